@@ -1,0 +1,24 @@
+Namespace Windows.Forms
+	Partial Public Class OptionalComboBox
+
+		Private components As System.ComponentModel.Container
+
+		Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+			If disposing Then
+				If Not (components Is Nothing) Then
+					components.Dispose()
+				End If
+			End If
+			MyBase.Dispose(disposing)
+		End Sub
+
+		' Required by the Windows Form Designer
+		Private Sub InitializeComponent()
+			' NOTE: The following procedure is required by the Windows Form Designer
+			' It can be modified using the Windows Form Designer. 
+			' Do not modify it using the code editor.
+			components = New System.ComponentModel.Container
+		End Sub
+
+	End Class
+End Namespace

@@ -1,0 +1,21 @@
+using System;
+using System.CodeDom.Compiler;
+
+namespace SEP
+{
+    [System.SerializableAttribute()]
+    [System.Xml.Serialization.XmlTypeAttribute(Namespace = "http://www.tordara-group.com/")]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.3038")]
+    public enum ResultSeverity
+    {
+
+        /// <remarks/>
+        Warning = 2,
+
+        /// <remarks/>
+        Info = 1,
+
+        /// <remarks/>
+        Error = 0,
+    }
+}

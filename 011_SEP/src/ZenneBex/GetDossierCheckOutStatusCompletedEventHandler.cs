@@ -1,0 +1,7 @@
+using System.CodeDom.Compiler;
+
+namespace ZenneBex
+{
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.3038")]
+    public delegate void GetDossierCheckOutStatusCompletedEventHandler(object sender, GetDossierCheckOutStatusCompletedEventArgs e);
+}

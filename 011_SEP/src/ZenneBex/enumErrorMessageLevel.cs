@@ -1,0 +1,24 @@
+using System;
+using System.CodeDom.Compiler;
+
+namespace ZenneBex
+{
+    [System.SerializableAttribute()]
+    [System.Xml.Serialization.XmlTypeAttribute(Namespace = "http://www.talsatro.com/TalsatroSoftwareServer")]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.3038")]
+    public enum enumErrorMessageLevel
+    {
+
+        /// <remarks/>
+        Warning = 1,
+
+        /// <remarks/>
+        Trace = 3,
+
+        /// <remarks/>
+        Error = 0,
+
+        /// <remarks/>
+        Message = 2,
+    }
+}

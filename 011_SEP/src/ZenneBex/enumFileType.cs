@@ -1,0 +1,21 @@
+using System;
+using System.CodeDom.Compiler;
+
+namespace ZenneBex
+{
+    [System.SerializableAttribute()]
+    [System.Xml.Serialization.XmlTypeAttribute(Namespace = "http://www.talsatro.com/TalsatroSoftwareServer")]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "2.0.50727.3038")]
+    public enum enumFileType
+    {
+
+        /// <remarks/>
+        DataSetDB = 1,
+
+        /// <remarks/>
+        All = 2,
+
+        /// <remarks/>
+        DataSet = 0,
+    }
+}

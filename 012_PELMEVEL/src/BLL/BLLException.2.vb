@@ -1,0 +1,23 @@
+Namespace BLL
+    ''' <summary>
+    ''' Unique-key violation at the business layer. The original exception is kept as the inner
+    ''' exception.
+    ''' </summary>
+    Public Class BLLUniqueConstraintException
+        Inherits BLLException
+        Public Sub New(ByVal message As String, ByVal innerException As Exception)
+            MyBase.New(message, innerException)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Carries only a message, with no inner exception.
+    ''' </summary>
+    Public Class BLLArgumentWarning
+        Inherits BLLException
+        Public Sub New(ByVal message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,930 @@
+using System;
+using ATL;
+
+internal partial class Module1
+{
+    internal static unsafe void ddm(void* _S1, uint _S1max, void* _S2, uint _N)
+    {
+        // memmove_s results 0 and 80 are both treated as success, so a truncated copy returns
+        // without raising. Result 12 raises a memory exception. Any other result raises an
+        // invalid-argument exception.
+        switch (memmove_s(_S1, _S1max, _S2, _N))
+        {
+            case 0:
+            case 80: return;
+            case 12:
+                AfxThrowMemoryException();
+                break;
+            default:
+                AfxThrowInvalidArgException();
+                break;
+        }
+        // This line is reached only after one of the throwing branches. It ensures the method
+        // never falls out of the switch without raising.
+        AfxThrowInvalidArgException();
+    }
+
+    internal static unsafe int ddn(CTreeCtrl* o, _TREEITEM* hItem) => SendMessageA(o->m_hWnd, 4363u, 9u, hItem);
+
+    internal static unsafe void ddp(CParamPage* o)
+    {
+    }
+
+    internal static unsafe void ddq(CParamPage* o)
+    {
+    }
+
+    internal static unsafe void ddr(CParamPage* o)
+    {
+    }
+
+    internal static unsafe void dds(CParamPage* o)
+    {
+    }
+
+    /// <summary>
+    /// Allocates 1808 bytes and constructs a CParamPage with 101 as its first argument. If
+    /// construction throws, the raw block is released through the unwind helper and the exception
+    /// is rethrown. If allocation returns null, null is returned.
+    /// </summary>
+    internal static unsafe CObject* ddt()
+    {
+        CParamPage* o = (CParamPage*)@new(1808u);
+        CParamPage* p;
+        try
+        {
+            p = o != null ? ddx(o, 101u, 0u) : null;
+        }
+        catch
+        {
+            ___CxxCallUnwindDelDtor((delegate*<void*, void>)&chs, o);
+            throw;
+        }
+        return (CObject*)p;
+    }
+
+    internal static unsafe CRuntimeClass* ddu() => exh();
+
+    /// <summary>
+    /// Binds three controls only. This page exchanges no value fields.
+    /// </summary>
+    internal static unsafe void dea(CParamPage* o, CDataExchange* pDX)
+    {
+        fixed (CComboBox* num = &o->m_ComboPays)
+            DDX_Control(pDX, 1006, (CWnd*)num);
+        fixed (CListCtrl* num1 = &o->m_ListSelect)
+            DDX_Control(pDX, 1005, (CWnd*)num1);
+        fixed (CListCtrl* num2 = &o->m_ListFields)
+            DDX_Control(pDX, 1013, (CWnd*)num2);
+    }
+
+    internal static unsafe AFX_MSGMAP* deb(CParamPage* o) => dec();
+
+    /// <summary>
+    /// Control bindings come first, followed by value bindings on the same IDs.
+    /// </summary>
+    internal static unsafe void dek(CParamSmtpDlg* o, CDataExchange* pDX)
+    {
+        fixed (CButton* num = &o->m_RadioBouton1)
+            DDX_Control(pDX, 1265, (CWnd*)num);
+        fixed (CButton* num1 = &o->m_RadioBouton2)
+            DDX_Control(pDX, 4360, (CWnd*)num1);
+        fixed (CIntEdit* num2 = &o->m_Edit_Delai)
+            DDX_IntEditControl(pDX, 4361, num2);
+        fixed (CEdit* num3 = &o->m_EditFieldPrenom)
+            DDX_Control(pDX, 4092, (CWnd*)num3);
+        fixed (CEdit* num4 = &o->m_EditFieldLogin)
+            DDX_Control(pDX, 4094, (CWnd*)num4);
+        fixed (CEdit* num5 = &o->m_EditFieldPassword)
+            DDX_Control(pDX, 4095, (CWnd*)num5);
+        fixed (CButton* num6 = &o->m_CheckReceiptAdvice)
+            DDX_Control(pDX, 4123, (CWnd*)num6);
+        fixed (CString* str = &o->m_sRadio1)
+            DDX_Text(pDX, 1265, (am*)str);
+        fixed (CString* str1 = &o->m_sRadio2)
+            DDX_Text(pDX, 4360, (am*)str1);
+        fixed (int* num7 = &o->m_Delai)
+            DDX_IntEditInt(pDX, 4361, num7);
+        fixed (CString* str2 = &o->m_EditPrenom)
+            DDX_Text(pDX, 4092, (am*)str2);
+        fixed (CString* str3 = &o->m_EditLogin)
+            DDX_Text(pDX, 4094, (am*)str3);
+        fixed (CString* str4 = &o->m_EditPassword)
+            DDX_Text(pDX, 4095, (am*)str4);
+        fixed (int* num8 = &o->m_Check)
+            DDX_Check(pDX, 4123, num8);
+    }
+
+    internal static unsafe AFX_MSGMAP* del(CParamSmtpDlg* o) => dem();
+
+    /// <summary>
+    /// Binds the controls and then the three text values. The user password, new password and user
+    /// name each share their control's ID.
+    /// </summary>
+    internal static unsafe void des(CPasswordDlg* o, CDataExchange* pDX)
+    {
+        fixed (CButton* num = &o->m_Check_Password_Change)
+            DDX_Control(pDX, 1165, (CWnd*)num);
+        fixed (CButton* num1 = &o->m_Edit_New_Password)
+            DDX_Control(pDX, 1000, (CWnd*)num1);
+        fixed (CButton* num2 = &o->m_Edit_User_Password)
+            DDX_Control(pDX, 1001, (CWnd*)num2);
+        fixed (CButton* num3 = &o->m_Edit_User_Name)
+            DDX_Control(pDX, 1002, (CWnd*)num3);
+        fixed (CString* str = &o->m_User_Password)
+            DDX_Text(pDX, 1001, (am*)str);
+        fixed (CString* str1 = &o->m_New_Password)
+            DDX_Text(pDX, 1000, (am*)str1);
+        fixed (CString* str2 = &o->m_User_Name)
+            DDX_Text(pDX, 1002, (am*)str2);
+    }
+
+    internal static unsafe AFX_MSGMAP* det(CPasswordDlg* o) => deu();
+
+    internal static unsafe int dex(CPEPage* o) => 1;
+
+    internal static unsafe void dfb(fo* o)
+    {
+        ekw((CObArray*)o);
+    }
+
+    internal static unsafe void dff(CPEBatchUpgradePage* o, CDataExchange* pDX)
+    {
+        fixed (CListCtrl* num15 = &o->m_ListSocietyItem)
+            DDX_Control(pDX, 1169, (CWnd*)num15);
+        fixed (CStatic* num16 = &o->m_PopupMenuButton)
+            DDX_Control(pDX, 1170, (CWnd*)num16);
+        fixed (CButton* num17 = &o->m_RunButton)
+            DDX_Control(pDX, 1171, (CWnd*)num17);
+        fixed (CButton* num18 = &o->m_MinusButton)
+            DDX_Control(pDX, 1194, (CWnd*)num18);
+        // The controls bound here depend on the batch kind. Kind 1259 binds six combo and check
+        // pairs, a job list and the plus button. Kind 1261 binds only the second primes field.
+        // Other kinds bind just the four shared controls above.
+        if (o->m_iBatch == 1259)
+        {
+            fixed (CComboBox* num = &o->m_CheckPrimesField)
+                DDX_Control(pDX, 1179, (CWnd*)num);
+            fixed (CComboBox* num1 = &o->m_CheckRecetteField)
+                DDX_Control(pDX, 1181, (CWnd*)num1);
+            fixed (CComboBox* num2 = &o->m_CheckRetenueField)
+                DDX_Control(pDX, 1180, (CWnd*)num2);
+            fixed (CComboBox* num3 = &o->m_CheckAssietteField)
+                DDX_Control(pDX, 1183, (CWnd*)num3);
+            fixed (CComboBox* num4 = &o->m_CheckBaseField)
+                DDX_Control(pDX, 1182, (CWnd*)num4);
+            fixed (CComboBox* num5 = &o->m_CheckInformations)
+                DDX_Control(pDX, 1184, (CWnd*)num5);
+            // Each check value is bound to the same ID as its combo control above. The two
+            // bindings for one ID must stay in step.
+            fixed (int* num6 = &o->m_UpdatePrimesField)
+                DDX_Check(pDX, 1179, num6);
+            fixed (int* num7 = &o->m_UpdateRecetteField)
+                DDX_Check(pDX, 1181, num7);
+            fixed (int* num8 = &o->m_UpdateRetenueField)
+                DDX_Check(pDX, 1180, num8);
+            fixed (int* num9 = &o->m_UpdateAssietteField)
+                DDX_Check(pDX, 1183, num9);
+            fixed (int* num10 = &o->m_UpdateBaseField)
+                DDX_Check(pDX, 1182, num10);
+            fixed (int* num11 = &o->m_UpdateInformations)
+                DDX_Check(pDX, 1184, num11);
+            fixed (CListCtrl* num12 = &o->m_ListJobCharacter)
+                DDX_Control(pDX, 1185, (CWnd*)num12);
+            fixed (CButton* num13 = &o->m_PlusButton)
+                DDX_Control(pDX, 1186, (CWnd*)num13);
+        }
+        if (o->m_iBatch == 1261)
+        {
+            fixed (CComboBox* num19 = &o->m_CheckPrimesField2)
+                DDX_Control(pDX, 1284, (CWnd*)num19);
+            fixed (int* num14 = &o->m_UpdatePrimesField2)
+                DDX_Check(pDX, 1284, num14);
+        }
+    }
+
+    internal static unsafe AFX_MSGMAP* dfg(CPEBatchUpgradePage* o) => dfh();
+
+    /// <summary>
+    /// Acts only when the society list reports a selected index of 0 or above. When nothing is
+    /// selected, pResult is left unset.
+    /// </summary>
+    internal static unsafe void dfl(CPEBatchUpgradePage* o, tagNMHDR* __unnamed000, int* pResult)
+    {
+        int num = SendMessageA(o->m_ListSocietyItem.m_hWnd, 4108u, uint.MaxValue, 3);
+        if (num >= 0)
+        {
+            dfn(o, num);
+            *pResult = 0;
+        }
+    }
+
+    internal static unsafe void dfm(CPEBatchUpgradePage* o, tagNMHDR* pNMHDR, int* pResult)
+    {
+        int num = SendMessageA(o->m_ListSocietyItem.m_hWnd, 4108u, uint.MaxValue, 3);
+        if (num >= 0)
+        {
+            // Only the space key toggles the selected row. Any other key still marks the
+            // notification as handled while a row is selected.
+            if (((tagLVKEYDOWN*)pNMHDR)->wVKey == 32)
+            {
+                dfn(o, num);
+            }
+            *pResult = 0;
+        }
+    }
+
+    internal static unsafe void dfp(CPEBatchUpgradePage* o) => dfo(o, 1);
+
+    internal static unsafe void dfq(CPEBatchUpgradePage* o) => dfo(o, 0);
+
+    /// <summary>
+    /// Chooses the report for the batch kind: 1258, 1259 or 1261. Any other kind leaves the report
+    /// name unchanged. Only kind 1259 uses a template outside the Admin folder.
+    /// </summary>
+    internal static unsafe void dfv(CPEBatchUpgradePage* o)
+    {
+        if (o->m_iBatch == 1258)
+        {
+            dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\BATCHUPG.RPT");
+            return;
+        }
+        if (o->m_iBatch == 1259)
+        {
+            dga(&o->m_CrystalReport).SetReportName(".\\Reports\\VERIFBATCH.RPT");
+            return;
+        }
+        if (o->m_iBatch != 1261)
+        {
+            return;
+        }
+        dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\BATCHDAT.RPT");
+    }
+
+    [System.Security.SecuritySafeCritical]
+    internal static unsafe PrintEngine.CCReport dga(dc* o)
+    {
+        // Recovers the managed report object from the GCHandle that the native wrapper stores. The
+        // handle must still be allocated when this is called.
+        return (PrintEngine.CCReport)((System.Runtime.InteropServices.GCHandle)new System.IntPtr(o->_nativeCCReport)).Target;
+    }
+
+    /// <summary>
+    /// Appends the element at the end of the array and returns the index it was given, which is the
+    /// size before insertion.
+    /// </summary>
+    internal static unsafe int dgb(fo* o, CBUSocietyList* newElement)
+    {
+        int num = ((CObArray*)o)->m_nSize;
+        eio((CObArray*)o, num, (CObject*)newElement);
+        return num;
+    }
+
+    internal static unsafe void dge(CBUSocietyList* o) => eze(&o->m_SocietyListData);
+
+    internal static unsafe void dgj(CPEHistoricPage* o, CDataExchange* pDX)
+    {
+        fixed (CComboBox* num = &o->m_ComboSortSelect)
+            DDX_Control(pDX, 1162, (CWnd*)num);
+        fixed (CComboBox* num1 = &o->m_Combo_authentified_field)
+            DDX_Control(pDX, 1163, (CWnd*)num1);
+        fixed (int* num2 = &o->m_Combosortindex)
+            DDX_CBIndex(pDX, 1162, num2);
+        fixed (int* num3 = &o->m_Combo_auth_index)
+            DDX_CBIndex(pDX, 1163, num3);
+    }
+
+    internal static unsafe AFX_MSGMAP* dgk(CPEHistoricPage* o) => dgl();
+
+    internal static unsafe void dgn(CPEHistoricPage* o) => ezk((CPropertyPage*)o);
+
+    internal static unsafe void dgo(CPEHistoricPage* o) => ezj((CPropertyPage*)o);
+
+    internal static unsafe int dgp(CPEHistoricPage* o) => 1;
+
+    internal static unsafe int dgq(CPEHistoricPage* o) => ezi((CPropertyPage*)o);
+
+    /// <summary>
+    /// The dialog data is saved first so that the combo index is current before the report is
+    /// chosen.
+    /// </summary>
+    internal static unsafe void dgu(CPEHistoricPage* o)
+    {
+        ehf((CWnd*)o, 1);
+        dgv(o);
+    }
+
+    /// <summary>
+    /// Chooses the history report from the authentication combo index. An index outside 0 to 2,
+    /// including -1 for no selection, keeps the previous report name.
+    /// </summary>
+    internal static unsafe void dgv(CPEHistoricPage* o)
+    {
+        switch (o->m_Combo_auth_index)
+        {
+            case 0: 
+            {
+                dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\HISTJRNL.RPT");
+                break;
+            }
+            case 1: 
+            {
+                dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\HISTUSER.RPT");
+                break;
+            }
+            case 2: 
+            {
+                dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\HISTDATE.RPT");
+                break;
+            }
+        }
+    }
+
+    /// <summary>
+    /// Remembers the selection, including -1 when nothing is selected. Follow-up work runs only for
+    /// a real item.
+    /// </summary>
+    internal static unsafe void dgx(CPEHistoricPage* o, tagNMHDR* pNMHDR, int* pResult)
+    {
+        int num = dgw(o);
+        o->m_nSelectedItem = num;
+        if (num != -1)
+        {
+            dgt(o);
+        }
+        *pResult = 0;
+    }
+
+    internal static unsafe CRuntimeClass* dgy() => dhx();
+
+    /// <summary>
+    /// The edit controls are bound before their double values on the same IDs. The values are held
+    /// in the page's own margin unit.
+    /// </summary>
+    internal static unsafe void dhd(CPEMarginsPage* o, CDataExchange* pDX)
+    {
+        fixed (CRealEdit* num = &o->m_LeftMargin)
+            DDX_RealEditControl(pDX, 1141, (CRealEdit*)num);
+        fixed (CRealEdit* num1 = &o->m_RightMargin)
+            DDX_RealEditControl(pDX, 1143, (CRealEdit*)num1);
+        fixed (CRealEdit* num2 = &o->m_TopMargin)
+            DDX_RealEditControl(pDX, 1140, (CRealEdit*)num2);
+        fixed (CRealEdit* num3 = &o->m_BottomMargin)
+            DDX_RealEditControl(pDX, 1142, (CRealEdit*)num3);
+        fixed (double* numPointer = &o->m_dUsLeftMargin)
+            DDX_RealEditDouble(pDX, 1141, numPointer);
+        fixed (double* numPointer1 = &o->m_dUsRightMargin)
+            DDX_RealEditDouble(pDX, 1143, numPointer1);
+        fixed (double* numPointer2 = &o->m_dUsTopMargin)
+            DDX_RealEditDouble(pDX, 1140, numPointer2);
+        fixed (double* numPointer3 = &o->m_dUsBottomMargin)
+            DDX_RealEditDouble(pDX, 1142, numPointer3);
+    }
+
+    /// <summary>
+    /// Converts a margin in inches to twips, at 1440 twips per inch, rounded to the nearest whole
+    /// twip. For example, 0.75 gives 1080. The result is cast to short, so any input above about
+    /// 22.75 inches no longer fits the range of a short.
+    /// </summary>
+    internal static unsafe short dhe(CPEMarginsPage* o, double dUs) => (short)(int)Round(dUs * 1440, 0);
+
+    /// <summary>
+    /// This is the inverse of the inch-to-twip conversion, kept to three decimals. For example,
+    /// 1080 twips gives 0.75, and 1000 twips gives 0.694.
+    /// </summary>
+    internal static unsafe double dhf(CPEMarginsPage* o, short nTwip) => Round((double)nTwip / 1440, 3);
+
+    /// <summary>
+    /// Converts a metric margin to twips using the factor 534.85, rounded to a whole twip. For
+    /// example, 2.0 gives 1070. Keep this factor identical to the one used in the reverse
+    /// conversion, or values will drift on every round trip.
+    /// </summary>
+    internal static unsafe short dhg(CPEMarginsPage* o, double dMetric) => (short)(int)Round(dMetric * 534.85, 0);
+
+    /// <summary>
+    /// This is the reverse of the metric conversion, kept to two decimals. For example, 1070 twips
+    /// gives 2.0. A round trip from 2.0 to 1070 and back to 2.0 is stable only because both
+    /// conversions share the same factor.
+    /// </summary>
+    internal static unsafe double dhh(CPEMarginsPage* o, short nTwip) => Round((double)nTwip / 534.85, 2);
+
+    /// <summary>
+    /// Sets up all four margin edits the same way for the current margin type. Two numbers are
+    /// chosen from the type: a first value of 4, 3 or 5, and a second value of 2, 2 or 0. Any type
+    /// other than 0 or 1 falls to the default branch. Every edit is then also given the bounds 0
+    /// and 99.
+    /// </summary>
+    internal static unsafe void dhi(CPEMarginsPage* o)
+    {
+        int num;
+        int num1;
+        switch (o->m_dwMarginType)
+        {
+            case 0: 
+            {
+                num = 4;
+                num1 = 2;
+                break;
+            }
+            case 1: 
+            {
+                num = 3;
+                num1 = 2;
+                break;
+            }
+            default:
+            {
+                num = 5;
+                num1 = 0;
+                break;
+            }
+        }
+        // The same three calls are applied to each margin in turn. If a margin edit is added, it
+        // needs all three calls, or its behaviour will differ from the others.
+        ezs(&o->m_LeftMargin, num);
+        ezr(&o->m_LeftMargin, num1);
+        ezq(&o->m_LeftMargin, 0, 99);
+        ezs(&o->m_RightMargin, num);
+        ezr(&o->m_RightMargin, num1);
+        ezq(&o->m_RightMargin, 0, 99);
+        ezs(&o->m_TopMargin, num);
+        ezr(&o->m_TopMargin, num1);
+        ezq(&o->m_TopMargin, 0, 99);
+        ezs(&o->m_BottomMargin, num);
+        ezr(&o->m_BottomMargin, num1);
+        ezq(&o->m_BottomMargin, 0, 99);
+    }
+
+    /// <summary>
+    /// Copies the page's margin values back into the shared parameter block. A null block is
+    /// ignored and nothing is written.
+    /// </summary>
+    internal static unsafe void dhk(CPEMarginsPage* o, CPEParam* pPEParam)
+    {
+        if (pPEParam != (CPEParam*)0)
+        {
+            pPEParam->nCommitLeftMargin = o->m_dUsLeftMargin;
+            pPEParam->nCommitRightMargin = o->m_dUsRightMargin;
+            pPEParam->nCommitTopMargin = o->m_dUsTopMargin;
+            pPEParam->nCommitBottomMargin = o->m_dUsBottomMargin;
+        }
+    }
+
+    /// <summary>
+    /// The page pointer is stored first, through the base call, and then tested instead of the
+    /// argument. Because the base call stores the same argument, this test is the same as a null
+    /// check on pPEParam.
+    /// </summary>
+    internal static unsafe void dhl(CPEMarginsPage* o, CPEParam* pPEParam)
+    {
+        did((CPEPage*)o, pPEParam);
+        if (o->m_PPEParam != (CPEParam*)0)
+        {
+            o->m_dUsLeftMargin = pPEParam->nCommitLeftMargin;
+            o->m_dUsRightMargin = pPEParam->nCommitRightMargin;
+            o->m_dUsTopMargin = pPEParam->nCommitTopMargin;
+            o->m_dUsBottomMargin = pPEParam->nCommitBottomMargin;
+        }
+    }
+
+    internal static unsafe AFX_MSGMAP* dhp(CPEMarginsPage* o) => dhq();
+
+    internal static unsafe int dhv(CPEPage* o) => 1;
+
+    internal static unsafe CRuntimeClass* dhw() => exh();
+
+    internal static unsafe AFX_MSGMAP* dib(CPEPage* o) => dic();
+
+    internal static unsafe void did(CPEPage* o, CPEParam* pPEParam) => o->m_PPEParam = pPEParam;
+
+    /// <summary>
+    /// Flags the parameter block with a value of 1 and does nothing when the block is null.
+    /// </summary>
+    internal static unsafe void die(CPEPage* o, CPEParam* pPEParam)
+    {
+        if (pPEParam != (CPEParam*)0)
+        {
+            pPEParam->dwDown = 1;
+        }
+    }
+
+    internal static unsafe int dig(CPEPage* o)
+    {
+        ehy((CDialog*)o);
+        return 1;
+    }
+
+    internal static unsafe void dih(COleDateTime* o, COleDateTime.DateTimeStatus status) => o->m_status = status;
+
+    internal static unsafe CRuntimeClass* dii() => dhx();
+
+    /// <summary>
+    /// The page combo value uses an exact string match. The record fields bind as plain text to IDs
+    /// that have no control member.
+    /// </summary>
+    internal static unsafe void din(CPEPrintPage* o, CDataExchange* pDX)
+    {
+        fixed (CComboBox* num = &o->m_ComboPagePrint)
+            DDX_Control(pDX, 1149, (CWnd*)num);
+        fixed (CComboBox* num1 = &o->m_ComboRecordPrint)
+            DDX_Control(pDX, 1150, (CWnd*)num1);
+        fixed (CString* num2 = &o->m_sComboPage)
+            DDX_CBStringExact(pDX, 1149, (am*)num2);
+        fixed (CString* str = &o->m_sFirstRecord)
+            DDX_Text(pDX, 1154, (am*)str);
+        fixed (CString* str1 = &o->m_sRecordMonth)
+            DDX_Text(pDX, 1151, (am*)str1);
+        fixed (CString* str2 = &o->m_sRecordYear)
+            DDX_Text(pDX, 1152, (am*)str2);
+        fixed (CString* str3 = &o->m_sLastRecord)
+            DDX_Text(pDX, 1153, (am*)str3);
+    }
+
+    /// <summary>
+    /// Copies the selected page-print text from the page into the parameter block. The argument
+    /// order of ehs here is the reverse of the one used in the load method below.
+    /// </summary>
+    internal static unsafe void dit(CPEPrintPage* o, CPEParam* pPEParam)
+    {
+        if (pPEParam != (CPEParam*)0)
+        {
+            ehs((am*)&pPEParam->chPrint, (am*)&o->m_sComboPage);
+        }
+    }
+
+    /// <summary>
+    /// Attaches the parameter block and then loads the page-print text from it. Nothing is loaded
+    /// when the block is null.
+    /// </summary>
+    internal static unsafe void diu(CPEPrintPage* o, CPEParam* pPEParam)
+    {
+        did((CPEPage*)o, pPEParam);
+        if (o->m_PPEParam != (CPEParam*)0)
+        {
+            ehs((am*)&o->m_sComboPage, (am*)&o->m_PPEParam->chPrint);
+        }
+    }
+
+    internal static unsafe AFX_MSGMAP* dix(CPEPrintPage* o) => diy();
+
+    internal static unsafe AFX_MSGMAP* djm(CPESheet* o) => djn();
+
+    [System.Security.SecuritySafeCritical]
+    internal static unsafe PrintEngine.CCReport djr(dc* o)
+    {
+        return (PrintEngine.CCReport)((System.Runtime.InteropServices.GCHandle)new System.IntPtr(o->_nativeCCReport)).Target;
+    }
+
+    internal static unsafe void djv(CPESocietyPage* o, CDataExchange* pDX)
+    {
+        fixed (CComboBox* num = &o->m_ComboSociety)
+            DDX_Control(pDX, 1152, (CWnd*)num);
+        fixed (int* num1 = &o->m_Combosocietyindex)
+            DDX_CBIndex(pDX, 1152, num1);
+        fixed (CComboBox* num2 = &o->m_ComboUser)
+            DDX_Control(pDX, 1153, (CWnd*)num2);
+        fixed (int* num3 = &o->m_ComboUserindex)
+            DDX_CBIndex(pDX, 1153, num3);
+        fixed (CComboBox* num4 = &o->m_ComboGroupe)
+            DDX_Control(pDX, 1157, (CWnd*)num4);
+        fixed (CComboBox* num5 = &o->m_ComboUserGroup)
+            DDX_Control(pDX, 1158, (CWnd*)num5);
+        fixed (int* num6 = &o->m_Combogroupeindex)
+            DDX_CBIndex(pDX, 1157, num6);
+        fixed (int* num7 = &o->m_Combousergroupeindex)
+            DDX_CBIndex(pDX, 1158, num7);
+        fixed (CComboBox* num8 = &o->m_ComboOperationType)
+            DDX_Control(pDX, 1156, (CWnd*)num8);
+        fixed (CStatic* num9 = &o->m_Societyname)
+            DDX_Control(pDX, 1159, (CWnd*)num9);
+        fixed (CStatic* num10 = &o->m_Usergroupe)
+            DDX_Control(pDX, 1160, (CWnd*)num10);
+        fixed (CString* str = &o->m_OperationType)
+            DDX_Text(pDX, 1156, (am*)str);
+        fixed (CString* str1 = &o->m_Society_displayname)
+            DDX_Text(pDX, 1159, (am*)str1);
+        fixed (CString* str2 = &o->m_UserGroup_displayname)
+            DDX_Text(pDX, 1160, (am*)str2);
+    }
+
+    internal static unsafe AFX_MSGMAP* djw(CPESocietyPage* o) => djx();
+
+    /// <summary>
+    /// Base initialisation runs first so that the controls exist before the combos are filled and
+    /// selected. The society combo restores its saved index, and the user combo starts at index 0.
+    /// </summary>
+    internal static unsafe int djy(CPESocietyPage* o)
+    {
+        dig((CPEPage*)o);
+        SetTextCombo(&o->m_ComboSociety, 205);
+        SendMessageA(o->m_ComboSociety.m_hWnd, 334u, (uint)o->m_Combosocietyindex, 0);
+        SetTextCombo(&o->m_ComboUser, 183);
+        SendMessageA(o->m_ComboUser.m_hWnd, 334u, 0u, 0);
+        // The controls are updated before the report is chosen, matching the order used in the
+        // change handlers.
+        dkh(o);
+        dkg(o);
+        return 1;
+    }
+
+    internal static unsafe void djz(CPESocietyPage* o) => ezk((CPropertyPage*)o);
+
+    internal static unsafe void dka(CPESocietyPage* o) => ezj((CPropertyPage*)o);
+
+    internal static unsafe int dkc(CPESocietyPage* o) => ezi((CPropertyPage*)o);
+
+    /// <summary>
+    /// Both change handlers save the dialog data before refreshing, so the indexes they read are
+    /// current.
+    /// </summary>
+    internal static unsafe void dke(CPESocietyPage* o)
+    {
+        ehf((CWnd*)o, 1);
+        dkh(o);
+    }
+
+    internal static unsafe void dkf(CPESocietyPage* o)
+    {
+        ehf((CWnd*)o, 1);
+        dkh(o);
+    }
+
+    /// <summary>
+    /// Chooses the company report from the combo index. Values outside 0 to 2 keep the previous
+    /// report name.
+    /// </summary>
+    internal static unsafe void dkg(CPESocietyPage* o)
+    {
+        switch (o->m_Combosocietyindex)
+        {
+            case 0: 
+            {
+                dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\Society.RPT");
+                break;
+            }
+            case 1: 
+            {
+                dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\SocietyGroup.RPT");
+                break;
+            }
+            case 2: 
+            {
+                dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\SocietyUser.RPT");
+                break;
+            }
+        }
+    }
+
+    internal static unsafe void dkp(CPEUsersPage* o, CDataExchange* pDX)
+    {
+        fixed (CComboBox* num = &o->m_ComboGroupe)
+            DDX_Control(pDX, 1152, (CWnd*)num);
+        fixed (CComboBox* num1 = &o->m_ComboUserGroup)
+            DDX_Control(pDX, 1153, (CWnd*)num1);
+        fixed (int* num2 = &o->m_Comboindex_type)
+            DDX_CBIndex(pDX, 1152, num2);
+        fixed (CComboBox* num3 = &o->m_ComboAccessType)
+            DDX_Control(pDX, 1157, (CWnd*)num3);
+        fixed (CComboBox* num4 = &o->m_ComboCompuType)
+            DDX_Control(pDX, 1158, (CWnd*)num4);
+        fixed (int* num5 = &o->m_Comboindex_access)
+            DDX_CBIndex(pDX, 1157, num5);
+        fixed (int* num6 = &o->m_Comboindex_authentif)
+            DDX_CBIndex(pDX, 1158, num6);
+        fixed (CComboBox* num7 = &o->m_ComboOperationType)
+            DDX_Control(pDX, 1156, (CWnd*)num7);
+        fixed (CStatic* num8 = &o->m_Credentialname)
+            DDX_Control(pDX, 1159, (CWnd*)num8);
+        fixed (CStatic* num9 = &o->m_Usergroupname)
+            DDX_Control(pDX, 1160, (CWnd*)num9);
+        fixed (CString* str = &o->m_OperationType)
+            DDX_Text(pDX, 1156, (am*)str);
+        fixed (CString* str1 = &o->m_userGroup_displayname)
+            DDX_Text(pDX, 1159, (am*)str1);
+        fixed (CString* str2 = &o->m_UserCredential_displayname)
+            DDX_Text(pDX, 1160, (am*)str2);
+    }
+
+    internal static unsafe AFX_MSGMAP* dkq(CPEUsersPage* o) => dkr();
+
+    /// <summary>
+    /// The group combo restores its saved type index, and the user-group combo starts with ely
+    /// called with 0.
+    /// </summary>
+    internal static unsafe int dks(CPEUsersPage* o)
+    {
+        dig((CPEPage*)o);
+        SetTextCombo(&o->m_ComboGroupe, 61656);
+        SendMessageA(o->m_ComboGroupe.m_hWnd, 334u, (uint)o->m_Comboindex_type, 0);
+        ely((CWnd*)&o->m_ComboUserGroup, 0);
+        dla(o);
+        dkz(o);
+        return 1;
+    }
+
+    internal static unsafe void dkt(CPEUsersPage* o) => ezk((CPropertyPage*)o);
+
+    internal static unsafe void dku(CPEUsersPage* o) => ezj((CPropertyPage*)o);
+
+    internal static unsafe int dkw(CPEUsersPage* o) => ezi((CPropertyPage*)o);
+
+    /// <summary>
+    /// Saves the dialog data first so that the refresh sees the current type index.
+    /// </summary>
+    internal static unsafe void dky(CPEUsersPage* o)
+    {
+        ehf((CWnd*)o, 1);
+        dla(o);
+    }
+
+    /// <summary>
+    /// Type 0 selects the group report and type 1 the users report. Any other type leaves the
+    /// report name unchanged.
+    /// </summary>
+    internal static unsafe void dkz(CPEUsersPage* o)
+    {
+        int comboindexType = o->m_Comboindex_type;
+        if (comboindexType == 0)
+        {
+            dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\GROUP.RPT");
+            return;
+        }
+        if (comboindexType != 1)
+        {
+            return;
+        }
+        dga(&o->m_CrystalReport).SetReportName(".\\Reports\\Admin\\USERS.RPT");
+    }
+
+    internal static unsafe void dlh(CPWDCompanyWebDlg* o, CDataExchange* pDX)
+    {
+        fixed (CEdit* num = &o->m_EditFieldReference)
+            DDX_Control(pDX, 1254, (CWnd*)num);
+        fixed (CEdit* num1 = &o->m_EditFieldLogin)
+            DDX_Control(pDX, 1255, (CWnd*)num1);
+        fixed (CEdit* num2 = &o->m_EditFieldPassword)
+            DDX_Control(pDX, 1256, (CWnd*)num2);
+        fixed (CString* str = &o->m_EditReference)
+            DDX_Text(pDX, 1254, (am*)str);
+        fixed (CString* str1 = &o->m_EditLogin)
+            DDX_Text(pDX, 1255, (am*)str1);
+        fixed (CString* str2 = &o->m_EditPassword)
+            DDX_Text(pDX, 1256, (am*)str2);
+    }
+
+    internal static unsafe AFX_MSGMAP* dli(CPWDCompanyWebDlg* o) => dlj();
+
+    internal static unsafe void dlp(CPWDMyJallavioDlg* o, CDataExchange* pDX)
+    {
+        fixed (CEdit* num = &o->m_EditFieldReference)
+            DDX_Control(pDX, 1254, (CWnd*)num);
+        fixed (CEdit* num1 = &o->m_EditFieldLogin)
+            DDX_Control(pDX, 1255, (CWnd*)num1);
+        fixed (CEdit* num2 = &o->m_EditFieldPassword)
+            DDX_Control(pDX, 1256, (CWnd*)num2);
+        fixed (CString* str = &o->m_EditReference)
+            DDX_Text(pDX, 1254, (am*)str);
+        fixed (CString* str1 = &o->m_EditLogin)
+            DDX_Text(pDX, 1255, (am*)str1);
+        fixed (CString* str2 = &o->m_EditPassword)
+            DDX_Text(pDX, 1256, (am*)str2);
+    }
+
+    internal static unsafe AFX_MSGMAP* dlq(CPWDMyJallavioDlg* o) => dlr();
+
+    internal static unsafe CRuntimeClass* dlu() => elb();
+
+    internal static unsafe void dlz(CPWDPROSCANWebserviceDlg* o, CDataExchange* pDX)
+    {
+        fixed (CEdit* num = &o->m_EditFieldReference)
+            DDX_Control(pDX, 1254, (CWnd*)num);
+        fixed (CEdit* num1 = &o->m_EditFieldLogin)
+            DDX_Control(pDX, 1255, (CWnd*)num1);
+        fixed (CEdit* num2 = &o->m_EditFieldPassword)
+            DDX_Control(pDX, 1256, (CWnd*)num2);
+        fixed (CString* str = &o->m_EditReference)
+            DDX_Text(pDX, 1254, (am*)str);
+        fixed (CString* str1 = &o->m_EditLogin)
+            DDX_Text(pDX, 1255, (am*)str1);
+        fixed (CString* str2 = &o->m_EditPassword)
+            DDX_Text(pDX, 1256, (am*)str2);
+    }
+
+    internal static unsafe AFX_MSGMAP* dma(CPWDPROSCANWebserviceDlg* o) => dmb();
+
+    internal static unsafe void dme(CPWDPROSCANWebserviceDlg* o) => exv((CDialog*)o);
+
+    /// <summary>
+    /// Binds six controls, but only five text values. ID 1295 has a control and no text field.
+    /// </summary>
+    internal static unsafe void dmi(CPWDRemunerationUCMDlg* o, CDataExchange* pDX)
+    {
+        fixed (CEdit* num = &o->m_EditFieldReference)
+            DDX_Control(pDX, 1254, (CWnd*)num);
+        fixed (CEdit* num1 = &o->m_EditFieldLogin)
+            DDX_Control(pDX, 1255, (CWnd*)num1);
+        fixed (CEdit* num2 = &o->m_EditFieldPassword)
+            DDX_Control(pDX, 1256, (CWnd*)num2);
+        fixed (CEdit* num3 = &o->m_EditFieldDesignation)
+            DDX_Control(pDX, 1257, (CWnd*)num3);
+        fixed (CEdit* num4 = &o->m_EditFieldAddress)
+            DDX_Control(pDX, 1294, (CWnd*)num4);
+        fixed (CEdit* num5 = &o->m_EditFieldAddress2)
+            DDX_Control(pDX, 1295, (CWnd*)num5);
+        fixed (CString* str = &o->m_EditReference)
+            DDX_Text(pDX, 1254, (am*)str);
+        fixed (CString* str1 = &o->m_EditLogin)
+            DDX_Text(pDX, 1255, (am*)str1);
+        fixed (CString* str2 = &o->m_EditPassword)
+            DDX_Text(pDX, 1256, (am*)str2);
+        fixed (CString* str3 = &o->m_EditDesignation)
+            DDX_Text(pDX, 1257, (am*)str3);
+        fixed (CString* str4 = &o->m_EditAddress)
+            DDX_Text(pDX, 1294, (am*)str4);
+    }
+
+    internal static unsafe AFX_MSGMAP* dmj(CPWDRemunerationUCMDlg* o) => dmk();
+
+    internal static unsafe void dmr(CPWDSePDlg* o, CDataExchange* pDX)
+    {
+        fixed (CEdit* num = &o->m_EditFieldReference)
+            DDX_Control(pDX, 1254, (CWnd*)num);
+        fixed (CEdit* num1 = &o->m_EditFieldLogin)
+            DDX_Control(pDX, 1255, (CWnd*)num1);
+        fixed (CEdit* num2 = &o->m_EditFieldPassword)
+            DDX_Control(pDX, 1256, (CWnd*)num2);
+        fixed (CString* str = &o->m_EditReference)
+            DDX_Text(pDX, 1254, (am*)str);
+        fixed (CString* str1 = &o->m_EditLogin)
+            DDX_Text(pDX, 1255, (am*)str1);
+        fixed (CString* str2 = &o->m_EditPassword)
+            DDX_Text(pDX, 1256, (am*)str2);
+    }
+
+    internal static unsafe AFX_MSGMAP* dms(CPWDSePDlg* o) => dmt();
+
+    internal static unsafe CRuntimeClass* dmw() => elb();
+
+    /// <summary>
+    /// Only text values are bound for the two password IDs, together with the logo control.
+    /// </summary>
+    internal static unsafe void dnb(CPwdSQLDlg* o, CDataExchange* pDX)
+    {
+        fixed (CStatic* num = &o->m_Logo)
+            DDX_Control(pDX, 1164, (CWnd*)num);
+        fixed (CString* str = &o->m_Edit_New_Password)
+            DDX_Text(pDX, 3172, (am*)str);
+        fixed (CString* str1 = &o->m_Edit_User_Password)
+            DDX_Text(pDX, 2725, (am*)str1);
+    }
+
+    internal static unsafe AFX_MSGMAP* dnc(CPwdSQLDlg* o) => dnd();
+
+    /// <summary>
+    /// Chooses the logo bitmap by product ID: resource 158 for product 2, and 137 for every other
+    /// product. The bitmap is attached to the GDI object, and its handle is then sent to the logo
+    /// control.
+    /// </summary>
+    internal static unsafe int dne(CPwdSQLDlg* o)
+    {
+        ehy((CDialog*)o);
+        uint productID = GetProductID();
+        switch (productID)
+        {
+            case 2:
+            {
+                eod((CGdiObject*)&o->BmUnknown, (void*)LoadBitmapW(AfxFindResourceHandle(158, 2), 158));
+                break;
+            }
+            default:
+            {
+                eod((CGdiObject*)&o->BmUnknown, (void*)LoadBitmapW(AfxFindResourceHandle(137, 2), 137));
+                break;
+            }
+        }
+        void* hBitmap = o->BmUnknown.m_hObject;
+        SendMessageA(o->m_Logo.m_hWnd, 370u, 0u, hBitmap);
+        // Loads the member values into the controls after the logo is set.
+        ehf((CWnd*)o, 0);
+        return 1;
+    }
+
+    /// <summary>
+    /// Saves the control values into members before the base OK handling closes the dialog.
+    /// </summary>
+    internal static unsafe void dnf(CPwdSQLDlg* o)
+    {
+        ehf((CWnd*)o, 1);
+        ehe((CDialog*)o);
+    }
+
+    internal static unsafe CRuntimeClass* dng() => epf();
+
+    internal static unsafe void dnk(CRightsItem* o) => eib((am*)&o->m_sFormInt);
+
+    internal static unsafe CRuntimeClass* dnl() => ept();
+
+    internal static unsafe void dns(CRightsModel* o) => doj(o, 1);
+
+    internal static unsafe void dnt(CRightsModel* o) => doj(o, 0);
+}
