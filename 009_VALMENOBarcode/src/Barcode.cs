@@ -34,6 +34,15 @@ namespace VALMENO.Barcode
 		public Rectangle BoundingRect { get { return m_Rect; } }
 		public override string ToString(){ return BarcodeString;}
 		#endregion
+
+		internal Barcode(string text, byte[] data, BarcodeType type, BarcodeDirection dir, Point bs1, Point bs2, Point be1, Point be2, int page)
+		{
+			m_BarcodeString = text; m_BarcodeData = data; m_Type = type; m_Dir = dir;
+			m_BoundStart1 = bs1; m_BoundStart2 = bs2; m_BoundEnd1 = be1; m_BoundEnd2 = be2; m_Page = page;
+			int l = Math.Min(Math.Min(bs1.X, bs2.X), Math.Min(be1.X, be2.X)), t = Math.Min(Math.Min(bs1.Y, bs2.Y), Math.Min(be1.Y, be2.Y));
+			int r = Math.Max(Math.Max(bs1.X, bs2.X), Math.Max(be1.X, be2.X)), b = Math.Max(Math.Max(bs1.Y, bs2.Y), Math.Max(be1.Y, be2.Y));
+			m_Rect = Rectangle.FromLTRB(l, t, r, b);
+		}
 	}
 
 	/// <summary>
