@@ -826,8 +826,10 @@ namespace Weldetec.Software.eInvoicing.External_Classes
                                 _eInvoiceParam.EInvoicingHeader.AdditionalDocumentReferenceIDAttachment_byte = new Byte[i];
                                 // ReadContentAsBase64 moves the reader past the text it consumes.
                                 // The bytes are copied into the buffer from index 0, and the array
-                                // keeps the length set above.
-                                reader.ReadContentAsBase64(_eInvoiceParam.EInvoicingHeader.AdditionalDocumentReferenceIDAttachment_byte, 0, _eInvoiceParam.EInvoicingHeader.AdditionalDocumentReferenceIDAttachment_byte.Length);
+                                // is then cut to the number of bytes decoded.
+                                Byte[] attachment = _eInvoiceParam.EInvoicingHeader.AdditionalDocumentReferenceIDAttachment_byte;
+                                Array.Resize(ref attachment, reader.ReadContentAsBase64(attachment, 0, attachment.Length));
+                                _eInvoiceParam.EInvoicingHeader.AdditionalDocumentReferenceIDAttachment_byte = attachment;
                                 break;
                             }
                             break;
