@@ -14,11 +14,11 @@ Namespace DAL
 		' without alias
 
 		Public Function Add(ByVal columnName As String) As SelectClause
-			Return Add(New Identifier(columnName), Nothing)
+			Return Add(New Identifier(columnName), CType(Nothing, Identifier))
 		End Function
 
 		Public Function Add(ByVal expression As IToken) As SelectClause
-			Return Add(expression, Nothing)
+			Return Add(expression, CType(Nothing, Identifier))
 		End Function
 
 		' with alias
@@ -50,7 +50,7 @@ Namespace DAL
 		' Add astrix (*) for all columns
 
 		Public Function AddAstrix() As SelectClause
-			Add(New Keyword("*"), Nothing)
+			Add(New Keyword("*"), CType(Nothing, Identifier))
 
             Return Me
         End Function
@@ -70,7 +70,7 @@ Namespace DAL
 
 		Public Function AddMin(ByVal fieldName As String) As SelectClause
 			' fieldName is inserted as raw text inside min(), not as an identifier.
-			Add(New Keyword("min(" + fieldName + ")"), Nothing)
+			Add(New Keyword("min(" + fieldName + ")"), CType(Nothing, Identifier))
 
             Return Me
         End Function
@@ -82,7 +82,7 @@ Namespace DAL
         End Function
 
 		Public Function AddMax(ByVal fieldName As String) As SelectClause
-			Add(New Keyword("max(" + fieldName + ")"), Nothing)
+			Add(New Keyword("max(" + fieldName + ")"), CType(Nothing, Identifier))
 
             Return Me
         End Function
@@ -96,7 +96,7 @@ Namespace DAL
         ' Add count(*)
 
         Public Function AddCount() As SelectClause
-			Add(New Keyword("count(*)"), Nothing)
+			Add(New Keyword("count(*)"), CType(Nothing, Identifier))
 
 			Return Me
 		End Function
@@ -105,7 +105,7 @@ Namespace DAL
 		''' tableNameOrAlias is not used, so this renders the same count(*) as AddCount().
 		''' </summary>
 		Public Function AddCount(ByVal tableNameOrAlias As String) As SelectClause
-            Add(New Keyword("count(*)"), Nothing)
+            Add(New Keyword("count(*)"), CType(Nothing, Identifier))
 
             Empty = False
             Return Me
