@@ -896,6 +896,7 @@ namespace XMultiViewer
             try
             {
                 // The picture box is repositioned whenever the window size changes.
+                if (_Utils == null) return;
                 _Utils.RecalcPageLocation(ref _PictureBox);
             }
             catch (UnexpectedViewException ex)

@@ -43,9 +43,9 @@ namespace XMultiViewer
 
                 pdfDoc.RenderPage(System.IntPtr.Zero);
 
-                // The 16-bit RGB555 format uses 2 bytes per pixel, so a 612 x 792 page takes about
-                // 970 KB.
-                Bitmap bitmap = new Bitmap(pdfDoc.PageWidth, pdfDoc.PageHeight, PixelFormat.Format16bppRgb555);
+                // The 32-bit RGB format uses 4 bytes per pixel, so a 612 x 792 page takes about
+                // 1.9 MB.
+                Bitmap bitmap = new Bitmap(pdfDoc.PageWidth, pdfDoc.PageHeight, PixelFormat.Format32bppRgb);
                 // Client bounds match the bitmap so the whole page lands inside the device
                 // context.
                 pdfDoc.ClientBounds = new Rectangle(0, 0, pdfDoc.PageWidth, pdfDoc.PageHeight);

@@ -1,0 +1,26 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace Host
+{
+    static partial class Program
+    {
+        /// <summary>view [--lang=fr|nl|en] FILE...: part 001's XViewer on the files (language 0=FR, 1=NL, 2=EN; product 0).</summary>
+        static int Verb_view(string[] args)
+        {
+            var viewer = new XMultiViewer.XViewer(ViewerLanguage(ref args), false, 0) { ViewFileName = true };
+            foreach (var file in args) viewer.AddFile(file);
+            Application.Run(viewer);
+            if (viewer.InError) Console.Error.WriteLine(viewer.ErrorMessage);
+            return viewer.InError ? 1 : 0;
+        }
+
+        static int ViewerLanguage(ref string[] args)
+        {
+            var option = args.FirstOrDefault(a => a.StartsWith("--lang="));
+            args = args.Where(a => a != option).ToArray();
+            return option == null ? 2 : Array.IndexOf(new[] { "fr", "nl", "en" }, option.Substring(7).ToLower());
+        }
+    }
+}
