@@ -144,7 +144,7 @@ Public Class BOManager
             ' The unwrapped id.Value is passed, so the same constructor as FindId(Object) is
             ' chosen.
             Return CType(_type.InvokeMember(Nothing, BindingFlags.CreateInstance, Nothing, Nothing, New Object() {id.Value}), BOBase)
-        Catch e As BLLRecordNotFoundException
+        Catch e As TargetInvocationException When TypeOf e.InnerException Is BLLRecordNotFoundException
             Return Nothing
         End Try
     End Function
@@ -152,7 +152,7 @@ Public Class BOManager
     Public Overridable Function FindId(ByVal id As IOptionalValue, ByVal crud As CrudBase) As BOBase
         Try
             Return CType(_type.InvokeMember(Nothing, BindingFlags.CreateInstance, Nothing, Nothing, New Object() {id.Value, crud}), BOBase)
-        Catch e As BLLRecordNotFoundException
+        Catch e As TargetInvocationException When TypeOf e.InnerException Is BLLRecordNotFoundException
             Return Nothing
         End Try
     End Function
@@ -162,7 +162,7 @@ Public Class BOManager
             ' Builds the object through the type's constructor taking the id; only
             ' BLLRecordNotFoundException is caught, others reach the caller.
             Return CType(_type.InvokeMember(Nothing, BindingFlags.CreateInstance, Nothing, Nothing, New Object() {id}), BOBase)
-        Catch e As BLLRecordNotFoundException
+        Catch e As TargetInvocationException When TypeOf e.InnerException Is BLLRecordNotFoundException
             Return Nothing
         End Try
     End Function
@@ -171,7 +171,7 @@ Public Class BOManager
         Try
             ' Uses the constructor taking the id followed by a CrudBase.
             Return CType(_type.InvokeMember(Nothing, BindingFlags.CreateInstance, Nothing, Nothing, New Object() {id, crud}), BOBase)
-        Catch e As BLLRecordNotFoundException
+        Catch e As TargetInvocationException When TypeOf e.InnerException Is BLLRecordNotFoundException
             Return Nothing
         End Try
     End Function

@@ -48,14 +48,14 @@ Namespace DAL
         End Function
 
         Protected Overrides Function CreateDataAdapter(ByVal cmd As System.Data.IDbCommand) As System.Data.IDataAdapter
-            Return New MySql.Data.MySqlClient.MySqlDataAdapter(CType(cmd, MySql.Data.MySqlClient.MySqlCommand))
+            Return New System.Data.Odbc.OdbcDataAdapter(CType(cmd, System.Data.Odbc.OdbcCommand))
         End Function
         ''' <summary>
         ''' The command gets this connection, its timeout and any open transaction before the fill.
         ''' </summary>
         Public Overrides Function ExecuteDataTable(ByVal cmd As System.Data.IDbCommand) As System.Data.DataTable
             Dim table As New System.Data.DataTable
-            Dim adapter As MySql.Data.MySqlClient.MySqlDataAdapter = CType(CreateDataAdapter(cmd), MySql.Data.MySqlClient.MySqlDataAdapter)
+            Dim adapter As System.Data.Odbc.OdbcDataAdapter = CType(CreateDataAdapter(cmd), System.Data.Odbc.OdbcDataAdapter)
 
             cmd.Connection = Connection
             cmd.CommandTimeout = CommandTimeout
@@ -76,12 +76,11 @@ Namespace DAL
         End Function
 
         ''' <summary>
-        ''' Maps MySQL error 1062 to UniqueConstraintException. Every other error, MySQL or not,
-        ''' becomes a plain DALException.
+        ''' Maps MySQL error 1062 to UniqueConstraintException. Every other error gets the ODBC
+        ''' base translation, which maps native error 1062 the same way.
         ''' </summary>
         Protected Overrides Function Translate(ByVal e As Exception, ByVal cmd As System.Data.IDbCommand) As DALException
-            ' The base result is discarded; this method always builds its own exception.
-            MyBase.Translate(e, cmd)
+            Dim translated As DALException = MyBase.Translate(e, cmd)
             Dim myex As MySql.Data.MySqlClient.MySqlException = TryCast(e, MySql.Data.MySqlClient.MySqlException)
             If Not myex Is Nothing Then
                 Select Case myex.Number
@@ -89,7 +88,7 @@ Namespace DAL
                         Return New UniqueConstraintException(e.Message, e)
                 End Select
             End If
-            Return New DALException(e.Message, e)
+            Return translated
 
         End Function
 

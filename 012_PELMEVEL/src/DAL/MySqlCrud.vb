@@ -16,7 +16,9 @@ Namespace DAL
 
         Public Overrides Sub Create(ByVal metaObject As MetaData.MetaObject, ByVal fieldValues As BLL.FieldValueCollection)
             ' LAST_INSERT_ID is kept per session, so it must be read on the same session right
-            ' after the insert.
+            ' after the insert: a transaction keeps the connection open between the two.
+            Me.Connection.BeginTransaction()
+            Try
             MyBase.Create(metaObject, fieldValues)
 
             Dim pk As MetaData.MetaField = metaObject.MetaFields.GetPrimaryKey
@@ -27,6 +29,9 @@ Namespace DAL
                 fieldValues(pk.PropertyName).OriginalValue = _
                     New BLL.OptionalInt(Convert.ToInt32(select1.ExecuteScalar(0)))
             End If
+            Finally
+                Me.Connection.CommitTransaction()
+            End Try
 
         End Sub
     End Class
