@@ -3942,8 +3942,9 @@ namespace Weldetec.Software.eInvoicing.External_Classes
             {
 
                 // Runs before anything is written. The header subtotals written under TaxTotal
-                // come from ListHeaderTaxSubTotal.
-                _eInvoiceParam.UpdateHeaderTaxSubTotal();  
+                // come from ListHeaderTaxSubTotal; a header read from a file already holds them.
+                if (_eInvoiceParam.EInvoicingHeader.ListHeaderTaxSubTotal.Count == 0)
+                    _eInvoiceParam.UpdateHeaderTaxSubTotal();  
 
                 // Write the start element and the root element.
                 if (_eInvoiceParam.EInvoicingHeader.InvoiceTypeCode == "380")
