@@ -34,7 +34,7 @@ Namespace WebScan.Lib
         ''' ignored and the data file is read instead. Returns False only when that file is missing.
         ''' </summary>
         Public Shared Function LoadTemplateField(ByVal obInvoiceFieldDS As DataTable, ByVal obInvoiceTableColumnDS As DataTable) As Boolean
-            Dim stInvoiceFieldsFilePath As String = Application.StartupPath & "\DB\TTemplateField.xml"
+            Dim stInvoiceFieldsFilePath As String = Path.Combine(Application.StartupPath, "DB", "TTemplateField.xml")
             Dim obInvoiceFieldsDB As New TTemplateFields()
 
             If Not obInvoiceFieldDS Is Nothing _

@@ -1,0 +1,57 @@
+' The project's string resources (My.Resources): field, column and table names of the generic
+' document trainer (GenericFieldMgr) and the display names of the field data types
+' (FieldDataTypeNames). Each header field has an internal name, a display name and a database name.
+Namespace My.Resources
+    Friend Module Resources
+        Friend Const str_invoice_no As String = "InvoiceNo"
+        Friend Const str_invoice_no_display As String = "Invoice no."
+        Friend Const str_invoice_no_db As String = "invoice_no"
+        Friend Const str_customer As String = "Customer"
+        Friend Const str_customer_display As String = "Customer"
+        Friend Const str_customer_db As String = "customer"
+        Friend Const str_invoice_date As String = "InvoiceDate"
+        Friend Const str_date_display As String = "Date"
+        Friend Const str_invoice_date_db As String = "invoice_date"
+        Friend Const str_purchase_ord As String = "PurchaseOrder"
+        Friend Const str_purchase_order As String = "Purchase order"
+        Friend Const str_purchase_ord_db As String = "purchase_order"
+        Friend Const str_comment As String = "Comment"
+        Friend Const str_comment_display As String = "Comment"
+        Friend Const str_comment_db As String = "comment"
+        Friend Const str_total_pages As String = "TotalPages"
+        Friend Const str_total_pages_display As String = "Total pages"
+        Friend Const str_total_pages_db As String = "total_pages"
+        Friend Const fldTotal As String = "Total"
+        Friend Const fldTax1 As String = "Tax1"
+        Friend Const fldTax2 As String = "Tax2"
+
+        Friend Const str_document_table As String = "DocumentHeader"
+        Friend Const str_document_table_lines As String = "DocumentLines"
+        Friend Const str_lines_tbl As String = "DocumentLines"
+        Friend Const str_image_field As String = "Image"
+        Friend Const str_document_table_column_1 As String = "ArticleNo"
+        Friend Const str_document_table_column_1_display As String = "Article no."
+        Friend Const str_document_table_column_1_db As String = "article_no"
+        Friend Const str_document_table_column_2 As String = "Description"
+        Friend Const str_document_table_column_2_display As String = "Description"
+        Friend Const str_document_table_column_2_db As String = "description"
+        Friend Const str_document_table_column_3 As String = "Quantity"
+        Friend Const str_document_table_column_3_display As String = "Quantity"
+        Friend Const str_document_table_column_3_db As String = "quantity"
+        Friend Const str_document_table_column_4 As String = "UnitPrice"
+        Friend Const str_document_table_column_4_display As String = "Unit price"
+        Friend Const str_document_table_column_4_db As String = "unit_price"
+        Friend Const str_document_table_column_5 As String = "Amount"
+        Friend Const str_document_table_column_5_display As String = "Amount"
+        Friend Const str_document_table_column_5_db As String = "amount"
+
+        ' Display names of OcrFieldDataType Text, DateTime, Currency, Decimal, Numeric, MultiLineText, Image.
+        Friend Const SF4EA1E821316E248415D394742187A08 As String = "Text"
+        Friend Const SA2EAF1C94BFA As String = "Date/Time"
+        Friend Const S9BA4FE82137B3 As String = "Currency"
+        Friend Const S551B6DD1919FE As String = "Decimal"
+        Friend Const S52535F8109C6C As String = "Numeric"
+        Friend Const S65881E16C3B42 As String = "Multi-line text"
+        Friend Const SACB9AAF0D8637 As String = "Image"
+    End Module
+End Namespace
