@@ -74,5 +74,47 @@ namespace Host
             Console.WriteLine("delete: found after delete: " + (m.FindId(c.CustomerId.Value)?.ToString() ?? "none") + ", rows: " + m.GetDataTable().Rows.Count);
             return 0;
         }
+
+        /// <summary>dalsql: the SQL builder's statement text for SQL Server, Oracle and MySQL (no server needed). Access is
+        /// left out: its builder makes OleDbCommand/OleDbParameter, which Mono does not implement (their finalizer kills the process).</summary>
+        static int Verb_dalsql(string[] args)
+        {
+            ConnectionBase sql = new PELMEVEL.DAL.SqlConnection("Server=127.0.0.1;Database=dal"), ora = new Oracle9Connection("Data Source=127.0.0.1"),
+                my = new PELMEVEL.DAL.MySqlConnection("Driver={MariaDB Unicode};Server=127.0.0.1");
+            DalPrint("SQL Server", DalStatements(sql.CreateSelect, sql.CreateInsert, sql.CreateUpdate, sql.CreateDelete));
+            DalPrint("Oracle", DalStatements(ora.CreateSelect, ora.CreateInsert, ora.CreateUpdate, ora.CreateDelete));
+            DalPrint("MySQL", DalStatements(my.CreateSelect, my.CreateInsert, my.CreateUpdate, my.CreateDelete));
+            return 0;
+        }
+
+        static void DalPrint(string dialect, StatementBase[] statements)
+        {
+            Console.WriteLine("== " + dialect);
+            foreach (var st in statements)
+            {
+                var cmd = st.CreateCommand();
+                var ps = new System.Collections.Generic.List<string>();
+                foreach (IDataParameter p in cmd.Parameters) ps.Add(p.ParameterName + "=" + p.Value);
+                Console.WriteLine(cmd.CommandText.Replace("\r\n", " ") + (ps.Count > 0 ? "   [" + string.Join(", ", ps) + "]" : ""));
+            }
+        }
+
+        /// <summary>One statement of each kind: select with join/where/group/order, union, top, insert, update, delete.</summary>
+        public static StatementBase[] DalStatements(Func<SelectStatementBase> select, Func<InsertStatementBase> insert, Func<UpdateStatementBase> update, Func<DeleteStatementBase> delete)
+        {
+            var s = select();
+            s.Select.Add("c.name").AddCount();
+            s.From.Add("customer", "c").Add(new Join("orders", "o", "c.id", "o.customer_id", JoinTypes.Left));
+            s.Where.And(new ConditionCompare("c.balance", " > ", new Constant(100m)));
+            s.GroupBy.Add("c.name"); s.OrderBy.Add("c.name");
+            var u = select(); u.Select.Add("name"); u.From.Add("customer");
+            var u2 = select(); u2.Select.Add("name"); u2.From.Add("supplier");
+            u.Union.SelectStatement = u2; u.Union.All = true;
+            var t = select(); t.Select.Top = "5"; t.Select.AddAstrix(); t.From.Add("customer"); t.OrderBy.Add("balance", true);
+            var i = insert(); i.TableName = "customer"; i.Values.Add("name", new Constant("Acme")).Add("balance", new Constant(10.5m));
+            var up = update(); up.TableName = "customer"; up.Set.Add("name", new Constant("Acme Ltd")); up.Where.And(new ConditionEqual("id", new Constant(1)));
+            var d = delete(); d.TableName = "customer"; d.Where.And(new ConditionEqual("id", new Constant(1)));
+            return new StatementBase[] { s, u, t, i, up, d };
+        }
     }
 }
