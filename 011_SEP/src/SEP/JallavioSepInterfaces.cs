@@ -85,7 +85,7 @@ namespace SEP {
         public event AuthorizeUserCompletedEventHandler AuthorizeUserCompleted;
         
         public JallavioSepInterfaces() {
-            this.Url = "http://interfaces.example/popsysepinterfaces/JallavioSepInterfaces.asmx";
+            this.Url = global::SEP.Properties.Settings.Default.SEP_JallavioSepInterfaces;
         }
         
         [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.tordara-group.com/DummyFunction", RequestNamespace="http://www.tordara-group.com/", ResponseNamespace="http://www.tordara-group.com/", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]

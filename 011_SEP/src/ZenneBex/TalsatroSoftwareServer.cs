@@ -309,7 +309,7 @@ namespace ZenneBex {
         }
         
         public TalsatroSoftwareServer() {
-            this.Url = "http://localhost:61828/TalsatroSoftwareServer/TalsatroSoftwareServer.asmx";
+            this.Url = global::SEP.Properties.Settings.Default.ZenneBex_TalsatroSoftwareServer;
         }
         
         [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://www.talsatro.com/TalsatroSoftwareServer/DummyFunc", RequestNamespace="http://www.talsatro.com/TalsatroSoftwareServer", ResponseNamespace="http://www.talsatro.com/TalsatroSoftwareServer", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
