@@ -222,7 +222,8 @@ static int morph(VImage *im, MorphologyMethod m, int size)
 
 int ImageDilate(VImage *im, int size) { return morph(im, DilateMorphology, size); }
 int ImageErode(VImage *im, int size) { return morph(im, ErodeMorphology, size); }
-int ImageDespeck(VImage *im) { return done(im, MagickDespeckleImage(im->wand), "Despeckle"); }
+/* Specks (isolated dots) go with a 3x3 median, which ImageMagick's own despeckle only lightens. */
+int ImageDespeck(VImage *im) { return done(im, MagickStatisticImage(im->wand, MedianStatistic, 3, 3), "Despeckle"); }
 
 /* method 1: error diffusion (Floyd-Steinberg) to black and white; otherwise a threshold at mid gray. */
 int ImageBinarize(VImage *im, int method)
@@ -252,14 +253,15 @@ int ImageFlip(VImage *im) { return done(im, MagickFlipImage(im->wand), "Flip"); 
 int ImageMirror(VImage *im) { return done(im, MagickFlopImage(im->wand), "Mirror"); }
 int ImageNegative(VImage *im) { return done(im, MagickNegateImage(im->wand, MagickFalse), "Negative"); }
 
-/* The angle ImageMagick's deskew measures on the current page (degrees). */
+/* The angle the current page is turned by, in the sense of ImageRotate: the negative of the correction
+ * ImageMagick's deskew measures. */
 float ImageGetSkewAngle(VImage *im)
 {
     MagickWand *c = MagickGetImage(im->wand);
     float a = 0;
     if (MagickDeskewImage(c, 0.4 * QuantumRange)) {
-        char *p = MagickGetImageProperty(c, "deskew:angle");
-        if (p) { a = (float)atof(p); MagickRelinquishMemory(p); }
+        char *p = MagickGetImageArtifact(c, "deskew:angle");
+        if (p) { a = -(float)atof(p); MagickRelinquishMemory(p); }
     }
     DestroyMagickWand(c);
     return a;

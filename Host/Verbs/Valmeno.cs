@@ -1,0 +1,76 @@
+using System;
+using System.ComponentModel;
+using System.IO;
+using System.Linq;
+using VALMENO.Barcode;
+using VALMENO.Image;
+
+namespace Host
+{
+    static partial class Program
+    {
+        static VALMENOImageFormat FormatOf(string file)
+        {
+            switch (Path.GetExtension(file).ToLowerInvariant())
+            {
+                case ".bmp": return VALMENOImageFormat.ImageFormatBmp;
+                case ".png": return VALMENOImageFormat.ImageFormatPng;
+                case ".jpg": case ".jpeg": return VALMENOImageFormat.ImageFormatJpg;
+                case ".tif": case ".tiff": return VALMENOImageFormat.ImageFormatTif;
+                default: return VALMENOImageFormat.ImageFormatUnknown;
+            }
+        }
+
+        /// <summary>image FILE OP...: 003's VALMENOImage loads FILE and runs the operations in order, one line each:
+        /// page=N delete=N split=N,FILE1,FILE2 gray rotate=DEG flip mirror negative binarize despeck blank skew save=FILE
+        /// (pages from 0).</summary>
+        static int Verb_image(string[] args)
+        {
+            var img = new VALMENOImage(args[0], FormatOf(args[0]));
+            foreach (var op in args.Skip(1))
+            {
+                var v = op.Substring(op.IndexOf('=') + 1).Split(',');
+                string shows = "";
+                switch (op.Split('=')[0])
+                {
+                    case "page": img.CurrentPage = int.Parse(v[0]); break;
+                    case "delete": img.DeletePage(int.Parse(v[0])); break;
+                    case "split":
+                        img.Split(int.Parse(v[0]), out var part1, out var part2);
+                        part1.SaveAs(v[1], FormatOf(v[1])); part2.SaveAs(v[2], FormatOf(v[2]));
+                        shows = $" -> {part1.PageCount} + {part2.PageCount} pages"; break;
+                    case "gray": img.ConvertToGrayScale(); break;
+                    case "rotate": img.Rotate(float.Parse(v[0], System.Globalization.CultureInfo.InvariantCulture)); break;
+                    case "flip": img.Flip(); break;
+                    case "mirror": img.Mirror(); break;
+                    case "negative": img.Negative(); break;
+                    case "binarize": img.Binarize(BinarizeMethod.ErrorDiffusion); break;
+                    case "despeck": img.Despeck(); break;
+                    case "blank": shows = " -> " + (img.IsBlank() ? "blank" : "not blank"); break;
+                    case "skew": shows = $" -> {img.GetSkewAngle():0.0} degrees"; break;
+                    case "save": img.SaveAs(v[0], FormatOf(v[0])); break;
+                    default: Console.Error.WriteLine("unknown operation " + op); return 2;
+                }
+                Console.WriteLine($"{op}{shows}: page {img.CurrentPage} of {img.PageCount}, {img.Width}x{img.Height}, {img.Bpp} bpp{(img.GrayScale ? ", gray" : "")}");
+            }
+            return 0;
+        }
+
+        /// <summary>barcode FILE [SETTING=VALUE...]: 009's BarcodeReader, its properties set by name
+        /// (e.g. ReadCode128=false ScanRectangle=0,0,400,200 ScanPage=1), reads FILE; one line a barcode.</summary>
+        static int Verb_barcode(string[] args)
+        {
+            var reader = new BarcodeReader();
+            foreach (var s in args.Skip(1))
+            {
+                var p = typeof(BarcodeReader).GetProperty(s.Split('=')[0]);
+                p.SetValue(reader, TypeDescriptor.GetConverter(p.PropertyType).ConvertFromInvariantString(s.Substring(s.IndexOf('=') + 1)));
+            }
+            var codes = reader.Read(args[0]);
+            foreach (var c in codes)
+                Console.WriteLine($"{c.Type} page {c.Page} {c.Direction} at {c.BoundingRect}: {c.BarcodeString}");
+            Console.WriteLine($"{codes.Length} barcode(s)");
+            return 0;
+        }
+    }
+}

@@ -1,0 +1,161 @@
+using System;
+using System.Drawing;
+using System.IO;
+using VALMENO.Image;
+using Xunit;
+using static Fixtures;
+
+public class ImageTests
+{
+    static VALMENOImage Load(string file) => new VALMENOImage(file, VALMENOImageFormat.ImageFormatUnknown);
+
+    static string ThreePages(string name) => Tiff(name, Page(300, 400, 5), Page(310, 400), Page(320, 400, 2));
+
+    [Fact]
+    public void Verb_counts_deletes_splits_and_saves_a_tiff_of_several_pages()
+    {
+        var tif = ThreePages("verb");
+        string a = Path.Combine(Dir, "part1.tif"), b = Path.Combine(Dir, "part2.png"), jpg = Path.Combine(Dir, "rest.jpg");
+        var shown = RunHost("image", tif, "page=2", "delete=1", "split=1," + a + "," + b, "save=" + jpg);
+        Assert.Contains("page=2: page 2 of 3, 320x400", shown);
+        Assert.Contains("delete=1: page 1 of 2, 320x400", shown);
+        Assert.Contains("-> 1 + 1 pages", shown);
+        Assert.Equal(300, Load(a).Width);
+        Assert.Equal(320, Load(b).Width);
+        Assert.Equal(320, Load(jpg).Width);
+    }
+
+    [Fact]
+    public void Pages_are_counted_deleted_and_split_from_0()
+    {
+        var img = Load(ThreePages("pages"));
+        Assert.Equal(3, img.PageCount);
+        img.CurrentPage = 2;
+        img.DeletePage(0);
+        Assert.Equal(2, img.PageCount);
+        Assert.Equal(1, img.CurrentPage);
+        Assert.Equal(320, img.Width);
+        img.DeleteCurrentPage();
+        Assert.Equal(310, img.Width);
+        Assert.Throws<VALMENOImageException>(() => img.DeletePage(0));
+
+        Load(ThreePages("split")).Split(2, out var first, out var rest);
+        Assert.Equal(2, first.PageCount);
+        Assert.Equal(1, rest.PageCount);
+        Assert.Equal(320, rest.Width);
+        Assert.Throws<VALMENOImageException>(() => first.Split(2, out _, out _));
+    }
+
+    [Fact]
+    public void Saves_png_and_jpg_of_the_current_page_and_tif_of_all_pages()
+    {
+        var img = Load(ThreePages("save"));
+        img.CurrentPage = 1;
+        foreach (var (ext, format, magic, pages) in new[] {
+            ("png", VALMENOImageFormat.ImageFormatPng, 0x89, 1), ("jpg", VALMENOImageFormat.ImageFormatJpg, 0xFF, 1),
+            ("tif", VALMENOImageFormat.ImageFormatTif, (int)'I', 3) })
+        {
+            var f = Path.Combine(Dir, "saved." + ext);
+            img.SaveAs(f, format);
+            Assert.Equal(magic, File.ReadAllBytes(f)[0]);
+            var back = Load(f);
+            Assert.Equal(pages, back.PageCount);
+            back.CurrentPage = pages == 3 ? 1 : 0;
+            Assert.Equal(310, back.Width);
+        }
+        var own = Load(Path.Combine(Dir, "saved.tif"));
+        own.DeletePage(0);
+        own.Save(VALMENOImageFormat.ImageFormatTif);
+        Assert.Equal(2, Load(Path.Combine(Dir, "saved.tif")).PageCount);
+    }
+
+    [Fact]
+    public void Missing_file_throws_the_engine_error()
+    {
+        Assert.Throws<VALMENOImageException>(() => Load(Path.Combine(Dir, "none.tif")));
+        var img = new VALMENOImage(File.ReadAllBytes(Png(Page(50, 50), "buffer")), VALMENOImageFormat.ImageFormatPng);
+        Assert.Contains("no file", Assert.Throws<VALMENOImageException>(() => img.Save(VALMENOImageFormat.ImageFormatPng)).Message);
+    }
+
+    [Fact]
+    public void Gray_scale_converts_a_colour_page()
+    {
+        var page = Page(100, 100);
+        using (var g = Graphics.FromImage(page)) g.FillRectangle(Brushes.Red, 10, 10, 40, 40);
+        var img = Load(Png(page, "colour"));
+        Assert.False(img.GrayScale);
+        img.ConvertToGrayScale();
+        Assert.True(img.GrayScale);
+    }
+
+    [Fact]
+    public void Rotate_flip_mirror_and_negative_move_and_invert_the_pixels()
+    {
+        var page = Page(200, 100);
+        using (var g = Graphics.FromImage(page)) g.FillRectangle(Brushes.Black, 0, 0, 20, 20);
+        var src = Png(page, "corner");
+        string Do(Action<VALMENOImage> op, string name)
+        {
+            var img = Load(src);
+            op(img);
+            var f = Path.Combine(Dir, name + ".png");
+            img.SaveAs(f, VALMENOImageFormat.ImageFormatPng);
+            return f;
+        }
+        var turned = Do(i => i.Rotate(90), "rotated");
+        Assert.Equal(200, Load(turned).Height);
+        Assert.Equal(0, Pixel(turned, 95, 5).R);
+        Assert.Equal(0, Pixel(Do(i => i.Flip(), "flipped"), 5, 95).R);
+        Assert.Equal(0, Pixel(Do(i => i.Mirror(), "mirrored"), 195, 5).R);
+        var negative = Do(i => i.Negative(), "negative");
+        Assert.Equal(255, Pixel(negative, 5, 5).R);
+        Assert.Equal(0, Pixel(negative, 100, 50).R);
+    }
+
+    [Fact]
+    public void Binarize_by_error_diffusion_leaves_black_and_white_dots_for_gray()
+    {
+        var page = Page(100, 100);
+        using (var g = Graphics.FromImage(page)) g.FillRectangle(new SolidBrush(Color.FromArgb(128, 128, 128)), 0, 0, 100, 50);
+        var img = Load(Png(page, "gray"));
+        img.Binarize(BinarizeMethod.ErrorDiffusion);
+        Assert.Equal(1, img.Bpp);
+        Assert.Equal(2, img.NumColors);
+        var f = Path.Combine(Dir, "binary.png");
+        img.SaveAs(f, VALMENOImageFormat.ImageFormatPng);
+        int black = 0;
+        for (int x = 0; x < 100; x++) if (Pixel(f, x, 25).R == 0) black++;
+        Assert.InRange(black, 30, 70);
+        Assert.Equal(255, Pixel(f, 50, 75).R);
+    }
+
+    [Fact]
+    public void Despeck_takes_the_dots_and_keeps_the_writing()
+    {
+        var page = Page(400, 300, 2);
+        foreach (var (x, y) in new[] { (20, 20), (350, 250), (200, 200) }) page.SetPixel(x, y, Color.Black);
+        var img = Load(Png(page, "specks"));
+        img.Despeck();
+        var f = Path.Combine(Dir, "despecked.png");
+        img.SaveAs(f, VALMENOImageFormat.ImageFormatPng);
+        Assert.Equal(255, Pixel(f, 20, 20).R);
+        Assert.Equal(255, Pixel(f, 200, 200).R);
+        Assert.Equal(0, Pixel(f, 100, 85).R);
+    }
+
+    [Fact]
+    public void Blank_page_test_tells_a_blank_from_a_written_page()
+    {
+        var blank = Page(800, 1000);
+        blank.SetPixel(400, 500, Color.Black);
+        Assert.True(Load(Png(blank, "blank")).IsBlank());
+        Assert.False(Load(Png(Page(800, 1000, 3), "written")).IsBlank());
+    }
+
+    [Fact]
+    public void Skew_angle_of_a_turned_page()
+    {
+        Assert.InRange(Load(Png(Page(800, 1000, 20, 4), "skewed")).GetSkewAngle(), 3.5f, 4.5f);
+        Assert.InRange(Load(Png(Page(800, 1000, 20), "straight")).GetSkewAngle(), -0.5f, 0.5f);
+    }
+}
