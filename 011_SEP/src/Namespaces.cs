@@ -1,3 +1,2 @@
-// Namespaces the files name in a using and take nothing from.
+// Namespace the files name in a using and take nothing from.
 namespace SEPNS { }
-namespace C1.C1Zip { }
