@@ -58,13 +58,18 @@ public class BarcodeTests
     }
 
     [Fact]
-    public void Settings_turn_a_symbology_off_and_limit_the_page_and_the_scan_rectangle()
+    public void Settings_turn_a_symbology_or_direction_off_and_limit_the_page_and_the_scan_rectangle()
     {
         Assert.DoesNotContain("Code128", RunHost("barcode", FourCodes(), "ReadCode128=false"));
         Assert.Contains("Code128", RunHost("barcode", FourCodes(), "ReadQRCode=false"));
 
         var reader = new BarcodeReader { ScanPage = 3 };
         Assert.Equal(BarcodeType.QRCode, reader.Read(FourCodes()).Single().Type);
+
+        var turned = new VALMENOImage(FourCodes(), VALMENOImageFormat.ImageFormatTif);
+        turned.Rotate(90);
+        Assert.Equal(BarcodeDirection.Down, new BarcodeReader { ScanPage = 0 }.Read(turned).Single().Direction);
+        Assert.Empty(new BarcodeReader { ScanPage = 0, ScanDown = false }.Read(turned));
 
         var page = Fixtures.Page(1000, 500);
         using (var g = Graphics.FromImage(page))
