@@ -171,36 +171,36 @@ Namespace Wrapper
     Public Class BarcodeVALMENOEngineBase
         Inherits EngineBase
 
-        Protected Function _readAllBarcodes(ByVal sFile As String, ByVal bDalmerenStamp As Boolean, ByVal enmType As VALMENO.Barcode.BarcodeType) As StringCollection
+        Protected Function _readAllBarcodes(ByVal sFile As String, ByVal bDalmerenStamp As Boolean, ByVal enmType As [Enum]) As StringCollection
             Using bmp As New Bitmap(sFile)
                 Return _readAllBarcodes(bmp, bDalmerenStamp, enmType)
             End Using
         End Function
 
         ''' <summary>All barcodes on the image, read with ZXing.Net; Unknown (0) keeps every type, else the type of that name.</summary>
-        Protected Function _readAllBarcodes(ByVal obImg As System.Drawing.Image, ByVal bDalmerenStamp As Boolean, ByVal enmType As VALMENO.Barcode.BarcodeType) As StringCollection
+        Protected Function _readAllBarcodes(ByVal obImg As System.Drawing.Image, ByVal bDalmerenStamp As Boolean, ByVal enmType As [Enum]) As StringCollection
             Dim coll As New StringCollection
             Dim reader As New ZXing.BarcodeReader()
             reader.Options.TryHarder = True
             Dim results = reader.DecodeMultiple(New Bitmap(obImg))
             If results IsNot Nothing Then
                 For Each r In results
-                    If enmType = 0 OrElse String.Compare(r.BarcodeFormat.ToString.Replace("_", ""), enmType.ToString, True) = 0 Then coll.Add(r.Text)
+                    If Convert.ToInt32(enmType) = 0 OrElse String.Compare(r.BarcodeFormat.ToString.Replace("_", ""), enmType.ToString, True) = 0 Then coll.Add(r.Text)
                 Next
             End If
             Return coll
         End Function
     End Class
 
-    Public Enum ScanPictureMode
-        BlackAndWhite = 0
-        Grayscale = 1
-        Color = 2
-    End Enum
-
     ''' <summary>No scanner can be reached here (TWAIN): none is listed and a scan yields no files.</summary>
     Public Class ScanEngineBase
         Inherits EngineBase
+
+        Public Enum ScanPictureMode
+            BlackAndWhite = 0
+            Grayscale = 1
+            Color = 2
+        End Enum
 
         Protected Function _getScanners() As ArrayList
             Return New ArrayList

@@ -85,3 +85,11 @@ Public Class ComponentDiagnostics
 
 End Class
 End Namespace
+
+Namespace Diagnostics
+    Public Enum LoggingLevel
+        Low = 0
+        Medium = 1
+        High = 2
+    End Enum
+End Namespace

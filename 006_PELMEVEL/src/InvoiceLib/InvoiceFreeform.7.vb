@@ -4,7 +4,6 @@ Imports PELMEVEL.Lib
 Namespace InvoiceLib
   Partial Friend Class InvoiceFreeform
 
-    Private Const MAX_DISCOUNT As Decimal = 5
 
     ''' <summary>
     ''' Counts a chain of known percentages outside the table part, each within the position window

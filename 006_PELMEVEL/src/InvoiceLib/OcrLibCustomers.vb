@@ -342,3 +342,11 @@ Namespace InvoiceLib
         End Sub
     End Class
 End Namespace
+
+Namespace InvoiceLib
+    Public Delegate Sub OcrLibSearchEventHandler(ByVal sender As Object, ByVal e As OcrLibSearchEventArgs)
+    Public Delegate Sub OcrLibFirmEventHandler(ByVal sender As Object, ByVal e As OcrLibFirmEventArgs)
+    Public Delegate Sub OcrLibDossierEventHandler(ByVal sender As Object, ByVal e As OcrLibDossierEventArgs)
+    Public Delegate Sub OcrLibSearchKeywordEventHandler(ByVal sender As Object, ByVal e As OcrLibSearchKeywordEventArgs)
+    Public Delegate Sub OcrLibBankAccountEventHandler(ByVal sender As Object, ByVal e As OcrLibBankAccountEventArgs)
+End Namespace

@@ -368,3 +368,11 @@ Public Class OcrLibEvents
 End Class
 
 End Namespace
+
+Namespace [Lib]
+    Public Delegate Sub OcrLibFieldValueEventHandler(ByVal sender As Object, ByVal e As OcrLibFieldValueEventArgs)
+    Public Delegate Sub OcrLibDocPagesEventHandler(ByVal sender As Object, ByVal e As OcrLibDocPagesEventArgs)
+    Public Delegate Sub OCRLibProcessingEventHandler(ByVal sender As Object, ByVal e As OCRLibProcessingEventArgs)
+    Public Delegate Sub DocumentEventHandler(ByVal sender As Object, ByVal e As DocumentEventArgs)
+    Public Delegate Sub WagesEventHandler(ByVal sender As Object, ByVal e As WagesEventArgs)
+End Namespace

@@ -1060,7 +1060,7 @@ Partial Public NotInheritable Class OcrEngine
 #End Region
 
 #Region "Library Functions"
-    Public Sub ProcessDocumentWithOCR(ByVal oDocList As DocFileInfoCollection, ByVal bDebugMode As Boolean)
+    Public Overloads Sub ProcessDocumentWithOCR(ByVal oDocList As DocFileInfoCollection, ByVal bDebugMode As Boolean)
         Dim oDocResults As OcrEngineDocumentCollection = Nothing
         ' The recognized documents are discarded. Only the work done while processing remains.
         ProcessDocumentWithOCR(oDocList, bDebugMode, "", oDocResults)

@@ -38,7 +38,6 @@ Namespace [Lib]
         ''' <summary>
         ''' This reference page height divides the real image height to give yDiff.
         ''' </summary>
-        Const DEFAULT_IMG_HEIGHT As Single = 2339
 
         Private dif As OcrLibFieldValueEventHandler
 
@@ -46,9 +45,7 @@ Namespace [Lib]
 
 #Region " Ocr Function Properties "
 
-        Public Property Document As OcrTemplateDocument
 
-        Public Property DocumentLanguage As Defines.DocumentLanguage
 
 #End Region
 

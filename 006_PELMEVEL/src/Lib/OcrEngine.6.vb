@@ -20,8 +20,6 @@ Namespace [Lib]
         ''' <summary>
         ''' Reference page size for the ratios set in ProcessRectangle.
         ''' </summary>
-        Private Const DEFAULT_IMG_HEIGHT As Single = 2339.0
-        Private Const DEFAULT_IMG_WIDTH As Single = 1664.0
 
 #End Region
 

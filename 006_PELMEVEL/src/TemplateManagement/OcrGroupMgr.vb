@@ -53,13 +53,13 @@ Public Class OcrGroupMgr
     End Function
 
     Private Sub LoadDocumentFile()
-        m_obXmlDocument = New Xml.XmlDocument()
+        m_obXmlDocument = New System.Xml.XmlDocument()
         m_obXmlDocument.Load(m_sDocumentInfoFile)
 
         m_collGroups = New OcrGroupCollection()
         ' The root element is itself the container; groups are read from its direct "group"
         ' children.
-        Dim obGroupsNode As Xml.XmlNode = m_obXmlDocument.DocumentElement
+        Dim obGroupsNode As System.Xml.XmlNode = m_obXmlDocument.DocumentElement
         m_collGroups.Load(obGroupsNode)
     End Sub
     Public Sub Save()
@@ -80,7 +80,7 @@ Public Class OcrGroupMgr
         ' There is no check for an existing group with the same name; a duplicate is appended to
         ' both views, and lookups return the first match.
         If (Groups.Add(obGroup) >= 0) Then
-            Dim obNode As Xml.XmlNode = obGroup.CreateXmlNode(m_obXmlDocument)
+            Dim obNode As System.Xml.XmlNode = obGroup.CreateXmlNode(m_obXmlDocument)
             m_obXmlDocument.DocumentElement.AppendChild(obNode)
             Return True
         Else
@@ -111,7 +111,7 @@ Public Class OcrGroupMgr
 
         ' The XML node is looked up before removal for the same reason: if it is missing, neither
         ' view is modified.
-        Dim obGroupNode As Xml.XmlNode = FindGroupNode(sGroupName)
+        Dim obGroupNode As System.Xml.XmlNode = FindGroupNode(sGroupName)
         If obGroupNode Is Nothing Then
             ' The xml does not contain the specified group
             ' This can only happem if the coll and xml got out of synch
@@ -194,12 +194,12 @@ Public Class OcrGroupMgr
 #Region "Documents XML"
     Public Function AddDocumentNode(ByVal sGroupName As String, ByVal obDocument As OcrDocument) As Boolean
         ' First, find group node.
-        Dim obGroupNode As Xml.XmlNode = FindGroupNode(sGroupName)
+        Dim obGroupNode As System.Xml.XmlNode = FindGroupNode(sGroupName)
         If Not obGroupNode Is Nothing Then
             ' Each group node must have a "documents" child; otherwise obDocNode is Nothing and
             ' AppendChild throws.
-            Dim obDocNode As Xml.XmlNode = obGroupNode.SelectSingleNode("documents")
-            Dim obNewNode As Xml.XmlNode = obDocument.CreateXmlNode(m_obXmlDocument)
+            Dim obDocNode As System.Xml.XmlNode = obGroupNode.SelectSingleNode("documents")
+            Dim obNewNode As System.Xml.XmlNode = obDocument.CreateXmlNode(m_obXmlDocument)
             obDocNode.AppendChild(obNewNode)
             Return True
         Else
@@ -207,7 +207,7 @@ Public Class OcrGroupMgr
         End If
     End Function
     Public Function UpdateDocumentNode(ByVal sGroupName As String, ByVal obDocument As OcrDocument) As Boolean
-        Dim obDocNode As Xml.XmlNode = FindDocumentNode(sGroupName, obDocument.Name)
+        Dim obDocNode As System.Xml.XmlNode = FindDocumentNode(sGroupName, obDocument.Name)
         If Not obDocNode Is Nothing Then
             ' Only the image and template paths are written to the node; name and id in the XML
             ' stay as they were.

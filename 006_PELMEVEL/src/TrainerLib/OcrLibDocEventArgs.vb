@@ -71,3 +71,7 @@ Public Class OcrLibDocTypeEventArgs
     End Property
 End Class
 End Namespace
+
+Namespace TrainerLib
+    Public Delegate Sub OCRLibDocumentEventHandler(ByVal sender As Object, ByVal e As OcrLibDocumentEventArgs)
+End Namespace

@@ -14,7 +14,7 @@ Namespace [Lib].Controls
 #Region "Declarations"
 
         Private m_sImageFile As String = ""
-        Private m_obImage, m_obScratchImage As Image
+        Private m_obImage, m_obScratchImage As System.Drawing.Image
         Private m_bCentreImage As Boolean
         Private m_TempRectFillColor, m_TempRectOutlineColor As Color
         Private m_PipeLine As New DrawingPipeLine(False)
@@ -329,11 +329,11 @@ Namespace [Lib].Controls
             End Set
         End Property
 
-        Public Property Image() As Image
+        Public Property Image() As System.Drawing.Image
             Get
                 Return m_obImage
             End Get
-            Set(ByVal Value As Image)
+            Set(ByVal Value As System.Drawing.Image)
 
                 ' The control takes ownership of the assigned image and disposes it, together with
                 ' its scratch copy, when it is replaced or cleared.
