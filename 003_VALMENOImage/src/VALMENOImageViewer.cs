@@ -205,6 +205,7 @@ namespace VALMENO.Image {
 						}
 					}
 				}
+				e.Graphics.ReleaseHdc();
 			} else {
 				// clear up
 				panel1.Width = 1;
