@@ -154,7 +154,7 @@ int ImageSplit(VImage *im, int page, VImage **im1, VImage **im2)
 
 VImage *ImageMakeCopy(VImage *im)
 {
-    VImage *c = wrap(CloneMagickWand(im->wand), im->file);
+    VImage *c = wrap(CloneMagickWand(im->wand), NULL);   /* saved only with SaveAs */
     MagickSetIteratorIndex(c->wand, MagickGetIteratorIndex(im->wand));
     return c;
 }
