@@ -52,7 +52,7 @@ namespace Stubs
                 object[] args = op.GetParameters().Select(p =>
                 {
                     XElement e = call.Element(XName.Get(p.Name, m_ns));
-                    return e == null ? null : new XmlSerializer(p.ParameterType, new XmlRootAttribute(p.Name) { Namespace = m_ns }).Deserialize(e.CreateReader());
+                    return e == null ? null : new XmlSerializer(p.ParameterType, new XmlRootAttribute(p.Name) { Namespace = m_ns }).Deserialize(XmlReader.Create(new StringReader(e.ToString())));
                 }).ToArray();
                 object result;
                 lock (m_handler)
@@ -60,15 +60,15 @@ namespace Stubs
                 body = new XElement(XName.Get(op.Name + "Response", m_ns));
                 if (op.ReturnType != typeof(void))
                 {
-                    var doc = new XDocument();
-                    using (XmlWriter w = doc.CreateWriter())
-                        new XmlSerializer(op.ReturnType, new XmlRootAttribute(op.Name + "Result") { Namespace = m_ns }).Serialize(w, result);
-                    body.Add(doc.Root);
+                    var xml = new StringWriter();
+                    new XmlSerializer(op.ReturnType, new XmlRootAttribute(op.Name + "Result") { Namespace = m_ns }).Serialize(xml, result);
+                    body.Add(XElement.Parse(xml.ToString()));
                 }
             }
             catch (Exception e)
             {
                 if (e is TargetInvocationException) e = e.InnerException;
+                Console.Error.WriteLine(e.Message);
                 status = 500;
                 body = new XElement(Soap + "Fault", new XElement("faultcode", "soap:Server"), new XElement("faultstring", e.Message));
             }
