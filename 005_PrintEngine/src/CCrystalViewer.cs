@@ -62,6 +62,7 @@ namespace PrintEngine
 			Export(strFile, ExportFormatType.Text);
 			m_Page.Text = File.ReadAllText(strFile).Replace("\n", Environment.NewLine);
 			File.Delete(strFile);
+			m_Page.Select(0, 0);
 			m_GroupTree.Nodes.Clear();
 			int nAt = 0;
 			foreach (string strLine in m_Page.Lines)
