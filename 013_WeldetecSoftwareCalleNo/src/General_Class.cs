@@ -77,7 +77,7 @@ namespace Weldetec.Software.CalleNo
                 }
                 
 
-                System.Data.OleDb.OleDbConnection DBConnection = new System.Data.OleDb.OleDbConnection();
+                OleDbConnection DBConnection = new OleDbConnection();
 
                 switch (_DBConnectionType)
                 {

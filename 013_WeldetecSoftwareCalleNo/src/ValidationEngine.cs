@@ -15,6 +15,23 @@ namespace Weldetec.Software.CalleNo
 	/// </summary>
     public class ValidationEngine
     {
+        /// <summary>
+        /// Account types as the grid pages compare them; same numbers as enumValidationAcctType.
+        /// </summary>
+        public enum eValidationAcctType
+        {
+            Customers = enumValidationAcctType.Customers,
+            Suppliers = enumValidationAcctType.Suppliers,
+            GeneralAcct = enumValidationAcctType.GeneralAcct,
+            Vat = enumValidationAcctType.VATCodes,
+            Journal = enumValidationAcctType.Journals,
+            DueDate = enumValidationAcctType.DueDates,
+            Period = enumValidationAcctType.Periods,
+            Merge = enumValidationAcctType.CustSuppMerge,
+            Split = enumValidationAcctType.CustSuppSplit,
+            DefaultParam = enumValidationAcctType.DefaultParam
+        }
+
         #region Private Fields
 
         bool bParametersInitialized;
@@ -61,8 +78,7 @@ namespace Weldetec.Software.CalleNo
 		{
 			try
 			{
-				// This constructor leaves _ListValidationDossier null, so AddParamDossierItem or
-				// OpenWizardValidation would fail until the list is set.
+				_ListValidationDossier = new List<ValidationDossierItem>();
 				SetParamConnections(parameters);
 			}
 			catch (ExpectedValidationException)
@@ -416,17 +432,17 @@ namespace Weldetec.Software.CalleNo
 				}
 
                 //Load the Xml Doc to bind to a stylesheet.
-                dossierItem.ValidationData.DsData.WriteXml("d:\\test.xml");
-                XDocument xdoc = XDocument.Load("d:\\test.xml");
+                dossierItem.ValidationData.DsData.WriteXml("test.xml");
+                XDocument xdoc = XDocument.Load("test.xml");
 
                 XProcessingInstruction xIp = new XProcessingInstruction("xml-stylesheet",
                              "type=\"text/xsl\" href=\"FormattingValidation.xsl\"");
                 
                 xdoc.Root.AddBeforeSelf(xIp);
-                xdoc.Save("c:\\test.xml");
+                xdoc.Save("test.xml");
 
                 XDocument xslDoc = XDocument.Load("../xsl/FormattingValidation.xsl");
-                xslDoc.Save("c:\\FormattingValidation.xsl");
+                xslDoc.Save("FormattingValidation.xsl");
 
                 dossierItem.ValidationData.DsData.WriteXml(memoryStream);
 
