@@ -1,3 +1,4 @@
+Imports PELMEVEL.InvoiceLib
 ' Names the engine files compare with and write, written from their callers: values are the names
 ' themselves (field, column and table names of the templates and result tables) unless the caller shows
 ' otherwise.
@@ -168,7 +169,7 @@ Friend NotInheritable Class BD_TBL_SEARCH_KEYWORDS_ELEMENTS
 End Class
 
 Friend Enum CalcNumberFieldType
-    AmountField = 1
+    AmountField = CalcNumberField.FldType.Amount
 End Enum
 
 Friend NotInheritable Class ClientFolderConstants
@@ -230,9 +231,29 @@ Friend NotInheritable Class ConstsInvoice
 End Class
 
 Friend NotInheritable Class DbFields
-    Friend Const DocumentDb As String = "DocumentDb"
-    Friend Const DocumentFullTextString As String = "DocumentFullTextString"
-    Friend Const DocumentItemDb As String = "DocumentItemDb"
+    Friend NotInheritable Class DocumentDb
+        Friend Const TableDbName As String = "Document"
+        Friend Const DocumentType As String = "DocumentType"
+        Friend Const DocumentDate As String = "DocumentDate"
+        Friend Const DueDate As String = "DueDate"
+        Friend Const DocumentDetails As String = "DocumentDetails"
+        Friend Const DocumentPONumber As String = "DocumentPONumber"
+        Friend Const DocumentTerms As String = "DocumentTerms"
+        Friend Const DocumentShipDate As String = "DocumentShipDate"
+        Friend Const DocumentShipVia As String = "DocumentShipVia"
+        Friend Const Document_ImageFilePath As String = "Document_ImageFilePath"
+    End Class
+    Friend NotInheritable Class DocumentFullTextString
+        Friend Const DocumentTable As String = "DocumentFullText"
+        Friend Const DocumentField As String = "FullText"
+    End Class
+    Friend NotInheritable Class DocumentItemDb
+        Friend Const TableDbName As String = "DocumentItem"
+        Friend Const ItemNumber As String = "ItemNumber"
+        Friend Const ItemText As String = "ItemText"
+        Friend Const ItemQuantity As String = "ItemQuantity"
+        Friend Const ItemPrice As String = "ItemPrice"
+    End Class
 End Class
 
 Friend NotInheritable Class DocumentDb
@@ -274,9 +295,6 @@ Friend NotInheritable Class DocumentFieldName
     Friend Const sUnit As String = "sUnit"
 End Class
 
-Friend NotInheritable Class DocumentKeyField
-    Friend Const OcrKeyFieldType As String = "OcrKeyFieldType"
-End Class
 
 Friend NotInheritable Class DocumentLanguagesDS
     Friend Const WordColumn As String = "WordColumn"
@@ -593,7 +611,12 @@ Friend Enum OcrResultFieldEnum
 End Enum
 
 Friend NotInheritable Class PELMEVELDomain
-    Friend Const PELMEVELKeySearch As String = "PELMEVELKeySearch"
+    Friend NotInheritable Class PELMEVELKeySearch
+        Friend Const Communication_Detail As String = "Communication_Detail"
+        Friend Const End_Table As String = "End_Table"
+        Friend Const Net As String = "Net"
+        Friend Const Skip_Line As String = "Skip_Line"
+    End Class
 End Class
 
 Friend NotInheritable Class PgConstants
@@ -721,7 +744,11 @@ Friend NotInheritable Class SearchNames
 End Class
 
 Friend NotInheritable Class SRM
-    Friend Const GetString As String = "GetString"
+    ''' <summary>Message text of a resource name (the name itself while the resources hold none).</summary>
+    Friend Shared Function GetString(ByVal sName As String) As String
+        Dim sText As String = My.Resources.ResourceManager.GetString(sName, My.Resources.Culture)
+        Return If(sText, sName)
+    End Function
 End Class
 
 Friend NotInheritable Class StaticResources

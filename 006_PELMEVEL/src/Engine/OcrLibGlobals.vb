@@ -17,7 +17,7 @@ Namespace Engine
     ''' table if there is one, and otherwise reads an XML file under StartupPath\DB. A successful
     ''' load replaces what the field held before.
     ''' </summary>
-    Public Class OcrLibGlobals
+    Partial Public Class OcrLibGlobals
         Inherits OcrWrapperGlobals
 
 

@@ -33,10 +33,12 @@ Namespace InvoiceLib
     Public Enum FldSign As Integer
       Positive = 0
       Negative = 1
+      Unknown = 2
     End Enum
 
     Public Enum FldType As Integer
       Currency = 0
+      Amount = 0
       Percentage = 1
       Numeric = 2
     End Enum

@@ -849,7 +849,7 @@ end_process:
             ' When GetFirmFormats returns a format, its name and keyword/format settings replace
             ' those on the chosen firm, and m_bHasTemplate is set. Without a format the firm keeps
             ' the values that came from the lookup.
-            Dim obFiles As OcrFirmFormat = obDB.GetFirmFormats(obFormats)
+            Dim obFiles As OcrFirmInfo = obDB.GetFirmFormats(obFormats)
             If Not obFiles Is Nothing Then
                 obFirmInfo.Name = obFiles.Name
                 ' Sales documents keep the TemplateXmlFile set earlier when the format has none.
@@ -1517,7 +1517,7 @@ end_process:
 
                     ' now replace any abracodabra that's left in the format
 
-                    If obFieldMgr.IsNumeric(m_obInvoiceDates(i).SearchKeyword, DocumentKeyField.OcrKeyFieldType.InvoiceDate) Then
+                    If obFieldMgr.IsNumeric(m_obInvoiceDates(i).SearchKeyword, InvoiceFirmKeyField.OcrKeyFieldType.InvoiceDate) Then
                         ' handle date fields with no date keywords...
                         ' strip all blanks (i.e. late-payment-fee)
                         m_obInvoiceDates(i).SearchKeyword = m_obInvoiceDates(i).SearchKeyword.Replace(" ", "")

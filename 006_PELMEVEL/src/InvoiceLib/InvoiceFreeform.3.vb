@@ -106,7 +106,7 @@ Namespace InvoiceLib
       Dim iVAT As Decimal = 0
       Dim iWVAT As Decimal = 0
       Dim ofld As New OcrFieldMgr
-      Dim iPercList As New PELMEVEL.OcrResults.CalcNumberFieldCollection
+      Dim iPercList As New PELMEVEL.InvoiceLib.CalcNumberFieldCollection
       Dim bLine As Boolean = True
 
 
@@ -114,7 +114,7 @@ Namespace InvoiceLib
       Dim oSuspectPerc As Decimal = 0
 
       For i As Integer = 0 To m_obAmountList.Count - 1
-        Dim oAmtFld As PELMEVEL.OcrResults.CalcNumberField = m_obAmountList(i)
+        Dim oAmtFld As PELMEVEL.InvoiceLib.CalcNumberField = m_obAmountList(i)
 
         If oAmtFld.PageNumber = PageNbr Then
 

@@ -24,7 +24,7 @@ Partial Friend Class InvoiceFreeformTable
         Dim iRow As Integer
         Dim obResultRowRectangle As System.Drawing.Rectangle
         Dim obResultTableRow As OcrEngineResultTableRow
-        Dim obColumnsWordRectangle(,) As Drawing.Rectangle
+        Dim obColumnsWordRectangle(,) As System.Drawing.Rectangle
 
         Dim iLine As Integer
         Dim obLine As OcrEngineRecognizedLine

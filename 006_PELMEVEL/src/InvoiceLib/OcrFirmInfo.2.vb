@@ -154,7 +154,7 @@ Namespace InvoiceLib
 			Dim obFieldMgr As New PELMEVEL.Lib.OcrFieldMgr
 			obFieldMgr.getFormatListLength(sFieldName, sLine)
 			Dim myFormats As New ArrayList
-			Dim obSearchKeyFormat As PELMEVEL.Dictionary.SearchFormat.SFormat()
+			Dim obSearchKeyFormat As Global.Dictionary.SearchFormat.SFormat()
 
 			' Lines longer than 160 characters after trimming never get formats.
 			If oGlobals.SearchFormatDS Is Nothing OrElse sLine.Trim.Length > 160 Then
@@ -179,10 +179,10 @@ Namespace InvoiceLib
 
 			If bGrpOnly = False Then
 				obSearchKeyFormat = oGlobals.SearchFormatDS.Collection.FindFormat(1, CUInt(keywordLength), _
-				  PELMEVEL.Dictionary.SearchFormat.Types.Formats, sFieldName)
+				  Global.Dictionary.SearchFormat.Types.Formats, sFieldName)
 			Else
 				obSearchKeyFormat = oGlobals.SearchGrpFormatDS.Collection.FindFormat(1, 3, _
-				  PELMEVEL.Dictionary.SearchFormat.Types.Formats, sFieldName)
+				  Global.Dictionary.SearchFormat.Types.Formats, sFieldName)
 			End If
 
 			'* retrieve datatable
@@ -278,7 +278,7 @@ Namespace InvoiceLib
 			Dim myKeywords As New ArrayList
 			Dim nMinLength As Integer = 0
 			Dim nMaxLength As Integer = 0
-			Dim obSearchKeyFormat As PELMEVEL.Dictionary.SearchFormat.SFormat()
+			Dim obSearchKeyFormat As Global.Dictionary.SearchFormat.SFormat()
 			Dim myKeywordString As String = ""
 
 			' Percentages bypass the relevance and length checks with a fixed range of 1 to 3,
@@ -322,11 +322,11 @@ Namespace InvoiceLib
 			If sType.ToLower = Translation.Deposit Then
 				If bGrpOnly = False Then
 					obSearchKeyFormat = oGlobals.SearchFormatDS.Collection.FindFormat(1, _
-					  CUInt(sLine.Trim.Length), PELMEVEL.Dictionary.SearchFormat.Types.KeyWords, _
+					  CUInt(sLine.Trim.Length), Global.Dictionary.SearchFormat.Types.KeyWords, _
 					  CUInt(nNumWords), Translation.DepositNo)
 				Else
 					obSearchKeyFormat = oGlobals.SearchGrpFormatDS.Collection.FindFormat(1, _
-					  3, PELMEVEL.Dictionary.SearchFormat.Types.KeyWords, 1, _
+					  3, Global.Dictionary.SearchFormat.Types.KeyWords, 1, _
 					  Translation.DepositYes)
 				End If
 
@@ -363,11 +363,11 @@ Namespace InvoiceLib
 
 			If bGrpOnly = False Then
 				obSearchKeyFormat = oGlobals.SearchFormatDS.Collection.FindFormat(1, _
-				  CUInt(sLine.Trim.Length), PELMEVEL.Dictionary.SearchFormat.Types.KeyWords, _
+				  CUInt(sLine.Trim.Length), Global.Dictionary.SearchFormat.Types.KeyWords, _
 				  CUInt(nNumWords), sType)
 			Else
 				obSearchKeyFormat = oGlobals.SearchGrpFormatDS.Collection.FindFormat(1, _
-				  3, PELMEVEL.Dictionary.SearchFormat.Types.KeyWords, 1, sType)
+				  3, Global.Dictionary.SearchFormat.Types.KeyWords, 1, sType)
 			End If
 
 			For i As Integer = 0 To obSearchKeyFormat.Length - 1
@@ -422,7 +422,7 @@ Namespace InvoiceLib
 			Dim myKeywords As New ArrayList
 			Dim nMinLength As Integer = 0
 			Dim nMaxLength As Integer = 0
-			Dim obSearchKeyFormat As PELMEVEL.Dictionary.SearchFormat.SFormat()
+			Dim obSearchKeyFormat As Global.Dictionary.SearchFormat.SFormat()
 			Dim myKeywordString As String = ""
 
 			If bIsPercentage = True Then
@@ -453,10 +453,10 @@ Namespace InvoiceLib
 
 			If bGrpOnly = False Then
 				obSearchKeyFormat = oGlobals.SearchFormatDS.Collection.FindFormat(1, CUInt(sLine.Trim.Length), _
-				  PELMEVEL.Dictionary.SearchFormat.Types.KeyWords, CUInt(nNumWords), sType)
+				  Global.Dictionary.SearchFormat.Types.KeyWords, CUInt(nNumWords), sType)
 			Else
 				obSearchKeyFormat = oGlobals.SearchGrpFormatDS.Collection.FindFormat(1, 3, _
-				  PELMEVEL.Dictionary.SearchFormat.Types.KeyWords, 1, sType)
+				  Global.Dictionary.SearchFormat.Types.KeyWords, 1, sType)
 			End If
 
 			For i As Integer = 0 To obSearchKeyFormat.Length - 1
@@ -573,7 +573,7 @@ Namespace InvoiceLib
 			Dim nMinLength As Integer = 0
 			Dim nMaxLength As Integer = 0
 			Dim myNotKeywordString As String = ""
-			Dim obSearchKeyFormat As PELMEVEL.Dictionary.SearchFormat.SFormat()
+			Dim obSearchKeyFormat As Global.Dictionary.SearchFormat.SFormat()
 
 			If bCalculateWordLength AndAlso obFieldMgr.IsRelevantText(sLine) = False Then
 				Return myNotKeywords
@@ -605,7 +605,7 @@ Namespace InvoiceLib
 			' Unlike the keyword lookups, this uses the computed min and max lengths rather than
 			' the trimmed line length.
 			obSearchKeyFormat = oGlobals.SearchFormatDS.Collection.FindFormat(CUInt(nMinLength), _
-			  CUInt(nMaxLength), PELMEVEL.Dictionary.SearchFormat.Types.NotKeyWords, CUInt(nNumWords), _
+			  CUInt(nMaxLength), Global.Dictionary.SearchFormat.Types.NotKeyWords, CUInt(nNumWords), _
 			  sType)
 
 			For i As Integer = 0 To obSearchKeyFormat.Length - 1
@@ -704,6 +704,10 @@ Namespace InvoiceLib
 		End Enum
 
 		Dim m_FieldType As OcrKeyFieldType
+
+		Public Sub New(ByVal emFieldType As OcrKeyFieldType)
+			m_FieldType = emFieldType
+		End Sub
 
 		Public Property FieldType() As OcrKeyFieldType
 			Get

@@ -171,7 +171,7 @@ Partial Public NotInheritable Class OcrEngine
         Dim oImageEngine As PELMEVEL.Image.ImageEngine = New PELMEVEL.Image.ImageEngine(OcrLibGlobals.g_sDevLicKey, OcrEngineType.JETBLUE)
         ' The image size from the file drives both the upper-quarter cut-off for long words and
         ' the xDiff scale factor.
-        Dim szImg As Drawing.Rectangle = oImageEngine.GetImageSize(sImagePath)
+        Dim szImg As System.Drawing.Rectangle = oImageEngine.GetImageSize(sImagePath)
 
         If obPages Is Nothing Then
 
@@ -367,7 +367,7 @@ Partial Public NotInheritable Class OcrEngine
         End If
 
         Dim oImageEngine As PELMEVEL.Image.ImageEngine = New PELMEVEL.Image.ImageEngine(OcrLibGlobals.g_sDevLicKey, OcrEngineType.JETBLUE)
-        Dim szImg As Drawing.Rectangle = oImageEngine.GetImageSize(sImageFile)
+        Dim szImg As System.Drawing.Rectangle = oImageEngine.GetImageSize(sImageFile)
 
         ' VERIFY FIRST PAGE
         ' # # # # # # # # #

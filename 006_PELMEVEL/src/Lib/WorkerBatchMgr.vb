@@ -13,6 +13,16 @@ Namespace [Lib]
 
         Public Delegate Sub WorkCompletHandle(ByVal oWorker As WorkerBatchMgr)
 
+        Public Sub New(ByVal iHeaderId As Int32, ByVal oDossier As DossierInfo, ByVal oFirm As InvoiceLib.OcrFirmInfo, ByVal oPageCollection As OcrResults.OcrEngineDocumentPageCollection, ByVal bIsPdf As Boolean, ByVal bUseSFS As Boolean)
+            m_iHeaderId = iHeaderId
+            m_oDossier = oDossier
+            m_oFirm = oFirm
+            If oFirm IsNot Nothing Then m_sFirmName = oFirm.Name
+            m_oPageCollection = oPageCollection
+            m_bIsPdf = bIsPdf
+            m_bUseSFS = bUseSFS
+        End Sub
+
         Public Event OnWorkComplete As WorkCompletHandle
 
         Public Sub Start()

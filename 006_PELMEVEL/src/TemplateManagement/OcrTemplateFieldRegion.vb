@@ -12,6 +12,15 @@ Namespace TemplateManagement
 
         Private m_RegionField As OcrTemplateField
 
+        ' Field names of the table columns a template marks (product lines).
+        Public Const ProductIdName As String = "ProductId"
+        Public Const DescriptionName As String = "Description"
+        Public Const QuantityName As String = "Quantity"
+        Public Const PriceName As String = "Price"
+        Public Const VATName As String = "VAT"
+        Public Const SumName As String = "Sum"
+        Public Const VATPercentageName As String = "VATPercentage"
+
         Public Sub New()
             m_RegionField = New OcrTemplateField
         End Sub

@@ -1,16 +1,21 @@
 Namespace Engine.Util
 
-    ''' <summary>Position of a table line, column or row on the page (held by the page viewer).</summary>
+    ''' <summary>A table line, column or row of the page viewer: its rectangle; a row holds its cells.</summary>
     Public Class LineInfo
-        Public Rectangle As System.Drawing.Rectangle
+        Public Rect As System.Drawing.Rectangle
     End Class
 
     Public Class ColumnInfo
-        Public Rectangle As System.Drawing.Rectangle
+        Public Rect As System.Drawing.Rectangle
+    End Class
+
+    Public Class CellInfo
+        Public Rect As System.Drawing.Rectangle
     End Class
 
     Public Class RowInfo
-        Public Rectangle As System.Drawing.Rectangle
+        Public Rect As System.Drawing.Rectangle
+        Public Cell() As CellInfo = New CellInfo() {}
     End Class
 
 End Namespace

@@ -54,20 +54,30 @@ Namespace [Lib].Controls
     Public Delegate Sub ClickShowMessagePnlEventHandler(ByVal sender As Object, ByVal e As ShowMessageEventArgs)
     Public Delegate Sub OCRLibDocEventHandler(ByVal sender As Object, ByVal e As PELMEVEL.DoumentLib.OcrLibDocEventArgs)
 
-    ''' <summary>The line, column or cell of the page a table edit moved to.</summary>
+    ''' <summary>The table line, column or cell the mouse went onto.</summary>
     Public Class ScrollableImageBoxLineChangeEventArgs
         Inherits EventArgs
-        Public Index As Integer
+        Public ReadOnly Line As PELMEVEL.Engine.Util.LineInfo
+        Public Sub New(ByVal obLine As PELMEVEL.Engine.Util.LineInfo)
+            Line = obLine
+        End Sub
     End Class
 
     Public Class ScrollableImageBoxColumnChangeEventArgs
         Inherits EventArgs
-        Public Index As Integer
+        Public ReadOnly Column As PELMEVEL.Engine.Util.ColumnInfo
+        Public Sub New(ByVal obColumn As PELMEVEL.Engine.Util.ColumnInfo)
+            Column = obColumn
+        End Sub
     End Class
 
     Public Class ScrollableImageBoxCellChangeEventArgs
         Inherits EventArgs
-        Public Row As Integer
-        Public Column As Integer
+        Public ReadOnly Row As PELMEVEL.Engine.Util.RowInfo
+        Public ReadOnly CellIndex As Integer
+        Public Sub New(ByVal obRow As PELMEVEL.Engine.Util.RowInfo, ByVal iCell As Integer)
+            Row = obRow
+            CellIndex = iCell
+        End Sub
     End Class
 End Namespace

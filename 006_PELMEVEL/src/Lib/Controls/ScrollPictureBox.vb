@@ -361,7 +361,7 @@ Namespace [Lib].Controls
                 Else
 
                     m_obImage = Value
-                    m_obScratchImage = DirectCast(m_obImage.Clone(), Image)
+                    m_obScratchImage = DirectCast(m_obImage.Clone(), System.Drawing.Image)
                     ResetValuesForNewImage()
                     AutoScroll = True
                     ' The scroll range matches the image at 100%, because ResetValuesForNewImage
@@ -788,7 +788,7 @@ Namespace [Lib].Controls
 
             Dim obEventArgs As New ShowDialogEventArgs("TemplateTableColumnEditor", m_Table)
             OnShowDialog(obEventArgs)
-            If obEventArgs.ReturnCode <> Windows.Forms.DialogResult.OK Then
+            If obEventArgs.ReturnCode <> System.Windows.Forms.DialogResult.OK Then
                 Exit Sub
             End If
             ' FieldType and ActionValue are read back from the event args, which the

@@ -578,7 +578,7 @@ Public Class TemplatePanel
 
                     ' Image.FromFile keeps the file locked until the image is disposed, so the
                     ' bitmap is released as soon as its size has been read.
-                    Dim objBmp As Image = Image.FromFile(sCurImageFilePath)
+                    Dim objBmp As System.Drawing.Image = System.Drawing.Image.FromFile(sCurImageFilePath)
                     obCurTemplateDocument.TemplateDocumentProperties.ImageWidth = objBmp.Width
                     obCurTemplateDocument.TemplateDocumentProperties.ImageHeight = objBmp.Height
                     objBmp.Dispose()

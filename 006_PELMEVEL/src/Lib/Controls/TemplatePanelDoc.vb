@@ -713,7 +713,7 @@ Partial Public Class TemplatePanelDoc
                 ' swallowed by the empty Catch. Properties not yet assigned when it happens keep
                 ' their previous values. For example, if the file cannot be opened, width, height
                 ' and reference points all stay as they were.
-                Dim obImage As Image = Image.FromFile(sCurImageFilePath)
+                Dim obImage As System.Drawing.Image = System.Drawing.Image.FromFile(sCurImageFilePath)
                 'We need to have the image sizes since it is important during
                 'a batch run to match templates to images. Without images being the same size
                 'we need to resize ref. points. When the user zooms in or out of an image, 
