@@ -3,7 +3,7 @@
 // dossier folder. The dossier keeps its common block in common.ini (key=value: company, SEP identifiers and
 // options) and one ';'-separated table per file with a header line (customers.csv, suppliers.csv, sales.csv,
 // purchases.csv, ...). Module1.dam and Module1.cys are the host's accessors for the common block and the
-// accounting handle of a dossier.
+// accounting handle of a dossier (NativeMethods.GetCommon is dam under the name 005 calls it).
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -189,4 +189,10 @@ public static unsafe class Module1
 
     /// <summary>Accounting handle of a dossier (the callers pass 100, 0).</summary>
     public static CAccting* cys(CDossier* pDossier, int nType, int nFlag) => ((HostDossier)HostHandle.Target(pDossier)).pAccting;
+}
+
+public static unsafe class NativeMethods
+{
+    /// <summary>Common block of a dossier, under the name 005 calls it (the same accessor as Module1.dam).</summary>
+    public static CCommon* GetCommon(CDossier* pDossier) => Module1.dam(pDossier);
 }

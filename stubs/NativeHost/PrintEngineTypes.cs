@@ -1,5 +1,5 @@
 // Part of the native-host stand-in, for 005 PrintEngine: the host's print-engine connection (CPEConnect), Windows'
-// DEVMODEA (only pointed at) and NativeMethods.GetCommon. The connection belongs to a dossier: it builds a report's
+// DEVMODEA (only pointed at); NativeMethods.GetCommon is in NativeHost.cs. The connection belongs to a dossier: it builds a report's
 // temporary data by copying the dossier's table (TABLE.csv) into the temporary database folder (the report's DBQ).
 using System;
 using System.IO;
@@ -49,10 +49,4 @@ public unsafe struct CPEConnect
 /// <summary>Windows' DEVMODEA; the print engine only holds a pointer to it.</summary>
 public struct _devicemodeA
 {
-}
-
-public static unsafe class NativeMethods
-{
-    /// <summary>The common block of a dossier.</summary>
-    public static CCommon* GetCommon(CDossier* pDossier) => Module1.dam(pDossier);
 }
