@@ -572,7 +572,7 @@ namespace PrintEngine
 					{
 						if (nFound == nOffSet)
 						{
-							area.AreaFormat.EnableSuppress = bShowSection;
+							area.AreaFormat.EnableSuppress = !bShowSection;
 							area.AreaFormat.EnableNewPageAfter = bNewPageAfter;
 							break;
 						}
