@@ -70,12 +70,9 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void dea(CParamPage* o, CDataExchange* pDX)
     {
-        fixed (CComboBox* num = &o->m_ComboPays)
-            DDX_Control(pDX, 1006, (CWnd*)num);
-        fixed (CListCtrl* num1 = &o->m_ListSelect)
-            DDX_Control(pDX, 1005, (CWnd*)num1);
-        fixed (CListCtrl* num2 = &o->m_ListFields)
-            DDX_Control(pDX, 1013, (CWnd*)num2);
+        DDX_Control(pDX, 1006, (CWnd*)&o->m_ComboPays);
+        DDX_Control(pDX, 1005, (CWnd*)&o->m_ListSelect);
+        DDX_Control(pDX, 1013, (CWnd*)&o->m_ListFields);
     }
 
     internal static unsafe AFX_MSGMAP* deb(CParamPage* o) => dec();
@@ -85,34 +82,20 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void dek(CParamSmtpDlg* o, CDataExchange* pDX)
     {
-        fixed (CButton* num = &o->m_RadioBouton1)
-            DDX_Control(pDX, 1265, (CWnd*)num);
-        fixed (CButton* num1 = &o->m_RadioBouton2)
-            DDX_Control(pDX, 4360, (CWnd*)num1);
-        fixed (CIntEdit* num2 = &o->m_Edit_Delai)
-            DDX_IntEditControl(pDX, 4361, num2);
-        fixed (CEdit* num3 = &o->m_EditFieldPrenom)
-            DDX_Control(pDX, 4092, (CWnd*)num3);
-        fixed (CEdit* num4 = &o->m_EditFieldLogin)
-            DDX_Control(pDX, 4094, (CWnd*)num4);
-        fixed (CEdit* num5 = &o->m_EditFieldPassword)
-            DDX_Control(pDX, 4095, (CWnd*)num5);
-        fixed (CButton* num6 = &o->m_CheckReceiptAdvice)
-            DDX_Control(pDX, 4123, (CWnd*)num6);
-        fixed (CString* str = &o->m_sRadio1)
-            DDX_Text(pDX, 1265, (am*)str);
-        fixed (CString* str1 = &o->m_sRadio2)
-            DDX_Text(pDX, 4360, (am*)str1);
-        fixed (int* num7 = &o->m_Delai)
-            DDX_IntEditInt(pDX, 4361, num7);
-        fixed (CString* str2 = &o->m_EditPrenom)
-            DDX_Text(pDX, 4092, (am*)str2);
-        fixed (CString* str3 = &o->m_EditLogin)
-            DDX_Text(pDX, 4094, (am*)str3);
-        fixed (CString* str4 = &o->m_EditPassword)
-            DDX_Text(pDX, 4095, (am*)str4);
-        fixed (int* num8 = &o->m_Check)
-            DDX_Check(pDX, 4123, num8);
+        DDX_Control(pDX, 1265, (CWnd*)&o->m_RadioBouton1);
+        DDX_Control(pDX, 4360, (CWnd*)&o->m_RadioBouton2);
+        DDX_IntEditControl(pDX, 4361, &o->m_Edit_Delai);
+        DDX_Control(pDX, 4092, (CWnd*)&o->m_EditFieldPrenom);
+        DDX_Control(pDX, 4094, (CWnd*)&o->m_EditFieldLogin);
+        DDX_Control(pDX, 4095, (CWnd*)&o->m_EditFieldPassword);
+        DDX_Control(pDX, 4123, (CWnd*)&o->m_CheckReceiptAdvice);
+        DDX_Text(pDX, 1265, (am*)&o->m_sRadio1);
+        DDX_Text(pDX, 4360, (am*)&o->m_sRadio2);
+        DDX_IntEditInt(pDX, 4361, &o->m_Delai);
+        DDX_Text(pDX, 4092, (am*)&o->m_EditPrenom);
+        DDX_Text(pDX, 4094, (am*)&o->m_EditLogin);
+        DDX_Text(pDX, 4095, (am*)&o->m_EditPassword);
+        DDX_Check(pDX, 4123, &o->m_Check);
     }
 
     internal static unsafe AFX_MSGMAP* del(CParamSmtpDlg* o) => dem();
@@ -123,20 +106,13 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void des(CPasswordDlg* o, CDataExchange* pDX)
     {
-        fixed (CButton* num = &o->m_Check_Password_Change)
-            DDX_Control(pDX, 1165, (CWnd*)num);
-        fixed (CButton* num1 = &o->m_Edit_New_Password)
-            DDX_Control(pDX, 1000, (CWnd*)num1);
-        fixed (CButton* num2 = &o->m_Edit_User_Password)
-            DDX_Control(pDX, 1001, (CWnd*)num2);
-        fixed (CButton* num3 = &o->m_Edit_User_Name)
-            DDX_Control(pDX, 1002, (CWnd*)num3);
-        fixed (CString* str = &o->m_User_Password)
-            DDX_Text(pDX, 1001, (am*)str);
-        fixed (CString* str1 = &o->m_New_Password)
-            DDX_Text(pDX, 1000, (am*)str1);
-        fixed (CString* str2 = &o->m_User_Name)
-            DDX_Text(pDX, 1002, (am*)str2);
+        DDX_Control(pDX, 1165, (CWnd*)&o->m_Check_Password_Change);
+        DDX_Control(pDX, 1000, (CWnd*)&o->m_Edit_New_Password);
+        DDX_Control(pDX, 1001, (CWnd*)&o->m_Edit_User_Password);
+        DDX_Control(pDX, 1002, (CWnd*)&o->m_Edit_User_Name);
+        DDX_Text(pDX, 1001, (am*)&o->m_User_Password);
+        DDX_Text(pDX, 1000, (am*)&o->m_New_Password);
+        DDX_Text(pDX, 1002, (am*)&o->m_User_Name);
     }
 
     internal static unsafe AFX_MSGMAP* det(CPasswordDlg* o) => deu();
@@ -150,56 +126,36 @@ internal partial class Module1
 
     internal static unsafe void dff(CPEBatchUpgradePage* o, CDataExchange* pDX)
     {
-        fixed (CListCtrl* num15 = &o->m_ListSocietyItem)
-            DDX_Control(pDX, 1169, (CWnd*)num15);
-        fixed (CStatic* num16 = &o->m_PopupMenuButton)
-            DDX_Control(pDX, 1170, (CWnd*)num16);
-        fixed (CButton* num17 = &o->m_RunButton)
-            DDX_Control(pDX, 1171, (CWnd*)num17);
-        fixed (CButton* num18 = &o->m_MinusButton)
-            DDX_Control(pDX, 1194, (CWnd*)num18);
+        DDX_Control(pDX, 1169, (CWnd*)&o->m_ListSocietyItem);
+        DDX_Control(pDX, 1170, (CWnd*)&o->m_PopupMenuButton);
+        DDX_Control(pDX, 1171, (CWnd*)&o->m_RunButton);
+        DDX_Control(pDX, 1194, (CWnd*)&o->m_MinusButton);
         // The controls bound here depend on the batch kind. Kind 1259 binds six combo and check
         // pairs, a job list and the plus button. Kind 1261 binds only the second primes field.
         // Other kinds bind just the four shared controls above.
         if (o->m_iBatch == 1259)
         {
-            fixed (CComboBox* num = &o->m_CheckPrimesField)
-                DDX_Control(pDX, 1179, (CWnd*)num);
-            fixed (CComboBox* num1 = &o->m_CheckRecetteField)
-                DDX_Control(pDX, 1181, (CWnd*)num1);
-            fixed (CComboBox* num2 = &o->m_CheckRetenueField)
-                DDX_Control(pDX, 1180, (CWnd*)num2);
-            fixed (CComboBox* num3 = &o->m_CheckAssietteField)
-                DDX_Control(pDX, 1183, (CWnd*)num3);
-            fixed (CComboBox* num4 = &o->m_CheckBaseField)
-                DDX_Control(pDX, 1182, (CWnd*)num4);
-            fixed (CComboBox* num5 = &o->m_CheckInformations)
-                DDX_Control(pDX, 1184, (CWnd*)num5);
+            DDX_Control(pDX, 1179, (CWnd*)&o->m_CheckPrimesField);
+            DDX_Control(pDX, 1181, (CWnd*)&o->m_CheckRecetteField);
+            DDX_Control(pDX, 1180, (CWnd*)&o->m_CheckRetenueField);
+            DDX_Control(pDX, 1183, (CWnd*)&o->m_CheckAssietteField);
+            DDX_Control(pDX, 1182, (CWnd*)&o->m_CheckBaseField);
+            DDX_Control(pDX, 1184, (CWnd*)&o->m_CheckInformations);
             // Each check value is bound to the same ID as its combo control above. The two
             // bindings for one ID must stay in step.
-            fixed (int* num6 = &o->m_UpdatePrimesField)
-                DDX_Check(pDX, 1179, num6);
-            fixed (int* num7 = &o->m_UpdateRecetteField)
-                DDX_Check(pDX, 1181, num7);
-            fixed (int* num8 = &o->m_UpdateRetenueField)
-                DDX_Check(pDX, 1180, num8);
-            fixed (int* num9 = &o->m_UpdateAssietteField)
-                DDX_Check(pDX, 1183, num9);
-            fixed (int* num10 = &o->m_UpdateBaseField)
-                DDX_Check(pDX, 1182, num10);
-            fixed (int* num11 = &o->m_UpdateInformations)
-                DDX_Check(pDX, 1184, num11);
-            fixed (CListCtrl* num12 = &o->m_ListJobCharacter)
-                DDX_Control(pDX, 1185, (CWnd*)num12);
-            fixed (CButton* num13 = &o->m_PlusButton)
-                DDX_Control(pDX, 1186, (CWnd*)num13);
+            DDX_Check(pDX, 1179, &o->m_UpdatePrimesField);
+            DDX_Check(pDX, 1181, &o->m_UpdateRecetteField);
+            DDX_Check(pDX, 1180, &o->m_UpdateRetenueField);
+            DDX_Check(pDX, 1183, &o->m_UpdateAssietteField);
+            DDX_Check(pDX, 1182, &o->m_UpdateBaseField);
+            DDX_Check(pDX, 1184, &o->m_UpdateInformations);
+            DDX_Control(pDX, 1185, (CWnd*)&o->m_ListJobCharacter);
+            DDX_Control(pDX, 1186, (CWnd*)&o->m_PlusButton);
         }
         if (o->m_iBatch == 1261)
         {
-            fixed (CComboBox* num19 = &o->m_CheckPrimesField2)
-                DDX_Control(pDX, 1284, (CWnd*)num19);
-            fixed (int* num14 = &o->m_UpdatePrimesField2)
-                DDX_Check(pDX, 1284, num14);
+            DDX_Control(pDX, 1284, (CWnd*)&o->m_CheckPrimesField2);
+            DDX_Check(pDX, 1284, &o->m_UpdatePrimesField2);
         }
     }
 
@@ -284,14 +240,10 @@ internal partial class Module1
 
     internal static unsafe void dgj(CPEHistoricPage* o, CDataExchange* pDX)
     {
-        fixed (CComboBox* num = &o->m_ComboSortSelect)
-            DDX_Control(pDX, 1162, (CWnd*)num);
-        fixed (CComboBox* num1 = &o->m_Combo_authentified_field)
-            DDX_Control(pDX, 1163, (CWnd*)num1);
-        fixed (int* num2 = &o->m_Combosortindex)
-            DDX_CBIndex(pDX, 1162, num2);
-        fixed (int* num3 = &o->m_Combo_auth_index)
-            DDX_CBIndex(pDX, 1163, num3);
+        DDX_Control(pDX, 1162, (CWnd*)&o->m_ComboSortSelect);
+        DDX_Control(pDX, 1163, (CWnd*)&o->m_Combo_authentified_field);
+        DDX_CBIndex(pDX, 1162, &o->m_Combosortindex);
+        DDX_CBIndex(pDX, 1163, &o->m_Combo_auth_index);
     }
 
     internal static unsafe AFX_MSGMAP* dgk(CPEHistoricPage* o) => dgl();
@@ -363,22 +315,14 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void dhd(CPEMarginsPage* o, CDataExchange* pDX)
     {
-        fixed (CRealEdit* num = &o->m_LeftMargin)
-            DDX_RealEditControl(pDX, 1141, (CRealEdit*)num);
-        fixed (CRealEdit* num1 = &o->m_RightMargin)
-            DDX_RealEditControl(pDX, 1143, (CRealEdit*)num1);
-        fixed (CRealEdit* num2 = &o->m_TopMargin)
-            DDX_RealEditControl(pDX, 1140, (CRealEdit*)num2);
-        fixed (CRealEdit* num3 = &o->m_BottomMargin)
-            DDX_RealEditControl(pDX, 1142, (CRealEdit*)num3);
-        fixed (double* numPointer = &o->m_dUsLeftMargin)
-            DDX_RealEditDouble(pDX, 1141, numPointer);
-        fixed (double* numPointer1 = &o->m_dUsRightMargin)
-            DDX_RealEditDouble(pDX, 1143, numPointer1);
-        fixed (double* numPointer2 = &o->m_dUsTopMargin)
-            DDX_RealEditDouble(pDX, 1140, numPointer2);
-        fixed (double* numPointer3 = &o->m_dUsBottomMargin)
-            DDX_RealEditDouble(pDX, 1142, numPointer3);
+        DDX_RealEditControl(pDX, 1141, (CRealEdit*)&o->m_LeftMargin);
+        DDX_RealEditControl(pDX, 1143, (CRealEdit*)&o->m_RightMargin);
+        DDX_RealEditControl(pDX, 1140, (CRealEdit*)&o->m_TopMargin);
+        DDX_RealEditControl(pDX, 1142, (CRealEdit*)&o->m_BottomMargin);
+        DDX_RealEditDouble(pDX, 1141, &o->m_dUsLeftMargin);
+        DDX_RealEditDouble(pDX, 1143, &o->m_dUsRightMargin);
+        DDX_RealEditDouble(pDX, 1140, &o->m_dUsTopMargin);
+        DDX_RealEditDouble(pDX, 1142, &o->m_dUsBottomMargin);
     }
 
     /// <summary>
@@ -524,20 +468,13 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void din(CPEPrintPage* o, CDataExchange* pDX)
     {
-        fixed (CComboBox* num = &o->m_ComboPagePrint)
-            DDX_Control(pDX, 1149, (CWnd*)num);
-        fixed (CComboBox* num1 = &o->m_ComboRecordPrint)
-            DDX_Control(pDX, 1150, (CWnd*)num1);
-        fixed (CString* num2 = &o->m_sComboPage)
-            DDX_CBStringExact(pDX, 1149, (am*)num2);
-        fixed (CString* str = &o->m_sFirstRecord)
-            DDX_Text(pDX, 1154, (am*)str);
-        fixed (CString* str1 = &o->m_sRecordMonth)
-            DDX_Text(pDX, 1151, (am*)str1);
-        fixed (CString* str2 = &o->m_sRecordYear)
-            DDX_Text(pDX, 1152, (am*)str2);
-        fixed (CString* str3 = &o->m_sLastRecord)
-            DDX_Text(pDX, 1153, (am*)str3);
+        DDX_Control(pDX, 1149, (CWnd*)&o->m_ComboPagePrint);
+        DDX_Control(pDX, 1150, (CWnd*)&o->m_ComboRecordPrint);
+        DDX_CBStringExact(pDX, 1149, (am*)&o->m_sComboPage);
+        DDX_Text(pDX, 1154, (am*)&o->m_sFirstRecord);
+        DDX_Text(pDX, 1151, (am*)&o->m_sRecordMonth);
+        DDX_Text(pDX, 1152, (am*)&o->m_sRecordYear);
+        DDX_Text(pDX, 1153, (am*)&o->m_sLastRecord);
     }
 
     /// <summary>
@@ -577,34 +514,20 @@ internal partial class Module1
 
     internal static unsafe void djv(CPESocietyPage* o, CDataExchange* pDX)
     {
-        fixed (CComboBox* num = &o->m_ComboSociety)
-            DDX_Control(pDX, 1152, (CWnd*)num);
-        fixed (int* num1 = &o->m_Combosocietyindex)
-            DDX_CBIndex(pDX, 1152, num1);
-        fixed (CComboBox* num2 = &o->m_ComboUser)
-            DDX_Control(pDX, 1153, (CWnd*)num2);
-        fixed (int* num3 = &o->m_ComboUserindex)
-            DDX_CBIndex(pDX, 1153, num3);
-        fixed (CComboBox* num4 = &o->m_ComboGroupe)
-            DDX_Control(pDX, 1157, (CWnd*)num4);
-        fixed (CComboBox* num5 = &o->m_ComboUserGroup)
-            DDX_Control(pDX, 1158, (CWnd*)num5);
-        fixed (int* num6 = &o->m_Combogroupeindex)
-            DDX_CBIndex(pDX, 1157, num6);
-        fixed (int* num7 = &o->m_Combousergroupeindex)
-            DDX_CBIndex(pDX, 1158, num7);
-        fixed (CComboBox* num8 = &o->m_ComboOperationType)
-            DDX_Control(pDX, 1156, (CWnd*)num8);
-        fixed (CStatic* num9 = &o->m_Societyname)
-            DDX_Control(pDX, 1159, (CWnd*)num9);
-        fixed (CStatic* num10 = &o->m_Usergroupe)
-            DDX_Control(pDX, 1160, (CWnd*)num10);
-        fixed (CString* str = &o->m_OperationType)
-            DDX_Text(pDX, 1156, (am*)str);
-        fixed (CString* str1 = &o->m_Society_displayname)
-            DDX_Text(pDX, 1159, (am*)str1);
-        fixed (CString* str2 = &o->m_UserGroup_displayname)
-            DDX_Text(pDX, 1160, (am*)str2);
+        DDX_Control(pDX, 1152, (CWnd*)&o->m_ComboSociety);
+        DDX_CBIndex(pDX, 1152, &o->m_Combosocietyindex);
+        DDX_Control(pDX, 1153, (CWnd*)&o->m_ComboUser);
+        DDX_CBIndex(pDX, 1153, &o->m_ComboUserindex);
+        DDX_Control(pDX, 1157, (CWnd*)&o->m_ComboGroupe);
+        DDX_Control(pDX, 1158, (CWnd*)&o->m_ComboUserGroup);
+        DDX_CBIndex(pDX, 1157, &o->m_Combogroupeindex);
+        DDX_CBIndex(pDX, 1158, &o->m_Combousergroupeindex);
+        DDX_Control(pDX, 1156, (CWnd*)&o->m_ComboOperationType);
+        DDX_Control(pDX, 1159, (CWnd*)&o->m_Societyname);
+        DDX_Control(pDX, 1160, (CWnd*)&o->m_Usergroupe);
+        DDX_Text(pDX, 1156, (am*)&o->m_OperationType);
+        DDX_Text(pDX, 1159, (am*)&o->m_Society_displayname);
+        DDX_Text(pDX, 1160, (am*)&o->m_UserGroup_displayname);
     }
 
     internal static unsafe AFX_MSGMAP* djw(CPESocietyPage* o) => djx();
@@ -677,32 +600,19 @@ internal partial class Module1
 
     internal static unsafe void dkp(CPEUsersPage* o, CDataExchange* pDX)
     {
-        fixed (CComboBox* num = &o->m_ComboGroupe)
-            DDX_Control(pDX, 1152, (CWnd*)num);
-        fixed (CComboBox* num1 = &o->m_ComboUserGroup)
-            DDX_Control(pDX, 1153, (CWnd*)num1);
-        fixed (int* num2 = &o->m_Comboindex_type)
-            DDX_CBIndex(pDX, 1152, num2);
-        fixed (CComboBox* num3 = &o->m_ComboAccessType)
-            DDX_Control(pDX, 1157, (CWnd*)num3);
-        fixed (CComboBox* num4 = &o->m_ComboCompuType)
-            DDX_Control(pDX, 1158, (CWnd*)num4);
-        fixed (int* num5 = &o->m_Comboindex_access)
-            DDX_CBIndex(pDX, 1157, num5);
-        fixed (int* num6 = &o->m_Comboindex_authentif)
-            DDX_CBIndex(pDX, 1158, num6);
-        fixed (CComboBox* num7 = &o->m_ComboOperationType)
-            DDX_Control(pDX, 1156, (CWnd*)num7);
-        fixed (CStatic* num8 = &o->m_Credentialname)
-            DDX_Control(pDX, 1159, (CWnd*)num8);
-        fixed (CStatic* num9 = &o->m_Usergroupname)
-            DDX_Control(pDX, 1160, (CWnd*)num9);
-        fixed (CString* str = &o->m_OperationType)
-            DDX_Text(pDX, 1156, (am*)str);
-        fixed (CString* str1 = &o->m_userGroup_displayname)
-            DDX_Text(pDX, 1159, (am*)str1);
-        fixed (CString* str2 = &o->m_UserCredential_displayname)
-            DDX_Text(pDX, 1160, (am*)str2);
+        DDX_Control(pDX, 1152, (CWnd*)&o->m_ComboGroupe);
+        DDX_Control(pDX, 1153, (CWnd*)&o->m_ComboUserGroup);
+        DDX_CBIndex(pDX, 1152, &o->m_Comboindex_type);
+        DDX_Control(pDX, 1157, (CWnd*)&o->m_ComboAccessType);
+        DDX_Control(pDX, 1158, (CWnd*)&o->m_ComboCompuType);
+        DDX_CBIndex(pDX, 1157, &o->m_Comboindex_access);
+        DDX_CBIndex(pDX, 1158, &o->m_Comboindex_authentif);
+        DDX_Control(pDX, 1156, (CWnd*)&o->m_ComboOperationType);
+        DDX_Control(pDX, 1159, (CWnd*)&o->m_Credentialname);
+        DDX_Control(pDX, 1160, (CWnd*)&o->m_Usergroupname);
+        DDX_Text(pDX, 1156, (am*)&o->m_OperationType);
+        DDX_Text(pDX, 1159, (am*)&o->m_userGroup_displayname);
+        DDX_Text(pDX, 1160, (am*)&o->m_UserCredential_displayname);
     }
 
     internal static unsafe AFX_MSGMAP* dkq(CPEUsersPage* o) => dkr();
@@ -758,36 +668,24 @@ internal partial class Module1
 
     internal static unsafe void dlh(CPWDCompanyWebDlg* o, CDataExchange* pDX)
     {
-        fixed (CEdit* num = &o->m_EditFieldReference)
-            DDX_Control(pDX, 1254, (CWnd*)num);
-        fixed (CEdit* num1 = &o->m_EditFieldLogin)
-            DDX_Control(pDX, 1255, (CWnd*)num1);
-        fixed (CEdit* num2 = &o->m_EditFieldPassword)
-            DDX_Control(pDX, 1256, (CWnd*)num2);
-        fixed (CString* str = &o->m_EditReference)
-            DDX_Text(pDX, 1254, (am*)str);
-        fixed (CString* str1 = &o->m_EditLogin)
-            DDX_Text(pDX, 1255, (am*)str1);
-        fixed (CString* str2 = &o->m_EditPassword)
-            DDX_Text(pDX, 1256, (am*)str2);
+        DDX_Control(pDX, 1254, (CWnd*)&o->m_EditFieldReference);
+        DDX_Control(pDX, 1255, (CWnd*)&o->m_EditFieldLogin);
+        DDX_Control(pDX, 1256, (CWnd*)&o->m_EditFieldPassword);
+        DDX_Text(pDX, 1254, (am*)&o->m_EditReference);
+        DDX_Text(pDX, 1255, (am*)&o->m_EditLogin);
+        DDX_Text(pDX, 1256, (am*)&o->m_EditPassword);
     }
 
     internal static unsafe AFX_MSGMAP* dli(CPWDCompanyWebDlg* o) => dlj();
 
     internal static unsafe void dlp(CPWDMyJallavioDlg* o, CDataExchange* pDX)
     {
-        fixed (CEdit* num = &o->m_EditFieldReference)
-            DDX_Control(pDX, 1254, (CWnd*)num);
-        fixed (CEdit* num1 = &o->m_EditFieldLogin)
-            DDX_Control(pDX, 1255, (CWnd*)num1);
-        fixed (CEdit* num2 = &o->m_EditFieldPassword)
-            DDX_Control(pDX, 1256, (CWnd*)num2);
-        fixed (CString* str = &o->m_EditReference)
-            DDX_Text(pDX, 1254, (am*)str);
-        fixed (CString* str1 = &o->m_EditLogin)
-            DDX_Text(pDX, 1255, (am*)str1);
-        fixed (CString* str2 = &o->m_EditPassword)
-            DDX_Text(pDX, 1256, (am*)str2);
+        DDX_Control(pDX, 1254, (CWnd*)&o->m_EditFieldReference);
+        DDX_Control(pDX, 1255, (CWnd*)&o->m_EditFieldLogin);
+        DDX_Control(pDX, 1256, (CWnd*)&o->m_EditFieldPassword);
+        DDX_Text(pDX, 1254, (am*)&o->m_EditReference);
+        DDX_Text(pDX, 1255, (am*)&o->m_EditLogin);
+        DDX_Text(pDX, 1256, (am*)&o->m_EditPassword);
     }
 
     internal static unsafe AFX_MSGMAP* dlq(CPWDMyJallavioDlg* o) => dlr();
@@ -796,18 +694,12 @@ internal partial class Module1
 
     internal static unsafe void dlz(CPWDPROSCANWebserviceDlg* o, CDataExchange* pDX)
     {
-        fixed (CEdit* num = &o->m_EditFieldReference)
-            DDX_Control(pDX, 1254, (CWnd*)num);
-        fixed (CEdit* num1 = &o->m_EditFieldLogin)
-            DDX_Control(pDX, 1255, (CWnd*)num1);
-        fixed (CEdit* num2 = &o->m_EditFieldPassword)
-            DDX_Control(pDX, 1256, (CWnd*)num2);
-        fixed (CString* str = &o->m_EditReference)
-            DDX_Text(pDX, 1254, (am*)str);
-        fixed (CString* str1 = &o->m_EditLogin)
-            DDX_Text(pDX, 1255, (am*)str1);
-        fixed (CString* str2 = &o->m_EditPassword)
-            DDX_Text(pDX, 1256, (am*)str2);
+        DDX_Control(pDX, 1254, (CWnd*)&o->m_EditFieldReference);
+        DDX_Control(pDX, 1255, (CWnd*)&o->m_EditFieldLogin);
+        DDX_Control(pDX, 1256, (CWnd*)&o->m_EditFieldPassword);
+        DDX_Text(pDX, 1254, (am*)&o->m_EditReference);
+        DDX_Text(pDX, 1255, (am*)&o->m_EditLogin);
+        DDX_Text(pDX, 1256, (am*)&o->m_EditPassword);
     }
 
     internal static unsafe AFX_MSGMAP* dma(CPWDPROSCANWebserviceDlg* o) => dmb();
@@ -819,46 +711,29 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void dmi(CPWDRemunerationUCMDlg* o, CDataExchange* pDX)
     {
-        fixed (CEdit* num = &o->m_EditFieldReference)
-            DDX_Control(pDX, 1254, (CWnd*)num);
-        fixed (CEdit* num1 = &o->m_EditFieldLogin)
-            DDX_Control(pDX, 1255, (CWnd*)num1);
-        fixed (CEdit* num2 = &o->m_EditFieldPassword)
-            DDX_Control(pDX, 1256, (CWnd*)num2);
-        fixed (CEdit* num3 = &o->m_EditFieldDesignation)
-            DDX_Control(pDX, 1257, (CWnd*)num3);
-        fixed (CEdit* num4 = &o->m_EditFieldAddress)
-            DDX_Control(pDX, 1294, (CWnd*)num4);
-        fixed (CEdit* num5 = &o->m_EditFieldAddress2)
-            DDX_Control(pDX, 1295, (CWnd*)num5);
-        fixed (CString* str = &o->m_EditReference)
-            DDX_Text(pDX, 1254, (am*)str);
-        fixed (CString* str1 = &o->m_EditLogin)
-            DDX_Text(pDX, 1255, (am*)str1);
-        fixed (CString* str2 = &o->m_EditPassword)
-            DDX_Text(pDX, 1256, (am*)str2);
-        fixed (CString* str3 = &o->m_EditDesignation)
-            DDX_Text(pDX, 1257, (am*)str3);
-        fixed (CString* str4 = &o->m_EditAddress)
-            DDX_Text(pDX, 1294, (am*)str4);
+        DDX_Control(pDX, 1254, (CWnd*)&o->m_EditFieldReference);
+        DDX_Control(pDX, 1255, (CWnd*)&o->m_EditFieldLogin);
+        DDX_Control(pDX, 1256, (CWnd*)&o->m_EditFieldPassword);
+        DDX_Control(pDX, 1257, (CWnd*)&o->m_EditFieldDesignation);
+        DDX_Control(pDX, 1294, (CWnd*)&o->m_EditFieldAddress);
+        DDX_Control(pDX, 1295, (CWnd*)&o->m_EditFieldAddress2);
+        DDX_Text(pDX, 1254, (am*)&o->m_EditReference);
+        DDX_Text(pDX, 1255, (am*)&o->m_EditLogin);
+        DDX_Text(pDX, 1256, (am*)&o->m_EditPassword);
+        DDX_Text(pDX, 1257, (am*)&o->m_EditDesignation);
+        DDX_Text(pDX, 1294, (am*)&o->m_EditAddress);
     }
 
     internal static unsafe AFX_MSGMAP* dmj(CPWDRemunerationUCMDlg* o) => dmk();
 
     internal static unsafe void dmr(CPWDSePDlg* o, CDataExchange* pDX)
     {
-        fixed (CEdit* num = &o->m_EditFieldReference)
-            DDX_Control(pDX, 1254, (CWnd*)num);
-        fixed (CEdit* num1 = &o->m_EditFieldLogin)
-            DDX_Control(pDX, 1255, (CWnd*)num1);
-        fixed (CEdit* num2 = &o->m_EditFieldPassword)
-            DDX_Control(pDX, 1256, (CWnd*)num2);
-        fixed (CString* str = &o->m_EditReference)
-            DDX_Text(pDX, 1254, (am*)str);
-        fixed (CString* str1 = &o->m_EditLogin)
-            DDX_Text(pDX, 1255, (am*)str1);
-        fixed (CString* str2 = &o->m_EditPassword)
-            DDX_Text(pDX, 1256, (am*)str2);
+        DDX_Control(pDX, 1254, (CWnd*)&o->m_EditFieldReference);
+        DDX_Control(pDX, 1255, (CWnd*)&o->m_EditFieldLogin);
+        DDX_Control(pDX, 1256, (CWnd*)&o->m_EditFieldPassword);
+        DDX_Text(pDX, 1254, (am*)&o->m_EditReference);
+        DDX_Text(pDX, 1255, (am*)&o->m_EditLogin);
+        DDX_Text(pDX, 1256, (am*)&o->m_EditPassword);
     }
 
     internal static unsafe AFX_MSGMAP* dms(CPWDSePDlg* o) => dmt();
@@ -870,12 +745,9 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void dnb(CPwdSQLDlg* o, CDataExchange* pDX)
     {
-        fixed (CStatic* num = &o->m_Logo)
-            DDX_Control(pDX, 1164, (CWnd*)num);
-        fixed (CString* str = &o->m_Edit_New_Password)
-            DDX_Text(pDX, 3172, (am*)str);
-        fixed (CString* str1 = &o->m_Edit_User_Password)
-            DDX_Text(pDX, 2725, (am*)str1);
+        DDX_Control(pDX, 1164, (CWnd*)&o->m_Logo);
+        DDX_Text(pDX, 3172, (am*)&o->m_Edit_New_Password);
+        DDX_Text(pDX, 2725, (am*)&o->m_Edit_User_Password);
     }
 
     internal static unsafe AFX_MSGMAP* dnc(CPwdSQLDlg* o) => dnd();

@@ -8,10 +8,13 @@ namespace ZenneBex
     /// <summary>
     /// 	Liaison d'un dossier Jallavio Light avec le serveur ZenneBex: envoi et réception du dossier par lots
     /// 	de morceaux de fichiers, état du dossier, activation ProSCAN et images scannées.
+    /// 	(015 keeps one rooted in a GCHandle: JallavioLightRoot_Assign/Deref/Get.)
     /// </summary>
-    public class CJallavioLight : TalsatroSoftwareServer
+    public class CJallavioLight
     {
         public const int ChunkSize = 32768;
+
+        private readonly TalsatroSoftwareServer m_pServer = new TalsatroSoftwareServer();
 
         private readonly string m_strDossierGuid;
 
@@ -54,7 +57,7 @@ namespace ZenneBex
                 OpenDossierBatchRequest open = NewRequest<OpenDossierBatchRequest>();
                 open.BatchType = enumBatchType.Upload;
                 open.FileType = enumFileType.All;
-                OpenDossierBatchResponse batch = OpenDossierBatch(open);
+                OpenDossierBatchResponse batch = m_pServer.OpenDossierBatch(open);
                 if (!Check(batch))
                     return false;
                 foreach (string strFile in aFiles)
@@ -68,13 +71,13 @@ namespace ZenneBex
                         chunk.Offset = offset;
                         chunk.Data = new byte[Math.Min(ChunkSize, data.Length - offset)];
                         Array.Copy(data, offset, chunk.Data, 0, chunk.Data.Length);
-                        if (!Check(SendFileChunk(chunk)))
+                        if (!Check(m_pServer.SendFileChunk(chunk)))
                             return false;
                     }
                 }
                 CloseDossierBatchRequest close = NewRequest<CloseDossierBatchRequest>();
                 close.BatchGuid = batch.BatchGuid;
-                return Check(CloseDossierBatch(close));
+                return Check(m_pServer.CloseDossierBatch(close));
             });
         }
 
@@ -87,7 +90,7 @@ namespace ZenneBex
                 OpenDossierBatchRequest open = NewRequest<OpenDossierBatchRequest>();
                 open.BatchType = enumBatchType.Download;
                 open.FileType = enumFileType.All;
-                OpenDossierBatchResponse batch = OpenDossierBatch(open);
+                OpenDossierBatchResponse batch = m_pServer.OpenDossierBatch(open);
                 if (!Check(batch))
                     return false;
                 Directory.CreateDirectory(strDirectory);
@@ -104,7 +107,7 @@ namespace ZenneBex
                             get.FileName = strName;
                             get.Offset = f.Length;
                             get.Length = ChunkSize;
-                            chunk = GetFileChunk(get);
+                            chunk = m_pServer.GetFileChunk(get);
                             if (!Check(chunk))
                                 return false;
                             f.Write(chunk.Data ?? new byte[0], 0, chunk.Data?.Length ?? 0);
@@ -121,7 +124,7 @@ namespace ZenneBex
         public DossierItem GetStatus()
         {
             GetDossierStatusResponse response = null;
-            return Call(() => Check(response = GetDossierStatus(NewRequest<GetDossierStatusRequest>()))) ? response.Item : null;
+            return Call(() => Check(response = m_pServer.GetDossierStatus(NewRequest<GetDossierStatusRequest>()))) ? response.Item : null;
         }
 
         public bool ActivateProscan(string strActivationCode)
@@ -130,7 +133,7 @@ namespace ZenneBex
             {
                 SetActivateProscanRequest request = NewRequest<SetActivateProscanRequest>();
                 request.ActivationCode = strActivationCode;
-                SetActivateProscanResponse response = GetActivateProscan(request);
+                SetActivateProscanResponse response = m_pServer.GetActivateProscan(request);
                 return Check(response) && (response.Activated || m_SEPError.SetError("Proscan", "ProSCAN not activated"));
             });
         }
@@ -144,7 +147,7 @@ namespace ZenneBex
             {
                 request.ImageName = Path.GetFileName(strFile);
                 request.Image = File.ReadAllBytes(strFile);
-                return Check(response = SendScannedImage(request));
+                return Check(response = m_pServer.SendScannedImage(request));
             }) ? response.ImageGuid : null;
         }
 
@@ -156,7 +159,7 @@ namespace ZenneBex
             {
                 GetScannedImageRequest request = NewRequest<GetScannedImageRequest>();
                 request.ImageGuid = strImageGuid;
-                GetScannedImageResponse response = GetScannedImage(request);
+                GetScannedImageResponse response = m_pServer.GetScannedImage(request);
                 if (!Check(response))
                     return false;
                 Directory.CreateDirectory(strDirectory);
@@ -173,7 +176,7 @@ namespace ZenneBex
             {
                 DeleteScannedImageRequest request = NewRequest<DeleteScannedImageRequest>();
                 request.ImageGuid = strImageGuid;
-                return Check(DeleteScannedImage(request));
+                return Check(m_pServer.DeleteScannedImage(request));
             });
         }
     }
