@@ -3,6 +3,14 @@ Imports PELMEVEL.InvoiceLib
 ' themselves (field, column and table names of the templates and result tables) unless the caller shows
 ' otherwise.
 Friend Module EngineConstants
+    ' Data type names in the FieldDataType column of TTemplateField.xml (the OcrFieldDataType names).
+    Friend Const PELMEVEL_INV_FLD_DT_TEXT As String = "Text"
+    Friend Const PELMEVEL_INV_FLD_DT_DATETIME As String = "DateTime"
+    Friend Const PELMEVEL_INV_FLD_DT_CURRENCY As String = "Currency"
+    Friend Const PELMEVEL_INV_FLD_DT_DECIMAL As String = "Decimal"
+    Friend Const PELMEVEL_INV_FLD_DT_IMAGE As String = "Image"
+    Friend Const PELMEVEL_INV_FLD_DT_MULTILINE_TEXT As String = "MultiLineText"
+    Friend Const PELMEVEL_INV_FLD_DT_NUMERIC As String = "Numeric"
 
     Friend Const ABNAMRO As String = "ABNAMRO"
     Friend Const Amount_Debit_Credit As String = "Amount_Debit_Credit"

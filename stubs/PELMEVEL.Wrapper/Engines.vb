@@ -43,8 +43,18 @@ Namespace Wrapper
         Public Sub UnloadEngine(ByVal bUseLogging As Boolean)
         End Sub
 
+        ''' <summary>Message of the last failed recognition.</summary>
+        Public Property ErrorMessage As String = ""
+
+        ''' <summary>Pages of the image; Nothing when recognition failed (ErrorMessage tells why).</summary>
         Public Function CreateFRDigitalDocument(ByVal emTextType As Defines.OcrTextType, ByVal emLanguage As Defines.DocumentLanguage, ByVal sImageFile As String) As OcrEngineDocumentPageCollection
-            Return Tesseract.RecognizeFile(sImageFile, emLanguage)
+            Try
+                ErrorMessage = ""
+                Return Tesseract.RecognizeFile(sImageFile, emLanguage)
+            Catch ex As Exception
+                ErrorMessage = ex.Message
+                Return Nothing
+            End Try
         End Function
 
         Public Sub CreateFRDigitalDocuments(ByVal emTextType As Defines.OcrTextType, ByVal emLanguage As Defines.DocumentLanguage, ByVal oDocList As DocFileInfoCollection, ByVal sBarcodeType As String)

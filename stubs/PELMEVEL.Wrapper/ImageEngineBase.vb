@@ -120,7 +120,13 @@ Namespace Wrapper
         End Function
 
         Protected Function _getImageSize(ByVal sImagePath As String) As Rectangle
+            Return _getImageSize(sImagePath, 1)
+        End Function
+
+        ''' <summary>Size of page iPageNumber (from 1) of the image.</summary>
+        Protected Function _getImageSize(ByVal sImagePath As String, ByVal iPageNumber As Integer) As Rectangle
             Using img As System.Drawing.Image = System.Drawing.Image.FromFile(sImagePath)
+                If iPageNumber > 1 Then img.SelectActiveFrame(FrameDimension.Page, iPageNumber - 1)
                 Return New Rectangle(0, 0, img.Width, img.Height)
             End Using
         End Function

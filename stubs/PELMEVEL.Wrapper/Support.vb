@@ -64,10 +64,9 @@ Namespace Wrapper
         Public Property ErrorMessage As String = ""
     End Class
 
+    ''' <summary>Names of the result fields the engine layer describes.</summary>
     Public Class ResultDescriptionFields
-        Public Enum ExtraPageCase
-            ExtraPage
-        End Enum
+        Public Const ExtraPageCase As String = "ExtraPageCase"
     End Class
 
     Public Class OcrEngineDocumentCollection

@@ -49,11 +49,11 @@ Public Class BarcodeVALMENOEngine
     ''' Overloads without enmType pass 0 as the type.
     ''' </summary>
     Public Function ReadBarcode(ByVal obImg As System.Drawing.Image, ByVal bDalmerenStamp As Boolean, ByVal enmType As BarcodeType) As String
-        Return _readBarcode(obImg, "", "", bDalmerenStamp, enmType)
+        Return _readBarcode(CType(obImg, Bitmap), "", "", bDalmerenStamp, enmType)
     End Function
 
     Public Function ReadBarcode(ByVal obImg As System.Drawing.Image, ByVal bDalmerenStamp As Boolean) As String
-        Return _readBarcode(obImg, "", "", bDalmerenStamp, 0)
+        Return _readBarcode(CType(obImg, Bitmap), "", "", bDalmerenStamp, 0)
     End Function
 
     Public Function ReadBarcode(ByVal sFile As String, ByVal bDalmerenStamp As Boolean, ByVal enmType As BarcodeType) As String
@@ -68,11 +68,11 @@ Public Class BarcodeVALMENOEngine
     ''' Overloads with sStartText always turn off stamp filtering.
     ''' </summary>
     Public Function ReadBarcode(ByVal obImg As System.Drawing.Image, ByVal sStartText As String, ByVal enmType As BarcodeType) As String
-        Return _readBarcode(obImg, "", sStartText, False, enmType)
+        Return _readBarcode(CType(obImg, Bitmap), "", sStartText, False, enmType)
     End Function
 
     Public Function ReadBarcode(ByVal obImg As System.Drawing.Image, ByVal sStartText As String) As String
-        Return _readBarcode(obImg, "", sStartText, False, 0)
+        Return _readBarcode(CType(obImg, Bitmap), "", sStartText, False, 0)
     End Function
 
     Public Function ReadBarcode(ByVal sFile As String, ByVal sStartText As String, ByVal enmType As BarcodeType) As String

@@ -88,6 +88,10 @@ Public Class ImageEngine
 	Public Function GetImageSize(ByVal sImagePath As String) As System.Drawing.Rectangle
         Return MyBase._getImageSize(sImagePath)
     End Function
+
+	Public Function GetImageSize(ByVal sImagePath As String, ByVal iPageNumber As Integer) As System.Drawing.Rectangle
+        Return MyBase._getImageSize(sImagePath, iPageNumber)
+    End Function
 #End Region
 
 #Region "Split Image In Two"

@@ -3,6 +3,9 @@ Imports PELMEVEL.Common
 
 Namespace TrainerLib
     Partial Public Class GenericFieldMgr
+        ' Result tables of a generic document: the header fields and the lines.
+        Friend Const DocumentHeaderTable As String = "DocumentHeader"
+        Friend Const DocumentTable As String = "DocumentLine"
         Private m_strDocumentHeaderTable As String
         Private m_strDocumentLineTable As String
         Private m_DocumentFields As TrainerFieldCollection

@@ -1,4 +1,3 @@
-Namespace TrainerLib
     ''' <summary>Display names of the trainer's document fields, table columns and data types.</summary>
     Friend NotInheritable Class Strings
         Friend Const DocumentSearchString As String = "Search text"
@@ -23,4 +22,3 @@ Namespace TrainerLib
         Friend Const DataTypeMultilineTextString As String = "Multi-line text"
         Friend Const DataTypeImageString As String = "Image"
     End Class
-End Namespace

@@ -22,6 +22,7 @@ Public MustInherit Class OcrEngineFieldMgr
         ''' </summary>
         Unknown = -1
         Comma = 0
+        European = 0
         Dot = 1
     End Enum
 #End Region

@@ -44,7 +44,7 @@ Partial Public Class TemplatePanelDoc
         m_emType = emType
         ' Stored globally so that UpdateTemplateProperties can build its OcrEngine with the same
         ' key.
-        g_sLicenseKey = sLicKey
+        OcrLibGlobals.g_sLicenseKey = sLicKey
     End Sub
 
     Public Event OcrLibDocument As OCRLibDocEventHandler
@@ -696,7 +696,7 @@ Partial Public Class TemplatePanelDoc
         If bAll = False Then
             ' find reference point
             Dim sReferencePoints As String = ""
-            Dim obOcrUtils As New OcrEngine(g_sLicenseKey, m_emType)
+            Dim obOcrUtils As New OcrEngine(OcrLibGlobals.g_sLicenseKey, m_emType)
             Try
                 obOcrUtils.LoadEngine()
 
