@@ -38,7 +38,7 @@ internal partial class Module1
 	internal unsafe static AFX_MSGMAP* gmh(CAddToTree2Dlg* _this) => gmi();
 	internal unsafe static void gml(CAddToTree2Dlg* _this) => ipx((CDialog*)_this, 2);
 	internal unsafe static int gmp(CRecordset* _this) => *(int*)((nint)_this + 200);
-	internal unsafe static CWinApp* AfxGetApp() => *(int*)((nint)AfxGetModuleState() + 4);
+	internal unsafe static CWinApp* AfxGetApp() => (CWinApp*)*(int*)((nint)AfxGetModuleState() + 4);
 	internal unsafe static CRuntimeClass* gms() => iqw();
 
 	internal unsafe static void gmx(CAddToTreeDlg* _this, CDataExchange* pDX)
@@ -69,15 +69,15 @@ internal partial class Module1
 		int nSel0 = *(int*)((nint)_this + 1744);
 		// Message 336 is CB_GETITEMDATA. With no selection (index -1) it returns -1, and the
 		// checks below rely on that.
-		HWND__* m_hWnd = *(int*)((nint)_this + 256);
+		HWND__* m_hWnd = (HWND__*)*(int*)((nint)_this + 256);
 		*(int*)((nint)_this + 200) = SendMessageA(m_hWnd, 336u, (uint)nSel0, 0);
 
 		int nSel1 = *(int*)((nint)_this + 1748);
-		HWND__* m_hWnd2 = *(int*)((nint)_this + 372);
+		HWND__* m_hWnd2 = (HWND__*)*(int*)((nint)_this + 372);
 		*(int*)((nint)_this + 204) = SendMessageA(m_hWnd2, 336u, (uint)nSel1, 0);
 
 		int nSel2 = *(int*)((nint)_this + 1752);
-		HWND__* m_hWnd3 = *(int*)((nint)_this + 488);
+		HWND__* m_hWnd3 = (HWND__*)*(int*)((nint)_this + 488);
 		*(int*)((nint)_this + 208) = SendMessageA(m_hWnd3, 336u, (uint)nSel2, 0);
 
 		int nSel3 = *(int*)((nint)_this + 1756);
@@ -137,7 +137,7 @@ internal partial class Module1
 	{
 		// An index outside 0 to size-1 throws, so the null return is never reached.
 		if (nIndex >= 0 && nIndex < *(int*)((nint)_this + 8))
-			return nIndex * 4 + *(int*)((nint)_this + 4);
+			return (MfcString*)(nIndex * 4 + *(int*)((nint)_this + 4));
 		AfxThrowInvalidArgException();
 		return null;
 	}
@@ -333,7 +333,7 @@ internal partial class Module1
 		int nCount = *(int*)((nint)_this + 12);
 		if (nCount != 0)
 			result = ~result;
-		return result;
+		return (__POSITION*)result;
 	}
 	[return: System.Runtime.InteropServices.MarshalAs(U1)]
 	internal unsafe static bool gqt(MfcString* str1, sbyte* psz2) => iuj(str1, psz2) != 0;
@@ -419,9 +419,9 @@ internal partial class Module1
 		HBITMAP__* result;
 		// A null CBitmap gives a null handle.
 		if (_this != null)
-			result = *(int*)((nint)_this + 4);
+			result = (HBITMAP__*)*(int*)((nint)_this + 4);
 		else
-			result = 0;
+			result = (HBITMAP__*)0;
 		return result;
 	}
 	internal unsafe static HBITMAP__* gse(CStatic* _this, HBITMAP__* hBitmap) => SendMessageA(*(int*)((nint)_this + 32), 370u, 0u, hBitmap);
@@ -580,7 +580,7 @@ internal partial class Module1
 		int nCount = *(int*)((nint)_this + 12);
 		if (nCount != 0)
 			result = ~result;
-		return result;
+		return (__POSITION*)result;
 	}
 	[return: System.Runtime.InteropServices.MarshalAs(U1)]
 	internal unsafe static bool gxs(COleDateTime* _this, COleDateTime* date)
@@ -743,7 +743,7 @@ internal partial class Module1
 			___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), pAllocated);
 			throw;
 		}
-		*(int*)((nint)_this + 180) = result;
+		*(int*)((nint)_this + 180) = (int)result;
 		// The unsigned cast rejects negative types as well as types above 12. Such calls return
 		// null, and nothing is appended to the array at +160.
 		if ((uint)nConvertType <= 12u)
@@ -754,7 +754,7 @@ internal partial class Module1
 			ipl(*(int*)((nint)_this + 180) + 20, szPrimaryKey);
 			// Inserting at the current size appends the new entry.
 			ixk((CObArray*)((nint)_this + 160), *(int*)((nint)_this + 160 + 8), *(int*)((nint)_this + 180));
-			return *(int*)((nint)_this + 180);
+			return (CConvertData*)*(int*)((nint)_this + 180);
 		}
 		return null;
 	}
@@ -827,7 +827,7 @@ internal partial class Module1
 	{
 		// Same bounds rule: an index outside 0 to size-1 throws.
 		if (nIndex >= 0 && nIndex < *(int*)((nint)_this + 8))
-			return nIndex * 4 + *(int*)((nint)_this + 4);
+			return (MfcString*)(nIndex * 4 + *(int*)((nint)_this + 4));
 		AfxThrowInvalidArgException();
 		return null;
 	}
