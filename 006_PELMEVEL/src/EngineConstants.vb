@@ -38,10 +38,10 @@ Friend Module EngineConstants
     Friend Const CST_PHONEFAX_TEXT As String = "CST_PHONEFAX_TEXT"
     Friend Const CST_TEXT_QUERY_FORM As String = "CST_TEXT_QUERY_FORM"
     Friend Const CST_VAT_NUMBER_TEXT As String = "CST_VAT_NUMBER_TEXT"
-    Friend Const datePattern As String = "dd/MM/yyyy"
-    Friend Const dayBankStatement As String = "dayBankStatement"
+    Friend Const datePattern As String = "^\d{1,2}[-/.]\d{1,2}[-/.]\d{2,4}$"
+    Friend Const dayBankStatement As String = "dag\s*afschrift"
     Friend Const Debit As String = "Debit"
-    Friend Const defaultFile As String = "defaultFile"
+    Friend Const defaultFile As String = "*.xml"
     Friend Const DESCRIPTION As String = "DESCRIPTION"
     Friend Const DOCUMENT_UNKNOWN_FIRM As String = "DOCUMENT_UNKNOWN_FIRM"
     Friend Const DOCUMENT_UNKNOWN_FIRM_ACCOUNT As String = "DOCUMENT_UNKNOWN_FIRM_ACCOUNT"
@@ -49,10 +49,10 @@ Friend Module EngineConstants
     Friend Const DOCUMENT_UNKNOWN_FIRM_KVK As String = "DOCUMENT_UNKNOWN_FIRM_KVK"
     Friend Const DOCUMENT_UNKNOWN_FIRM_PHONE As String = "DOCUMENT_UNKNOWN_FIRM_PHONE"
     Friend Const DOCUMENT_UNKNOWN_FIRMNAME As String = "DOCUMENT_UNKNOWN_FIRMNAME"
-    Friend Const EnhancedScanDirectory As String = "EnhancedScanDirectory"
+    Friend Const EnhancedScanDirectory As String = "\enhanced\"
     Friend Const fActionComparFreeform As String = "fActionComparFreeform"
     Friend Const fActionTotalsSuspected As String = "fActionTotalsSuspected"
-    Friend Const FiltervrijeScanDirectory As String = "FiltervrijeScanDirectory"
+    Friend Const FiltervrijeScanDirectory As String = "\filtervrij\"
     Friend Const FIRM_FIELD_ACCOUNTNUMBER As String = "FIRM_FIELD_ACCOUNTNUMBER"
     Friend Const FIRM_FIELD_DUEDATE As String = "FIRM_FIELD_DUEDATE"
     Friend Const FIRM_FIELD_INTERNETADDRESS As String = "FIRM_FIELD_INTERNETADDRESS"
@@ -76,8 +76,8 @@ Friend Module EngineConstants
     Friend Const ING As String = "ING"
     Friend Const ING_Commercial As String = "ING_Commercial"
     Friend Const KBC As String = "KBC"
-    Friend Const leadingZeros As String = "leadingZeros"
-    Friend Const LogsFolder As String = "LogsFolder"
+    Friend Const leadingZeros As String = "^0+$"
+    Friend Const LogsFolder As String = "\Logs\"
     Friend Const MASC As String = "MASC"
     Friend Const Operation_Date As String = "Operation_Date"
     Friend Const Outstanding_Balance As String = "Outstanding_Balance"
@@ -102,7 +102,7 @@ Friend Module EngineConstants
     Friend Const ProcessRemovePages As String = "ProcessRemovePages"
     Friend Const Rabo As String = "Rabo"
     Friend Const ReferencepointName As String = "ReferencepointName"
-    Friend Const ResultTableDLLPath As String = "ResultTableDLLPath"
+    Friend Const ResultTableDLLPath As String = "\ResultTables"
     Friend Const ResultTableInfoSep As String = "|"
     Friend Const s0 As String = "0"
     Friend Const s2 As String = "2"
@@ -137,7 +137,7 @@ Friend Module EngineConstants
     Friend Const ss As String = "s"
     Friend Const sSlash As String = "/"
     Friend Const st As String = "t"
-    Friend Const StandardScanDirectory As String = "StandardScanDirectory"
+    Friend Const StandardScanDirectory As String = "\standard\"
     Friend Const STR_FIELDS_TREE_NODE As String = "STR_FIELDS_TREE_NODE"
     Friend Const STR_IMAGES_TREE_NODE As String = "STR_IMAGES_TREE_NODE"
     Friend Const STR_TABLES_TREE_NODE As String = "STR_TABLES_TREE_NODE"
@@ -153,10 +153,10 @@ Friend Module EngineConstants
     Friend Const sZERO As String = "0"
     Friend Const Transaction_Date As String = "Transaction_Date"
     Friend Const TRANSACTIONDATE As String = "TRANSACTIONDATE"
-    Friend Const UniversalStartupPath As String = "UniversalStartupPath"
-    Friend Const UsersPath As String = "UsersPath"
+    Friend Const UniversalStartupPath As String = "\"
+    Friend Const UsersPath As String = "\Users"
     Friend Const Value_Date As String = "Value_Date"
-    Friend Const yearFormat As String = "yyyy"
+    Friend Const yearFormat As String = "{0:yyyy}"
 End Module
 
 Friend Enum BankDocType
@@ -173,7 +173,7 @@ Friend Enum BankDocType
 End Enum
 
 Friend NotInheritable Class BD_TBL_SEARCH_KEYWORDS_ELEMENTS
-    Friend Const strHASONEWORD As String = "strHASONEWORD"
+    Friend Const strHASONEWORD As String = "hasoneword"
 End Class
 
 Friend Enum CalcNumberFieldType
@@ -181,13 +181,13 @@ Friend Enum CalcNumberFieldType
 End Enum
 
 Friend NotInheritable Class ClientFolderConstants
-    Friend Const ClientPrefix As String = "ClientPrefix"
-    Friend Const ClientPathSeperator As String = "ClientPathSeperator"
-    Friend Const ClientTemplateConfigFolder As String = "ClientTemplateConfigFolder"
+    Friend Const ClientPrefix As String = "Client"
+    Friend Const ClientPathSeperator As String = "\"
+    Friend Const ClientTemplateConfigFolder As String = "Config"
 End Class
 
 Friend NotInheritable Class CMN
-    Friend Const D_MAX_ROUNDUP As String = "D_MAX_ROUNDUP"
+    Friend Const D_MAX_ROUNDUP As String = "0.05"
 End Class
 
 Friend NotInheritable Class ConstsInvoice
@@ -305,8 +305,8 @@ End Class
 
 
 Friend NotInheritable Class DocumentLanguagesDS
-    Friend Const WordColumn As String = "WordColumn"
-    Friend Const LanguageColumn As String = "LanguageColumn"
+    Friend Const WordColumn As String = "Words"
+    Friend Const LanguageColumn As String = "Language"
 End Class
 
 Friend Enum eProcessing
@@ -423,8 +423,8 @@ Friend NotInheritable Class InvoiceTableField
 End Class
 
 Friend NotInheritable Class LanguageStr
-    Friend Const beNL As String = "beNL"
-    Friend Const beEN As String = "beEN"
+    Friend Const beNL As String = "nl-BE"
+    Friend Const beEN As String = "en-BE"
 End Class
 
 Friend Enum LISTOCRPROCESSSTEPS
@@ -432,7 +432,7 @@ Friend Enum LISTOCRPROCESSSTEPS
 End Enum
 
 Friend NotInheritable Class ltConstantsCalcNumber
-    Friend Const rcDayMonthYearOne As String = "rcDayMonthYearOne"
+    Friend Const rcDayMonthYearOne As String = "1"
 End Class
 
 Friend NotInheritable Class mlDefines
@@ -464,24 +464,24 @@ Friend NotInheritable Class OcrConst
     Friend Const TARGET_COMPANY_FIRMID As String = "TARGET_COMPANY_FIRMID"
     Friend Const UNKNOWN_FIRMNAME As String = "UNKNOWN_FIRMNAME"
     Friend Const http As String = "http"
-    Friend Const DATEFORMAT As String = "DATEFORMAT"
-    Friend Const DATEFORMATENGLISH As String = "DATEFORMATENGLISH"
-    Friend Const DATEFORMATDMP As String = "DATEFORMATDMP"
-    Friend Const DATEFORMATDMPDUEDATE As String = "DATEFORMATDMPDUEDATE"
-    Friend Const DATEFORMATONLYINVOICEDATE As String = "DATEFORMATONLYINVOICEDATE"
-    Friend Const DATEFORMATONLYDUEDATE As String = "DATEFORMATONLYDUEDATE"
-    Friend Const DATEFORMATONLYINVOICEDATENONE As String = "DATEFORMATONLYINVOICEDATENONE"
-    Friend Const DATEFORMATONLYDUEDATEONLY_NONE As String = "DATEFORMATONLYDUEDATEONLY_NONE"
-    Friend Const DATEFORMATCONVERTINVOICE As String = "DATEFORMATCONVERTINVOICE"
-    Friend Const DATEFORMATCONVERTDUE As String = "DATEFORMATCONVERTDUE"
-    Friend Const DATEFORMATCONVERTDUENOTGT As String = "DATEFORMATCONVERTDUENOTGT"
+    Friend Const DATEFORMAT As String = "{0:dd-MM-yyyy}"
+    Friend Const DATEFORMATENGLISH As String = "{0:MM/dd/yyyy}"
+    Friend Const DATEFORMATDMP As String = "{0:dd-MM-yyyy}"
+    Friend Const DATEFORMATDMPDUEDATE As String = "{0:dd-MM-yyyy}"
+    Friend Const DATEFORMATONLYINVOICEDATE As String = "{0:dd-MM-yyyy}"
+    Friend Const DATEFORMATONLYDUEDATE As String = "{0:dd-MM-yyyy}"
+    Friend Const DATEFORMATONLYINVOICEDATENONE As String = "{0:dd-MM-yyyy}"
+    Friend Const DATEFORMATONLYDUEDATEONLY_NONE As String = "{0:dd-MM-yyyy}"
+    Friend Const DATEFORMATCONVERTINVOICE As String = "{0:dd-MM-yyyy}"
+    Friend Const DATEFORMATCONVERTDUE As String = "{0:dd-MM-yyyy}"
+    Friend Const DATEFORMATCONVERTDUENOTGT As String = "{0:dd-MM-yyyy}"
     Friend Const DATEFILL As String = "DATEFILL"
-    Friend Const INVOICEORDERNUMBER As String = "INVOICEORDERNUMBER"
-    Friend Const NUMMER As String = "NUMMER"
-    Friend Const INVOICENUMBER As String = "INVOICENUMBER"
-    Friend Const NO As String = "NO"
+    Friend Const INVOICEORDERNUMBER As String = "invoiceordernumber"
+    Friend Const NUMMER As String = "nummer"
+    Friend Const INVOICENUMBER As String = "invoicenumber"
+    Friend Const NO As String = "no"
     Friend Const endYear As String = "endYear"
-    Friend Const ASCII_OFF As String = "ASCII_OFF"
+    Friend Const ASCII_OFF As Integer = 0
 End Class
 
 Friend NotInheritable Class OcrErrorTexts
@@ -606,8 +606,8 @@ Friend NotInheritable Class OcrFieldNames
 End Class
 
 Friend NotInheritable Class OcrFileNames
-    Friend Const FolderTemp As String = "FolderTemp"
-    Friend Const FolderDb As String = "FolderDb"
+    Friend Const FolderTemp As String = "\Temp"
+    Friend Const FolderDb As String = "\DB"
 End Class
 
 Friend Enum OcrResultFieldEnum
@@ -628,7 +628,7 @@ Friend NotInheritable Class PELMEVELDomain
 End Class
 
 Friend NotInheritable Class PgConstants
-    Friend Const IMAGE_FILE_EXTENSION As String = "IMAGE_FILE_EXTENSION"
+    Friend Const IMAGE_FILE_EXTENSION As String = ".tif"
 End Class
 
 Friend NotInheritable Class ResultField
@@ -764,26 +764,26 @@ Friend NotInheritable Class StaticResources
 End Class
 
 Friend NotInheritable Class StringConstants
-    Friend Const Empty As String = "Empty"
+    Friend Const Empty As String = ""
 End Class
 
 Friend NotInheritable Class StringResources
-    Friend Const DateCultureName As String = "DateCultureName"
-    Friend Const ReverseDateCultureName As String = "ReverseDateCultureName"
-    Friend Const KeywordLineSuffix As String = "KeywordLineSuffix"
-    Friend Const BlockGapSuffix As String = "BlockGapSuffix"
-    Friend Const LineSuffix1 As String = "LineSuffix1"
-    Friend Const LineSuffix2 As String = "LineSuffix2"
-    Friend Const LineSuffix3 As String = "LineSuffix3"
-    Friend Const LineSuffix4 As String = "LineSuffix4"
-    Friend Const LineSuffix5 As String = "LineSuffix5"
-    Friend Const LineSuffix6 As String = "LineSuffix6"
-    Friend Const LineSuffix7 As String = "LineSuffix7"
-    Friend Const LineSuffix8 As String = "LineSuffix8"
-    Friend Const LineSuffix9 As String = "LineSuffix9"
-    Friend Const LineSuffix10 As String = "LineSuffix10"
-    Friend Const LineSuffix11 As String = "LineSuffix11"
-    Friend Const LineSuffix12 As String = "LineSuffix12"
+    Friend Const DateCultureName As String = "nl-NL"
+    Friend Const ReverseDateCultureName As String = "en-US"
+    Friend Const KeywordLineSuffix As String = " "
+    Friend Const BlockGapSuffix As String = " "
+    Friend Const LineSuffix1 As String = " "
+    Friend Const LineSuffix2 As String = " "
+    Friend Const LineSuffix3 As String = " "
+    Friend Const LineSuffix4 As String = " "
+    Friend Const LineSuffix5 As String = " "
+    Friend Const LineSuffix6 As String = " "
+    Friend Const LineSuffix7 As String = " "
+    Friend Const LineSuffix8 As String = " "
+    Friend Const LineSuffix9 As String = " "
+    Friend Const LineSuffix10 As String = " "
+    Friend Const LineSuffix11 As String = " "
+    Friend Const LineSuffix12 As String = " "
 End Class
 
 Friend NotInheritable Class SysMessages
@@ -800,11 +800,11 @@ Friend NotInheritable Class TemplateTreeViewProperties
 End Class
 
 Friend NotInheritable Class Translation
-    Friend Const InvoiceDate As String = "InvoiceDate"
-    Friend Const TypeVAT As String = "TypeVAT"
-    Friend Const Deposit As String = "Deposit"
-    Friend Const DepositNo As String = "DepositNo"
-    Friend Const DepositYes As String = "DepositYes"
+    Friend Const InvoiceDate As String = "invoicedate"
+    Friend Const TypeVAT As String = "typevat"
+    Friend Const Deposit As String = "deposit"
+    Friend Const DepositNo As String = "depositno"
+    Friend Const DepositYes As String = "deposityes"
 End Class
 
 Friend NotInheritable Class ValidationColumn
