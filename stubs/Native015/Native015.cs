@@ -507,7 +507,6 @@ internal unsafe partial class Module1
     [DllImport(Native, EntryPoint = "LoadIconW")] internal static extern HICON__* LoadIconW(int p0, ushort p1);
     [DllImport(Native, EntryPoint = "LoadLibraryA")] internal static extern HINSTANCE__* LoadLibraryA(int p0);
     [DllImport(Native, EntryPoint = "RegCloseKey")] internal static extern void RegCloseKey(uint p0);
-    [DllImport(Native, EntryPoint = "Round")] internal static extern double Round(double p0, int p1);
     [DllImport(Native, EntryPoint = "SendMessageA")] internal static extern HICON__* SendMessageA(HWND__* p0, uint p1, HICON__* p2, int p3);
     [DllImport(Native, EntryPoint = "SendMessageA")] internal static extern int SendMessageA(HWND__* p0, uint p1, uint p2, tagLVITEMA* p3);
     [DllImport(Native, EntryPoint = "SendMessageA")] internal static extern int SendMessageA(HWND__* p0, uint p1, uint p2, int p3);
