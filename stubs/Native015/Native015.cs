@@ -38,7 +38,7 @@ internal struct CCodeDlg { }
 [StructLayout(LayoutKind.Explicit)]
 internal unsafe struct CComboBox
 {
-    [FieldOffset(32)] internal int m_hWnd;
+    [FieldOffset(32)] internal HWND__* m_hWnd;
 }
 internal struct CDataExchange { }
 internal struct CDataSourcesDlg { }
@@ -62,7 +62,7 @@ internal struct CListBox { }
 [StructLayout(LayoutKind.Explicit)]
 internal unsafe struct CListCtrl
 {
-    [FieldOffset(32)] internal int m_hWnd;
+    [FieldOffset(32)] internal HWND__* m_hWnd;
 }
 internal struct CMapStringToOb { }
 internal struct CObject { }
@@ -73,20 +73,20 @@ internal unsafe struct COleDateTime
 }
 internal unsafe struct CPEBatchUpgradePage
 {
-    internal CButton m_CheckAssietteField;
-    internal CButton m_CheckBaseField;
-    internal CButton m_CheckInformations;
-    internal CButton m_CheckPrimesField;
-    internal CButton m_CheckPrimesField2;
-    internal CButton m_CheckRecetteField;
-    internal CButton m_CheckRetenueField;
+    internal CComboBox m_CheckAssietteField;
+    internal CComboBox m_CheckBaseField;
+    internal CComboBox m_CheckInformations;
+    internal CComboBox m_CheckPrimesField;
+    internal CComboBox m_CheckPrimesField2;
+    internal CComboBox m_CheckRecetteField;
+    internal CComboBox m_CheckRetenueField;
     internal dc m_CrystalReport;
     internal int m_iBatch;
     internal CListCtrl m_ListJobCharacter;
     internal CListCtrl m_ListSocietyItem;
     internal CButton m_MinusButton;
     internal CButton m_PlusButton;
-    internal CButton m_PopupMenuButton;
+    internal CStatic m_PopupMenuButton;
     internal CButton m_RunButton;
     internal int m_UpdateAssietteField;
     internal int m_UpdateBaseField;
@@ -108,10 +108,10 @@ internal unsafe struct CPEHistoricPage
 internal unsafe struct CPEMarginsPage
 {
     internal CRealEdit m_BottomMargin;
-    internal int m_dUsBottomMargin;
-    internal int m_dUsLeftMargin;
-    internal int m_dUsRightMargin;
-    internal int m_dUsTopMargin;
+    internal double m_dUsBottomMargin;
+    internal double m_dUsLeftMargin;
+    internal double m_dUsRightMargin;
+    internal double m_dUsTopMargin;
     internal int m_dwMarginType;
     internal CRealEdit m_LeftMargin;
     internal CPEParam* m_PPEParam;
@@ -126,21 +126,21 @@ internal unsafe struct CPEParam
 {
     internal am chPrint;
     internal int dwDown;
-    internal int nCommitBottomMargin;
-    internal int nCommitLeftMargin;
-    internal int nCommitRightMargin;
-    internal int nCommitTopMargin;
+    internal double nCommitBottomMargin;
+    internal double nCommitLeftMargin;
+    internal double nCommitRightMargin;
+    internal double nCommitTopMargin;
 }
 internal unsafe struct CPEPrintPage
 {
     internal CComboBox m_ComboPagePrint;
     internal CComboBox m_ComboRecordPrint;
     internal CPEParam* m_PPEParam;
-    internal am m_sComboPage;
-    internal am m_sFirstRecord;
-    internal am m_sLastRecord;
-    internal am m_sRecordMonth;
-    internal am m_sRecordYear;
+    internal CString m_sComboPage;
+    internal CString m_sFirstRecord;
+    internal CString m_sLastRecord;
+    internal CString m_sRecordMonth;
+    internal CString m_sRecordYear;
 }
 internal struct CPESheet { }
 internal unsafe struct CPESocietyPage
@@ -149,17 +149,17 @@ internal unsafe struct CPESocietyPage
     internal int m_Combogroupeindex;
     internal CComboBox m_ComboOperationType;
     internal CComboBox m_ComboSociety;
-    internal uint m_Combosocietyindex;
+    internal int m_Combosocietyindex;
     internal CComboBox m_ComboUser;
     internal CComboBox m_ComboUserGroup;
     internal int m_Combousergroupeindex;
     internal int m_ComboUserindex;
     internal dc m_CrystalReport;
-    internal am m_OperationType;
-    internal am m_Society_displayname;
-    internal CWnd m_Societyname;
-    internal am m_UserGroup_displayname;
-    internal CWnd m_Usergroupe;
+    internal CString m_OperationType;
+    internal CString m_Society_displayname;
+    internal CStatic m_Societyname;
+    internal CString m_UserGroup_displayname;
+    internal CStatic m_Usergroupe;
 }
 internal unsafe struct CPEUsersPage
 {
@@ -171,62 +171,62 @@ internal unsafe struct CPEUsersPage
     internal int m_Comboindex_type;
     internal CComboBox m_ComboOperationType;
     internal CComboBox m_ComboUserGroup;
-    internal CWnd m_Credentialname;
+    internal CStatic m_Credentialname;
     internal dc m_CrystalReport;
-    internal am m_OperationType;
-    internal am m_UserCredential_displayname;
-    internal am m_userGroup_displayname;
-    internal CWnd m_Usergroupname;
+    internal CString m_OperationType;
+    internal CString m_UserCredential_displayname;
+    internal CString m_userGroup_displayname;
+    internal CStatic m_Usergroupname;
 }
 internal unsafe struct CPWDCompanyWebDlg
 {
     internal CEdit m_EditFieldLogin;
     internal CEdit m_EditFieldPassword;
     internal CEdit m_EditFieldReference;
-    internal am m_EditLogin;
-    internal am m_EditPassword;
-    internal am m_EditReference;
+    internal CString m_EditLogin;
+    internal CString m_EditPassword;
+    internal CString m_EditReference;
 }
 internal unsafe struct CPWDMyJallavioDlg
 {
     internal CEdit m_EditFieldLogin;
     internal CEdit m_EditFieldPassword;
     internal CEdit m_EditFieldReference;
-    internal am m_EditLogin;
-    internal am m_EditPassword;
-    internal am m_EditReference;
+    internal CString m_EditLogin;
+    internal CString m_EditPassword;
+    internal CString m_EditReference;
 }
 internal unsafe struct CPWDPROSCANWebserviceDlg
 {
     internal CEdit m_EditFieldLogin;
     internal CEdit m_EditFieldPassword;
     internal CEdit m_EditFieldReference;
-    internal am m_EditLogin;
-    internal am m_EditPassword;
-    internal am m_EditReference;
+    internal CString m_EditLogin;
+    internal CString m_EditPassword;
+    internal CString m_EditReference;
 }
 internal unsafe struct CPWDRemunerationUCMDlg
 {
-    internal am m_EditAddress;
-    internal am m_EditDesignation;
+    internal CString m_EditAddress;
+    internal CString m_EditDesignation;
     internal CEdit m_EditFieldAddress;
     internal CEdit m_EditFieldAddress2;
     internal CEdit m_EditFieldDesignation;
     internal CEdit m_EditFieldLogin;
     internal CEdit m_EditFieldPassword;
     internal CEdit m_EditFieldReference;
-    internal am m_EditLogin;
-    internal am m_EditPassword;
-    internal am m_EditReference;
+    internal CString m_EditLogin;
+    internal CString m_EditPassword;
+    internal CString m_EditReference;
 }
 internal unsafe struct CPWDSePDlg
 {
     internal CEdit m_EditFieldLogin;
     internal CEdit m_EditFieldPassword;
     internal CEdit m_EditFieldReference;
-    internal am m_EditLogin;
-    internal am m_EditPassword;
-    internal am m_EditReference;
+    internal CString m_EditLogin;
+    internal CString m_EditPassword;
+    internal CString m_EditReference;
 }
 internal unsafe struct CParamPage
 {
@@ -243,32 +243,32 @@ internal unsafe struct CParamSmtpDlg
     internal CEdit m_EditFieldLogin;
     internal CEdit m_EditFieldPassword;
     internal CEdit m_EditFieldPrenom;
-    internal am m_EditLogin;
-    internal am m_EditPassword;
-    internal am m_EditPrenom;
+    internal CString m_EditLogin;
+    internal CString m_EditPassword;
+    internal CString m_EditPrenom;
     internal CButton m_RadioBouton1;
     internal CButton m_RadioBouton2;
-    internal am m_sRadio1;
-    internal am m_sRadio2;
+    internal CString m_sRadio1;
+    internal CString m_sRadio2;
 }
 internal unsafe struct CPasswordDlg
 {
     internal CButton m_Check_Password_Change;
-    internal CEdit m_Edit_New_Password;
-    internal CEdit m_Edit_User_Name;
-    internal CEdit m_Edit_User_Password;
-    internal am m_New_Password;
-    internal am m_User_Name;
-    internal am m_User_Password;
+    internal CButton m_Edit_New_Password;
+    internal CButton m_Edit_User_Name;
+    internal CButton m_Edit_User_Password;
+    internal CString m_New_Password;
+    internal CString m_User_Name;
+    internal CString m_User_Password;
 }
 internal struct CPoint { }
 internal struct CPropertyPage { }
 internal unsafe struct CPwdSQLDlg
 {
     internal CGdiObject BmUnknown;
-    internal am m_Edit_New_Password;
-    internal am m_Edit_User_Password;
-    internal CWnd m_Logo;
+    internal CString m_Edit_New_Password;
+    internal CString m_Edit_User_Password;
+    internal CStatic m_Logo;
 }
 internal struct CRealEdit { }
 internal struct CRecordset { }
@@ -386,7 +386,12 @@ internal unsafe struct CSoftUpdateDlg
     internal am m_strVersion;
 }
 internal struct CSqlRightsWinNTDlg { }
-internal struct CStatic { }
+[StructLayout(LayoutKind.Explicit)]
+internal unsafe struct CStatic
+{
+    [FieldOffset(32)] internal HWND__* m_hWnd;
+}
+internal struct CString { }
 internal struct CStringArray { }
 internal unsafe struct CStringList
 {
@@ -483,14 +488,13 @@ internal unsafe partial class Module1
     [DllImport(Native, EntryPoint = "AfxThrowOleException")] internal static extern void AfxThrowOleException(int p0);
     [DllImport(Native, EntryPoint = "AfxTryCleanup")] internal static extern void AfxTryCleanup();
     [DllImport(Native, EntryPoint = "DDX_CBIndex")] internal static extern void DDX_CBIndex(CDataExchange* p0, int p1, int* p2);
-    [DllImport(Native, EntryPoint = "DDX_CBIndex")] internal static extern void DDX_CBIndex(CDataExchange* p0, int p1, uint* p2);
     [DllImport(Native, EntryPoint = "DDX_CBStringExact")] internal static extern void DDX_CBStringExact(CDataExchange* p0, int p1, am* p2);
     [DllImport(Native, EntryPoint = "DDX_Check")] internal static extern void DDX_Check(CDataExchange* p0, int p1, int* p2);
     [DllImport(Native, EntryPoint = "DDX_Control")] internal static extern void DDX_Control(CDataExchange* p0, int p1, CWnd* p2);
     [DllImport(Native, EntryPoint = "DDX_IntEditControl")] internal static extern void DDX_IntEditControl(CDataExchange* p0, int p1, CIntEdit* p2);
     [DllImport(Native, EntryPoint = "DDX_IntEditInt")] internal static extern void DDX_IntEditInt(CDataExchange* p0, int p1, int* p2);
     [DllImport(Native, EntryPoint = "DDX_RealEditControl")] internal static extern void DDX_RealEditControl(CDataExchange* p0, int p1, CRealEdit* p2);
-    [DllImport(Native, EntryPoint = "DDX_RealEditDouble")] internal static extern void DDX_RealEditDouble(CDataExchange* p0, int p1, int* p2);
+    [DllImport(Native, EntryPoint = "DDX_RealEditDouble")] internal static extern void DDX_RealEditDouble(CDataExchange* p0, int p1, double* p2);
     [DllImport(Native, EntryPoint = "DDX_Text")] internal static extern void DDX_Text(CDataExchange* p0, int p1, am* p2);
     [DllImport(Native, EntryPoint = "DDX_Text")] internal static extern void DDX_Text(CDataExchange* p0, int p1, CStringW* p2);
     [DllImport(Native, EntryPoint = "GetCurrentDirectoryA")] internal static extern uint GetCurrentDirectoryA(uint p0, sbyte* p1);
@@ -511,8 +515,8 @@ internal unsafe partial class Module1
     [DllImport(Native, EntryPoint = "SendMessageA")] internal static extern int SendMessageA(HWND__* p0, uint p1, uint p2, tagLVITEMA* p3);
     [DllImport(Native, EntryPoint = "SendMessageA")] internal static extern int SendMessageA(HWND__* p0, uint p1, uint p2, int p3);
     [DllImport(Native, EntryPoint = "SendMessageA")] internal static extern int SendMessageA(HWND__* p0, uint p1, uint p2, sbyte* p3);
+    [DllImport(Native, EntryPoint = "SendMessageA")] internal static extern int SendMessageA(HWND__* p0, uint p1, uint p2, _TREEITEM* p3);
     [DllImport(Native, EntryPoint = "SendMessageA")] internal static extern int SendMessageA(HWND__* p0, uint p1, uint p2, void* p3);
-    [DllImport(Native, EntryPoint = "SendMessageA")] internal static extern int SendMessageA(int p0, uint p1, uint p2, int p3);
     [DllImport(Native, EntryPoint = "SetTextCombo")] internal static extern void SetTextCombo(CComboBox* p0, int p1);
     [DllImport(Native, EntryPoint = "___CxxCallUnwindDelDtor")] internal static extern void ___CxxCallUnwindDelDtor(delegate*<void*, void> p0, CParamPage* p1);
     [DllImport(Native, EntryPoint = "cfy")] internal static extern AFX_MSGMAP* cfy();
