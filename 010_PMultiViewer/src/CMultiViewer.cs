@@ -175,7 +175,7 @@ namespace PMultiViewer
         //--------------------------------------------------------------------------
         public void SetIndex(int index)
         {
-            m_nIndexScan = m_FileList.GetUpperBound(index);
+            m_nIndexScan = index;
         }
    
         public void InitializeComponent()
