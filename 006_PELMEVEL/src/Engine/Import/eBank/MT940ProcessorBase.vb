@@ -54,7 +54,7 @@ Namespace Engine.Import.eBank
                 mOutputFile = outputFile
                 ' Each instance gets its own GUID-named path without extension in the user's temp
                 ' folder.
-                mTemporaryFile = FileIO.SpecialDirectories.Temp & "\" & Guid.NewGuid.ToString
+                mTemporaryFile = IO.Path.Combine(FileIO.SpecialDirectories.Temp, Guid.NewGuid.ToString)
 
                 mGeneralPatterns = generalPatterns
                 mSpecificPatterns = specificPatterns
@@ -175,7 +175,7 @@ Namespace Engine.Import.eBank
         End Sub
 
         Protected Sub MatchAndEdit(ByVal bankSearchFormats As OcrLibGlobals)
-            Dim strictComparative As MatchAndEditProcessor = New MatchAndEditProcessor(bankSearchFormats, mGeneralPatterns, mSpecificPatterns, mPrivateAccounts, mLines86, False, True, "C", "", 1)
+            Dim strictComparative As MatchAndEditProcessor = New MatchAndEditProcessor(bankSearchFormats, mGeneralPatterns, mSpecificPatterns, mPrivateAccounts, mLines86, MT940Constants.REPEATOR_PARENT_WITH_REMARKS_NAME_CHILD, MT940Constants.REG_EX_SECTION_61_NAME_3_UPDATED, "C", "", MT940Constants.ROW_86_NAME)
             ' The handler is attached before Process so that events raised during processing reach
             ' OnBankAccount.
             AddHandler strictComparative.OcrLibBankAccount, AddressOf OnBankAccount

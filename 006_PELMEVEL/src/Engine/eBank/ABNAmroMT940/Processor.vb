@@ -46,7 +46,7 @@ Namespace Engine.eBank.ABNAmroMT940
 			e.LedgerCode = BankAccountEventArgs.LedgerCode
 			e.IsCredit = BankAccountEventArgs.IsCredit
 		End Sub
-		Private Sub SaveNewMT940File()
+		Private Overloads Sub SaveNewMT940File()
 			Dim lines As New List(Of HeaderLine)
 			' MT940 header tags: :20 transaction reference, :25 account identification, :28
 			' statement number.

@@ -58,7 +58,7 @@ Public Class Processor
         RaiseEvent OcrLibBankInfo(Me, e)
     End Sub
 
-    Private Sub SaveNewMT940File()
+    Private Overloads Sub SaveNewMT940File()
         Dim headers As New List(Of PELMEVEL.Wrapper.eBank.Shared.HeaderLine)
 
         ' The tags are wrapped in quotes to match how ReadFortisFile writes tags into the

@@ -32,6 +32,8 @@ Namespace Engine.eBank.FortisBankASC
         Friend Shared ReadOnly transformDateGroup As String = "231_DATE"
         Friend Shared ReadOnly transformDateAction As String = "Date MT940"
         Friend Shared ReadOnly transformDateFieldToActOn As String = "Boekingsdatum"
+        Friend Shared ReadOnly removeDotField1 As String = "Boekingsdatum"
+        Friend Shared ReadOnly removeDotField2 As String = "Valutadatum"
 
         Friend Shared ReadOnly replaceConditionFieldName As String = "Credit_Debit"
 

@@ -1,4 +1,4 @@
-Imports PELMEVEL.InvoiceLib.OcrLibGlobals
+Imports PELMEVEL.Engine.OcrLibGlobals
 Namespace Engine.eBank.FortisBankCSV
 ''' <summary>
 ''' Has two entry points: Start parses the CSV export, and MT940Start takes input that is already
@@ -24,7 +24,7 @@ Public Class Processor
     ''' Entry for CSV input. ProcessData writes mTemporaryFile, which StartMT940Reader reads back,
     ''' so the order is fixed. With bConvertFile True, matching is skipped.
     ''' </summary>
-    Public Sub Start(ByVal bankSearchFormats As InvoiceLib.OcrLibGlobals, ByVal bConvertFile As Boolean)
+    Public Sub Start(ByVal bankSearchFormats As Engine.OcrLibGlobals, ByVal bConvertFile As Boolean)
         ReadFile()
         ProcessData()
 
@@ -40,7 +40,7 @@ Public Class Processor
     ''' <summary>
     ''' Entry for MT940 input. ProcessFile takes the place of both ReadFile and ProcessData.
     ''' </summary>
-    Public Sub MT940Start(ByVal bankSearchFormats As InvoiceLib.OcrLibGlobals, ByVal bConvertFile As Boolean)
+    Public Sub MT940Start(ByVal bankSearchFormats As Engine.OcrLibGlobals, ByVal bConvertFile As Boolean)
         ProcessFile()
 
         StartMT940Reader("fortis", mTemporaryFile)

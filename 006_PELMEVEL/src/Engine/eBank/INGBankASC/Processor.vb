@@ -315,11 +315,11 @@ Namespace Engine.eBank.INGBankASC
 #End Region
 
         Private Sub UpdateNewMT940File()
-            Dim lHeaders As New List(Of HeaderLine)
+            Dim lHeaders As New List(Of Wrapper.eBank.Shared.HeaderLine)
 
-            lHeaders.Add(New HeaderLine(NVPConstants.CToBE))
-            lHeaders.Add(New HeaderLine(NVPConstants.CFuture))
-            lHeaders.Add(New HeaderLine(NVPConstants.CFuture1))
+            lHeaders.Add(New Wrapper.eBank.Shared.HeaderLine(NVPConstants.CToBE))
+            lHeaders.Add(New Wrapper.eBank.Shared.HeaderLine(NVPConstants.CFuture))
+            lHeaders.Add(New Wrapper.eBank.Shared.HeaderLine(NVPConstants.CFuture1))
             SaveNewMT940File(lHeaders)
         End Sub
 

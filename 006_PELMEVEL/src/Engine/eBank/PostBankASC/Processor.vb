@@ -1,4 +1,4 @@
-Imports PELMEVEL.InvoiceLib.OcrLibGlobals
+Imports PELMEVEL.Engine.OcrLibGlobals
 Namespace Engine.eBank.PostBankASC
 ''' <summary>
 ''' Turns the fixed-format export into an MT940 temporary file and reads it back. It can then match
@@ -25,7 +25,7 @@ Public Class Processor
     ''' must keep this order. With bConvertFile True, matching is skipped and the file is only
     ''' converted.
     ''' </summary>
-    Public Sub Start(ByVal bankSearchFormats As InvoiceLib.OcrLibGlobals, ByVal bConvertFile As Boolean)
+    Public Sub Start(ByVal bankSearchFormats As Engine.OcrLibGlobals, ByVal bConvertFile As Boolean)
         ReadPOSTBANKFile()
         ProcessData()
 

@@ -14,6 +14,11 @@ Partial Friend Class ProcessorCsv
 
     Public Event OcrLibBankInfo As OcrLibBankAccountEventHandler
 
+    Public Sub New(ByVal generalPatterns As Wrapper.eBank.Shared.PatternCollection, ByVal specificPatterns As Wrapper.eBank.Shared.PatternCollection, ByVal privateAccounts As Wrapper.eBank.Shared.PrivateAccountCollection, ByVal inputFile As String, ByVal outputFile As String, ByRef lines86 As Wrapper.eBank.Shared.Line86Collection)
+        MyBase.New(generalPatterns, specificPatterns, privateAccounts, inputFile, outputFile, lines86)
+    End Sub
+
+
     Friend Sub OnOcrLibBankInfo(ByVal e As PELMEVEL.InvoiceLib.OcrLibBankAccountEventArgs)
         RaiseEvent OcrLibBankInfo(Me, e)
     End Sub

@@ -69,7 +69,7 @@ Namespace Engine.eBank.SNSCSV
             myConfiguration.RecordName = SnsRecord
 
             'omschrijving mt940
-            myConfiguration.Fields.Add(New FixedPatternFileProcessor.Field(Line86, 1))
+            myConfiguration.Fields.Add(New FixedPatternFileProcessor.Field(InitialRecord86_1, 1))
 
             'rekeningnummer
             myConfiguration.Fields.Add(New FixedPatternFileProcessor.Field(InitialRekeningnummer, 2))
@@ -367,7 +367,7 @@ Namespace Engine.eBank.SNSCSV
         ''' order of Lines is the order of the records in each statement, so changing it changes the
         ''' output layout.
         ''' </summary>
-        Private Sub SaveNewMT940File()
+        Private Overloads Sub SaveNewMT940File()
             Dim myMT940Generator As New MT940Library.Processor
             myMT940Generator.OutputFile = mTemporaryFile
             myMT940Generator.GroupingLevel = SnsFieldcategories.Generate

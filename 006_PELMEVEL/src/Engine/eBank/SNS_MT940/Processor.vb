@@ -12,6 +12,11 @@ Namespace Engine.eBank.SNS_MT940
 
         Public Event OcrLibBankInfo As OcrLibBankAccountEventHandler
 
+        Public Sub New(ByVal generalPatterns As PatternCollection, ByVal specificPatterns As PatternCollection, ByVal privateAccounts As PrivateAccountCollection, ByVal inputFile As String, ByVal outputFile As String, ByRef lines86 As Line86Collection)
+            MyBase.New(generalPatterns, specificPatterns, privateAccounts, inputFile, outputFile, lines86)
+        End Sub
+
+
         Friend Sub OnOcrLibBankInfo(ByVal e As OcrLibBankAccountEventArgs)
             RaiseEvent OcrLibBankInfo(Me, e)
         End Sub

@@ -19,6 +19,11 @@ Namespace Engine.eBank.VanLanschotMT940
         ''' Lets the host answer bank account lookups made during matching; see OnBankAccount.
         ''' </summary>
         Public Event OcrLibBankInfo As OcrLibBankAccountEventHandler
+
+        Public Sub New(ByVal generalPatterns As PatternCollection, ByVal specificPatterns As PatternCollection, ByVal privateAccounts As PrivateAccountCollection, ByVal inputFile As String, ByVal outputFile As String, ByRef lines86 As Line86Collection)
+            MyBase.New(generalPatterns, specificPatterns, privateAccounts, inputFile, outputFile, lines86)
+        End Sub
+
         Friend Overloads Sub OnOcrLibBankInfo(ByVal e As OcrLibBankAccountEventArgs)
             RaiseEvent OcrLibBankInfo(Me, e)
         End Sub
@@ -63,7 +68,7 @@ Namespace Engine.eBank.VanLanschotMT940
         ''' <summary>
         ''' Adding header lines and footer text.
         ''' </summary>
-        Private Sub SaveNewMT940File()
+        Private Overloads Sub SaveNewMT940File()
             ' Header lines are written in the order they are added here.
             Dim HeadersList As New List(Of HeaderLine)
             HeadersList.Add(New HeaderLine(VanLanschot_Header_3))
@@ -200,10 +205,10 @@ Namespace Engine.eBank.VanLanschotMT940
 
                                             strTemp = VanLanschot_AttributeDate & strTemp
 
-                                        ElseIf IsNumeric(strTemp, 100) AndAlso strTemp.Length = 10 Then
+                                        ElseIf Manager.IsNumeric(strTemp, 100) AndAlso strTemp.Length = 10 Then
                                             'De selectie alleen laten spelen als er 10 characters zijn.
                                             strTemp = strTemp.Substring(0, 3) & "." & strTemp.Substring(3, 2) & "." & strTemp.Substring(5, 2) & "." & strTemp.Substring(7, 3)
-                                        ElseIf IsNumeric(strTemp, 100) AndAlso strTemp.Length = 9 Then
+                                        ElseIf Manager.IsNumeric(strTemp, 100) AndAlso strTemp.Length = 9 Then
                                             strTemp = strTemp.Substring(0, 2) & "." & strTemp.Substring(2, 2) & "." & strTemp.Substring(4, 2) & "." & strTemp.Substring(6, 3)
                                         Else
                                             strTemp = ""

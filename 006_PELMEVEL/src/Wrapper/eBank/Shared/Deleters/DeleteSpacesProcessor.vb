@@ -31,9 +31,9 @@ Namespace Wrapper.eBank.Shared.Deleters
             Dim nvps As List(Of NVP.NameValuePair) = Nothing
             Dim nPos As Integer
             Dim sLocal As String
-            NVP.NameValuePair.ResetSearch()
-            NVP.NameValuePair.FindNameValuePair(NVPName, nvp.NameValueTypes)
-            nvps = NVP.NameValuePair.NameValuePairsFound
+            PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair.ResetSearch()
+            PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair.FindNameValuePair(NVPName, nvp.NameValueTypes)
+            nvps = PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair.NameValuePairsFound
             For Each n As NVP.NameValuePair In nvps
                 nPos = 0
                 nPos = 0

@@ -35,9 +35,9 @@ Namespace Wrapper.eBank.Shared.ReplaceByCondition
             Dim nvps As List(Of NVP.NameValuePair) = Nothing
             ' A Nothing pair is ignored and nothing changes.
             If Not nvp Is Nothing Then
-                NVP.NameValuePair.ResetSearch()
-                NVP.NameValuePair.FindNameValuePair(FieldToActOn, nvp.NameValueTypes)
-                nvps = NVP.NameValuePair.NameValuePairsFound
+                PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair.ResetSearch()
+                PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair.FindNameValuePair(FieldToActOn, nvp.NameValueTypes)
+                nvps = PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair.NameValuePairsFound
                 For Each n As NVP.NameValuePair In nvps
                     ' Rules are applied in order to the value as already changed. Rules "A" to "B"
                     ' and then "B" to "C" therefore turn "A" into "C".

@@ -52,8 +52,8 @@ Namespace Wrapper.eBank.Shared.StringProcessors
             Dim nvps As List(Of NVP.NameValuePair) = Nothing
             If Not nvp Is Nothing Then
                 ' The search state is held in shared members, so it is reset before every search.
-                NVP.NameValuePair.ResetSearch()
-                NVP.NameValuePair.FindNameValuePair(FieldToActOn, nvp.NameValueTypes)
+                PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair.ResetSearch()
+                PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair.FindNameValuePair(FieldToActOn, nvp.NameValueTypes)
                 nvps = PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair.NameValuePairsFound
                 For Each n As NVP.NameValuePair In nvps
                     Transform(n)
@@ -73,7 +73,7 @@ Namespace Wrapper.eBank.Shared.StringProcessors
 
             ' A pair that already has the target name is overwritten in place. Any other matched
             ' pair gets the result added to it under Name.
-            If nvp.Name = Name Then
+            If nvp.Name = Name OrElse Name Is Nothing Then
                 nvp.Value = strBuffer
             Else
                 nvp.Add(Name, strBuffer)
