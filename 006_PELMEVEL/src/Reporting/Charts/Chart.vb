@@ -1681,7 +1681,7 @@ Namespace Reporting.Charts
     Private Function _CalculateImageWatermarkRectangle(ByVal obWaterMark As ChartWatermark) As RectangleF
 
       '''' Load the watermark image to get its size
-      Dim obImage As Image = Image.FromFile(obWaterMark.ImageFile)
+      Dim obImage As System.Drawing.Image = System.Drawing.Image.FromFile(obWaterMark.ImageFile)
       Dim obSize As New SizeF(obImage.Width, obImage.Height)
       ' The rectangle uses the image's native pixel size, and positions follow the same rules as
       ' for text watermarks.
@@ -1788,7 +1788,7 @@ Namespace Reporting.Charts
 
         Case WatermarkType.Imagemark
           '''' Load the watermark image and draw it
-          Dim obImage As Image = Image.FromFile(obWaterMark.ImageFile)
+          Dim obImage As System.Drawing.Image = System.Drawing.Image.FromFile(obWaterMark.ImageFile)
           ' Using disposes the image after drawing, even when drawing throws.
           Using obImage
             DrawingUtil.DrawWatermarkImage(g_obGraphics, obImage, Me.BackgroundAttributes.BackgroundColor, rect)
@@ -2688,7 +2688,7 @@ Namespace Reporting.Charts
     ''' <summary>
     ''' Function which is used to return a demo version of the chart image
     ''' </summary>
-    Private Sub ProcessForDEMOVersion(ByRef obChartImg As Image)
+    Private Sub ProcessForDEMOVersion(ByRef obChartImg As System.Drawing.Image)
       If (obChartImg Is Nothing) Then
         Throw New ApplicationException(OUT_OF_MEM_ITP_STRING)
       End If

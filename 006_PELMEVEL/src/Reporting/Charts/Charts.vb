@@ -145,6 +145,8 @@ Public MustInherit Class ChartElement
     ''' </summary>
     Friend Shared g_obGraphics As Graphics
     Friend Shared g_obCultureInfo As Globalization.CultureInfo
+    ' File name of the chart trace log inside ComponentDiagnostics.LogFolder.
+    Friend Shared LogFileName As String = "chart.log"
 
     ' Position for the chart element
     Friend m_Point As PointF

@@ -109,6 +109,8 @@ Namespace Reporting.Charts
             End If
 
             m_obSeriesList = New ArrayList(Me.SeriesCount)
+            ' The values of all series together give the value range.
+            Dim objCollectionV As New ArrayList()
             For i As Integer = 0 To Me.SeriesCount - 1
                 Dim intCount As Integer
                 obSeriesNode = m_obDataSeriesNodes(i)
@@ -151,7 +153,6 @@ Namespace Reporting.Charts
                 Dim objCollectionX As New ArrayList(intCount)
                 Dim objCollectionY As New ArrayList(intCount)
 
-                Dim objCollectionV As New ArrayList(intCount)
                 Dim objCollectionL As New ArrayList(intCount)
                 For j As Integer = 0 To intCount - 1
 

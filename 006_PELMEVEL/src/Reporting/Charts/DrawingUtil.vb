@@ -341,7 +341,7 @@ Public Class DrawingUtil
         Dim szImage As SizeF
 
         Try
-            Dim img As Image = Image.FromFile(strImgFile)
+            Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(strImgFile)
             szImage = New SizeF(img.Width, img.Height)
         Catch e As Exception
             System.Diagnostics.Trace.WriteLine(e.Message)
@@ -502,7 +502,7 @@ Public Class DrawingUtil
     ''' Pixels equal to bgColor become fully transparent, and the colour matrix then scales the
     ''' alpha of every remaining pixel to 30%.
     ''' </summary>
-    Public Shared Sub DrawWatermarkImage(ByVal obGraphics As Graphics, ByVal obImageToDraw As Image, ByVal bgColor As Color, ByVal obDestRect As RectangleF)
+    Public Shared Sub DrawWatermarkImage(ByVal obGraphics As Graphics, ByVal obImageToDraw As System.Drawing.Image, ByVal bgColor As Color, ByVal obDestRect As RectangleF)
         Dim obImgAttribute As ImageAttributes = New ImageAttributes()
         Dim obOldClrMap As ColorMap = New ColorMap
         ' The remap matches only an exact ARGB value, so colours close to bgColor stay visible.
@@ -537,7 +537,7 @@ Public Class DrawingUtil
     ''' centred. Where it is larger, it is squeezed to fit, so the aspect ratio can change. For
     ''' example, a 100×300 image in a 200×200 rect is drawn at (50,0) with size 100×200.
     ''' </summary>
-    Public Shared Sub DrawImageInCenter(ByVal obGraphics As Graphics, ByVal obImgeToDraw As Image, ByVal obDestRect As RectangleF)
+    Public Shared Sub DrawImageInCenter(ByVal obGraphics As Graphics, ByVal obImgeToDraw As System.Drawing.Image, ByVal obDestRect As RectangleF)
         Dim left As Single = obDestRect.Left
         Dim top As Single = obDestRect.Top
         Dim width As Single = obDestRect.Width
@@ -574,7 +574,7 @@ Public Class DrawingUtil
     ''' Fills obDestRect exactly, ignoring the image's aspect ratio. Draw errors are traced and
     ''' swallowed.
     ''' </summary>
-    Public Shared Sub DrawImageStretchedInContainer(ByVal obGraphics As Graphics, ByVal obImgeToDraw As Image, ByVal obDestRect As RectangleF)
+    Public Shared Sub DrawImageStretchedInContainer(ByVal obGraphics As Graphics, ByVal obImgeToDraw As System.Drawing.Image, ByVal obDestRect As RectangleF)
         Try
             obGraphics.DrawImage(obImgeToDraw, obDestRect, New RectangleF(0, 0, obImgeToDraw.Width, obImgeToDraw.Height), GraphicsUnit.Pixel)
         Catch e As Exception
@@ -587,7 +587,7 @@ Public Class DrawingUtil
     ''' tiles on the right and bottom that reach past the rect unless the Graphics clip stops them.
     ''' For example, a 30×20 image in a 100×50 rect gives 4 columns and 3 rows, covering 120×60.
     ''' </summary>
-    Public Shared Sub DrawTitledImageInContainer(ByVal obGraphics As Graphics, ByVal obImgeToDraw As Image, ByVal obDestRect As RectangleF)
+    Public Shared Sub DrawTitledImageInContainer(ByVal obGraphics As Graphics, ByVal obImgeToDraw As System.Drawing.Image, ByVal obDestRect As RectangleF)
         Dim iColumn As UInteger = 0
         Dim iRow As UInteger = 0
         Dim iTempBox As Single = obDestRect.Width / obImgeToDraw.Width

@@ -28,7 +28,7 @@ Friend Class NumericAutoScale
 
     Friend m_dTickUnit As Double
 
-    Friend m_StdTickerUnits As TickerUnitCollection
+    Friend m_StdTickerUnits As TickerUnitCollection = New TickerUnitCollection()
     Friend m_MinStdTickerUnit As TickerUnit
     Friend m_MaxStdTickerUnit As TickerUnit
 

@@ -9,7 +9,7 @@ Namespace Reporting.Charts
         Private DemoWidthFactor, DemoHeightFactor As Single
         Private DemoTextImprint, DemoFontFamily As String
 
-        Private m_obSrcImage As Image
+        Private m_obSrcImage As System.Drawing.Image
         Private m_fSrcWidth As Single
         Private m_fSrcHeight As Single
 
@@ -66,7 +66,7 @@ Namespace Reporting.Charts
         '''     Renders the demo text that will be superimposed on the source image.
         ''' </summary>
         ''' <param name="obSrcImage">A copy of the chart image for which demo is to be generated.</param>
-        Public Sub GetDemoImage(ByRef obSrcImage As Image)
+        Public Sub GetDemoImage(ByRef obSrcImage As System.Drawing.Image)
             If (obSrcImage Is Nothing) Then
                 Throw New ArgumentException("Invalid source image", "Image")
             End If

@@ -10,6 +10,13 @@ Namespace Reporting.Charts
 
         Private m_dValue As Double
 
+        Friend Sub New()
+        End Sub
+
+        Friend Sub New(ByVal dValue As Double)
+            m_dValue = dValue
+        End Sub
+
         Friend Property Value() As Double
             Get
                 Return m_dValue

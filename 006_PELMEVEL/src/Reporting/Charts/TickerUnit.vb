@@ -3,6 +3,11 @@ Namespace Reporting.Charts
 		Implements IComparable
 		Private m_dValue As Double
 		Private m_strFormat As String
+
+		Friend Sub New(ByVal dValue As Double, ByVal strFormat As String)
+			m_dValue = dValue
+			m_strFormat = strFormat
+		End Sub
 		Friend Property Value() As Double
 			Get
 				Return m_dValue

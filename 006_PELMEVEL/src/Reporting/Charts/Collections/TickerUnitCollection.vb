@@ -1,6 +1,11 @@
 Namespace Reporting.Charts.Collections
 	Friend Class TickerUnitCollection
 		Inherits ArrayList
+
+		Friend Sub New()
+			InitializeCollection()
+			Me.Sort()
+		End Sub
 		''' <summary>
 		''' Every element must be a TickerUnit, because TryCast yields Nothing for any other type.
 		''' </summary>

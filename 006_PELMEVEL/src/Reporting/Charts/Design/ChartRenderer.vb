@@ -22,6 +22,11 @@ Namespace Reporting.Charts.Design
         Friend m_strImagePath As String
         Friend m_strMappedUrl As String
 
+        Friend Sub New(ByVal obCtl As ChartWebControl, ByVal obCtx As HttpContext)
+            m_obCtl = obCtl
+            m_obCtx = obCtx
+        End Sub
+
         ' Rendering
         Friend Sub RenderControl()
             ' m_obCtx must also be set before this call, since data source and image path setup
