@@ -6,10 +6,7 @@ using System.Diagnostics;
 using System.IO;
 using System.Text;
 using System.Xml.Serialization;
-using PELMEVEL.OcrLogic;
 using PELMEVEL.OcrResults;
-using PELMEVEL.Processing.ItemExtraction;
-using PELMEVEL.BookkeepingPackage.RecognitionResult;
 using Talsatro.Software.ProSCAN.Exceptions;
 using System.Data.SqlClient;
 

@@ -21,7 +21,6 @@ using PELMEVEL.Image;
 using PELMEVEL.Wrapper;
 using System.Security.Cryptography.X509Certificates;
 using System.Data.Odbc;
-using PELMEVEL.Invoice;
 #endregion
 
 namespace Talsatro.Software.ProSCAN
@@ -939,7 +938,7 @@ namespace Talsatro.Software.ProSCAN
                 #endregion
 
                 #region Determine Database type
-                System.Data.OleDb.OleDbConnection oCon = new System.Data.OleDb.OleDbConnection();
+                OleDbConnection oCon = new OleDbConnection();
                 switch (m_DBConnectionType)
                 {
                     case enumDatabaseConnectionType.Unknown:
@@ -976,8 +975,8 @@ namespace Talsatro.Software.ProSCAN
 
                 #region Open connection to common and checkversion
                 oCon.Open();
-                System.Data.OleDb.OleDbCommand oVersCmd = new System.Data.OleDb.OleDbCommand("Select [Build] From [D_Version]", oCon);
-                System.Data.OleDb.OleDbDataReader oVersRead = oVersCmd.ExecuteReader();
+                OleDbCommand oVersCmd = new OleDbCommand("Select [Build] From [D_Version]", oCon);
+                OleDbDataReader oVersRead = oVersCmd.ExecuteReader();
                 if (oVersRead.HasRows)
                 {
                     oVersRead.Read();
@@ -995,7 +994,7 @@ namespace Talsatro.Software.ProSCAN
 
                 #region Retrieve Accounting Year IDs
                 int iCounter = 0;
-                System.Data.OleDb.OleDbConnection oYearCon = new System.Data.OleDb.OleDbConnection(m_sConnectionStringDossier);
+                OleDbConnection oYearCon = new OleDbConnection(m_sConnectionStringDossier);
                 oYearCon.Open();
                 AccountingYear[] iYears = new AccountingYear[100];
                 string sSql = "";
@@ -1003,8 +1002,8 @@ namespace Talsatro.Software.ProSCAN
                 {
                     #region Retrieve ProSCAN Webservice user, Vatnumber, Country                    
                     string sCommand = "Select Name,CountryID,VATNum,VATFormat,ProSCANWebServiceLicName From [D_DParam]";
-                    System.Data.OleDb.OleDbCommand oCom = new System.Data.OleDb.OleDbCommand(sCommand, oCon);
-                    System.Data.OleDb.OleDbDataReader QryD_DParam = oCom.ExecuteReader();
+                    OleDbCommand oCom = new OleDbCommand(sCommand, oCon);
+                    OleDbDataReader QryD_DParam = oCom.ExecuteReader();
                     if (QryD_DParam.HasRows)
                     {
                         QryD_DParam.Read();
@@ -1015,16 +1014,16 @@ namespace Talsatro.Software.ProSCAN
                         switch (QryD_DParam["CountryID"].ToString())
                         {
                             case "BE":
-                                m_oDocumentCountry = DocumentCountry.BELGIUM;
+                                m_oDocumentCountry = DocumentCountry.Belgium;
                                 break;
                             case "NL":
-                                m_oDocumentCountry = DocumentCountry.NETHERLANDS;
+                                m_oDocumentCountry = DocumentCountry.Netherlands;
                                 break;
                             case "LU":
                                 m_oDocumentCountry = DocumentCountry.LUXEMBURG;
                                 break;
                             case "FR":
-                                m_oDocumentCountry = DocumentCountry.FRANCE;
+                                m_oDocumentCountry = DocumentCountry.France;
                                 break;
                             case "GB":
                                 m_oDocumentCountry = DocumentCountry.UK;
@@ -1049,12 +1048,12 @@ namespace Talsatro.Software.ProSCAN
                         default:
                             break;
                     }
-                    System.Data.OleDb.OleDbCommand oCmd = new System.Data.OleDb.OleDbCommand(sSql, oCon);
-                    System.Data.OleDb.OleDbDataReader QryA_AParam = oCmd.ExecuteReader();
+                    OleDbCommand oCmd = new OleDbCommand(sSql, oCon);
+                    OleDbDataReader QryA_AParam = oCmd.ExecuteReader();
                     while (QryA_AParam.Read())
                     {
-                        System.Data.OleDb.OleDbCommand oYearCmd = new System.Data.OleDb.OleDbCommand("Select * From " + QryA_AParam["Name"] + " Where ClosingFinal = 0", oYearCon);
-                        System.Data.OleDb.OleDbDataReader QryA_AccountingYear = oYearCmd.ExecuteReader();
+                        OleDbCommand oYearCmd = new OleDbCommand("Select * From " + QryA_AParam["Name"] + " Where ClosingFinal = 0", oYearCon);
+                        OleDbDataReader QryA_AccountingYear = oYearCmd.ExecuteReader();
                         if (QryA_AccountingYear.HasRows)
                         {
                             QryA_AccountingYear.Read();
@@ -1857,7 +1856,7 @@ namespace Talsatro.Software.ProSCAN
             try
             {
                 trTrace.SendTraceMessage(enumTraceType.Informational, "Clean file " + sFileName);
-                ciUtil.DocumentRepair(sFileName, ImageEngineBase.colorType.autoColor, ImageEngineBase.autoRotateType.autoRotateAll, ImageEngine.imageType.modifyAndReplace);
+                ciUtil.DocumentRepair(sFileName, ImageEngineBase.colorType.autoColor, ImageEngineBase.autoRotateType.autoRotateAll, ImageEngine.imageType.None);
             }
             catch (ExpectedProSCANException)
             {
@@ -2397,7 +2396,7 @@ namespace Talsatro.Software.ProSCAN
                 //et ne memoriser la synchro que si le dossier est un dossier lite"               
                 oCmd = new OleDbCommand("SELECT IsJallavioLightDossier FROM D_DParam where IsJallavioLightDossier <> 0", oCon);
                 oCon.Open();
-                System.Data.OleDb.OleDbDataReader oDrread = oCmd.ExecuteReader();
+                OleDbDataReader oDrread = oCmd.ExecuteReader();
                 if (oDrread.HasRows)
                 {
                     strSql = "Select * From D_Synchronize where DataType = ? and Operation = ? and ParentName = ? and KeyID = ?";
@@ -2406,7 +2405,7 @@ namespace Talsatro.Software.ProSCAN
                     oCmd.Parameters.AddWithValue("@Operation", cOperation.ToString());
                     oCmd.Parameters.AddWithValue("@ParentName", strParentName ?? "");
                     oCmd.Parameters.AddWithValue("@KeyID", "ID = " + iId.ToString());
-                    System.Data.OleDb.OleDbDataReader oDrcheck = oCmd.ExecuteReader();
+                    OleDbDataReader oDrcheck = oCmd.ExecuteReader();
                     if (!oDrcheck.HasRows)
                     {
                         strSql = "INSERT INTO D_Synchronize (DataType ,Operation ,KeyID, ParentName) VALUES (?,?,?,?)";

@@ -4,18 +4,11 @@ using System.Windows.Forms;
 using System.Data;
 using System.Collections.Generic;
 
-using Talsatro.Software.Dalmeren;
 using PELMEVEL.Lib;
 using PELMEVEL.Wrapper;
-using PELMEVEL.License;
 using PELMEVEL.Image;
-using PELMEVEL.Pdf;
-using PELMEVEL.Bar;
 using PELMEVEL.TemplateManagement;
-using PELMEVEL.ServerLicensing;
-using PELMEVEL.Scripting;
 using PELMEVEL.OcrResults;
-using PELMEVEL.Interpreter;
 
 using Vintasoft.Twain;
 using C1.C1Zip;
@@ -25,9 +18,6 @@ using System.IO;
 using System.Linq;
 using System.ServiceProcess;
 using Talsatro.Software.ProSCAN.Exceptions;
-using Talsatro.Software.Tools;
-using Talsatro.Software.Tools.Exceptions;
-using Talsatro.Software.Tools.Serialization;
 
 using System.Security.Principal;
 using System.Windows.Forms.Design;
@@ -335,10 +325,10 @@ namespace Talsatro.Software.ProSCAN
         public bool bGlobalTemplate = false;
 
         /// <summary>Country of the Invoice processed</summary>
-        public PELMEVEL.TemplateManagement.DocumentCountry oDocumentCountry = null;
+        public PELMEVEL.TemplateManagement.DocumentCountry oDocumentCountry;
 
         /// <summary>Structure that contains the result of the test of the Invoice processed</summary>
-        public PELMEVEL.OcrResults.TestResultSet oTestResults;
+        public TestResultSet oTestResults;
 
         /// <summary>Lookup information of the Firm</summary>
         public FirmLookUpResultWebService FirmLookUp = new FirmLookUpResultWebService();

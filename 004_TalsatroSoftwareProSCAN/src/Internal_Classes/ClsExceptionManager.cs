@@ -3,7 +3,6 @@ using System.Data.SqlClient;
 using System.Drawing;
 using System.Windows.Forms;
 using System.Text;
-using Talsatro.Software.ProSCAN.Internal_Classes.Popup;
 using Talsatro.Software.ProSCAN.Exceptions;
 
 

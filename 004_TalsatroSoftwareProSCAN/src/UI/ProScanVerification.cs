@@ -11,7 +11,6 @@ using System.Data.OleDb;
 using Talsatro.Software.ProSCAN.Internal_Classes;
 using Talsatro.Software.ProSCAN.Exceptions;
 using Talsatro.Software.ProSCAN.UI;
-using Talsatro.Software.ProSCAN.AccountingWebService;
 using PELMEVEL.TrainerLib;
 using System.Xml.Serialization;
 using Microsoft.Win32;

@@ -8,104 +8,6 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
     public partial class Service : System.Web.Services.Protocols.SoapHttpClientProtocol {
         
         /// <summary>
-        /// Each event stores its handlers in a separate delegate field; adding and removing must
-        /// use the same field, or handlers could never be detached.
-        /// </summary>
-        public event GetDossierIndustryTypesCompletedEventHandler GetDossierIndustryTypesCompleted {
-            add { this.bb += value; }
-            remove { this.bb -= value; }
-        }
-        
-        public event GetDossierIndustryTypeNameCompletedEventHandler GetDossierIndustryTypeNameCompleted {
-            add { this.bc += value; }
-            remove { this.bc -= value; }
-        }
-        
-        public event AddDossierIndustryTypeCompletedEventHandler AddDossierIndustryTypeCompleted {
-            add { this.bd += value; }
-            remove { this.bd -= value; }
-        }
-        
-        public event UpdateDossierIndustryTypeCompletedEventHandler UpdateDossierIndustryTypeCompleted {
-            add { this.be += value; }
-            remove { this.be -= value; }
-        }
-        
-        public event DeleteDossierIndustryTypeCompletedEventHandler DeleteDossierIndustryTypeCompleted {
-            add { this.bf += value; }
-            remove { this.bf -= value; }
-        }
-        
-        public event GetJointVentureListCompletedEventHandler GetJointVentureListCompleted {
-            add { this.bg += value; }
-            remove { this.bg -= value; }
-        }
-        
-        public event GetJointVentureNameCompletedEventHandler GetJointVentureNameCompleted {
-            add { this.bh += value; }
-            remove { this.bh -= value; }
-        }
-        
-        public event GetJointVentureIndustryTypesCompletedEventHandler GetJointVentureIndustryTypesCompleted {
-            add { this.bi += value; }
-            remove { this.bi -= value; }
-        }
-        
-        public event GetJointVentureLedgersByNameCompletedEventHandler GetJointVentureLedgersByNameCompleted {
-            add { this.bj += value; }
-            remove { this.bj -= value; }
-        }
-        
-        public event GetJointVentureLedgersCompletedEventHandler GetJointVentureLedgersCompleted {
-            add { this.bk += value; }
-            remove { this.bk -= value; }
-        }
-        
-        public event GetJointVentureLedgerIdCompletedEventHandler GetJointVentureLedgerIdCompleted {
-            add { this.bl += value; }
-            remove { this.bl -= value; }
-        }
-        
-        public event GetIndustryTypeIdFromJVCompletedEventHandler GetIndustryTypeIdFromJVCompleted {
-            add { this.bm += value; }
-            remove { this.bm -= value; }
-        }
-        
-        public event ExistJointVentureIndustryTypeCompletedEventHandler ExistJointVentureIndustryTypeCompleted {
-            add { this.bn += value; }
-            remove { this.bn -= value; }
-        }
-        
-        public event GetJointVentureIndustryTypeNameCompletedEventHandler GetJointVentureIndustryTypeNameCompleted {
-            add { this.bo += value; }
-            remove { this.bo -= value; }
-        }
-        
-        public event AddJointVentureIndustryTypeCompletedEventHandler AddJointVentureIndustryTypeCompleted {
-            add { this.bp += value; }
-            remove { this.bp -= value; }
-        }
-        
-        public event UpdateJointVentureIndustryTypeCompletedEventHandler UpdateJointVentureIndustryTypeCompleted {
-            add { this.bq += value; }
-            remove { this.bq -= value; }
-        }
-        
-        public event DeleteJointVentureIndustryTypeCompletedEventHandler DeleteJointVentureIndustryTypeCompleted {
-            add { this.br += value; }
-            remove { this.br -= value; }
-        }
-        
-        /// <summary>
-        /// Handlers attached here go to bs, not to the field the batch-info completion method
-        /// raises, so ReceiveBatchInfoToBook completions never reach them.
-        /// </summary>
-        public event ReceiveBatchesDossierBookInfoCompletedEventHandler ReceiveBatchesDossierBookInfoCompleted {
-            add { this.bs += value; }
-            remove { this.bs -= value; }
-        }
-        
-        /// <summary>
         /// The SOAP action, request namespace and response namespace must match the service
         /// contract exactly, or the server rejects the message or the response fails to
         /// deserialize.
@@ -153,14 +55,14 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
 
         private void OnReceiveBatchInfoToBookOperationCompleted(object arg) {
-            // The completion is raised through d, not through any event declared above; when
-            // nothing is attached to d the result, including any error, is dropped without notice.
-            if ((this.d != null)) {
+            // The completion is raised through ReceiveBatchInfoToBookCompleted, not through any event declared above; when
+            // nothing is attached to ReceiveBatchInfoToBookCompleted the result, including any error, is dropped without notice.
+            if ((this.ReceiveBatchInfoToBookCompleted != null)) {
                 // InvokeAsync hands the completion state in as an object, so it is cast back
                 // before its results, error, cancel flag and user state are copied into the typed
                 // arguments.
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.d(this, new ReceiveBatchInfoToBookCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.ReceiveBatchInfoToBookCompleted(this, new ReceiveBatchInfoToBookCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -195,11 +97,11 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnUpdateBatchReceivedForBookOperationCompleted(object arg) {
-            // The completion is raised through f; with no handler attached the boolean result and
+            // The completion is raised through UpdateBatchReceivedForBookCompleted; with no handler attached the boolean result and
             // any error are discarded.
-            if ((this.f != null)) {
+            if ((this.UpdateBatchReceivedForBookCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.f(this, new UpdateBatchReceivedForBookCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UpdateBatchReceivedForBookCompleted(this, new UpdateBatchReceivedForBookCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -231,11 +133,11 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnUpdateBatchDocumentBookReceivedOperationCompleted(object arg) {
-            // The completion is raised through g; with no handler attached the result and any
+            // The completion is raised through UpdateBatchDocumentBookReceivedCompleted; with no handler attached the result and any
             // error are discarded.
-            if ((this.g != null)) {
+            if ((this.UpdateBatchDocumentBookReceivedCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.g(this, new UpdateBatchDocumentBookReceivedCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UpdateBatchDocumentBookReceivedCompleted(this, new UpdateBatchDocumentBookReceivedCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         

@@ -36,12 +36,12 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// transport failure arrives in Error here instead of being thrown.
         /// </summary>
         private void OnCreateOrganizationOperationCompleted(object arg) {
-            // When h is null, the finished result, including any Error, is dropped silently.
-            if ((this.h != null)) {
+            // When CreateOrganizationCompleted is null, the finished result, including any Error, is dropped silently.
+            if ((this.CreateOrganizationCompleted != null)) {
                 // The arg is always the InvokeCompletedEventArgs built by InvokeAsync, so this
                 // cast only depends on the callback being wired as above.
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.h(this, new CreateOrganizationCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.CreateOrganizationCompleted(this, new CreateOrganizationCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -99,10 +99,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it through Error rather than as an exception.
         /// </summary>
         private void OnCreateOrganizationProductsOperationCompleted(object arg) {
-            // Nothing is raised, and the result is lost, while i is null.
-            if ((this.i != null)) {
+            // Nothing is raised, and the result is lost, while CreateOrganizationProductsCompleted is null.
+            if ((this.CreateOrganizationProductsCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.i(this, new CreateOrganizationProductsCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.CreateOrganizationProductsCompleted(this, new CreateOrganizationProductsCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -158,10 +158,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the captured synchronization context. Errors arrive in Error.
         /// </summary>
         private void OnSendBatchToCalvivanServerOperationCompleted(object arg) {
-            // While j is null, the returned DataSet and any Error are discarded.
-            if ((this.j != null)) {
+            // While SendBatchToCalvivanServerCompleted is null, the returned DataSet and any Error are discarded.
+            if ((this.SendBatchToCalvivanServerCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.j(this, new SendBatchToCalvivanServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.SendBatchToCalvivanServerCompleted(this, new SendBatchToCalvivanServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -203,10 +203,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// as an exception.
         /// </summary>
         private void OnLoginOperationCompleted(object arg) {
-            // The login result is dropped while k is null.
-            if ((this.k != null)) {
+            // The login result is dropped while LoginCompleted is null.
+            if ((this.LoginCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.k(this, new LoginCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.LoginCompleted(this, new LoginCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -245,10 +245,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the context captured when the call began. Errors arrive in Error.
         /// </summary>
         private void OnGetDossiersOperationCompleted(object arg) {
-            // The fetched dossiers are discarded while l is null.
-            if ((this.l != null)) {
+            // The fetched dossiers are discarded while GetDossiersCompleted is null.
+            if ((this.GetDossiersCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.l(this, new GetDossiersCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetDossiersCompleted(this, new GetDossiersCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -297,10 +297,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the captured context, with failures carried in Error.
         /// </summary>
         private void OnUploadScansCompletedOperationCompleted(object arg) {
-            // The result is dropped while m is null.
-            if ((this.m != null)) {
+            // The result is dropped while UploadScansCompletedCompleted is null.
+            if ((this.UploadScansCompletedCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.m(this, new UploadScansCompletedCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UploadScansCompletedCompleted(this, new UploadScansCompletedCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -344,10 +344,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the captured context. Errors arrive in Error.
         /// </summary>
         private void OnUploadScansToServer2OperationCompleted(object arg) {
-            // The result is dropped while n is null.
-            if ((this.n != null)) {
+            // The result is dropped while UploadScansToServer2Completed is null.
+            if ((this.UploadScansToServer2Completed != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.n(this, new UploadScansToServer2CompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UploadScansToServer2Completed(this, new UploadScansToServer2CompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -390,10 +390,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the captured context, with failures carried in Error.
         /// </summary>
         private void OnUploadScansToServer3OperationCompleted(object arg) {
-            // The response is dropped while o is null.
-            if ((this.o != null)) {
+            // The response is dropped while UploadScansToServer3Completed is null.
+            if ((this.UploadScansToServer3Completed != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.o(this, new UploadScansToServer3CompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UploadScansToServer3Completed(this, new UploadScansToServer3CompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -445,10 +445,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the captured context. Errors arrive in Error.
         /// </summary>
         private void OnUploadScansToServerOperationCompleted(object arg) {
-            // The result, including the returned path, is dropped while p is null.
-            if ((this.p != null)) {
+            // The result, including the returned path, is dropped while UploadScansToServerCompleted is null.
+            if ((this.UploadScansToServerCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.p(this, new UploadScansToServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UploadScansToServerCompleted(this, new UploadScansToServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -495,10 +495,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the captured context, with failures in Error.
         /// </summary>
         private void OnUploadDocsToServerOperationCompleted(object arg) {
-            // The result is dropped while q is null.
-            if ((this.q != null)) {
+            // The result is dropped while UploadDocsToServerCompleted is null.
+            if ((this.UploadDocsToServerCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.q(this, new UploadDocsToServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UploadDocsToServerCompleted(this, new UploadDocsToServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -542,10 +542,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the captured context. Errors arrive in Error.
         /// </summary>
         private void OnDownloadZipCompletedOperationCompleted(object arg) {
-            // The result is dropped while r is null.
-            if ((this.r != null)) {
+            // The result is dropped while DownloadZipCompletedCompleted is null.
+            if ((this.DownloadZipCompletedCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.r(this, new DownloadZipCompletedCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.DownloadZipCompletedCompleted(this, new DownloadZipCompletedCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -609,10 +609,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the captured context. Errors arrive in Error.
         /// </summary>
         private void OnDownloadZipsFromServerOperationCompleted(object arg) {
-            // The downloaded data is lost while t is null.
-            if ((this.t != null)) {
+            // The downloaded data is lost while DownloadZipsFromServerCompleted is null.
+            if ((this.DownloadZipsFromServerCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.t(this, new DownloadZipsFromServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.DownloadZipsFromServerCompleted(this, new DownloadZipsFromServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -669,10 +669,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// This runs on the captured context, with failures in Error.
         /// </summary>
         private void OnSendBatchToDalmerenServerOperationCompleted(object arg) {
-            // The result is dropped while u is null.
-            if ((this.u != null)) {
+            // The result is dropped while SendBatchToDalmerenServerCompleted is null.
+            if ((this.SendBatchToDalmerenServerCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.u(this, new SendBatchToDalmerenServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.SendBatchToDalmerenServerCompleted(this, new SendBatchToDalmerenServerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         

@@ -33,14 +33,14 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// any error, including a service fault, are dropped without notice.
         /// </summary>
         private void OnUpdateBatchHeaderLinecountOperationCompleted(object arg) {
-            if ((this.al != null)) {
+            if ((this.UpdateBatchHeaderLinecountCompleted != null)) {
                 // The cast always holds, because InvokeAsync always passes an
                 // InvokeCompletedEventArgs to this callback.
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
                 // Results, Error, Cancelled and UserState are passed on unchanged. Reading the
                 // result on the event args is only meaningful when Error is null and Cancelled is
                 // false.
-                this.al(this, new UpdateBatchHeaderLinecountCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UpdateBatchHeaderLinecountCompleted(this, new UpdateBatchHeaderLinecountCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -93,9 +93,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnUpdateBatchHeadersOperationCompleted(object arg) {
-            if ((this.am != null)) {
+            if ((this.UpdateBatchHeadersCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.am(this, new UpdateBatchHeadersCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UpdateBatchHeadersCompleted(this, new UpdateBatchHeadersCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -138,9 +138,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnDeleteDossierOperationCompleted(object arg) {
-            if ((this.an != null)) {
+            if ((this.DeleteDossierCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.an(this, new DeleteDossierCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.DeleteDossierCompleted(this, new DeleteDossierCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -194,9 +194,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnSaveDossierOperationCompleted(object arg) {
-            if ((this.ao != null)) {
+            if ((this.SaveDossierCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.ao(this, new SaveDossierCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.SaveDossierCompleted(this, new SaveDossierCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -231,9 +231,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnGetAllFirmsOperationCompleted(object arg) {
-            if ((this.ap != null)) {
+            if ((this.GetAllFirmsCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.ap(this, new GetAllFirmsCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetAllFirmsCompleted(this, new GetAllFirmsCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -270,9 +270,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnGetDossierFirmNameOperationCompleted(object arg) {
-            if ((this.aq != null)) {
+            if ((this.GetDossierFirmNameCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.aq(this, new GetDossierFirmNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetDossierFirmNameCompleted(this, new GetDossierFirmNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -307,9 +307,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnGetDossierFirmsOperationCompleted(object arg) {
-            if ((this.ar != null)) {
+            if ((this.GetDossierFirmsCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.ar(this, new GetDossierFirmsCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetDossierFirmsCompleted(this, new GetDossierFirmsCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -356,9 +356,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnAddDossierFirmOperationCompleted(object arg) {
-            if ((this.at != null)) {
+            if ((this.AddDossierFirmCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.at(this, new AddDossierFirmCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.AddDossierFirmCompleted(this, new AddDossierFirmCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -401,9 +401,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnUpdateDossierFirmOperationCompleted(object arg) {
-            if ((this.au != null)) {
+            if ((this.UpdateDossierFirmCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.au(this, new UpdateDossierFirmCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UpdateDossierFirmCompleted(this, new UpdateDossierFirmCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -438,9 +438,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnDeleteDossierFirmOperationCompleted(object arg) {
-            if ((this.av != null)) {
+            if ((this.DeleteDossierFirmCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.av(this, new DeleteDossierFirmCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.DeleteDossierFirmCompleted(this, new DeleteDossierFirmCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -476,9 +476,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnGetDossierFirmLedgersOperationCompleted(object arg) {
-            if ((this.aw != null)) {
+            if ((this.GetDossierFirmLedgersCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.aw(this, new GetDossierFirmLedgersCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetDossierFirmLedgersCompleted(this, new GetDossierFirmLedgersCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -513,9 +513,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnGetDossierCodeOperationCompleted(object arg) {
-            if ((this.ax != null)) {
+            if ((this.GetDossierCodeCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.ax(this, new GetDossierCodeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetDossierCodeCompleted(this, new GetDossierCodeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -551,9 +551,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnGetLedgerDescriptionOperationCompleted(object arg) {
-            if ((this.ay != null)) {
+            if ((this.GetLedgerDescriptionCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.ay(this, new GetLedgerDescriptionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetLedgerDescriptionCompleted(this, new GetLedgerDescriptionCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -594,9 +594,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnSaveDossierFirmLedgerOperationCompleted(object arg) {
-            if ((this.az != null)) {
+            if ((this.SaveDossierFirmLedgerCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.az(this, new SaveDossierFirmLedgerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.SaveDossierFirmLedgerCompleted(this, new SaveDossierFirmLedgerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -631,9 +631,9 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// it.
         /// </summary>
         private void OnDeleteDossierFirmLedgerOperationCompleted(object arg) {
-            if ((this.ba != null)) {
+            if ((this.DeleteDossierFirmLedgerCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.ba(this, new DeleteDossierFirmLedgerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.DeleteDossierFirmLedgerCompleted(this, new DeleteDossierFirmLedgerCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
     }

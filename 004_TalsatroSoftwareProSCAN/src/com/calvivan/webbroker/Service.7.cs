@@ -54,12 +54,12 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// is passed on in the event arguments.
         /// </summary>
         private void OnGetDossierIndustryTypesOperationCompleted(object arg) {
-            // When bb is null the result is dropped, and nothing reports the outcome of the call.
-            if ((this.bb != null)) {
+            // When GetDossierIndustryTypesCompleted is null the result is dropped, and nothing reports the outcome of the call.
+            if ((this.GetDossierIndustryTypesCompleted != null)) {
                 // The cast holds because InvokeAsync always hands its callback an
                 // InvokeCompletedEventArgs.
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bb(this, new GetDossierIndustryTypesCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetDossierIndustryTypesCompleted(this, new GetDossierIndustryTypesCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -98,10 +98,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnGetDossierIndustryTypeNameOperationCompleted(object arg) {
-            // When bc is null the result of the call is dropped.
-            if ((this.bc != null)) {
+            // When GetDossierIndustryTypeNameCompleted is null the result of the call is dropped.
+            if ((this.GetDossierIndustryTypeNameCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bc(this, new GetDossierIndustryTypeNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetDossierIndustryTypeNameCompleted(this, new GetDossierIndustryTypeNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -145,10 +145,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnAddDossierIndustryTypeOperationCompleted(object arg) {
-            // When bd is null the outcome of the add is dropped, and any error goes unreported.
-            if ((this.bd != null)) {
+            // When AddDossierIndustryTypeCompleted is null the outcome of the add is dropped, and any error goes unreported.
+            if ((this.AddDossierIndustryTypeCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bd(this, new AddDossierIndustryTypeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.AddDossierIndustryTypeCompleted(this, new AddDossierIndustryTypeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -191,10 +191,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnUpdateDossierIndustryTypeOperationCompleted(object arg) {
-            // When be is null the outcome of the update is dropped.
-            if ((this.be != null)) {
+            // When UpdateDossierIndustryTypeCompleted is null the outcome of the update is dropped.
+            if ((this.UpdateDossierIndustryTypeCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.be(this, new UpdateDossierIndustryTypeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.UpdateDossierIndustryTypeCompleted(this, new UpdateDossierIndustryTypeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -232,10 +232,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnDeleteDossierIndustryTypeOperationCompleted(object arg) {
-            // When bf is null the outcome of the delete is dropped.
-            if ((this.bf != null)) {
+            // When DeleteDossierIndustryTypeCompleted is null the outcome of the delete is dropped.
+            if ((this.DeleteDossierIndustryTypeCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bf(this, new DeleteDossierIndustryTypeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.DeleteDossierIndustryTypeCompleted(this, new DeleteDossierIndustryTypeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -276,10 +276,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnGetJointVentureListOperationCompleted(object arg) {
-            // When bg is null the list that comes back is dropped.
-            if ((this.bg != null)) {
+            // When GetJointVentureListCompleted is null the list that comes back is dropped.
+            if ((this.GetJointVentureListCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bg(this, new GetJointVentureListCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetJointVentureListCompleted(this, new GetJointVentureListCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -315,10 +315,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnGetJointVentureNameOperationCompleted(object arg) {
-            // When bh is null the result is dropped.
-            if ((this.bh != null)) {
+            // When GetJointVentureNameCompleted is null the result is dropped.
+            if ((this.GetJointVentureNameCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bh(this, new GetJointVentureNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetJointVentureNameCompleted(this, new GetJointVentureNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -353,10 +353,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnGetJointVentureIndustryTypesOperationCompleted(object arg) {
-            // When bi is null the result is dropped.
-            if ((this.bi != null)) {
+            // When GetJointVentureIndustryTypesCompleted is null the result is dropped.
+            if ((this.GetJointVentureIndustryTypesCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bi(this, new GetJointVentureIndustryTypesCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetJointVentureIndustryTypesCompleted(this, new GetJointVentureIndustryTypesCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -392,10 +392,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnGetJointVentureLedgersByNameOperationCompleted(object arg) {
-            // When bj is null the result is dropped.
-            if ((this.bj != null)) {
+            // When GetJointVentureLedgersByNameCompleted is null the result is dropped.
+            if ((this.GetJointVentureLedgersByNameCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bj(this, new GetJointVentureLedgersByNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetJointVentureLedgersByNameCompleted(this, new GetJointVentureLedgersByNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -431,10 +431,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnGetJointVentureLedgersOperationCompleted(object arg) {
-            // When bk is null the result is dropped.
-            if ((this.bk != null)) {
+            // When GetJointVentureLedgersCompleted is null the result is dropped.
+            if ((this.GetJointVentureLedgersCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bk(this, new GetJointVentureLedgersCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetJointVentureLedgersCompleted(this, new GetJointVentureLedgersCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -473,10 +473,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnGetJointVentureLedgerIdOperationCompleted(object arg) {
-            // When bl is null the ledger id is dropped.
-            if ((this.bl != null)) {
+            // When GetJointVentureLedgerIdCompleted is null the ledger id is dropped.
+            if ((this.GetJointVentureLedgerIdCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bl(this, new GetJointVentureLedgerIdCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetJointVentureLedgerIdCompleted(this, new GetJointVentureLedgerIdCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -513,10 +513,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnGetIndustryTypeIdFromJVOperationCompleted(object arg) {
-            // When bm is null the result is dropped.
-            if ((this.bm != null)) {
+            // When GetIndustryTypeIdFromJVCompleted is null the result is dropped.
+            if ((this.GetIndustryTypeIdFromJVCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bm(this, new GetIndustryTypeIdFromJVCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetIndustryTypeIdFromJVCompleted(this, new GetIndustryTypeIdFromJVCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -555,10 +555,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnExistJointVentureIndustryTypeOperationCompleted(object arg) {
-            // When bn is null the answer is dropped.
-            if ((this.bn != null)) {
+            // When ExistJointVentureIndustryTypeCompleted is null the answer is dropped.
+            if ((this.ExistJointVentureIndustryTypeCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bn(this, new ExistJointVentureIndustryTypeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.ExistJointVentureIndustryTypeCompleted(this, new ExistJointVentureIndustryTypeCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
         
@@ -595,10 +595,10 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         }
         
         private void OnGetJointVentureIndustryTypeNameOperationCompleted(object arg) {
-            // When bo is null the name is dropped.
-            if ((this.bo != null)) {
+            // When GetJointVentureIndustryTypeNameCompleted is null the name is dropped.
+            if ((this.GetJointVentureIndustryTypeNameCompleted != null)) {
                 System.Web.Services.Protocols.InvokeCompletedEventArgs invokeArgs = ((System.Web.Services.Protocols.InvokeCompletedEventArgs)(arg));
-                this.bo(this, new GetJointVentureIndustryTypeNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
+                this.GetJointVentureIndustryTypeNameCompleted(this, new GetJointVentureIndustryTypeNameCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState));
             }
         }
     }
