@@ -780,6 +780,7 @@ Namespace WebScan.Lib.Controls
                 'GLI #452 -  These are two different objects that should
                 'have the same name
                 obTemplateColumn.ColumnField.Name = obDrawColumn.ObjectId 'GLI# 1952:
+                obTemplateColumn.RegionField.Name = obDrawColumn.ObjectId
                 obTemplateColumn.TemplateRegionProperties.Name = obDrawColumn.ObjectId
 
                 'set anchor property
@@ -798,6 +799,7 @@ Namespace WebScan.Lib.Controls
 
                 'add field data type to field
                 obTemplateColumn.ColumnField.FieldDataType = ColumnFieldDataType
+                obTemplateColumn.RegionField.FieldDataType = ColumnFieldDataType
 
                 'Set column location.
                 obTemplateColumn.RegionLocation.From(obDrawColumn.Area)
