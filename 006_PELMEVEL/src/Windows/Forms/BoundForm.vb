@@ -67,7 +67,7 @@ Namespace Windows.Forms
             For Each mf In bo.MetaObject.MetaFields
                 If mf.DisplayEdit.Visible Then
                     ' A checkbox shows its own caption, so it gets no separate label.
-                    If Not mf.DisplayEdit.ControlType = ControlTypes.boolean Then
+                    If Not mf.DisplayEdit.ControlType = ControlTypes.CheckBox Then
                         Dim lb As Label = New Label
                         lb.Location = New Point(10, location.Y)
                         lb.AutoSize = True
@@ -81,13 +81,13 @@ Namespace Windows.Forms
                     End If
 
                     Select Case mf.DisplayEdit.ControlType
-                        Case ControlTypes.string, ControlTypes.text
+                        Case ControlTypes.TextBox, ControlTypes.MultiLineTextBox
                             'Textbox
                             Dim txt As TextBox = New TextBox
                             txt.Location = location
                             txt.Size = New Size(mf.DisplayEdit.Width, 20)
                             txt.TabIndex = i
-                            If mf.DisplayEdit.ControlType = ControlTypes.text Then
+                            If mf.DisplayEdit.ControlType = ControlTypes.MultiLineTextBox Then
                                 txt.Multiline = True
                                 txt.ScrollBars = ScrollBars.Vertical
                                 txt.Size = New Size(mf.DisplayEdit.Width, 50)
@@ -99,12 +99,12 @@ Namespace Windows.Forms
                             End If
                             parent.Controls.Add(txt)
                             boundForm.AddBinding(New TextBoxBindingManager(txt, bo, mf.PropertyName))
-                        Case ControlTypes.numeric
+                        Case ControlTypes.NumberBox
                             'Numberbox
                             Dim num As NumberBox = New NumberBox
                             ' Only int fields are limited to integers. Other numeric types keep
                             ' the NumberBox default style.
-                            If mf.Type = MetaType.int Then
+                            If mf.Type = MetaType.[Integer] Then
                                 num.NumberStyle = Globalization.NumberStyles.Integer
                             End If
                             num.Location = location
@@ -112,7 +112,7 @@ Namespace Windows.Forms
                             num.TabIndex = i
                             parent.Controls.Add(num)
                             boundForm.AddBinding(New NumberBoxBindingManager(num, bo, mf.PropertyName))
-                        Case ControlTypes.dateControl
+                        Case ControlTypes.DateBox
                             'Calendarcombobox
                             Dim d As Janus.Windows.CalendarCombo.CalendarCombo = New Janus.Windows.CalendarCombo.CalendarCombo
                             ' Culture names are matched exactly, so any variant not listed (for
@@ -142,7 +142,7 @@ Namespace Windows.Forms
                             d.TabIndex = i
                             parent.Controls.Add(d)
                             boundForm.AddBinding(New DateBoxBindingManager(d, bo, mf.PropertyName))
-                        Case ControlTypes.combo
+                        Case ControlTypes.ComboBox
                             'Combobox
                             Dim cb As OptionalComboBox = New OptionalComboBox
                             cb.DropDownStyle = ComboBoxStyle.DropDownList
@@ -151,7 +151,7 @@ Namespace Windows.Forms
                             cb.TabIndex = i
                             parent.Controls.Add(cb)
                             boundForm.AddBinding(New ComboBoxBindingManager(cb, bo, mf.PropertyName))
-                        Case ControlTypes.fkCombo
+                        Case ControlTypes.FKLookupBox
                             'FKCombobox
                             Dim fkcb As New FKLookupBox
                             fkcb.Location = location
@@ -159,7 +159,7 @@ Namespace Windows.Forms
                             fkcb.TabIndex = i
                             parent.Controls.Add(fkcb)
                             boundForm.AddBinding(New FKLookupBoxBindingManager(fkcb, bo, mf.PropertyName))
-                        Case ControlTypes.boolean
+                        Case ControlTypes.CheckBox
                             'Checkbox
                             Dim chb As New CheckBox
                             chb.Location = location

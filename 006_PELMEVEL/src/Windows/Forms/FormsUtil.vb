@@ -158,7 +158,7 @@ Public Class FormsUtil
                 oGridExColumn.ShowInFieldChooser = oMetaFieldDisplay.Showable
                 oGridExColumn.Visible = oMetaFieldDisplay.Visible
                 If Not oMetaFieldDisplay.MetaField Is Nothing Then
-                    If (oMetaFieldDisplay.MetaField.Type = MetaType.YesNo) Then
+                    If (oMetaFieldDisplay.MetaField.Type = MetaType.[Boolean]) Then
                         ' Yes/No fields become checkboxes only for MySqlCrud, which compares
                         ' against the strings "true" and "false".
                         If (TypeOf manager.MetaObject.Crud Is PELMEVEL.DAL.MySqlCrud) Then

@@ -49,6 +49,11 @@ Namespace Windows.Forms
 			Return (Me.DialogResult = System.Windows.Forms.DialogResult.OK)
 		End Function
 
+		''' <summary>A generic form has no detail part: the child collection is not shown.</summary>
+		Function ShowBO(ByVal bo As BLL.BOBase, ByVal child As BLL.BOCollection, ByVal fk As String) As Boolean Implements IEditForm.ShowBO
+			Return ShowBO(bo)
+		End Function
+
 		Protected Overridable Sub buttonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 			Try
 				Me.BoundObject.Save()

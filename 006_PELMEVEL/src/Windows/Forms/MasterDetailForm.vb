@@ -122,7 +122,7 @@ Namespace Windows.Forms
         End Sub
 
         ' Gets or sets the <see cref="BOBase"/> bound to the form.
-        Protected Property BoundObject() As BOBase
+        Protected Property BoundObject() As BOBase Implements IEditForm.BoundObject
             Get
                 Return _boundObject
             End Get
