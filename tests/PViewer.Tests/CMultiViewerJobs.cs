@@ -1,0 +1,180 @@
+using System;
+using System.Diagnostics;
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Microsoft.Win32;
+using PELMEVEL.Lib.Controls;
+using PMultiViewer;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+/// <summary>The jobs of 010 CMultiViewer, driven as the pview verb sets it going: new CMultiViewer(language, readOnly, productId), AddFile, show.</summary>
+public sealed class CMultiViewerJobs : IDisposable
+{
+    readonly string dir = Path.Combine(Path.GetTempPath(), "pviewer-" + Guid.NewGuid().ToString("N"));
+    public CMultiViewerJobs() { Directory.CreateDirectory(dir); }
+    public void Dispose() { foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) f.Dispose(); Directory.Delete(dir, true); }
+
+    /// <summary>A picture made by ImageMagick, one frame per colour (several only for TIFF and GIF).</summary>
+    string Picture(string name, params string[] colors)
+    {
+        string path = Path.Combine(dir, name);
+        var args = string.Join(" ", colors.Select(c => "-size 800x1000 xc:" + c)) + " \"" + path + "\"";
+        using (var p = Process.Start(new ProcessStartInfo("convert", args) { UseShellExecute = false })) p.WaitForExit();
+        return path;
+    }
+
+    static CMultiViewer Open(params string[] files)
+    {
+        var viewer = new CMultiViewer(2, false, 0);
+        foreach (var file in files) viewer.AddFile(file);
+        viewer.Show();
+        Application.DoEvents();
+        return viewer;
+    }
+
+    static T Get<T>(object o, string field) =>
+        (T)o.GetType().GetField(field, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
+
+    static void Click(Form viewer, string button)
+    {
+        Get<ToolStripItem>(viewer, button).PerformClick();
+        Application.DoEvents();
+    }
+
+    static bool Enabled(Form viewer, params string[] buttons) => buttons.Any(b => Get<ToolStripItem>(viewer, b).Enabled);
+
+    static ScrollPictureBox Box(Form viewer) => Get<ScrollPictureBox>(viewer, "m_ctlPagePictureBox");
+
+    /// <summary>Colour of the frame the picture box shows.</summary>
+    static Color Shown(Form viewer) => ((Bitmap)Box(viewer).Image).GetPixel(400, 500);
+
+    static void AssertColor(string expected, Color actual)
+    {
+        var c = Color.FromName(expected);
+        Assert.True(Math.Abs(c.R - actual.R) < 40 && Math.Abs(c.G - actual.G) < 40 && Math.Abs(c.B - actual.B) < 40, expected + " != " + actual);
+    }
+
+    [Fact]
+    public void ShowsTiffJpgBmpAndGifFrameByFrame()
+    {
+        var viewer = Open(Picture("multi.tif", "red", "lime", "blue"), Picture("b.jpg", "teal"), Picture("c.bmp", "orange"), Picture("d.gif", "yellow", "purple"));
+        AssertColor("Red", Shown(viewer));
+        Assert.False(Enabled(viewer, "m_btnPreviousPage"));
+        Click(viewer, "m_btnNextPage");
+        AssertColor("Lime", Shown(viewer));
+        Click(viewer, "m_btnNextPage");
+        AssertColor("Blue", Shown(viewer));
+        Assert.False(Enabled(viewer, "m_btnNextPage"));
+        Click(viewer, "m_btnPreviousPage");
+        AssertColor("Lime", Shown(viewer));
+        Click(viewer, "m_btnNext");
+        AssertColor("Teal", Shown(viewer));
+        Assert.False(Enabled(viewer, "m_btnNextPage", "m_btnPreviousPage"));
+        Click(viewer, "m_btnNext");
+        AssertColor("Orange", Shown(viewer));
+        Click(viewer, "m_btnNext");
+        AssertColor("Yellow", Shown(viewer));
+        Click(viewer, "m_btnNextPage");
+        AssertColor("Purple", Shown(viewer));
+        Assert.True(Box(viewer).Visible);
+    }
+
+    [Fact]
+    public void MovesToFirstPreviousNextAndLastFile()
+    {
+        var viewer = Open(Picture("a.bmp", "red"), Picture("b.jpg", "teal"), Picture("c.bmp", "orange"));
+        Assert.False(Enabled(viewer, "m_btnFirst", "m_btnPrevious"));
+        Click(viewer, "m_btnLast");
+        AssertColor("Orange", Shown(viewer));
+        Assert.False(Enabled(viewer, "m_btnNext", "m_btnLast"));
+        Click(viewer, "m_btnPrevious");
+        AssertColor("Teal", Shown(viewer));
+        Assert.True(Enabled(viewer, "m_btnFirst") && Enabled(viewer, "m_btnLast"));
+        Click(viewer, "m_btnFirst");
+        AssertColor("Red", Shown(viewer));
+        Click(viewer, "m_btnNext");
+        AssertColor("Teal", Shown(viewer));
+    }
+
+    [Fact]
+    public void ZoomsInOutToScreenAndToWidth()
+    {
+        var viewer = Open(Picture("big.jpg", "teal"));
+        var box = Box(viewer);
+        var zoom = Get<ToolStripComboBox>(viewer, "m_cbxViewType");
+        Assert.Equal(0, zoom.SelectedIndex);
+        int screen = box.CurrentZoomValue;
+        zoom.SelectedIndex = 1;
+        int width = box.CurrentZoomValue;
+        Assert.Equal(box.Width * 100 / 800, width, 1.0);
+        Assert.True(screen < width, screen + "% to screen, " + width + "% to width");
+        Click(viewer, "m_btnZoomIn");
+        Assert.Equal(2, zoom.SelectedIndex);
+        Assert.Equal(width + 20, box.CurrentZoomValue);
+        Click(viewer, "m_btnZoomOut");
+        Click(viewer, "m_btnZoomOut");
+        Assert.Equal(width - 20, box.CurrentZoomValue);
+        zoom.SelectedIndex = 0;
+        Assert.Equal(screen, box.CurrentZoomValue);
+    }
+
+    [Fact]
+    public void HandsAPdfToTheProgramOutside()
+    {
+        // The desktop's opener, replaced for the test by a script that writes down what it is given.
+        string bin = Path.Combine(dir, "bin"), opened = Path.Combine(dir, "opened.txt"), path = Environment.GetEnvironmentVariable("PATH");
+        Directory.CreateDirectory(bin);
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh\necho \"$@\" > " + opened + "\n");
+        using (var p = Process.Start(new ProcessStartInfo("chmod", "+x " + Path.Combine(bin, "xdg-open")) { UseShellExecute = false })) p.WaitForExit();
+        Environment.SetEnvironmentVariable("PATH", bin + ":" + path);
+        try
+        {
+            string pdf = Path.Combine(dir, "doc.pdf");
+            File.WriteAllText(pdf, "%PDF-1.4\n%%EOF\n");
+            var viewer = Open(pdf, Picture("b.jpg", "teal"));
+            for (int i = 0; i < 50 && !File.Exists(opened); i++) System.Threading.Thread.Sleep(100);
+            Assert.Equal(pdf, File.ReadAllText(opened).Trim());
+            Assert.False(Box(viewer).Visible);
+            Click(viewer, "m_btnNext");
+            AssertColor("Teal", Shown(viewer));
+        }
+        finally { Environment.SetEnvironmentVariable("PATH", path); }
+    }
+
+    const string Key = @"Software\Talsatro\Software 3.0\Settings\MultiViewer\";
+
+    [Fact]
+    public void RemembersWhereTheWindowWas()
+    {
+        Registry.CurrentUser.DeleteSubKeyTree(Key, false);
+        var viewer = Open(Picture("b.jpg", "teal"));
+        Assert.Equal(new Rectangle(0, 0, 600, 400), viewer.Bounds);
+        viewer.Bounds = new Rectangle(40, 50, 700, 500);
+        viewer.Close();
+        using (var key = Registry.CurrentUser.OpenSubKey(Key))
+        {
+            Assert.Equal(40, key.GetValue("XValue"));
+            Assert.Equal(500, key.GetValue("YSizeValue"));
+        }
+        var again = Open(Picture("c.bmp", "orange"));
+        Assert.Equal(new Rectangle(40, 50, 700, 500), again.Bounds);
+    }
+
+    [Fact]
+    public void SetIndexHoldsTheViewerOnTheScannedFile()
+    {
+        var viewer = new CMultiViewer(2, false, 0);
+        foreach (var file in new[] { Picture("a.bmp", "red"), Picture("b.jpg", "teal"), Picture("c.bmp", "orange") }) viewer.AddFile(file);
+        viewer.SetIndex(1);
+        viewer.Show();
+        Application.DoEvents();
+        AssertColor("Teal", Shown(viewer));
+        Assert.False(Enabled(viewer, "m_btnFirst", "m_btnPrevious", "m_btnNext", "m_btnLast"));
+    }
+}
