@@ -30,13 +30,13 @@ Namespace Engine.eBank.INGBankASC
         Friend Const CHeader As String = CData
         Friend Const CBody As String = CData
         Friend Const CMT940File As String = CData
-        ' The statement line built from date, mark, currency and amount; also the concatenation
-        ' kind the shared concatenator knows for this bank.
-        Friend Const CStatementLine As String = "INGASC"
+        ' The statement line built from date, mark, currency and amount, stored in its record.
+        Friend Const CStatementLine As String = CData
         Friend Const CDifference As String = "NTRFNONREF"
 
         ' MT940 lines
-        Friend Const C20Tag As String = ":20:"
+        ' Also the first header line of each statement.
+        Friend Const C20Tag As String = "ING"
         Friend Const C20TagValue As String = ":20:ING"
         Friend Const C25Tag As String = ":25:"
         Friend Const CAccountInformation As String = C25Tag

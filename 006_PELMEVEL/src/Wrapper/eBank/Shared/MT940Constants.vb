@@ -11,7 +11,9 @@ Namespace Wrapper.eBank.Shared
 
         Public Const ROW_START As String = "*:20:*"
         Public Const ROW_START_NAME As String = "20"
-        Public Const ROW_33 As String = "*:25:*"
+        ' The account line (:25:), or the statement number line (:28:, :28C:) where a converted file
+        ' has no account line.
+        Public Const ROW_33 As String = "*:2[58]*"
         Public Const ROW_33_NAME As String = "25"
         Public Const ROW_61 As String = "*:61:*"
         Public Const ROW_61_NAME As String = "61"
