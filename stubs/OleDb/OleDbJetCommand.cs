@@ -1,7 +1,8 @@
 // Stand-in for System.Data.OleDb (beside OleDb.cs): the further Jet / T-SQL forms part 004's SQL uses, for the
 // command 004 binds the name OleDbCommand to. Before the text reaches OleDb.cs's command it rewrites
-// left(s, n) / right(s, n) (keywords in SQLite) into substr, and ends a T-SQL batch's INSERT before the
-// SELECT that reads the new ID (SQLite needs the ';'). Jet's one-argument ISNULL(x) (a null test) is served
+// left(s, n) / right(s, n) (keywords in SQLite) into substr, T-SQL's convert(datetime, 'm/d/yyyy', 101) into
+// the ISO date text SQLite compares, and ends a T-SQL batch's INSERT before the SELECT that reads the new ID
+// (SQLite needs the ';'). Jet's one-argument ISNULL(x) (a null test) is served
 // as a SQLite function.
 using System;
 using System.Data;
@@ -21,6 +22,7 @@ namespace OleDb.Sqlite
     {
         static readonly Regex Left = new Regex(@"\bleft\s*\(\s*([^(),]+?)\s*,\s*([^()]+?)\s*\)", RegexOptions.IgnoreCase);
         static readonly Regex Right = new Regex(@"\bright\s*\(\s*([^(),]+?)\s*,\s*([^()]+?)\s*\)", RegexOptions.IgnoreCase);
+        static readonly Regex UsDate = new Regex(@"\bconvert\s*\(\s*datetime\s*,\s*'(\d{1,2})/(\d{1,2})/(\d{4})'\s*,\s*101\s*\)", RegexOptions.IgnoreCase);
         static readonly Regex Batch = new Regex(@"^(\s*insert\b[\s\S]*?\bselect\b[\s\S]*?)\s+(select\s+max\s*\(\s*\w+\s*\)\s+as\s+\w+\s+from\s+\w+\s*)$", RegexOptions.IgnoreCase);
 
         internal readonly OleDbCommand Inner;
@@ -50,6 +52,7 @@ namespace OleDb.Sqlite
         {
             sql = Left.Replace(sql, "substr($1, 1, $2)");
             sql = Right.Replace(sql, "substr($1, -($2))");
+            sql = UsDate.Replace(sql, m => string.Format("'{0}-{1:00}-{2:00}'", m.Groups[3].Value, int.Parse(m.Groups[1].Value), int.Parse(m.Groups[2].Value)));
             return Batch.Replace(sql, "$1; $2");
         }
     }
