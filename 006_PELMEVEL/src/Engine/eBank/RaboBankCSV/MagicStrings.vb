@@ -21,31 +21,31 @@ Namespace Engine.eBank.RaboBankCSV
         Friend Const RaboStatementValueDate As String = "valuedate"
 
         ' Built lines (per record)
-        Friend Const MT940 As String = "940"
+        Friend Const MT940 As String = ":61:"
         Friend Const MTHeader As String = "header"
-        Friend Const MT49 As String = "statementline"
+        Friend Const MT49 As String = RaboStatement
         Friend Const MT61 As String = RaboStatement
-        Friend Const MT20 As String = RaboStatement
+        Friend Const MT20 As String = "mt20"
         Friend Const MT20_TransactionReference As String = ":20:"
         Friend Const MT25 As String = RaboStatement
         Friend Const MT25_AccountNumber As String = ":25:"
-        Friend Const MT25_BankCode As String = "bankcode"
-        Friend Const MT25_BankCodeValue As String = "RABONL2U"
+        Friend Const MT25_BankCode As String = "tag20"
+        Friend Const MT25_BankCodeValue As String = ":20:RABOBANK"
         Friend Const MT28C As String = RaboStatement
-        Friend Const MT28C_SequenceNumber As String = "sequencenumber"
+        Friend Const MT28C_SequenceNumber As String = "tag28"
         Friend Const MT28C_SequenceNumberValue As String = ":28C:1"
-        Friend Const MT60F_OpeningBalance As String = ":60F:"
+        Friend Const MT60F_OpeningBalance As String = "mt60f"
         Friend Const MT60F_OpeningBalanceStart As String = ":60F:"
         Friend Const MT60F_OpeningBalanceEnd As String = ""
-        Friend Const MT62F_OpeningBalance As String = ":62F:"
+        Friend Const MT62F_OpeningBalance As String = "mt62f"
         Friend Const MT62F_OpeningBalanceStart As String = ":62F:"
         Friend Const MT62F_OpeningBalanceEnd As String = ""
-        Friend Const MT86 As String = "description"
-        Friend Const MT82 As String = ":20:"
-        Friend Const MT83 As String = ":25:"
-        Friend Const MT84 As String = "sequencenumber"
-        Friend Const MT85 As String = "statementline"
-        Friend Const MT64 As String = "closing"
+        Friend Const MT86 As String = "tag20"
+        Friend Const MT82 As String = "tag28"
+        Friend Const MT83 As String = "header"
+        Friend Const MT84 As String = "description"
+        Friend Const MT85 As String = "tag28"
+        Friend Const MT64 As String = "tag28"
         Friend Const MT65 As String = ":65:"
     End Class
 

@@ -22,18 +22,18 @@ Namespace Engine.eBank.SNSCSV
     End Module
 
     Friend NotInheritable Class SnsFieldnames
-        Friend Const Account As String = "accountnumber"
+        Friend Const Account As String = "description"
         Friend Const Account25 As String = "account25"
-        Friend Const BeginBalance As String = "beginbalance"
+        Friend Const BeginBalance As String = "statementline"
         Friend Const BeginBalanceMT940 As String = "beginbalancemt940"
         Friend Const CreditAmount As String = "amount"
         Friend Const [Date] As String = "entrydate"
-        Friend Const DateConversion As String = "entrydate"
+        Friend Const DateConversion As String = "valuedate"
         Friend Const DebetAmount As String = "amount"
         Friend Const DescriptionConversion As String = "description86"
-        Friend Const EndBalance As String = "endbalance"
+        Friend Const EndBalance As String = "description86"
         Friend Const EndBalanceMT940 As String = "endbalancemt940"
-        Friend Const Header As String = "accountnumber"
+        Friend Const Header As String = "header"
         Friend Const Indication As String = "indication"
         Friend Const MT940AccountNumber As String = "entrydate"
         Friend Const MT940AccountNumberEnd As String = "amount"
@@ -41,7 +41,7 @@ Namespace Engine.eBank.SNSCSV
         Friend Const MT940SourceLine As String = "sourceline"
         Friend Const OmschrijvingConversion As String = "indication"
         Friend Const Pagenumber As String = "pagenumber"
-        Friend Const Reference As String = "currency"
+        Friend Const Reference As String = "entrydate"
         Friend Const ReferenceMT940 As String = "reference"
         Friend Const Relationship As String = "accountnumber"
         Friend Const RelationshipMT940 As String = "relationship"
@@ -70,11 +70,11 @@ Namespace Engine.eBank.SNSCSV
         Friend Const Reference As String = ":20:"
         Friend Const Relationship As String = ":25:"
         Friend Const Indication As String = ":28C:1"
-        Friend Const SourceLineStart As String = ":86:"
-        Friend Const IndicationBeginBalance As String = ":60F:C"
-        Friend Const BeginBalanceEnd As String = "0,00"
-        Friend Const IndicationEndBalance As String = ":62F:C"
-        Friend Const EndBalanceEnd As String = "0,00"
+        Friend Const SourceLineStart As String = ":62F:C000000EUR0,00"
+        Friend Const IndicationBeginBalance As String = ":61:"
+        Friend Const BeginBalanceEnd As String = ""
+        Friend Const IndicationEndBalance As String = ":86:"
+        Friend Const EndBalanceEnd As String = ""
         Friend Const Header1 As String = "SNS"
         Friend Const Header2 As String = "940"
         Friend Const Header3 As String = "SNS"
@@ -82,9 +82,10 @@ Namespace Engine.eBank.SNSCSV
         Friend Const OriginalRelationshipLine As String = SnsFieldnames.RelationshipMT940
         Friend Const Account25 As String = SnsFieldnames.Account25
         Friend Const Pagenumber As String = SnsFieldnames.Pagenumber
+        ' The statement line, its remark and the closing line, in the order they are written.
         Friend Const BeginBalance As String = SnsFieldnames.BeginBalanceMT940
-        Friend Const AccountStatementLine As String = SnsFieldnames.MT940AccountStatement
-        Friend Const EndBalance As String = SnsFieldnames.EndBalanceMT940
+        Friend Const AccountStatementLine As String = SnsFieldnames.EndBalanceMT940
+        Friend Const EndBalance As String = SnsFieldnames.MT940SourceLine
     End Class
 
 End Namespace

@@ -8,10 +8,10 @@ Namespace Wrapper.eBank.Shared
     ''' </summary>
     Public NotInheritable Class LineIdentifier
         ' Fortis STA: header lines of the converted file
-        Public Const INVOICE_ADMIN_TYPE_1 As String = "FORTIS"
+        Public Const INVOICE_ADMIN_TYPE_1 As String = "MT940"
         Public Const INVOICE_ADMIN_TYPE_2 As String = "MT940"
         Public Const INVOICE_ADMIN_TYPE_3 As String = "940"
-        Public Const INVOICE_ADMIN_TYPE_4 As String = "FORTIS"
+        Public Const INVOICE_ADMIN_TYPE_4 As String = "MT940"
         ' Fortis STA: keys of the export lines
         Public Const INVOICE_ADMIN_TYPE_CLIENTINFO As String = ":86:"
         Public Const INVOICE_ADMIN_TYPE_FIZ1 As String = "/CNT"
@@ -51,34 +51,34 @@ Namespace Wrapper.eBank.Shared
         Public Const NVP_POSTBANK_ASC_GROUP As String = NVP_POSTBANK_ASC_RECORD
         Public Const NVP_XLS_VALUE_DATE As String = NVP_POSTBANK_ASC_RECORD
         Public Const NVP_XLS_COMBINED_INFO As String = NVP_POSTBANK_ASC_RECORD
-        Public Const NVP_XLS_BANK_NAME As String = NVP_POSTBANK_ASC_RECORD
+        Public Const NVP_XLS_BANK_NAME As String = "bankname"
         Public Const NVP_XLS_ORGINAL_INFO As String = "originalinfo"
-        Public Const NVP_XLS_INFO As String = "info"
+        Public Const NVP_XLS_INFO As String = NVP_POSTBANK_ASC_RECORD
         Public Const NVP_SL As String = NVP_POSTBANK_ASC_RECORD
         Public Const NVP_POSTBANK_ASC_FULL_INFO As String = "fullinfo"
-        Public Const INVOICE_ADMIN_VALUE_DATE As String = "entrydate"
-        Public Const INVOICE_ADMIN_ORIGINAL_SL As String = "statementline"
-        Public Const INVOICE_ADMIN_CD As String = "valuedate"
+        Public Const INVOICE_ADMIN_VALUE_DATE As String = "valuedate"
+        Public Const INVOICE_ADMIN_ORIGINAL_SL As String = NVP_POSTBANK_ASC_RECORD
+        Public Const INVOICE_ADMIN_CD As String = "entrydate"
         Public Const INVOICE_ADMIN_AMOUNT As String = "indication"
         Public Const INVOICE_ADMIN_L3 As String = "amount"
         Public Const CONFIG_ING_ASC_PATTERN_CHAR As String = "NTRF"
         Public Const NVP_SL61 As String = "sl61"
-        Public Const INVOICE_ADMIN_LED_CODE As String = "ledcode"
-        Public Const NVP_XLS_LED_CODE As String = ":62F:C"
-        Public Const NVP_SL86 As String = "sl86"
+        Public Const INVOICE_ADMIN_LED_CODE As String = "tag61"
+        Public Const NVP_XLS_LED_CODE As String = ":61:"
+        Public Const NVP_SL86 As String = "tag20"
         Public Const NVP_SL86_STARTER As String = ":86:"
         Public Const NVP_SL20 As String = NVP_POSTBANK_ASC_RECORD
         Public Const NVP_SL21 As String = NVP_POSTBANK_ASC_RECORD
-        Public Const NVP_STATEMENT_LINE As String = "sl20"
+        Public Const NVP_STATEMENT_LINE As String = "tag20"
         Public Const NVP_STATEMENT_LINE_FIX_TAG As String = ":20:POSTBANK"
-        Public Const NVP_STATEMENT_REFERENCE As String = "sl21"
+        Public Const NVP_STATEMENT_REFERENCE As String = "tag25"
         Public Const NVP_XLS_BANK_REF As String = ":25:POSTBANK"
-        Public Const NVP_SL62F As String = "sl62f"
-        Public Const NVP_SL60F As String = "sl60f"
+        Public Const NVP_SL62F As String = "tag25"
+        Public Const NVP_SL60F As String = "tag62"
         Public Const NVP_SL_STARTER As String = ""
         Public Const NVP_SL_ENDER As String = ""
-        Public Const NVP_SI As String = "si"
-        Public Const NVP_SI_STARTER As String = ""
+        Public Const NVP_SI As String = "tag62"
+        Public Const NVP_SI_STARTER As String = ":62F:C000000EUR0,00"
         Public Const NVP_SI_ENDER As String = ""
     End Class
 
