@@ -219,7 +219,7 @@ Public Class Manager
 
 #Region " Process of files; most easy getting them out "
     ''' <summary>
-    ''' Runs with matching on and skips the CheckObject test that ProcessFile makes.
+    ''' Converts only (the processors skip matching when told to convert) and skips the CheckObject test that ProcessFile makes.
     ''' </summary>
     Public Function CreateFile(ByVal sBank As String, ByVal sFormat As String, ByVal bankFile As String, ByVal outputFormat As String, ByVal outputFile As String) As Boolean
         ' A path that does not exist leaves mBankFile as it was, so the processor gets the
@@ -253,7 +253,7 @@ Public Class Manager
             bankSearchFormats.LoadSearchFormats("All", e.SearchFormatDS, e.SearchGrpFormatDS)
 
 
-            ' Matching is off here; CreateFile is the path that turns it on.
+            ' The processors match here; CreateFile is the path that only converts.
             Return StartProcess(bankSearchFormats, False, sBank, sFormat)
         End If
 
