@@ -4,6 +4,9 @@ Namespace Engine.Properties
     ''' Settings of the engine (My.Settings) read by the PostBank tab and Fortis CSV conversions: the
     ''' names the read fields get, the groupings (every group is one transaction record), the index
     ''' patterns of the date fields, and the MT940 lines of the temporary MT940 file with their tags.
+    ''' The processors address the read fields by position and rewrite them in place, so a field name
+    ''' here is the name of what that position holds once rewritten (e.g. the PostBank date lands in
+    ''' the field read as Description).
     ''' </summary>
     Partial Friend NotInheritable Class Settings
 

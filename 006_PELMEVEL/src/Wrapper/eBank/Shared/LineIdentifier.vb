@@ -4,7 +4,8 @@ Namespace Wrapper.eBank.Shared
     ''' Line keys and names of the Fortis STA and PostBank CSV conversions. The STA keys are the
     ''' first characters of an export line (tags and /XXX/ sub-fields of the :86: block); the
     ''' PostBank names take the names the shared CSV reader maps (entrydate, description1, amount,
-    ''' ownaccountnumber, indication); every grouping is one transaction record.
+    ''' ownaccountnumber, indication); every grouping is one transaction record, and a built line
+    ''' that carries the record's own name is the one a later step reads or writes.
     ''' </summary>
     Public NotInheritable Class LineIdentifier
         ' Fortis STA: header lines of the converted file
