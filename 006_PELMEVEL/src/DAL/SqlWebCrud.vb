@@ -25,10 +25,12 @@ Namespace DAL
                 ' HttpContext.Current is Nothing outside a web request, so this line throws there.
                 Dim conn As SqlConnection = CType(HttpContext.Current.Items(_configKey), SqlConnection)
 
-                ' Each read opens a new connection and stores it under _configKey for the rest of
-                ' the request, replacing the earlier entry.
-                conn = New SqlConnection(_connectString)
-                HttpContext.Current.Items(_configKey) = conn
+                ' The first read of a request makes the connection and stores it under _configKey
+                ' for the rest of the request.
+                If conn Is Nothing Then
+                    conn = New SqlConnection(_connectString)
+                    HttpContext.Current.Items(_configKey) = conn
+                End If
                 Return conn
             End Get
 

@@ -128,27 +128,27 @@ Namespace Web
 
                 Select Case eElementName
 
-                  Case XML.Element.Menu
+                  Case Common.Constants.XML.Element.Menu
                     _menu = New Menu(node)
 
-                  Case XML.Element.Sites
+                  Case Common.Constants.XML.Element.Sites
                     LoadSites(node)
 
-                  Case XML.Element.Name
+                  Case Common.Constants.XML.Element.Name
                     _title = node.InnerText
 
-                  Case XML.Element.Version
+                  Case Common.Constants.XML.Element.Version
                     _version = node.InnerText
 
-                  Case XML.Element.Editor
+                  Case Common.Constants.XML.Element.Editor
                     _editorName = node.InnerText
                     ' Editor and owner need an href attribute. Without it, Attributes returns
                     ' Nothing, the load fails, and the failure is wrapped below.
-                    _editorUrl = node.Attributes(XML.Attribute.Href).Value
+                    _editorUrl = node.Attributes(Common.Constants.XML.Attribute.Href).Value
 
-                  Case XML.Element.Owner
+                  Case Common.Constants.XML.Element.Owner
                     _ownerName = node.InnerText
-                    _ownerUrl = node.Attributes(XML.Attribute.Href).Value
+                    _ownerUrl = node.Attributes(Common.Constants.XML.Attribute.Href).Value
 
                 End Select
             End Select
@@ -175,16 +175,16 @@ Namespace Web
 
       For Each xmlNodeSite As XmlNode In node
 
-        If xmlNodeSite.Attributes(XML.Element.Site.Name) Is Nothing Then
+        If xmlNodeSite.Attributes(Common.Constants.XML.Element.Site.Name) Is Nothing Then
           Throw New PELMEVELConfigException(Msg.PELMEVELConfigException_NoName)
         End If
 
-        If xmlNodeSite.Attributes(XML.Element.Site.Redir) Is Nothing Then
+        If xmlNodeSite.Attributes(Common.Constants.XML.Element.Site.Redir) Is Nothing Then
           Throw New PELMEVELConfigException(Msg.PELMEVELConfigException_NoRedir)
         End If
 
-        _sites.Add(xmlNodeSite.Attributes(XML.Element.Site.Name).Value, _
-                   xmlNodeSite.Attributes(XML.Element.Site.Redir).Value)
+        _sites.Add(xmlNodeSite.Attributes(Common.Constants.XML.Element.Site.Name).Value, _
+                   xmlNodeSite.Attributes(Common.Constants.XML.Element.Site.Redir).Value)
       Next
 
     End Sub

@@ -2,6 +2,9 @@ Namespace Web.Security
 Public MustInherit Class SecuritySession
     Public Delegate Sub SessionEvent(ByVal session As SecuritySession)
     Public Shared OnSessionCreate As SessionEvent
+    ' The user name a session gets when no client certificate came with the request, or a simulated one.
+    Public Const NO_CERT_ISSUED As String = ""
+    Public Const SIMULATED_CERT_ISSUED As String = "SIMULATED_CERT"
     Public ReadOnly IsSimulateClientCert As Boolean
     Public ReadOnly IsClientCertValid As Boolean
 

@@ -46,7 +46,7 @@ Namespace Web.UI
 
           ' A check box shows its caption as its own Text, so the caption cell holds only a
           ' non-breaking space.
-          If MetaField.DisplayEdit.ControlType = PELMEVEL.MetaData.ControlTypes.Boolean Then
+          If MetaField.DisplayEdit.ControlType = PELMEVEL.MetaData.ControlTypes.CheckBox Then
             tableCell.Controls.Add(New LiteralControl("&nbsp;"))
           Else
             tableCell.Controls.Add(New LiteralControl(MetaField.DisplayEdit.Caption & ":&nbsp;&nbsp;"))
@@ -62,8 +62,8 @@ Namespace Web.UI
 
           Select Case MetaField.DisplayEdit.ControlType
 
-            Case PELMEVEL.MetaData.ControlTypes.Text, _
-            PELMEVEL.MetaData.ControlTypes.Memo
+            Case PELMEVEL.MetaData.ControlTypes.TextBox, _
+            PELMEVEL.MetaData.ControlTypes.MultiLineTextBox
               Dim textBox As New System.Web.UI.WebControls.TextBox()
               control = textBox
 
@@ -73,7 +73,7 @@ Namespace Web.UI
 
               Me.AddBinding(New PELMEVEL.Web.UI.TextBoxBindingManager(textBox, bo, MetaField.PropertyName))
 
-            Case PELMEVEL.MetaData.ControlTypes.Number
+            Case PELMEVEL.MetaData.ControlTypes.NumberBox
               Dim numberBox As New PELMEVEL.Web.UI.WebControls.NumberBox()
               control = numberBox
 
@@ -90,7 +90,7 @@ Namespace Web.UI
 
               Me.AddBinding(New PELMEVEL.Web.UI.NumberBoxBindingManager(numberBox, bo, MetaField.PropertyName))
 
-            Case PELMEVEL.MetaData.ControlTypes.Date
+            Case PELMEVEL.MetaData.ControlTypes.DateBox
               Dim dateBox As New PeterBlum.PetersDatePackage.DateTextBox()
               control = dateBox
 
@@ -103,7 +103,7 @@ Namespace Web.UI
 
               Me.AddBinding(New PELMEVEL.Web.UI.DateTextBoxBindingManager(dateBox, bo, MetaField.PropertyName))
 
-            Case PELMEVEL.MetaData.ControlTypes.Boolean
+            Case PELMEVEL.MetaData.ControlTypes.CheckBox
               Dim checkBox As New System.Web.UI.WebControls.CheckBox()
 
               checkBox.ID = MetaField.PropertyName
@@ -113,8 +113,8 @@ Namespace Web.UI
 
               Me.AddBinding(New PELMEVEL.Web.UI.CheckBoxBindingManager(checkBox, bo, MetaField.PropertyName))
 
-            Case PELMEVEL.MetaData.ControlTypes.DropDown, _
-            PELMEVEL.MetaData.ControlTypes.Singleselection
+            Case PELMEVEL.MetaData.ControlTypes.ComboBox, _
+            PELMEVEL.MetaData.ControlTypes.FKLookupBox
               Dim dropDownList As New System.Web.UI.WebControls.DropDownList()
 
               dropDownList.ID = MetaField.PropertyName

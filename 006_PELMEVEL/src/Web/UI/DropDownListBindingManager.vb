@@ -111,7 +111,7 @@ Namespace Web.UI
 
         ' Selects the item whose value equals the property's current value as text.
         If Not currentValue.IsDBNull Then
-          Me.Control.Items.FindByValue(bo(MetaField.PropertyName).ToString()).Selected = True
+          Me.Control.Items.FindByValue(bo(MetaField.PropertyName).Value.ToString()).Selected = True
         End If
       End If
 

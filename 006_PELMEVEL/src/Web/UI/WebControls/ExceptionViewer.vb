@@ -36,7 +36,7 @@ Namespace Web.UI.WebControls
         tableRow.Cells.Add(tableCell)
         tableCell.CssClass = Css.ExceptionViewer.Table.TableCell01.Value
 
-        Dim image As New Image()
+        Dim image As New System.Web.UI.WebControls.Image()
         image.ImageUrl = Me.ImageUrl
         tableCell.Controls.Add(image)
 

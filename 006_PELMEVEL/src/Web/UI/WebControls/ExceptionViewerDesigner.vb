@@ -12,7 +12,7 @@ Public Class ExceptionViewerDesigner : Inherits ControlDesigner
         Dim c As ExceptionViewer = CType(Me.Component, ExceptionViewer)
         ' There is no real exception at design time. A placeholder carrying the ClientID is set on
         ' the component, so the preview has something to render.
-        c.Exception = New Exception("ExceptionViewer - " & c.ClientID)
+        c.Exception = New System.Exception("ExceptionViewer - " & c.ClientID)
         Dim sw As New StringWriter
         Dim tw As New HtmlTextWriter(sw)
         c.RenderControl(tw)

@@ -1112,13 +1112,13 @@ Namespace Web.UI.WebControls
         Dim retVal As HorizontalAlign
         Select Case enType
 
-            Case MetaData.HorizontalAlignmentType.Right
+            Case MetaData.HorizontalAlignmentType.AlignRight
                 retVal = HorizontalAlign.Right
 
-            Case MetaData.HorizontalAlignmentType.Center
+            Case MetaData.HorizontalAlignmentType.AlignMiddle
                 retVal = HorizontalAlign.Center
 
-            Case MetaData.HorizontalAlignmentType.Left
+            Case MetaData.HorizontalAlignmentType.AlignLeft
                 retVal = HorizontalAlign.Left
 
             Case Else

@@ -202,9 +202,9 @@ Namespace Global.Conductor.Web.UI.WebControls
                         writer.Write(HtmlTextWriter.TagRightChar)
                         writer.WriteBeginTag("f")
                         writer.WriteAttribute("fk", dataColumn.ColumnName)
-                        ' SelfClosingChar then TagRightChar closes the empty element as <f fk="x"
+                        ' SelfClosingChars then TagRightChar closes the empty element as <f fk="x"
                         ' />.
-                        writer.Write(HtmlTextWriter.SelfClosingChar)
+                        writer.Write(HtmlTextWriter.SelfClosingChars)
                         writer.Write(HtmlTextWriter.TagRightChar)
                         writer.WriteEndTag(dataColumn.ColumnName)
                     Next
