@@ -1,7 +1,8 @@
 -- ProSCAN: the tables of a dossier database (NNNsoc.mdb / PWnnnnSOC) that the add-on reads and writes, in the
 -- plainest form (columns from the add-on's SQL). A_NN_ stands for an accounting year's prefix (A_01_, ...).
--- INT columns hold Jet long integers; msysobjects lists the tables as Jet's system table does (Type 1).
+-- INT columns hold Jet long integers; msysobjects and sysobjects list the tables as Jet and SQL Server do.
 CREATE VIEW msysobjects AS SELECT name AS Name, 1 AS Type FROM sqlite_master WHERE type = 'table';
+CREATE VIEW sysobjects AS SELECT name AS name, 'U' AS xtype FROM sqlite_master WHERE type = 'table';
 CREATE TABLE D_Version (Build INT);
 CREATE TABLE D_DParam (Name VARCHAR(100), CountryID VARCHAR(2), VATNum VARCHAR(20), VATFormat VARCHAR(2),
     ProSCANWebServiceLicName VARCHAR(50), ProscanGnrlID VARCHAR(20), ProscanGnrlID_Sale VARCHAR(20), ScannerFolder VARCHAR(255),

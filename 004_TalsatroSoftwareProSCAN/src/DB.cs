@@ -41,10 +41,10 @@ namespace Talsatro.Software.ProSCAN
                 // A fresh GUID per run gives each run its own processing folder, so files from
                 // different runs cannot collide.
                 Guid guiID = Guid.NewGuid();
-                Directory.CreateDirectory(Global_Class.m_sProSCANTemporaryDirectory + "Processing" + "\\" + guiID.ToString());
+                Directory.CreateDirectory(Global_Class.m_sProSCANTemporaryDirectory + "Processing" + Path.DirectorySeparatorChar + guiID.ToString());
                 // WorkingDir keeps a trailing backslash because later code appends file names to
                 // it by plain string concatenation as well as with Path.Combine.
-                Global_Class.WorkingDir = Global_Class.m_sProSCANProcessingDirectory + guiID.ToString() + "\\";
+                Global_Class.WorkingDir = Global_Class.m_sProSCANProcessingDirectory + guiID.ToString() + Path.DirectorySeparatorChar;
             }
             catch (ExpectedProSCANException ex)
             {

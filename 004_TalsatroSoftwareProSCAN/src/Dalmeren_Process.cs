@@ -14,7 +14,7 @@ namespace Talsatro.Software.ProSCAN
 
         private List<int> _InvoiceIDList;
         private List<int> _InvoiceIDListForOCR = new List<int>();
-        private string _WorkingDir = Global_Class.m_sProSCANProcessingDirectory + Guid.NewGuid().ToString() + "\\";
+        private string _WorkingDir = Global_Class.m_sProSCANProcessingDirectory + Guid.NewGuid().ToString() + Path.DirectorySeparatorChar;
         private int _InitialInvoiceCount;
         private Dalmeren_Process_Invoice _ProcessInvoice;
         private Stopwatch _TimingAllProcess = new Stopwatch();

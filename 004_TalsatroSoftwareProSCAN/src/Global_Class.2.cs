@@ -932,7 +932,7 @@ namespace Talsatro.Software.ProSCAN
                 {
                     System.IO.Directory.CreateDirectory(m_sProSCANTemporaryDirectory + "Processing");
                 }
-                m_sProSCANProcessingDirectory = m_sProSCANTemporaryDirectory + "Processing" + @"\";
+                m_sProSCANProcessingDirectory = m_sProSCANTemporaryDirectory + "Processing" + Path.DirectorySeparatorChar;
                 #endregion
 
                 #endregion

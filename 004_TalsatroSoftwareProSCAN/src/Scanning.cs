@@ -101,8 +101,8 @@ namespace Talsatro.Software.ProSCAN
 
                 // This creates the per-scan folder named after _ScanID. _WorkingDir is then built
                 // from m_sProSCANProcessingDirectory, and every page file is written there.
-                Directory.CreateDirectory(Global_Class.m_sProSCANTemporaryDirectory + "Processing\\" + this._ScanID.ToString());
-                this._WorkingDir = Global_Class.m_sProSCANProcessingDirectory + this._ScanID.ToString() + "\\";
+                Directory.CreateDirectory(Global_Class.m_sProSCANTemporaryDirectory + "Processing" + Path.DirectorySeparatorChar + this._ScanID.ToString());
+                this._WorkingDir = Global_Class.m_sProSCANProcessingDirectory + this._ScanID.ToString() + Path.DirectorySeparatorChar;
 
                
                 
@@ -1330,7 +1330,7 @@ namespace Talsatro.Software.ProSCAN
                         {
                             // Same GUID-prefix match as in the separator method. It relies on the
                             // "{group}.{0000}.TIF" naming used by both scanning paths.
-                            if (iFileId.ToString() == oPage.Substring(oPage.LastIndexOf('\\') + 1, iFileId.ToString().Length))
+                            if (iFileId.ToString() == oPage.Substring(oPage.LastIndexOf(Path.DirectorySeparatorChar) + 1, iFileId.ToString().Length))
                             {
                                 iFile = iFile + 1;
                                 iCumul2 = iCumul2 + 1;
@@ -1431,7 +1431,7 @@ namespace Talsatro.Software.ProSCAN
                         // A page belongs to this group when its file name starts with the group
                         // GUID. Page files are named "{group}.{0000}.TIF", so the first 36
                         // characters after the last backslash are the group GUID string.
-                        if (oGroupId.ToString() == oPage.Substring(oPage.LastIndexOf('\\') + 1, oGroupId.ToString().Length))
+                        if (oGroupId.ToString() == oPage.Substring(oPage.LastIndexOf(Path.DirectorySeparatorChar) + 1, oGroupId.ToString().Length))
                         {
                             iCumul = iCumul + 1;
                             iCumul2 = iCumul2 + 1;

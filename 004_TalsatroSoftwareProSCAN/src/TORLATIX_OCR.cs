@@ -36,7 +36,7 @@ namespace Talsatro.Software.ProSCAN
         /// Each instance gets its own folder under the processing directory, so parallel runs never
         /// share temporary TIFF names.
         /// </summary>
-        private String _WorkingDir = Global_Class.m_sProSCANProcessingDirectory + Guid.NewGuid().ToString() + "\\";
+        private String _WorkingDir = Global_Class.m_sProSCANProcessingDirectory + Guid.NewGuid().ToString() + Path.DirectorySeparatorChar;
         //keeps track of the pages processed so far
         private DocFileInfoCollection _DocFileInfoCollection = new DocFileInfoCollection();
         /// <summary>

@@ -26,7 +26,7 @@ namespace OleDb.Sqlite
             var conn = SelectCommand.Connection;
             bool open = conn != null && conn.State == ConnectionState.Closed;
             if (open) conn.Open();
-            try { return new OleDbDataAdapter(SelectCommand.Inner).Fill(table); }
+            try { SelectCommand.Prepare(); return new OleDbDataAdapter(SelectCommand.Inner).Fill(table); }
             finally { if (open) conn.Close(); }
         }
 

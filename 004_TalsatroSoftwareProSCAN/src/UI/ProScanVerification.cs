@@ -197,7 +197,7 @@ namespace Talsatro.Software.ProSCAN.UI
 				this.pnlImage.Controls.Add(this.m_ctlPagePictureBox);
 				// Each window gets its own GUID-named folder under the temp path. Cached invoice
 				// TIFFs and exported files go there, so two windows never share file names.
-				this.m_sWorkingDir = Path.GetTempPath() + "\\" + Guid.NewGuid().ToString() + "\\";
+				this.m_sWorkingDir = Path.GetTempPath() + Path.DirectorySeparatorChar + Guid.NewGuid().ToString() + Path.DirectorySeparatorChar;
 				Directory.CreateDirectory(this.m_sWorkingDir);
 				// Zoom combo rows: ZoomLevel holds the enum value as an int, Wording holds the
 				// text shown. The row order matters because zoom in and out step SelectedIndex by
