@@ -100,7 +100,7 @@ Public Class ScrollPictureBoxWeb
                 ' The stream stays open, because GDI+ requires the source stream of
                 ' Image.FromStream for the image's lifetime.
                 Dim oMemoryStream As New IO.MemoryStream(bytes)
-                m_ctlPagePictureBox.Image = Image.FromStream(oMemoryStream)
+                m_ctlPagePictureBox.Image = System.Drawing.Image.FromStream(oMemoryStream)
                 m_ctlPagePictureBox.Image.SelectActiveFrame(FrameDimension.Page, iPageNumber)
                 ' The outlines are filtered by m_iCurrentPage, which callers must set before
                 ' calling LoadImage.
