@@ -149,8 +149,9 @@ Friend Class NumericAutoScale
 
     ''' <summary>
     ''' The bounds come from the chosen standard units, and the range is measured against the lower
-    ''' unit. Units 20 and 100 give 80*100/20 = 400%. When this exceeds 75, both raw values are
-    ''' positive and the lower unit is below 100, the axis starts at 0.
+    ''' unit. Units 20 and 100 give 80*100/20 = 400%. When this exceeds 75, the raw minimum is not
+    ''' negative, the maximum is positive and the lower unit is below 100, the axis starts at 0 (a
+    ''' minimum of 0 has only the smallest unit below it).
     ''' </summary>
     Friend Overrides Sub PostProcessValues()
         Dim dValDiff As Double = Me.m_MaxStdTickerUnit.Value - Me.m_MinStdTickerUnit.Value
@@ -164,7 +165,7 @@ Friend Class NumericAutoScale
         Me.m_fScaledMinVal = Me.m_MinStdTickerUnit.Value
         Me.m_fScaledMaxVal = Me.m_MaxStdTickerUnit.Value
 
-        If (dRangePercent > 75) AndAlso (iMinValSign > 0) AndAlso (iMaxValSign > 0) _
+        If (dRangePercent > 75) AndAlso (iMinValSign >= 0) AndAlso (iMaxValSign > 0) _
         AndAlso Me.m_fScaledMinVal < 100 Then
             Me.m_fScaledMinVal = 0
         End If
