@@ -29,9 +29,6 @@ namespace DevExpress.XtraGrid
             Controls.Add(Grid);
             // A value outside a drop-down's list stays shown as it is.
             Grid.DataError += (s, e) => e.ThrowException = false;
-            // An edited cell goes to its DataRow at once, so the table holds what the grid shows.
-            Grid.CellEndEdit += (s, e) => (Grid.Rows[e.RowIndex].DataBoundItem as DataRowView)?.EndEdit();
-            Grid.Leave += (s, e) => Grid.EndEdit();
         }
 
         public BaseView MainView
@@ -49,6 +46,13 @@ namespace DevExpress.XtraGrid
         }
 
         public void RefreshDataSource() { _mainView?.Bind(); }
+
+        /// <summary>Ends the edit under way, so the table holds what the grid shows.</summary>
+        internal void CommitEdit()
+        {
+            Grid.EndEdit();
+            if (_dataSource is DataTable t) foreach (DataRow r in t.Rows) r.EndEdit();
+        }
 
         public void BeginInit() { }
         public void EndInit() { }

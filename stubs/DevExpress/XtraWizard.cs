@@ -77,7 +77,7 @@ namespace DevExpress.XtraWizard
         public WizardPageCollection Pages { get; }
         /// <summary>Shown at the side of the welcome and completion pages.</summary>
         public Image Image { get { return _picture.Image; } set { _picture.Image = value; } }
-        public BaseWizardPage SelectedPage => _index >= 0 && _index < Pages.Count ? Pages[_index] : null;
+        BaseWizardPage SelectedPage => _index >= 0 && _index < Pages.Count ? Pages[_index] : null;
 
         public event CancelEventHandler FinishClick;
         public event WizardCommandButtonClickEventHandler NextClick;
@@ -97,6 +97,7 @@ namespace DevExpress.XtraWizard
         {
             var page = SelectedPage;
             if (page == null) return;
+            CommitGrids(page);
             if (_index == Pages.Count - 1)
             {
                 FinishClick?.Invoke(this, new CancelEventArgs());
@@ -108,6 +109,12 @@ namespace DevExpress.XtraWizard
             page.RaiseValidating();
             page.RaiseCommit();
             ShowPage(_index + 1);
+        }
+
+        static void CommitGrids(Control c)
+        {
+            if (c is XtraGrid.GridControl g) g.CommitEdit();
+            foreach (Control k in c.Controls) CommitGrids(k);
         }
 
         internal void ShowPage(int index)
