@@ -1505,8 +1505,9 @@ namespace Talsatro.Software.ProSCAN
             try
             {
                 // Closing through the title bar counts as cancel. The source is reset to Unknown
-                // so the returned profile cannot be used as a valid scan setup.
-                if (e.CloseReason == CloseReason.UserClosing)
+                // so the returned profile cannot be used as a valid scan setup. Next disposes the
+                // form, which Mono also reports as the user closing it.
+                if (e.CloseReason == CloseReason.UserClosing && !this.IsDisposed)
                 {
                     m_ScanProfile.oSource = enumScanProfileSource.Unknown;
                     m_ScanProfile.bCancelPressed = true;

@@ -9,12 +9,20 @@ namespace Host
     static partial class Program
     {
         /// <summary>
-        /// proscan JOB DOSSIER [--year=N] [options]: part 004 on a dossier: DIR/NNNsoc.mdb for Jet (with DIR/common.mdb),
+        /// proscan JOB DOSSIER [--year=N] [--trace=FILE] [options]: part 004 on a dossier: DIR/NNNsoc.mdb for Jet (with DIR/common.mdb),
         /// DIR/PWnnnnSOC.db for SQL Server (with DIR/PWCOMMON.db; the DSN PROSCAN names this machine). Jobs:
         ///   dossier   create the dossier's files from 004's schema (sql/*.sql) and fill them from --data=FILE.sql
         ///   start     start the engine on the dossier (file and version checks, accounting years)
         ///   fetch     fetch the OCR results from the web broker (--broker=URL --user=U --password=P) and make the
         ///             invoice proposals
+        ///   scan      scan a batch (--source=FOLDER, the pages the scanner stand-in feeds; --separator=BlankPage or
+        ///             BarCode with --barcode=TEXT; --batch=Purchases or Sales) through the scanning wizard; --auto
+        ///             presses its Next button as a user would
+        ///   reprocess make the invoice proposals again for stored invoice images (--invoices=ID,ID...)
+        ///   verify    book the stored invoice image --invoice=ID into the year's waiting list (what the accounting
+        ///             program does with a proposal) and open the verification window on it
+        ///   export    export a TIFF file (--tiff=FILE) to PDF
+        ///   error     start the engine without an accounting year: the error dialog on the missing parameter
         /// </summary>
         static int Verb_proscan(string[] args)
         {
@@ -26,14 +34,58 @@ namespace Host
                 Console.WriteLine("dossier created: " + dossier);
                 return 0;
             }
-            var p = ProScanParameters(dossier, int.Parse(opt("year", "1")));
+            var p = ProScanParameters(dossier, int.Parse(opt("year", job == "error" ? "0" : "1")));
+            p.ProSCANDebugMode = opt("trace", null) != null;
+            p.TraceLogFile = opt("trace", "");
             p.UrlWebService = opt("broker", "");
             p.JVNameWebService = opt("user", "");
             p.LicKeyWebService = opt("password", "");
-            using (var engine = new ProSCANEngine(p))
+            ProSCANEngine engine;
+            try { engine = new ProSCANEngine(p); }
+            catch (Talsatro.Software.ProSCAN.Exceptions.ExpectedProSCANException e)
+            {
+                // The host shows the add-on's error dialog.
+                Console.WriteLine("error: " + e.Message);
+                Talsatro.Software.ProSCAN.Internal_Classes.clsException.ShowException(e);
+                return 1;
+            }
+            using (engine)
             {
                 Console.WriteLine("engine started on dossier {0}, year {1}: initialized {2}", p.JallavioDossierID, p.AccountingYear, engine.IsInitialized());
-                if (job == "fetch")
+                if (job == "scan")
+                {
+                    // The wizard opens on the preset last saved; the scanner stand-in feeds the pages of --source.
+                    Environment.SetEnvironmentVariable("VINTASOFT_TWAIN_SOURCE_DIR", Path.GetFullPath(opt("source", ".")));
+                    new ScanProfile
+                    {
+                        oSource = enumScanProfileSource.Scanner, sScannerName = Vintasoft.Twain.VSTwain.SourceName, iResolution = 240,
+                        oBatchType = (enumDocumentBatchType)Enum.Parse(typeof(enumDocumentBatchType), opt("batch", "Purchases")),
+                        oDocumentType = enumScanProfileDocumentType.MultiInvoiceMultiPageWithSeparator,
+                        oSeparatorType = (enumScanProfileSeparatorType)Enum.Parse(typeof(enumScanProfileSeparatorType), opt("separator", "BlankPage")),
+                        sSpecialBarcode = opt("barcode", ""),
+                    }.SavePresetToRegistry();
+                    if (args.Contains("--auto")) PressWhenShown("ScanProfileUI", "cmdNext");
+                    var result = engine.StartScanning();
+                    Console.WriteLine("pages scanned {0}, files {1}, invoices detected {2}, batch {3}", result.ScanningResults.PagesScanned,
+                        result.ScanningResults.FilesScanned, result.ScanningResults.InvoicesDetected, result.ScanningResults.BatchID);
+                }
+                if (job == "export")
+                {
+                    string pdf = new ProSCANUtil().ExportTiffToPdf(Path.GetFullPath(opt("tiff", "")));
+                    Console.WriteLine("exported: {0} ({1} bytes)", pdf, new FileInfo(pdf).Length);
+                }
+                if (job == "verify")
+                {
+                    int id = int.Parse(opt("invoice", "1"));
+                    RunSql(dossier, "INSERT INTO A_" + p.AccountingYear.ToString("00") + "_WaitingHistoric (RecordID, DocType, PDFFile, OCR_Result)"
+                        + " SELECT ID, 300, file_bin, ResultSet FROM D_ProScan_InvoiceImage WHERE ID = " + id);
+                    var window = engine.OpenVerificationWindow(enumDocumentBatchType.Purchases);
+                    window.Shown += (s, e) => window.ShowInvoiceForRecordID(id);
+                    System.Windows.Forms.Application.Run(window);
+                }
+                if (job == "reprocess")
+                    engine.ListBatchInvoiceId.AddRange(opt("invoices", "").Split(',').Select(int.Parse));
+                if (job == "fetch" || job == "reprocess")
                 {
                     var result = engine.StartWebServiceNewOcr();
                     Console.WriteLine("invoices processed {0}, failed {1}", result.TotalInvoicesProcessed, result.TotalInvoicesFailed);
@@ -49,6 +101,21 @@ namespace Host
                 }
             }
             return 0;
+        }
+
+        /// <summary>Presses a button of a form once the form is shown (what a user does in the wizard).</summary>
+        static void PressWhenShown(string form, string button)
+        {
+            var timer = new System.Windows.Forms.Timer { Interval = 500 };
+            timer.Tick += (s, e) =>
+            {
+                var f = System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().FirstOrDefault(x => x.Name == form && x.Visible);
+                var b = f?.Controls.Find(button, true).OfType<System.Windows.Forms.Button>().FirstOrDefault();
+                if (b == null) return;
+                timer.Stop();
+                b.PerformClick();
+            };
+            timer.Start();
         }
 
         /// <summary>The parameters the accounting host hands to ProSCANEngine for a Jet dossier file.</summary>
