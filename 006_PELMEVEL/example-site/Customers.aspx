@@ -1,5 +1,5 @@
 <%@ Page Language="C#" Inherits="PELMEVEL.Web.PELMEVELWebPage" %>
-<%@ Register TagPrefix="pel" Namespace="PELMEVEL.Web.UI.WebControls" Assembly="PELMEVEL.Engine.UI" %>
+<%@ Register TagPrefix="pel" Namespace="PELMEVEL.Web.UI.WebControls" Assembly="PELMEVEL.Engine" %>
 <script runat="server">
 // The customers (ListEdit); Add opens the bound form of a new customer (Customer.aspx). The list keeps no view state:
 // Mono's DataGrid cannot reload the state of the columns ListEdit adds after the grid.

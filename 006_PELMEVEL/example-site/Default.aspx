@@ -1,5 +1,5 @@
 <%@ Page Language="C#" Inherits="PELMEVEL.Web.PELMEVELWebPage" %>
-<%@ Register TagPrefix="pel" Namespace="PELMEVEL.Reporting.Charts" Assembly="PELMEVEL.Engine.UI" %>
+<%@ Register TagPrefix="pel" Namespace="PELMEVEL.Reporting.Charts" Assembly="PELMEVEL.Engine" %>
 <script runat="server">
 // The overview: sales per region as an HTML table (TableRenderer) and as a chart (ChartWebControl).
 System.Data.DataTable Sales()
