@@ -126,7 +126,7 @@ namespace Host
             var doc = new OcrTemplateDocument();
             doc.LoadFile(args[0]);
             Console.WriteLine("loaded: fields " + string.Join(", ", doc.FieldRegions.Cast<OcrTemplateFieldRegion>().Select(r => r.RegionField.Name + " " + r.RegionLocation.GetRegionRectangle()))
-                + "; tables " + string.Join(", ", doc.TableRegions.Cast<OcrTemplateTableRegion>().Select(t => t.TemplateRegionProperties.Name + " " + t.RegionLocation.GetRegionRectangle() + " columns " + t.ColumnRegions.Count)));
+                + "; tables " + string.Join(", ", doc.TableRegions.Cast<OcrTemplateTableRegion>().Select(t => t.TemplateRegionProperties.Name + " " + t.RegionLocation.GetRegionRectangle() + " columns " + string.Join("/", t.ColumnRegions.Cast<OcrTemplateColumnRegion>().Select(c => c.RegionField.Name + " " + c.RegionField.FieldDataType)))));
             string saved = doc.Save();
             var again = new OcrTemplateDocument();
             again.LoadTemplateData(saved);

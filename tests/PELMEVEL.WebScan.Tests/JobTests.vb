@@ -76,7 +76,7 @@ Public Class JobTests
         Dim sXml As String = Path.Combine(m_sDir, "t.xml")
         RunVerb("webtrain", MakePage("page.png", "Page one"), "document", sXml)
         Dim sOut As String = RunVerb("templatecheck", sXml)
-        Assert.Contains("loaded: fields Total {X=300,Y=60,Width=180,Height=30}; tables Lines {X=40,Y=200,Width=480,Height=200} columns 1", sOut)
+        Assert.Contains("loaded: fields Total {X=300,Y=60,Width=180,Height=30}; tables Lines {X=40,Y=200,Width=480,Height=200} columns Amount Currency", sOut)
         Assert.Contains("saved and loaded back: equal", sOut)
     End Sub
 
