@@ -47,25 +47,12 @@ Namespace Wrapper
             Return bmp
         End Function
 
-        ''' <summary>Writes the pages as one multi-page TIFF (LZW).</summary>
+        ''' <summary>Writes the pages as one multi-page TIFF (LZW) and disposes them.</summary>
         Private Shared Sub SaveMultiTif(ByVal lstPages As List(Of Bitmap), ByVal sOutFilePath As String)
-            Dim codec As ImageCodecInfo = Array.Find(ImageCodecInfo.GetImageEncoders(), Function(c) c.MimeType = "image/tiff")
-            Dim ep As New EncoderParameters(2)
-            ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.MultiFrame))
-            ep.Param(1) = New EncoderParameter(Encoder.Compression, CLng(EncoderValue.CompressionLZW))
-            Dim sTmp As String = Tesseract.TempFile(".tif")
-            lstPages(0).Save(sTmp, codec, ep)
-            ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.FrameDimensionPage))
-            For i As Integer = 1 To lstPages.Count - 1
-                lstPages(0).SaveAdd(lstPages(i), ep)
-            Next
-            ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.Flush))
-            lstPages(0).SaveAdd(ep)
+            TiffWriter.WritePages(lstPages, sOutFilePath, False)
             For Each b As Bitmap In lstPages
                 b.Dispose()
             Next
-            File.Copy(sTmp, sOutFilePath, True)
-            File.Delete(sTmp)
         End Sub
 
         Private Shared Function LoadPages(ByVal sFile As String, ByVal oType As colorType) As List(Of Bitmap)
@@ -194,12 +181,19 @@ Namespace Wrapper
             End Try
         End Function
 
+        ''' <summary>Turns the image clockwise by 90, 180 or 270 degrees (into a new bitmap).</summary>
         Protected Sub _imageRotate(ByRef oImg As Bitmap, ByVal iAngle As Integer)
+            Dim emFlip As RotateFlipType
             Select Case ((iAngle Mod 360) + 360) Mod 360
-                Case 90 : oImg.RotateFlip(RotateFlipType.Rotate90FlipNone)
-                Case 180 : oImg.RotateFlip(RotateFlipType.Rotate180FlipNone)
-                Case 270 : oImg.RotateFlip(RotateFlipType.Rotate270FlipNone)
+                Case 90 : emFlip = RotateFlipType.Rotate90FlipNone
+                Case 180 : emFlip = RotateFlipType.Rotate180FlipNone
+                Case 270 : emFlip = RotateFlipType.Rotate270FlipNone
+                Case Else : Return
             End Select
+            Dim bmp As New Bitmap(oImg)
+            bmp.RotateFlip(emFlip)
+            oImg.Dispose()
+            oImg = bmp
         End Sub
 
         Protected Sub _convertToGrayScale(ByRef oImg As Bitmap)

@@ -46,7 +46,7 @@ Namespace Wrapper
             Return sLang
         End Function
 
-        ''' <summary>Page images of a file: each TIFF frame, each PDF page (300 dpi), or the image itself.</summary>
+        ''' <summary>Page images of a file as PNG files: each image frame, each PDF page (300 dpi).</summary>
         Friend Function PageFiles(ByVal sFile As String, ByRef bTemp As Boolean) As List(Of String)
             Dim lst As New List(Of String)
             bTemp = True
@@ -58,12 +58,8 @@ Namespace Wrapper
                 Return lst
             End If
             Using img As System.Drawing.Image = System.Drawing.Image.FromFile(sFile)
+                ' Every page goes to tesseract as PNG: it reads not all TIFF encodings.
                 Dim n As Integer = img.GetFrameCount(FrameDimension.Page)
-                If n <= 1 Then
-                    bTemp = False
-                    lst.Add(sFile)
-                    Return lst
-                End If
                 For i As Integer = 0 To n - 1
                     img.SelectActiveFrame(FrameDimension.Page, i)
                     Dim sPage As String = TempFile(".png")

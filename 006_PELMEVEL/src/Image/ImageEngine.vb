@@ -139,7 +139,7 @@ Public Class ImageEngine
         Dim oImg As Bitmap = Nothing
 
         Try
-            oImg = CType(Bitmap.FromFile(sFileName), Bitmap)
+            oImg = New Bitmap(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(sFileName)))
             MyBase._imageRotate(oImg, iAngle)
         Catch ex As Exception
             System.Diagnostics.Trace.WriteLine(ex.Message, "Error")
@@ -163,7 +163,7 @@ Public Class ImageEngine
         Dim oImg As Bitmap = Nothing
 
         Try
-            oImg = CType(Bitmap.FromFile(sFileName), Bitmap)
+            oImg = New Bitmap(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(sFileName)))
             MyBase._convertToGrayScale(oImg)
         Catch ex As Exception
             System.Diagnostics.Trace.WriteLine(ex.Message, "Error")

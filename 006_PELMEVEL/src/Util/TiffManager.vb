@@ -32,37 +32,22 @@ Namespace Util
             Return lst
         End Function
 
-        ''' <summary>Joins the page files (each may hold several pages) into one multi-page TIFF.</summary>
+        ''' <summary>Joins the page files (each may hold several pages) into one multi-page TIFF (LZW).</summary>
         Public Sub JoinTiffImages(ByVal arrImages As ArrayList, ByVal sOutFile As String, ByVal compression As EncoderValue)
-            Dim codec As ImageCodecInfo = Array.Find(ImageCodecInfo.GetImageEncoders(), Function(c) c.MimeType = "image/tiff")
-            Dim ep As New EncoderParameters(2)
-            ep.Param(1) = New EncoderParameter(Encoder.Compression, CLng(compression))
-            Dim obFirst As Bitmap = Nothing
-            Dim lstOpen As New List(Of System.Drawing.Image)
+            Dim lstPages As New List(Of Bitmap)
             Try
                 For Each sFile As String In arrImages
-                    Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(sFile)
-                    lstOpen.Add(img)
-                    For i As Integer = 0 To img.GetFrameCount(FrameDimension.Page) - 1
-                        img.SelectActiveFrame(FrameDimension.Page, i)
-                        If obFirst Is Nothing Then
-                            obFirst = New Bitmap(img)
-                            ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.MultiFrame))
-                            obFirst.Save(sOutFile, codec, ep)
-                        Else
-                            ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.FrameDimensionPage))
-                            obFirst.SaveAdd(New Bitmap(img), ep)
-                        End If
-                    Next
+                    Using img As System.Drawing.Image = System.Drawing.Image.FromFile(sFile)
+                        For i As Integer = 0 To img.GetFrameCount(FrameDimension.Page) - 1
+                            img.SelectActiveFrame(FrameDimension.Page, i)
+                            lstPages.Add(New Bitmap(img))
+                        Next
+                    End Using
                 Next
-                If obFirst IsNot Nothing Then
-                    ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.Flush))
-                    obFirst.SaveAdd(ep)
-                End If
+                PELMEVEL.Wrapper.TiffWriter.WritePages(lstPages, sOutFile, False)
             Finally
-                If obFirst IsNot Nothing Then obFirst.Dispose()
-                For Each img As System.Drawing.Image In lstOpen
-                    img.Dispose()
+                For Each b As Bitmap In lstPages
+                    b.Dispose()
                 Next
             End Try
         End Sub

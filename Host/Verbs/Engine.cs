@@ -1,0 +1,128 @@
+using System;
+using System.Collections;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using PELMEVEL.Lib;
+using PELMEVEL.OcrResults;
+using PELMEVEL.Wrapper;
+
+namespace Host
+{
+    static partial class Program
+    {
+        const string EngineKey = "NO-LICENCE";
+
+        static void PrintPages(OcrEngineDocumentPageCollection pages)
+        {
+            for (int p = 0; p < pages.Count; p++)
+            {
+                Console.WriteLine($"page {p + 1} {pages[p].RecognizedRectangle.Width}x{pages[p].RecognizedRectangle.Height}, {pages[p].Lines.Count} lines");
+                foreach (OcrEngineRecognizedLine line in pages[p].Lines)
+                    Console.WriteLine($"  [{line.RecognizedRectangle.X},{line.RecognizedRectangle.Y}] {line.RecognizedText}");
+            }
+        }
+
+        /// <summary>engocr IMAGE (J1): the OCR engine on an image (TIFF/JPG/PNG/PDF). Its licence check refuses, so the
+        /// recognition behind it runs next: page, line, word and character model printed.</summary>
+        static int Verb_engocr(string[] args)
+        {
+            var engine = new OcrEngine(EngineKey);
+            try { engine.GetOcrResultPage(args[0]); }
+            catch (OcrEngineNotInitializedException e) { Console.WriteLine("licence: " + e.Message); }
+            var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Block, Defines.DocumentLanguage.English, args[0]);
+            if (pages == null) { Console.Error.WriteLine(engine.ErrorMessage); return 1; }
+            PrintPages(pages);
+            return 0;
+        }
+
+        /// <summary>engimage OP ARGS (J11): image utilities of PELMEVEL.Image.ImageEngine.
+        /// OP: pages FILE | size FILE | rotate FILE ANGLE | gray FILE | blank FILE | split FILE TEMPDIR |
+        /// join OUT.tif FILE... | pdf2tif FILE.pdf | half FILE | archivepdf OUT.pdf IMAGE.tif TEMPDIR</summary>
+        static int Verb_engimage(string[] args)
+        {
+            var img = new PELMEVEL.Image.ImageEngine(EngineKey);
+            switch (args[0])
+            {
+                case "pages": Console.WriteLine(img.GetNumberOfPages(args[1])); break;
+                case "size": Console.WriteLine(img.GetImageSize(args[1])); break;
+                case "rotate": img.ImageRotate(args[1], int.Parse(args[2])); break;
+                case "gray": img.ConvertToGrayScale(args[1]); break;
+                case "blank": Console.WriteLine(img.IsBlankPage(args[1]) ? "blank" : "not blank"); break;
+                case "split":
+                    foreach (var f in new PELMEVEL.Util.TiffManager(args[1]).SplitTiffImage(args[2])) Console.WriteLine(f);
+                    break;
+                case "join": new PELMEVEL.Util.TiffManager().JoinTiffImages(new ArrayList(args.Skip(2).ToArray()), args[1], System.Drawing.Imaging.EncoderValue.CompressionLZW); break;
+                case "pdf2tif": img.SwitchPDFtoTIF(args[1], false, false); break;
+                case "half": foreach (var f in img.SplitImageInTwo(args[1])) Console.WriteLine(f); break;
+                case "archivepdf": img.CreateArchivePDF(args[3], args[2], ImageEngineBase.colorType.Bw, args[1]); break;
+                default: Console.Error.WriteLine("unknown op " + args[0]); return 2;
+            }
+            return 0;
+        }
+
+        /// <summary>engbarcode create TEXT OUT.png | engbarcode read IMAGE (J13). Reading goes through the barcode engine,
+        /// whose licence check refuses; the reading behind it (ZXing) is what the engine would return.</summary>
+        static int Verb_engbarcode(string[] args)
+        {
+            var engine = new PELMEVEL.Barcode.BarcodeVALMENOEngine(EngineKey);
+            if (args[0] == "create")
+            {
+                using (var bmp = engine.CreateImageBarcode(args[1])) bmp.Save(args[2], System.Drawing.Imaging.ImageFormat.Png);
+                Console.WriteLine("written " + args[2]);
+                return 0;
+            }
+            Console.WriteLine("engine: '" + engine.ReadBarcode(args[1], false) + "' (licence refused)");
+            var reader = new ZXing.BarcodeReader();
+            using (var bmp = new Bitmap(args[1]))
+                foreach (var r in reader.DecodeMultiple(bmp) ?? new ZXing.Result[0]) Console.WriteLine(r.BarcodeFormat + ": " + r.Text);
+            return 0;
+        }
+
+        /// <summary>engviewer IMAGE [NAME=X,Y,W,H ...] [--zoom=N] [--close-after=SECONDS] (J16): the ScrollPictureBox page
+        /// viewer with the image, zoomed, and the given field rectangles drawn over it.</summary>
+        static int Verb_engviewer(string[] args)
+        {
+            var box = new PELMEVEL.Lib.Controls.ScrollPictureBox(EngineKey, true) { Dock = DockStyle.Fill };
+            var form = new Form { Text = "PELMEVEL page viewer - " + Path.GetFileName(args[0]), Width = 1000, Height = 800 };
+            form.Controls.Add(box);
+            box.ImageFile = args[0];
+            box.Image = Image.FromFile(args[0]);
+            foreach (var a in args.Skip(1).Where(a => a.Contains("=") && !a.StartsWith("--")))
+            {
+                var n = a.Split('=')[1].Split(',').Select(int.Parse).ToArray();
+                var rect = new PELMEVEL.Lib.Drawing.DrawingRectangle
+                {
+                    ObjectId = a.Split('=')[0], Area = new Rectangle(n[0], n[1], n[2], n[3]),
+                    OutlineColor = Color.Red, FillColor = Color.Yellow, OutlineThickness = 3,
+                    DrawType = PELMEVEL.Lib.Drawing.RectangleDrawType.Outline
+                };
+                box.PipeLine.AddDrawRectangle(rect);
+            }
+            var zoom = args.FirstOrDefault(a => a.StartsWith("--zoom="));
+            form.Shown += (s, e) => { if (zoom != null) box.ZoomIn(int.Parse(zoom.Substring(7))); box.Invalidate(); };
+            var close = args.FirstOrDefault(a => a.StartsWith("--close-after="));
+            if (close != null)
+            {
+                var t = new Timer { Interval = int.Parse(close.Substring(14)) * 1000 };
+                t.Tick += (s, e) => form.Close();
+                t.Start();
+            }
+            Application.Run(form);
+            return 0;
+        }
+
+        /// <summary>engtemplate load FILE.xml [OUT.xml] (J3): loads a zonal template, prints its regions, saves it back.</summary>
+        static int Verb_engtemplate(string[] args)
+        {
+            var doc = new PELMEVEL.TemplateManagement.OcrTemplateDocument();
+            doc.LoadFile(args[1]);
+            Console.WriteLine($"fields {doc.FieldRegions.Count}, tables {doc.TableRegions.Count}, images {doc.ImageRegions.Count}");
+            foreach (PELMEVEL.TemplateManagement.OcrTemplateFieldRegion f in doc.FieldRegions)
+                Console.WriteLine($"  {f.RegionField.Name} {f.RegionLocation.X},{f.RegionLocation.Y},{f.RegionLocation.Width},{f.RegionLocation.Height}");
+            if (args.Length > 2) { doc.SaveToFile(args[2]); Console.WriteLine("saved " + args[2]); }
+            return 0;
+        }
+    }
+}
