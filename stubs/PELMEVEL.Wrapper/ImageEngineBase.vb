@@ -30,7 +30,7 @@ Namespace Wrapper
 
         Private Shared Function Convert(ByVal img As System.Drawing.Image, ByVal oType As colorType) As Bitmap
             Dim bmp As New Bitmap(img.Width, img.Height, PixelFormat.Format24bppRgb)
-            bmp.SetResolution(img.HorizontalResolution, img.VerticalResolution)
+            If img.HorizontalResolution > 0 AndAlso img.VerticalResolution > 0 Then bmp.SetResolution(img.HorizontalResolution, img.VerticalResolution)
             Using g As Graphics = Graphics.FromImage(bmp)
                 g.DrawImage(img, 0, 0, img.Width, img.Height)
             End Using
@@ -135,7 +135,7 @@ Namespace Wrapper
         End Function
 
         Protected Function _IsBlank(ByVal sFile As String) As Boolean
-            Return _IsBlank(sFile, 0.5)
+            Return _IsBlank(sFile, 0.1)
         End Function
 
         Protected Function _IsBlank(ByVal sFile As String, ByVal dDeviation As Double) As Boolean
@@ -145,7 +145,7 @@ Namespace Wrapper
         End Function
 
         Protected Function _IsBlank(ByVal obImg As System.Drawing.Image) As Boolean
-            Return _IsBlank(obImg, 0.5)
+            Return _IsBlank(obImg, 0.1)
         End Function
 
         ''' <summary>Blank when at most dDeviation percent of the (sampled) pixels are dark.</summary>

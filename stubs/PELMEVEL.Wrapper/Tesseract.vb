@@ -63,7 +63,9 @@ Namespace Wrapper
                 For i As Integer = 0 To n - 1
                     img.SelectActiveFrame(FrameDimension.Page, i)
                     Dim sPage As String = TempFile(".png")
-                    img.Save(sPage, ImageFormat.Png)
+                    Using bmpPage As New Bitmap(img)
+                        bmpPage.Save(sPage, ImageFormat.Png)
+                    End Using
                     lst.Add(sPage)
                 Next
             End Using

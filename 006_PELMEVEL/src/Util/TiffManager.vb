@@ -25,7 +25,9 @@ Namespace Util
                 For i As Integer = 0 To n - 1
                     img.SelectActiveFrame(FrameDimension.Page, i)
                     Dim sPage As String = Path.Combine(sTempPath, Path.GetFileNameWithoutExtension(m_sFile) & "_" & (i + 1) & ".tif")
-                    img.Save(sPage, ImageFormat.Tiff)
+                    Using bmpPage As New Bitmap(img)
+                        bmpPage.Save(sPage, ImageFormat.Tiff)
+                    End Using
                     lst.Add(sPage)
                 Next
             End Using
