@@ -113,10 +113,26 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engtemplate load FILE.xml [OUT.xml] (J3): loads a zonal template, prints its regions, saves it back.</summary>
+        /// <summary>engtemplate load FILE.xml [OUT.xml] (J3): loads a zonal template, prints its regions, saves it back.
+        /// engtemplate process FILE.xml IMAGE: template processing; the engine's licence check refuses, then the text
+        /// of each field region is read from the recognised page as the engine does.</summary>
         static int Verb_engtemplate(string[] args)
         {
             var doc = new PELMEVEL.TemplateManagement.OcrTemplateDocument();
+            if (args[0] == "process")
+            {
+                var engine = new OcrEngine(EngineKey);
+                try { engine.ProcessDocumentTemplate(args[1], args[2]); }
+                catch (OcrEngineNotInitializedException e) { Console.WriteLine("licence: " + e.Message); }
+                doc.LoadFile(args[1]);
+                var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.English, args[2]);
+                foreach (PELMEVEL.TemplateManagement.OcrTemplateFieldRegion f in doc.FieldRegions)
+                {
+                    var loc = f.RegionLocation;
+                    Console.WriteLine(f.RegionField.Name + ": " + engine.LocateTextInPage(pages[Math.Max(loc.PageNumber, 1) - 1], new Rectangle(loc.X, loc.Y, loc.Width, loc.Height)));
+                }
+                return 0;
+            }
             doc.LoadFile(args[1]);
             Console.WriteLine($"fields {doc.FieldRegions.Count}, tables {doc.TableRegions.Count}, images {doc.ImageRegions.Count}");
             foreach (PELMEVEL.TemplateManagement.OcrTemplateFieldRegion f in doc.FieldRegions)
