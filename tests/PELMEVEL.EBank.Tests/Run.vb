@@ -2,6 +2,9 @@ Imports System.IO
 Imports PELMEVEL.Engine.eBank
 Imports PELMEVEL.InvoiceLib
 
+' The engine keeps its name-value search results in shared state, as a single-threaded host does: one test at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>Runs 006's eBank.Manager the way the Host verb ebank does.</summary>
 Friend Module Run
     Friend Function Sample(ByVal name As String) As String
