@@ -49,10 +49,10 @@ Friend Module EngineConstants
     Friend Const DOCUMENT_UNKNOWN_FIRM_KVK As String = "DOCUMENT_UNKNOWN_FIRM_KVK"
     Friend Const DOCUMENT_UNKNOWN_FIRM_PHONE As String = "DOCUMENT_UNKNOWN_FIRM_PHONE"
     Friend Const DOCUMENT_UNKNOWN_FIRMNAME As String = "DOCUMENT_UNKNOWN_FIRMNAME"
-    Friend Const EnhancedScanDirectory As String = "\enhanced\"
+    Friend Const EnhancedScanDirectory As String = "/enhanced/"
     Friend Const fActionComparFreeform As String = "fActionComparFreeform"
     Friend Const fActionTotalsSuspected As String = "fActionTotalsSuspected"
-    Friend Const FiltervrijeScanDirectory As String = "\filtervrij\"
+    Friend Const FiltervrijeScanDirectory As String = "/filtervrij/"
     Friend Const FIRM_FIELD_ACCOUNTNUMBER As String = "FIRM_FIELD_ACCOUNTNUMBER"
     Friend Const FIRM_FIELD_DUEDATE As String = "FIRM_FIELD_DUEDATE"
     Friend Const FIRM_FIELD_INTERNETADDRESS As String = "FIRM_FIELD_INTERNETADDRESS"
@@ -77,7 +77,7 @@ Friend Module EngineConstants
     Friend Const ING_Commercial As String = "ING_Commercial"
     Friend Const KBC As String = "KBC"
     Friend Const leadingZeros As String = "^0+$"
-    Friend Const LogsFolder As String = "\Logs\"
+    Friend Const LogsFolder As String = "/Logs/"
     Friend Const MASC As String = "MASC"
     Friend Const Operation_Date As String = "Operation_Date"
     Friend Const Outstanding_Balance As String = "Outstanding_Balance"
@@ -102,7 +102,7 @@ Friend Module EngineConstants
     Friend Const ProcessRemovePages As String = "ProcessRemovePages"
     Friend Const Rabo As String = "Rabo"
     Friend Const ReferencepointName As String = "ReferencepointName"
-    Friend Const ResultTableDLLPath As String = "\ResultTables"
+    Friend Const ResultTableDLLPath As String = "/ResultTables"
     Friend Const ResultTableInfoSep As String = "|"
     Friend Const s0 As String = "0"
     Friend Const s2 As String = "2"
@@ -137,7 +137,7 @@ Friend Module EngineConstants
     Friend Const ss As String = "s"
     Friend Const sSlash As String = "/"
     Friend Const st As String = "t"
-    Friend Const StandardScanDirectory As String = "\standard\"
+    Friend Const StandardScanDirectory As String = "/standard/"
     Friend Const STR_FIELDS_TREE_NODE As String = "STR_FIELDS_TREE_NODE"
     Friend Const STR_IMAGES_TREE_NODE As String = "STR_IMAGES_TREE_NODE"
     Friend Const STR_TABLES_TREE_NODE As String = "STR_TABLES_TREE_NODE"
@@ -153,8 +153,8 @@ Friend Module EngineConstants
     Friend Const sZERO As String = "0"
     Friend Const Transaction_Date As String = "Transaction_Date"
     Friend Const TRANSACTIONDATE As String = "TRANSACTIONDATE"
-    Friend Const UniversalStartupPath As String = "\"
-    Friend Const UsersPath As String = "\Users"
+    Friend Const UniversalStartupPath As String = "/"
+    Friend Const UsersPath As String = "/Users"
     Friend Const Value_Date As String = "Value_Date"
     Friend Const yearFormat As String = "{0:yyyy}"
 End Module
@@ -182,7 +182,7 @@ End Enum
 
 Friend NotInheritable Class ClientFolderConstants
     Friend Const ClientPrefix As String = "Client"
-    Friend Const ClientPathSeperator As String = "\"
+    Friend Const ClientPathSeperator As String = "/"
     Friend Const ClientTemplateConfigFolder As String = "Config"
 End Class
 
@@ -606,8 +606,8 @@ Friend NotInheritable Class OcrFieldNames
 End Class
 
 Friend NotInheritable Class OcrFileNames
-    Friend Const FolderTemp As String = "\Temp"
-    Friend Const FolderDb As String = "\DB"
+    Friend Const FolderTemp As String = "/Temp"
+    Friend Const FolderDb As String = "/DB"
 End Class
 
 Friend Enum OcrResultFieldEnum

@@ -140,5 +140,22 @@ namespace Host
             if (args.Length > 2) { doc.SaveToFile(args[2]); Console.WriteLine("saved " + args[2]); }
             return 0;
         }
+
+        /// <summary>engsplit SEPARATOR OUTDIR TEMPDIR FILE... (J12): batch scan splitting into one TIFF per document;
+        /// SEPARATOR: BlankPage, BarcodeOnPage, BarcodeOnSinglePage, OneDocFile, DalmerenBarcode, ...
+        /// (barcode separators go through the barcode engine, whose licence check refuses).</summary>
+        static int Verb_engsplit(string[] args)
+        {
+            System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.ConsoleTraceListener(true));
+            var sep = (PELMEVEL.DocumentLib.DocumentScanning.SeperatorType)Enum.Parse(typeof(PELMEVEL.DocumentLib.DocumentScanning.SeperatorType), args[0]);
+            Directory.CreateDirectory(args[1]);
+            Directory.CreateDirectory(args[2]);
+            var files = new System.Collections.Specialized.StringCollection();
+            files.AddRange(args.Skip(3).ToArray());
+            var docs = new PELMEVEL.DocumentLib.DocumentScanning(EngineKey).ProcessImages(files, args[2], args[1], sep);
+            var img = new PELMEVEL.Image.ImageEngine(EngineKey);
+            foreach (DocFileInfo d in docs) Console.WriteLine(d.FileName + ": " + img.GetNumberOfPages(d.FileName) + " page(s)");
+            return 0;
+        }
     }
 }

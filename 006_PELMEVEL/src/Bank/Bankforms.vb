@@ -52,12 +52,12 @@ Friend Class Bankforms
                 imageFiles.Add(page.ImageFilePath)
             Next
             Dim obIE As New ImageEngine(OcrLibGlobals.g_sLicenseKey)
-            obIE.CreateArchivePDF(imageFiles, procResults.DocumentPages, (sOutputPath & "\" & sDocName & ".pdf"))
+            obIE.CreateArchivePDF(imageFiles, procResults.DocumentPages, (sOutputPath & "/" & sDocName & ".pdf"))
             obIE.Dispose()
         End If
         ' The file name is "<bank>_<doc>.xml". For an unknown doc type the description is Nothing,
         ' which concatenates as "", so the name starts with "_".
-        Dim writer As TextWriter = New StreamWriter(sOutputPath & "\" & GetBankDescription(iScanDocType) & "_" & sDocName & ".xml")
+        Dim writer As TextWriter = New StreamWriter(sOutputPath & "/" & GetBankDescription(iScanDocType) & "_" & sDocName & ".xml")
         writer.Write(XML)
         writer.Close()
         If IsSharePoint Then
@@ -67,15 +67,15 @@ Friend Class Bankforms
             Dim shareEngine As New SharePointEngine
             ' When an archive PDF was built, only that PDF is uploaded.
             If bCreateIndex Then
-                shareEngine.UploadFile(arrAttributes(0), arrAttributes(1), arrAttributes(4), arrAttributes(2), arrAttributes(3), (sOutputPath & "\" & sDocName & ".pdf"), Nothing)
+                shareEngine.UploadFile(arrAttributes(0), arrAttributes(1), arrAttributes(4), arrAttributes(2), arrAttributes(3), (sOutputPath & "/" & sDocName & ".pdf"), Nothing)
             Else
                 ' ExportFileType 0 uploads the scan as .tif; any other value uploads it as .pdf.
                 If ExportFileType = 0 Then
-                    shareEngine.UploadFile(arrAttributes(0), arrAttributes(1), arrAttributes(4), arrAttributes(2), arrAttributes(3), (sOutputPath & "\" & sDocName & ".tif"), Nothing)
+                    shareEngine.UploadFile(arrAttributes(0), arrAttributes(1), arrAttributes(4), arrAttributes(2), arrAttributes(3), (sOutputPath & "/" & sDocName & ".tif"), Nothing)
                 Else
-                    shareEngine.UploadFile(arrAttributes(0), arrAttributes(1), arrAttributes(4), arrAttributes(2), arrAttributes(3), (sOutputPath & "\" & sDocName & ".pdf"), Nothing)
+                    shareEngine.UploadFile(arrAttributes(0), arrAttributes(1), arrAttributes(4), arrAttributes(2), arrAttributes(3), (sOutputPath & "/" & sDocName & ".pdf"), Nothing)
                 End If
-                shareEngine.UploadFile(arrAttributes(0), arrAttributes(1), arrAttributes(4), arrAttributes(2), arrAttributes(3), (sOutputPath & "\" & sDocName & ".xml"), Nothing)
+                shareEngine.UploadFile(arrAttributes(0), arrAttributes(1), arrAttributes(4), arrAttributes(2), arrAttributes(3), (sOutputPath & "/" & sDocName & ".xml"), Nothing)
             End If
         End If
     End Sub  'CreateOutputFile

@@ -57,7 +57,7 @@ Namespace DocumentLib
 
             Dim sTotalDoc As Integer
             Dim oDocFileList As New PELMEVEL.Wrapper.DocFileInfoCollection
-            Dim sTempImageFile As String = String.Concat(sTempFolder, "\", System.Guid.NewGuid().ToString("N"), _GetImageFileExt)
+            Dim sTempImageFile As String = String.Concat(sTempFolder, "/", System.Guid.NewGuid().ToString("N"), _GetImageFileExt)
 
             m_oDocPageList = New ArrayList()
 
@@ -100,9 +100,11 @@ Namespace DocumentLib
                         ' when criteria is barcode or blank page and image has more than 1 page
                         If iTotalPagesinfile > 1 Then
                             For index As Integer = 0 To iTotalPagesinfile - 1
-                                Dim tmpFile As String = sTempFolder & "\" & System.Guid.NewGuid().ToString("N") & _GetImageFileExt()
+                                Dim tmpFile As String = sTempFolder & "/" & System.Guid.NewGuid().ToString("N") & _GetImageFileExt()
                                 tiffImage.SelectActiveFrame(System.Drawing.Imaging.FrameDimension.Page, index)
-                                tiffImage.Save(tmpFile, Imaging.ImageFormat.Tiff)
+                                Using obPage As New Bitmap(tiffImage)
+                                    obPage.Save(tmpFile, Imaging.ImageFormat.Tiff)
+                                End Using
 
                                 _processImage(oDocFileList, sTempFolder, sOutputPath, tmpFile, iSeperator, sBarcodeName, iCounter, True)
                             Next
@@ -115,7 +117,7 @@ Namespace DocumentLib
                         End If
                     Else
                         '' just copy one doc to one doc without Create multitif or split TIF into TIF
-                        Dim sNewImageFile As String = sTempFolder & "\" & System.Guid.NewGuid().ToString("N") & _GetImageFileExt()
+                        Dim sNewImageFile As String = sTempFolder & "/" & System.Guid.NewGuid().ToString("N") & _GetImageFileExt()
                         Dim ofInfoFile As New IO.FileInfo(sImageFileFromPDF)
                         ofInfoFile.CopyTo(sNewImageFile, True)
                         Trace.WriteLine("Start repair/save image")
@@ -150,7 +152,7 @@ Namespace DocumentLib
         ''' following pages.
         ''' </summary>
         Private Sub _processImage(ByRef oDocFileList As PELMEVEL.Wrapper.DocFileInfoCollection, ByVal sTempFolder As String, ByVal sOutputPath As String, ByVal sImageFile As String, ByVal iSeperator As DocumentScanning.SeperatorType, ByRef sBarcodeName As String, ByRef iCounter As Integer, ByVal bUseVALMENO As Boolean)
-            Dim sBlankPageImage As String = sTempFolder & "\" & System.Guid.NewGuid().ToString("N") & _GetImageFileExt()
+            Dim sBlankPageImage As String = sTempFolder & "/" & System.Guid.NewGuid().ToString("N") & _GetImageFileExt()
             iCounter += 1
             Dim imgEngine As ImageEngine = New ImageEngine(PELMEVEL.Engine.OcrLibGlobals.g_sLicenseKey)
             Dim bBlankpage As Boolean = imgEngine.IsBlankPageWithOCR(sImageFile)
@@ -321,8 +323,8 @@ Namespace DocumentLib
         Public Function ProcessText(ByVal sImageFiles As Specialized.StringCollection, ByVal sTempFolder As String, ByVal sOutputPath As String) As PELMEVEL.Wrapper.DocFileInfoCollection
 
             Dim oDocFileList As New PELMEVEL.Wrapper.DocFileInfoCollection
-            Dim sTempImageFile As String = String.Concat(sTempFolder, "\", System.Guid.NewGuid().ToString("N"), _GetImageFileExt)
-            Dim sTempPDFFile As String = String.Concat(sTempFolder, "\", System.Guid.NewGuid().ToString("N"), _GetImageFileExt)
+            Dim sTempImageFile As String = String.Concat(sTempFolder, "/", System.Guid.NewGuid().ToString("N"), _GetImageFileExt)
+            Dim sTempPDFFile As String = String.Concat(sTempFolder, "/", System.Guid.NewGuid().ToString("N"), _GetImageFileExt)
             Dim sOriginImageFile As String = String.Concat("ScanDoc_", DateTime.Today.Year.ToString, DateTime.Today.Month.ToString, DateTime.Today.Day.ToString)
 
             Dim iTotalDoc As Integer

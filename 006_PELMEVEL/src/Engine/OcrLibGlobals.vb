@@ -267,7 +267,7 @@ Namespace Engine
         '
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         Public Sub LoadSearchFormats(ByVal sLanguage As String, ByVal obSearchFormatDS As DataTable, ByVal obGrpSearchFormatDS As DataTable)
-            Dim oFileName As String = Me.m_sStartupPath & "\DB\TSearchFormat.xml"
+            Dim oFileName As String = Me.m_sStartupPath & "/DB/TSearchFormat.xml"
 
             If Not obSearchFormatDS Is Nothing Then
                 m_obSearchFormat = New TSearchFormatDS(obSearchFormatDS)
@@ -293,7 +293,7 @@ Namespace Engine
                 Dim sKeywordFileName As String
                 Dim view As DataView
 
-                sKeywordFileName = m_sStartupPath & "\DB\TKeyword.xml"
+                sKeywordFileName = m_sStartupPath & "/DB/TKeyword.xml"
 
                 Dim oKeywordFile As New PELMEVEL.Engine.DocEngine.DB.TKeyword
                 ' If the file is missing, the method returns without a word and m_obKeyword keeps
@@ -319,7 +319,7 @@ Namespace Engine
              ByVal sLanguage As String, _
              ByVal obSearchKeywordDS As DataTable)
 
-            Dim oFileName As String = Me.m_sStartupPath & "\DB\TSearchKeyword.xml"
+            Dim oFileName As String = Me.m_sStartupPath & "/DB/TSearchKeyword.xml"
 
             If Not obSearchKeywordDS Is Nothing Then
                 m_obSearchKeyword = New TSearchKeywordDS(obSearchKeywordDS)
@@ -334,7 +334,7 @@ Namespace Engine
         ' gets all dynamic keywords eventually for a given language
         Public Sub LoadSearchKeywords(ByVal obSearchKeywordDS As DataTable)
 
-            Dim oFileName As String = Me.m_sStartupPath & "\DB\TSearchKeyword.xml"
+            Dim oFileName As String = Me.m_sStartupPath & "/DB/TSearchKeyword.xml"
 
             If Not obSearchKeywordDS Is Nothing Then
                 m_obSearchKeyword = New TSearchKeywordDS(obSearchKeywordDS)
@@ -356,7 +356,7 @@ Namespace Engine
             Dim sDocumentLanguageFileName As String
             Dim oDocumentLanguageFile As PELMEVEL.Engine.InvEngine.DB.TDocumentLanguage
             oDocumentLanguageFile = New PELMEVEL.Engine.InvEngine.DB.TDocumentLanguage
-            sDocumentLanguageFileName = Me.m_sStartupPath & "\DB\TDocumentLanguage.xml"
+            sDocumentLanguageFileName = Me.m_sStartupPath & "/DB/TDocumentLanguage.xml"
 
             If Not obDocumentLanguageDS Is Nothing Then
                 m_obDocumentLanguageDS = obDocumentLanguageDS
@@ -373,7 +373,7 @@ Namespace Engine
             Dim sInvoiceFieldFileName As String
             Dim oInvoiceFieldFile As TTemplateFields
             oInvoiceFieldFile = New TTemplateFields
-            sInvoiceFieldFileName = Me.m_sStartupPath & "\DB\TTemplateField.xml"
+            sInvoiceFieldFileName = Me.m_sStartupPath & "/DB/TTemplateField.xml"
 
             ' Both tables must be supplied. If either is Nothing, both are read from the file and
             ' the supplied one is ignored.
@@ -394,7 +394,7 @@ Namespace Engine
             Dim sDocFieldFileName As String
             Dim oDocFieldFile As TDocTemplateFields
             oDocFieldFile = New TDocTemplateFields
-            sDocFieldFileName = Me.m_sStartupPath & "\DB\TDocTemplateField.xml"
+            sDocFieldFileName = Me.m_sStartupPath & "/DB/TDocTemplateField.xml"
 
             If Not obDocFieldDS Is Nothing AndAlso Not obDocTableColumnDS Is Nothing Then
                 m_obDocTemplateFieldDS = obDocFieldDS
@@ -425,7 +425,7 @@ Namespace Engine
             ' DocKeywordDS is used, even if a different sDBPath is passed.
             If (Me.DocKeywordDS Is Nothing) Then
                 dbFile = New PELMEVEL.Engine.DocEngine.DB.TKeyword
-                dbFile.ReadXml(sDBPath & "\TKeywords.xml")
+                dbFile.ReadXml(sDBPath & "/TKeywords.xml")
                 Me.DocKeywordDS = dbFile.Tables(0).Copy
             End If
             obKeywords = Me.DocKeywordDS
@@ -466,7 +466,7 @@ Namespace Engine
 
             If (Me.DocKeywordDS Is Nothing) Then
                 dbFile = New PELMEVEL.Engine.DocEngine.DB.TKeyword
-                dbFile.ReadXml(Me.m_sStartupPath & "\DB\TKeyword.xml")
+                dbFile.ReadXml(Me.m_sStartupPath & "/DB/TKeyword.xml")
                 Me.DocKeywordDS = dbFile.Tables(0).Copy
             End If
             obKeywords = Me.DocKeywordDS
@@ -533,7 +533,7 @@ Namespace Engine
         Public Sub New(ByVal bUsedInWeb As Boolean)
             ' In web mode HttpContext.Current must exist, so the object has to be built while a
             ' request is running. Without one this line throws before any path is set.
-            m_sStartupPath = If(bUsedInWeb, System.Web.HttpContext.Current.Server.MapPath("~") & "\Bin", System.Windows.Forms.Application.StartupPath)
+            m_sStartupPath = If(bUsedInWeb, System.Web.HttpContext.Current.Server.MapPath("~") & "/Bin", System.Windows.Forms.Application.StartupPath)
             ' delete all files older than a week from the temp folder
             CleanupFiles(IO.Path.GetTempPath)
         End Sub

@@ -447,7 +447,7 @@ Public Class ImageEngine
         If Not System.IO.Directory.Exists(sTempPath) Then System.IO.Directory.CreateDirectory(sTempPath)
 
         Dim sImageFilePath As String = sFilePath
-        Dim sRepairImage As String = sTempPath & "\" & System.IO.Path.GetFileName(sFilePath)
+        Dim sRepairImage As String = sTempPath & "/" & System.IO.Path.GetFileName(sFilePath)
 
         Try
 
@@ -598,7 +598,7 @@ Public Class ImageEngine
 	Public Sub CreateArchivePDFSigned(ByVal sCertFile As String, ByVal sPassword As String, ByVal sImageFile As String, ByVal oType As PELMEVEL.Wrapper.ImageEngineBase.colorType, ByVal sOutPutFile As String)
 		' Pages go to a Temp folder under the application's startup path. It is created when
 		' missing and left in place afterwards.
-		Dim sTempPath As String = System.Windows.Forms.Application.StartupPath & "\Temp"
+		Dim sTempPath As String = System.Windows.Forms.Application.StartupPath & "/Temp"
 
 		If Not System.IO.Directory.Exists(sTempPath) Then System.IO.Directory.CreateDirectory(sTempPath)
 
@@ -631,7 +631,7 @@ Public Class ImageEngine
 	End Sub
 
 	Public Sub CreateArchivePDFSigned(ByVal sCertFile As String, ByVal sPassword As String, ByVal sImageFile As String, ByVal oType As PELMEVEL.Wrapper.ImageEngineBase.colorType, ByVal sOutPutFile As String, ByVal sPdfText As String)
-		Dim sTempPath As String = System.Windows.Forms.Application.StartupPath & "\Temp"
+		Dim sTempPath As String = System.Windows.Forms.Application.StartupPath & "/Temp"
 
 		If Not System.IO.Directory.Exists(sTempPath) Then System.IO.Directory.CreateDirectory(sTempPath)
 
@@ -660,7 +660,7 @@ Public Class ImageEngine
 	End Sub
 
 	Public Sub CreatePDFSigned(ByVal sCertFile As String, ByVal sPassword As String, ByVal sImageFile As String, ByVal oType As PELMEVEL.Wrapper.ImageEngineBase.colorType, ByVal sOutPutFile As String)
-		Dim sTempPath As String = System.Windows.Forms.Application.StartupPath & "\Temp"
+		Dim sTempPath As String = System.Windows.Forms.Application.StartupPath & "/Temp"
 
 		If Not System.IO.Directory.Exists(sTempPath) Then System.IO.Directory.CreateDirectory(sTempPath)
 
@@ -706,7 +706,7 @@ Public Class ImageEngine
 	End Sub
 
 	Public Sub CreatePDFSigned(ByVal sCertFile As String, ByVal sPassword As String, ByVal sImageFile As String, ByVal oType As PELMEVEL.Wrapper.ImageEngineBase.colorType, ByVal sOutPutFile As String, ByVal sPdfText As String)
-		Dim sTempPath As String = System.Windows.Forms.Application.StartupPath & "\Temp"
+		Dim sTempPath As String = System.Windows.Forms.Application.StartupPath & "/Temp"
 
 		If Not System.IO.Directory.Exists(sTempPath) Then System.IO.Directory.CreateDirectory(sTempPath)
 

@@ -56,8 +56,8 @@ Partial Friend Class InvoiceFreeformTable
                 obPage.RecognizedTableRectangle = rcTable
             End If
             If (bDebugMode) Then
-                Dim sFolder As String = sAppDir & "\Result"
-                Dim sAppName As String = sFolder & "\" & Path.GetFileNameWithoutExtension(sFile) & ".OCR"
+                Dim sFolder As String = sAppDir & "/Result"
+                Dim sAppName As String = sFolder & "/" & Path.GetFileNameWithoutExtension(sFile) & ".OCR"
                 OCRResultFile = sAppName
                 Dim oFile As StreamWriter = File.AppendText(sAppName)
                 ' One line is appended per page whether or not a table was found. The file keeps

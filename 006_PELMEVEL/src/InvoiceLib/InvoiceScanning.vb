@@ -51,24 +51,24 @@ Namespace InvoiceLib
             Dim objDocPage As DocumentPage
             ' Each repaired page is written to the name made one pass earlier, so this first name
             ' goes to the first page that is kept.
-            sTmpFileName = sTempFolder & "\" & Guid.NewGuid().ToString("N") & Me._GetImageFileExt()
+            sTmpFileName = sTempFolder & "/" & Guid.NewGuid().ToString("N") & Me._GetImageFileExt()
             sLastImageFile = ""
             ' Month and day are padded to two digits, so month 3 becomes "03". Every document gets
             ' this same base name until the archive step adds a suffix.
             sInvDocName = "InvDoc_" & Date.Today.Year.ToString & Date.Today.Month.ToString("00") & Date.Today.Day.ToString("00")
-            sBatchPath = sTempFolder & "\" & Date.Today.Year.ToString & "-" & Date.Today.Month.ToString("00") & "-" & Date.Today.Day.ToString("00") & "\"
+            sBatchPath = sTempFolder & "/" & Date.Today.Year.ToString & "-" & Date.Today.Month.ToString("00") & "-" & Date.Today.Day.ToString("00") & "/"
             bDoSepDoc = True
             bIsFirstDoc = True
             bSkipPage = False
             bIsFirstPage = True
             iBatchNumber = 0
-            sOutputPath = sOutputPath & "\" & Date.Today.Year.ToString("00") & "-" & Date.Today.Day.ToString("00") & "-" & Date.Today.Month.ToString("00") & "-" & Date.Today.Day.ToString("00")
+            sOutputPath = sOutputPath & "/" & Date.Today.Year.ToString("00") & "-" & Date.Today.Day.ToString("00") & "-" & Date.Today.Month.ToString("00") & "-" & Date.Today.Day.ToString("00")
             iDocNumber = 1
             iPageNumber = 1
 
             ' Batch files go straight into the dated output folder, which is created if it is
             ' missing.
-            sBatchPath = sOutputPath & "\"
+            sBatchPath = sOutputPath & "/"
             If Not System.IO.Directory.Exists(sBatchPath) Then
                 System.IO.Directory.CreateDirectory(sBatchPath)
             End If
@@ -99,7 +99,7 @@ Namespace InvoiceLib
                     ' Moves the name forward one step so each page gets its own temp file. A blank
                     ' page still uses up a name.
                     sLastImageFile = sTmpFileName
-                    sTmpFileName = sTempFolder & "\" & Guid.NewGuid().ToString("N") & Me._GetImageFileExt()
+                    sTmpFileName = sTempFolder & "/" & Guid.NewGuid().ToString("N") & Me._GetImageFileExt()
 
                     ' Continue For skips repair and skips adding the page, so blank pages never
                     ' show up in any document.
@@ -171,7 +171,7 @@ Namespace InvoiceLib
                     For Each objDocPageX As DocumentPage In objDocumentX.DocumentPages
                         arrImages.Add(objDocPageX.ImageFilePath)
                     Next
-                    Dim sPdfFile As String = objBatchX.BatchPath & "\" & objDocumentX.DocumentName & ".pdf"
+                    Dim sPdfFile As String = objBatchX.BatchPath & "/" & objDocumentX.DocumentName & ".pdf"
                     Dim sPdfArchiveFile As String
                     Dim objfi As System.IO.FileInfo
                     Dim iPdfFileCounter As Integer

@@ -158,8 +158,8 @@ Partial Public NotInheritable Class OcrEngine
             Throw New OcrEngineNotInitializedException("Could not activate OCR Engine")
         End If
 
-        Dim sDbFile As String = m_oLibGlobals.StartupPath & "\DB"
-        Dim sTempPath As String = m_oLibGlobals.StartupPath & "\Temp"
+        Dim sDbFile As String = m_oLibGlobals.StartupPath & "/DB"
+        Dim sTempPath As String = m_oLibGlobals.StartupPath & "/Temp"
         ' Unlike the indexing and export methods, a failed Initialize here does not throw. It
         ' returns False.
         If Not Initialize(m_oLibGlobals.StartupPath, sDbFile, sTempPath) Then
@@ -359,8 +359,8 @@ Partial Public NotInheritable Class OcrEngine
             Throw New OcrEngineNotInitializedException("Could not activate OCR Engine")
         End If
 
-        Dim sDbFile As String = m_oLibGlobals.StartupPath & "\DB"
-        Dim sTempPath As String = m_oLibGlobals.StartupPath & "\Temp"
+        Dim sDbFile As String = m_oLibGlobals.StartupPath & "/DB"
+        Dim sTempPath As String = m_oLibGlobals.StartupPath & "/Temp"
         If (Not Initialize(m_oLibGlobals.StartupPath, sDbFile, sTempPath)) Then
             _dispose("")
             Throw New OcrEngineNotInitializedException("OCR Engine Initialization failed")
@@ -413,8 +413,8 @@ Partial Public NotInheritable Class OcrEngine
             Throw New OcrEngineNotInitializedException("Could not activate OCR Engine")
         End If
 
-        Dim sDbFile As String = m_oLibGlobals.StartupPath & "\DB"
-        Dim sTempPath As String = m_oLibGlobals.StartupPath & "\Temp"
+        Dim sDbFile As String = m_oLibGlobals.StartupPath & "/DB"
+        Dim sTempPath As String = m_oLibGlobals.StartupPath & "/Temp"
         If (Not Initialize(m_oLibGlobals.StartupPath, sDbFile, sTempPath)) Then
             _dispose("")
             Throw New OcrEngineNotInitializedException("OCR Engine Initialization failed")

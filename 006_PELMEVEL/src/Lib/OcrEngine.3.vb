@@ -127,8 +127,8 @@ Namespace [Lib]
             Dim sDBPath As String
             Dim sTempPath As String
 
-            sDBPath = m_oLibGlobals.StartupPath & "\DB"
-            sTempPath = m_oLibGlobals.StartupPath & "\Temp"
+            sDBPath = m_oLibGlobals.StartupPath & "/DB"
+            sTempPath = m_oLibGlobals.StartupPath & "/Temp"
 
             ' DB and Temp are always subfolders of StartupPath. Only StartupPath itself was
             ' checked to exist.
@@ -219,8 +219,8 @@ Namespace [Lib]
             Dim sDBPath As String
             Dim sTempPath As String
 
-            sDBPath = m_oLibGlobals.StartupPath & "\DB"
-            sTempPath = m_oLibGlobals.StartupPath & "\Temp"
+            sDBPath = m_oLibGlobals.StartupPath & "/DB"
+            sTempPath = m_oLibGlobals.StartupPath & "/Temp"
 
             If Not Initialize(m_oLibGlobals.StartupPath, sDBPath, sTempPath) Then
                 _dispose("")
@@ -318,8 +318,8 @@ Namespace [Lib]
             Dim sDBPath As String
             Dim sTempPath As String
 
-            sDBPath = m_oLibGlobals.StartupPath & "\DB"
-            sTempPath = m_oLibGlobals.StartupPath & "\Temp"
+            sDBPath = m_oLibGlobals.StartupPath & "/DB"
+            sTempPath = m_oLibGlobals.StartupPath & "/Temp"
 
             If Not Initialize(m_oLibGlobals.StartupPath, sDBPath, sTempPath) Then
                 _dispose("")
@@ -394,8 +394,8 @@ Namespace [Lib]
             Dim sDBPath As String
             Dim sTempPath As String
 
-            sDBPath = m_oLibGlobals.StartupPath & "\DB"
-            sTempPath = m_oLibGlobals.StartupPath & "\Temp"
+            sDBPath = m_oLibGlobals.StartupPath & "/DB"
+            sTempPath = m_oLibGlobals.StartupPath & "/Temp"
 
             If Not Initialize(m_oLibGlobals.StartupPath, sDBPath, sTempPath) Then
                 _dispose("")

@@ -457,7 +457,7 @@ ByVal bUseSFS As Boolean _
 
                                     Dim ProcessingResultdebugFileName As String = m_oLibGlobals.StartupPath & LogsFolder
 
-                                    ProcessingResultdebugFileName &= "\" & Path.GetFileNameWithoutExtension(sProcessFile) & ".log"
+                                    ProcessingResultdebugFileName &= "/" & Path.GetFileNameWithoutExtension(sProcessFile) & ".log"
 
                                     'Ok write to logfile
 

@@ -450,8 +450,8 @@ Namespace [Lib]
             End If
 
             If Not Initialize(m_oLibGlobals.StartupPath, _
-                              m_oLibGlobals.StartupPath & "\DB", _
-                              m_oLibGlobals.StartupPath & "\Temp") Then
+                              m_oLibGlobals.StartupPath & "/DB", _
+                              m_oLibGlobals.StartupPath & "/Temp") Then
                 _dispose("")
                 Throw New Wrapper.OcrEngineNotInitializedException("OCR Engine Initialization failed")
             End If

@@ -411,8 +411,8 @@ Namespace [Lib]
 				_dispose("")
 				Throw New OcrEngineNotInitializedException("Could not activate OCR Engine")
 			End If
-			Dim DBPath As String = m_oLibGlobals.StartupPath + "\DB"
-			Dim TempFolder As String = m_oLibGlobals.StartupPath + "\Temp"
+			Dim DBPath As String = m_oLibGlobals.StartupPath + "/DB"
+			Dim TempFolder As String = m_oLibGlobals.StartupPath + "/Temp"
 			If Not Initialize(m_oLibGlobals.StartupPath, DBPath, TempFolder) Then
 				_dispose("")
 				Throw New OcrEngineNotInitializedException("OCR Engine Initialization failed")

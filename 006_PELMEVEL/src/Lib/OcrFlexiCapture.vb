@@ -85,12 +85,12 @@ Public Class OcrFlexiCapture
     Private Sub InitializeProcessing()
         ' The error folder always lives under the application startup path, whatever root path was
         ' given.
-        Dim oErrPath As String = System.Windows.Forms.Application.StartupPath + "\OCRError"
+        Dim oErrPath As String = System.Windows.Forms.Application.StartupPath + "/OCRError"
         If Not System.IO.Directory.Exists(oErrPath) Then
             System.IO.Directory.CreateDirectory(oErrPath)
         End If
 
-        Dim oAddLayoutPath As String = m_strRootPath + "\AdditionalSupplier"
+        Dim oAddLayoutPath As String = m_strRootPath + "/AdditionalSupplier"
         If Not System.IO.Directory.Exists(oAddLayoutPath) Then
             System.IO.Directory.CreateDirectory(oAddLayoutPath)
         End If
@@ -117,7 +117,7 @@ Public Class OcrFlexiCapture
         ' sTempPath.
         imgMgr.Dispose()
         ' A relative project path, always the SEA layout here.
-        Dim sProjectPath As String = "Layouts\SEA.fcproj"
+        Dim sProjectPath As String = "Layouts/SEA.fcproj"
         Return ExportImagesToXML(sProjectPath, ImageFiles, sTempPath)
     End Function
 

@@ -354,7 +354,7 @@ Namespace OrderMatching
                     Dim sp_words() As String = {"~:~:~"}
 
                     ' Named apart from the <name>.xml results file written below.
-                    Dim ss As StreamWriter = New StreamWriter(sBatchPath + "\" + "ordermatching _" + oDoc.DocumentName + ".xml")
+                    Dim ss As StreamWriter = New StreamWriter(sBatchPath + "/" + "ordermatching _" + oDoc.DocumentName + ".xml")
                     ''*********************创建xml文件***********************
                     Dim x As New XmlSerializer(GetType(System.String))
                     Dim content As String = vbCrLf
@@ -438,12 +438,12 @@ Namespace OrderMatching
                 Dim iEngine As New ImageEngine(g_sLicenseKey)
                 ' Written as <name>.pdf in sBatchPath, the file uploaded below when CreateIndex is
                 ' set.
-                iEngine.CreateArchivePDF(iAryList, procResults.DocumentPages, sBatchPath & "\" & oDoc.DocumentName & ".pdf")
+                iEngine.CreateArchivePDF(iAryList, procResults.DocumentPages, sBatchPath & "/" & oDoc.DocumentName & ".pdf")
                 iEngine.Dispose()
             End If
 
             ' Creates a StreamWriter to write with. Creates a new file. 
-            Dim xmlWriter As StreamWriter = New StreamWriter(sBatchPath & "\" & oDoc.DocumentName & ".xml")
+            Dim xmlWriter As StreamWriter = New StreamWriter(sBatchPath & "/" & oDoc.DocumentName & ".xml")
             ''*********************创建xml文件***********************
             Dim x1 As New XmlSerializer(GetType(OcrEngineDocProcessingResults))
             x1.Serialize(xmlWriter, procResults)
@@ -451,8 +451,8 @@ Namespace OrderMatching
 
             If sExportType = "CSV" Then
                 Dim xmlDS1 As New DataSet
-                xmlDS1.ReadXml(sBatchPath & "\" & oDoc.DocumentName & ".xml")
-                DataSetToCSV(xmlDS1, sBatchPath & "\" & oDoc.DocumentName & ".xml", sBatchPath & "\" & oDoc.DocumentName & ".csv")
+                xmlDS1.ReadXml(sBatchPath & "/" & oDoc.DocumentName & ".xml")
+                DataSetToCSV(xmlDS1, sBatchPath & "/" & oDoc.DocumentName & ".xml", sBatchPath & "/" & oDoc.DocumentName & ".csv")
             End If
 
             ''************************创建完成***********************************
@@ -466,13 +466,13 @@ Namespace OrderMatching
                 ' files. With CreateIndex only the archive PDF is uploaded.
                 If CreateIndex = False Then
                     If ExportFileType = 0 Then
-                        spStuff.UploadFile(SP_Info(0), SP_Info(1), SP_Info(4), SP_Info(2), SP_Info(3), sBatchPath + "\" & oDoc.DocumentName & ".tif", Nothing)
+                        spStuff.UploadFile(SP_Info(0), SP_Info(1), SP_Info(4), SP_Info(2), SP_Info(3), sBatchPath + "/" & oDoc.DocumentName & ".tif", Nothing)
                     Else
-                        spStuff.UploadFile(SP_Info(0), SP_Info(1), SP_Info(4), SP_Info(2), SP_Info(3), sBatchPath + "\" & oDoc.DocumentName & ".pdf", Nothing)
+                        spStuff.UploadFile(SP_Info(0), SP_Info(1), SP_Info(4), SP_Info(2), SP_Info(3), sBatchPath + "/" & oDoc.DocumentName & ".pdf", Nothing)
                     End If
-                    spStuff.UploadFile(SP_Info(0), SP_Info(1), SP_Info(4), SP_Info(2), SP_Info(3), sBatchPath + "\" & oDoc.DocumentName & ".xml", Nothing)
+                    spStuff.UploadFile(SP_Info(0), SP_Info(1), SP_Info(4), SP_Info(2), SP_Info(3), sBatchPath + "/" & oDoc.DocumentName & ".xml", Nothing)
                 Else
-                    spStuff.UploadFile(SP_Info(0), SP_Info(1), SP_Info(4), SP_Info(2), SP_Info(3), sBatchPath + "\" & oDoc.DocumentName & ".pdf", Nothing)
+                    spStuff.UploadFile(SP_Info(0), SP_Info(1), SP_Info(4), SP_Info(2), SP_Info(3), sBatchPath + "/" & oDoc.DocumentName & ".pdf", Nothing)
                 End If
             End If
         End Sub

@@ -817,7 +817,7 @@ Namespace TrainerLib
                         ' An invalid one-character pattern, such as "*" or "(", is retried escaped
                         ' with a backslash; longer invalid patterns are skipped.
                         If pattern.Length = 1 Then
-                            regexMatch = Regex.Match(value, "\" & pattern, RegexOptions.IgnoreCase)
+                            regexMatch = Regex.Match(value, "/" & pattern, RegexOptions.IgnoreCase)
                             If (regexMatch.Value = "") = False Then Return True
                         End If
                     End Try

@@ -21,7 +21,7 @@ Namespace Util
             If Not Directory.Exists(Wrapper.OcrWrapperGlobals.g_strOcrTempPath) Then
                 Directory.CreateDirectory(Wrapper.OcrWrapperGlobals.g_strOcrTempPath)
             End If
-            Dim strFodler As String = Wrapper.OcrWrapperGlobals.g_strOcrTempPath & "\"
+            Dim strFodler As String = Wrapper.OcrWrapperGlobals.g_strOcrTempPath & "/"
             ' Only files directly in the folder are listed; subfolders are left alone.
             Dim entries As String() = Directory.GetFiles(strFodler, "*")
             'Delete Files

@@ -188,7 +188,7 @@ Namespace Util
 #End Region
 
 		Public Function OpenOCRCharacterConversionXML(ByVal oGlobals As PELMEVEL.Engine.OcrLibGlobals) As PELMEVEL.Engine.DocEngine.Classes.OCRCharacterConversion
-			Dim sFile As String = oGlobals.StartupPath & "\DB\OCRCharacterConversion.xml"
+			Dim sFile As String = oGlobals.StartupPath & "/DB/OCRCharacterConversion.xml"
 			Dim ocrCharacterConversion As PELMEVEL.Engine.DocEngine.Classes.OCRCharacterConversion
 			ocrCharacterConversion = CType(PELMEVEL.Xml.XmlUtil.XmlToFromFile(sFile, GetType(PELMEVEL.Engine.DocEngine.Classes.OCRCharacterConversion)), PELMEVEL.Engine.DocEngine.Classes.OCRCharacterConversion)
 			Return ocrCharacterConversion

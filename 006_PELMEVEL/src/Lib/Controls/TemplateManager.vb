@@ -160,7 +160,7 @@ Public MustInherit Class TemplateManager
 
                     Dim foldername As String = strClientTemplateConfigPath
                     ' The backslash is added only when absent, so it is never doubled.
-                    If Not foldername.EndsWith("\") Then foldername += "\"
+                    If Not foldername.EndsWith("/") Then foldername += "/"
                     Dim pattern As String = "*.xml"
                     ' With a three-letter extension pattern, GetFiles also matches longer
                     ' extensions that begin with .xml. The order of the returned files is not
