@@ -397,10 +397,11 @@ Namespace DocumentLib
                     IO.File.Move(oDocPageList(0).ToString, sOcrFile)
                 End If
             Else
-                ' Only the first pending page file is moved, under a .PDF name. File.Move does not
-                ' convert its content.
+                ' The pending pages become one PDF.
                 sOcrFile = sOcrFile.Replace(".TIF", ".PDF")
-                IO.File.Move(oDocPageList(0).ToString, sOcrFile)
+                Dim imgEngine As New ImageEngine(PELMEVEL.Engine.OcrLibGlobals.g_sLicenseKey)
+                imgEngine.CreatePDF(oDocPageList, Nothing, sOcrFile)
+                imgEngine.Dispose()
             End If
 
             ''' Clear cac bien tam

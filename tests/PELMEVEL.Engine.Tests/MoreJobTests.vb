@@ -1,0 +1,99 @@
+Imports System.Drawing
+Imports System.Drawing.Imaging
+Imports System.IO
+Imports System.Windows.Forms
+Imports PELMEVEL.Wrapper
+Imports Xunit
+
+' Template, batch splitting and page viewer jobs.
+Public Class MoreJobTests
+
+    Private ReadOnly m_sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_sSamples As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "samples")
+
+    Public Sub New()
+        Directory.CreateDirectory(m_sDir)
+    End Sub
+
+    Private Function MakePage(ByVal sName As String, ByVal ParamArray lines() As String) As String
+        Dim sFile As String = Path.Combine(m_sDir, sName)
+        Using bmp As New Bitmap(1400, 300, PixelFormat.Format24bppRgb)
+            bmp.SetResolution(300, 300)
+            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans", 36, GraphicsUnit.Pixel)
+                g.Clear(Color.White)
+                For i As Integer = 0 To lines.Length - 1
+                    g.DrawString(lines(i), f, Brushes.Black, 50, 60 + 100 * i)
+                Next
+            End Using
+            bmp.Save(sFile, ImageFormat.Tiff)
+        End Using
+        Return sFile
+    End Function
+
+    <Fact>
+    Public Sub J3_TemplateSavesAndLoadsBackAndReadsItsZones()
+        Dim doc As New PELMEVEL.TemplateManagement.OcrTemplateDocument()
+        doc.LoadFile(Path.Combine(m_sSamples, "invoice-template.xml"))
+        Dim sOut As String = Path.Combine(m_sDir, "out.xml")
+        doc.SaveToFile(sOut)
+        Dim doc2 As New PELMEVEL.TemplateManagement.OcrTemplateDocument()
+        doc2.LoadFile(sOut)
+        Assert.Equal(2, doc2.FieldRegions.Count)
+        Dim total As PELMEVEL.TemplateManagement.OcrTemplateFieldRegion = doc2.FieldRegions(1)
+        Assert.Equal("TotalAmount", total.RegionField.Name)
+        Assert.Equal(140, total.RegionLocation.Y)
+
+        ' Zonal reading, as the engine does behind its licence check.
+        Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY")
+        Dim pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.English, MakePage("tpl.tif", "INVOICE 2024-117", "Total amount EUR 1.234,56"))
+        Dim loc = total.RegionLocation
+        Assert.Equal("Total amount EUR 1.234,56", engine.LocateTextInPage(pages(0), New Rectangle(loc.X, loc.Y, loc.Width, loc.Height)))
+    End Sub
+
+    <Fact>
+    Public Sub J12_BlankPagesSplitTheBatch()
+        Dim sBlank As String = Path.Combine(m_sDir, "blank.tif")
+        Using bmp As New Bitmap(1400, 300)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.White)
+            End Using
+            bmp.Save(sBlank, ImageFormat.Tiff)
+        End Using
+        Dim sBatch As String = Path.Combine(m_sDir, "batch.tif")
+        Call New PELMEVEL.Util.TiffManager().JoinTiffImages(New ArrayList({sBlank, MakePage("a.tif", "Letter one"), MakePage("b.tif", "Letter one continued"), sBlank, MakePage("c.tif", "Letter two")}), sBatch, EncoderValue.CompressionLZW)
+        Dim files As New Specialized.StringCollection
+        files.Add(sBatch)
+        Dim sOut As String = Path.Combine(m_sDir, "out")
+        Directory.CreateDirectory(sOut)
+        Directory.CreateDirectory(Path.Combine(m_sDir, "tmp"))
+        Dim docs As DocFileInfoCollection = New PELMEVEL.DocumentLib.DocumentScanning("ANY-KEY").ProcessImages(files, Path.Combine(m_sDir, "tmp"), sOut, PELMEVEL.DocumentLib.DocumentScanning.SeperatorType.BlankPage)
+        Dim img As New PELMEVEL.Image.ImageEngine("ANY-KEY")
+        Assert.Equal(2, docs.Count)
+        Assert.Equal(2, img.GetNumberOfPages(docs(0).FileName))
+        Assert.Equal(1, img.GetNumberOfPages(docs(1).FileName))
+    End Sub
+
+    <Fact>
+    Public Sub J16_ViewerDrawsThePageAndTheFieldRectangles()
+        Dim box As New PELMEVEL.Lib.Controls.ScrollPictureBox("ANY-KEY", True)
+        box.Size = New Size(800, 400)
+        box.Image = Image.FromFile(MakePage("view.tif", "INVOICE 2024-117"))
+        box.PipeLine.AddDrawRectangle(New PELMEVEL.Lib.Drawing.DrawingRectangle With {
+            .ObjectId = "number", .Area = New Rectangle(40, 40, 500, 80), .OutlineColor = Color.Red, .OutlineThickness = 3,
+            .DrawType = PELMEVEL.Lib.Drawing.RectangleDrawType.Outline})
+        Using bmp As New Bitmap(800, 400)
+            box.DrawToBitmap(bmp, New Rectangle(0, 0, 800, 400))
+            Dim iRed As Integer = 0, iDark As Integer = 0
+            For y As Integer = 0 To 399 Step 2
+                For x As Integer = 0 To 799 Step 2
+                    Dim c As Color = bmp.GetPixel(x, y)
+                    If c.R > 200 AndAlso c.G < 60 AndAlso c.B < 60 Then iRed += 1
+                    If c.R < 60 AndAlso c.G < 60 AndAlso c.B < 60 Then iDark += 1
+                Next
+            Next
+            Assert.True(iRed > 50, "field rectangle not drawn")
+            Assert.True(iDark > 50, "page text not drawn")
+        End Using
+    End Sub
+
+End Class
