@@ -157,5 +157,20 @@ namespace Host
             foreach (DocFileInfo d in docs) Console.WriteLine(d.FileName + ": " + img.GetNumberOfPages(d.FileName) + " page(s)");
             return 0;
         }
+
+        /// <summary>engflexi EXPORT.xml SUPPLIER (J10, the XML half): a forms-capture export read into result tables
+        /// for the supplier's layout (the export file is consumed, so a copy is read).</summary>
+        static int Verb_engflexi(string[] args)
+        {
+            var copy = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".xml");
+            File.Copy(args[0], copy);
+            var results = new OcrEngineProcessingResults();
+            new OcrFlexiCapture(EngineKey).UpdateResultTableInfo(copy, Path.GetTempPath(), args[1], ref results);
+            foreach (OcrEngineResultField f in results.Fields) Console.WriteLine(f.Name + " = " + f.Value);
+            foreach (OcrEngineResultTable t in results.Tables)
+                foreach (OcrEngineResultTableRow r in t.Rows)
+                    Console.WriteLine("row " + r.Number + ": " + string.Join("; ", r.Fields.Cast<OcrEngineResultField>().Select(f => f.Name + "=" + f.Value)));
+            return 0;
+        }
     }
 }

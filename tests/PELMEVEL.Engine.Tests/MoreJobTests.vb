@@ -96,4 +96,22 @@ Public Class MoreJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub J10_FlexiCaptureExportBecomesResultTableForItsSupplier()
+        Dim sCopy As String = Path.Combine(m_sDir, "fc.xml")
+        File.Copy(Path.Combine(m_sSamples, "flexicapture-export.xml"), sCopy)
+        Dim results As New PELMEVEL.OcrResults.OcrEngineProcessingResults()
+        Call New PELMEVEL.Lib.OcrFlexiCapture("ANY-KEY").UpdateResultTableInfo(sCopy, m_sDir, "ACME", results)
+        Assert.Equal(1, results.Tables.Count)
+        Assert.Equal(2, results.Tables(0).Rows.Count)
+        ' A line without a unit price takes its line total as unit price.
+        Assert.Equal("2.50", CType(results.Tables(0).Rows(1).Fields.Find("Unit Price"), PELMEVEL.OcrResults.OcrEngineResultField).Value)
+        Assert.False(File.Exists(sCopy))
+
+        File.Copy(Path.Combine(m_sSamples, "flexicapture-export.xml"), sCopy)
+        Dim other As New PELMEVEL.OcrResults.OcrEngineProcessingResults()
+        Call New PELMEVEL.Lib.OcrFlexiCapture("ANY-KEY").UpdateResultTableInfo(sCopy, m_sDir, "OTHER", other)
+        Assert.Equal(0, other.Tables.Count)
+    End Sub
+
 End Class
