@@ -172,5 +172,20 @@ namespace Host
                     Console.WriteLine("row " + r.Number + ": " + string.Join("; ", r.Fields.Cast<OcrEngineResultField>().Select(f => f.Name + "=" + f.Value)));
             return 0;
         }
+
+        /// <summary>enginvoice IMAGE [DOSSIER] (J2): invoice field extraction on the recognised pages (ProcessText):
+        /// firm, number, date, totals, VAT and table lines as result fields and tables.</summary>
+        static int Verb_enginvoice(string[] args)
+        {
+            System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.ConsoleTraceListener(true));
+            var engine = new OcrEngine(EngineKey);
+            var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.English, args[0]);
+            var results = engine.ProcessText(pages, args.Length > 1 ? args[1] : "1", true, false);
+            foreach (OcrEngineResultField f in results.Fields) Console.WriteLine(f.Name + " = " + f.Value);
+            foreach (OcrEngineResultTable t in results.Tables)
+                foreach (OcrEngineResultTableRow r in t.Rows)
+                    Console.WriteLine(t.Name + " row " + r.Number + ": " + string.Join("; ", r.Fields.Cast<OcrEngineResultField>().Select(f => f.Name + "=" + f.Value)));
+            return 0;
+        }
     }
 }

@@ -17,7 +17,7 @@ Namespace InvoiceLib
 		''' <summary>
 		''' Items are keyed by Zipcode using exact, case-sensitive string equality.
 		''' </summary>
-		Private m_Objects As ArrayList
+		Private m_Objects As New ArrayList
 
 
 		''' <summary>

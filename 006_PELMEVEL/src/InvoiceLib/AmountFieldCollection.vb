@@ -8,7 +8,7 @@ Namespace InvoiceLib
 Friend Class AmountFieldCollection
       Implements IList, ICollection, IEnumerable
 
-      Private m_Objects As ArrayList
+      Private m_Objects As New ArrayList
 
       ''' <summary>
       ''' Returns Nothing when no field has this amount.

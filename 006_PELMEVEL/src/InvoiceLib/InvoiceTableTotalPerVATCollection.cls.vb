@@ -14,7 +14,7 @@ Namespace InvoiceLib
 ''' </summary>
 Friend Class InvoiceTableTotalPerVATCollection
   Implements System.Collections.IList
-  Private m_Objects As ArrayList 'ArrayList
+  Private m_Objects As New ArrayList 'ArrayList
 
   ''' <summary>
   ''' Scans from the end so the most recently added temporary line wins. Returns "" when there is

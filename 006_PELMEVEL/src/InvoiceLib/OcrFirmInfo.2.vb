@@ -866,7 +866,7 @@ Namespace InvoiceLib
 			End Set
 		End Property
 
-		Private m_Objects As ArrayList
+		Private m_Objects As New ArrayList
 
 		Public Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
 			m_Objects.RemoveAt(index)

@@ -140,7 +140,7 @@ Namespace InvoiceLib
 
     Friend Class InvoiceTableColumnCollection : Implements IList
 
-        Private m_Objects As ArrayList
+        Private m_Objects As New ArrayList
 
         Public Function Find(ByVal sValue As String) As InvoiceTableColumn
             For Each obInvoiceTable As InvoiceTableColumn In m_Objects

@@ -342,7 +342,7 @@ End Class
 Friend Class OcrEngineResultSuspectCharCollection
     Implements IList, ICollection, IEnumerable
 
-    Private m_Suspects As ArrayList
+    Private m_Suspects As New ArrayList
     Public ReadOnly Property IsReadOnly() As Boolean Implements System.Collections.IList.IsReadOnly
         Get
             Return m_Suspects.IsReadOnly
