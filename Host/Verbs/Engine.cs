@@ -187,5 +187,16 @@ namespace Host
                     Console.WriteLine(t.Name + " row " + r.Number + ": " + string.Join("; ", r.Fields.Cast<OcrEngineResultField>().Select(f => f.Name + "=" + f.Value)));
             return 0;
         }
+
+        /// <summary>engscan FOLDER (J14): the scan engine lists the scanners and scans into FOLDER; no scanner can be
+        /// reached here (TWAIN), so the list is empty and scanning reports that.</summary>
+        static int Verb_engscan(string[] args)
+        {
+            var scan = new PELMEVEL.Scan.ScanEngine(EngineKey, Defines.OcrEngineType.None);
+            Console.WriteLine("scanners: " + scan.GetScanners().Count);
+            try { scan.StartScanning(args[0], 300, false, ScanEngineBase.ScanPictureMode.BlackAndWhite); }
+            catch (InvalidOperationException e) { Console.WriteLine("scan: " + e.Message); }
+            return 0;
+        }
     }
 }

@@ -13,16 +13,16 @@ Namespace InvoiceLib
 		'------------------------------------
 		Private m_oType As AddressFieldType
 		Private m_rc As Rectangle
-		Private m_sName As String
-		Private m_sStreet As String
-		Private m_sZipCity As String
-		Private m_sZipcode As String
-		Private m_sVATNumber As String
-		Private m_sAccountNumber As String
-		Private m_sPhoneNumber As String
-		Private m_sClearingNumber As String
-		Private m_sKvkNumber As String
-		Private m_sInternet As String
+		Private m_sName As String = ""
+		Private m_sStreet As String = ""
+		Private m_sZipCity As String = ""
+		Private m_sZipcode As String = ""
+		Private m_sVATNumber As String = ""
+		Private m_sAccountNumber As String = ""
+		Private m_sPhoneNumber As String = ""
+		Private m_sClearingNumber As String = ""
+		Private m_sKvkNumber As String = ""
+		Private m_sInternet As String = ""
 
 		'------------------------------------
 		' Properites
