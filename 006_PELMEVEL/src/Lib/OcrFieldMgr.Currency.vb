@@ -38,17 +38,32 @@ Namespace [Lib]
             Return fld.Value <> ""
         End Function
 
-        ''' <summary>Adds the word's amount, if any, to oGlobals.CurrencyList with its page and line.</summary>
+        ''' <summary>
+        ''' Adds the word's amount, if any, to oGlobals.CurrencyList with its page and line; a plain number
+        ''' of the "Numeric List" formats goes to oGlobals.NumericList instead.
+        ''' </summary>
         Friend Function AddCurrencyInWord(ByVal oGlobals As OcrLibGlobals, ByVal obWord As OcrEngineRecognizedWord, ByVal iPageNumber As Integer, ByVal iLineNumber As Integer, ByVal bInTablePart As Boolean, ByVal bInTransferPart As Boolean) As Boolean
             Dim fld As New CalcNumberField
-            If Not ExistsCurrencyInWord(oGlobals, obWord, "", fld) Then Return False
+            Dim obList As CalcNumberFieldCollection
+            If ExistsCurrencyInWord(oGlobals, obWord, "", fld) Then
+                If oGlobals.CurrencyList Is Nothing Then oGlobals.CurrencyList = New CalcNumberFieldCollection
+                obList = oGlobals.CurrencyList
+            Else
+                Dim sNumber As String = ContainsFormat(oGlobals, obWord.RecognizedText, "Numeric List", 0, Nothing, False)
+                If sNumber = "" OrElse Not IsNumeric(sNumber, 100) Then Return False
+                fld.FieldType = CalcNumberField.FldType.Numeric
+                fld.Rectangle = obWord.RecognizedRectangle
+                fld.OCRSuspectPercentage = obWord.SuspectPercentage
+                fld.Value = sNumber
+                If oGlobals.NumericList Is Nothing Then oGlobals.NumericList = New CalcNumberFieldCollection
+                obList = oGlobals.NumericList
+            End If
             fld.PageNumber = iPageNumber
             fld.LineNumber = iLineNumber
             fld.IsInTablePart = bInTablePart
             fld.IsInTransferPart = bInTransferPart
-            If oGlobals.CurrencyList Is Nothing Then oGlobals.CurrencyList = New CalcNumberFieldCollection
-            oGlobals.CurrencyList.Add(fld)
-            Return True
+            obList.Add(fld)
+            Return obList Is oGlobals.CurrencyList
         End Function
 
         ''' <summary>
@@ -57,7 +72,7 @@ Namespace [Lib]
         ''' </summary>
         Friend Sub GetAllAmounts(ByVal oGlobals As OcrLibGlobals, ByVal obPages As OcrEngineDocumentPageCollection)
             oGlobals.CurrencyList = New CalcNumberFieldCollection
-            If oGlobals.NumericList Is Nothing Then oGlobals.NumericList = New CalcNumberFieldCollection
+            oGlobals.NumericList = New CalcNumberFieldCollection
             For iPage As Integer = 0 To obPages.Count - 1
                 Dim obPage As OcrEngineDocumentPage = obPages(iPage)
                 For iLine As Integer = 0 To obPage.Lines.Count - 1
