@@ -119,7 +119,9 @@ Namespace Wrapper
             Dim bTemp As Boolean
             Dim lst As List(Of String) = PageFiles(sFile, bTemp)
             For Each sPage As String In lst
-                oPages.Add(RecognizePage(sPage, sLang))
+                Dim oPage As OcrEngineDocumentPage = RecognizePage(sPage, sLang)
+                oPage.FileName = sFile
+                oPages.Add(oPage)
                 If bTemp Then File.Delete(sPage)
             Next
             Return oPages
