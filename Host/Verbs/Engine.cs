@@ -173,12 +173,15 @@ namespace Host
             return 0;
         }
 
-        /// <summary>enginvoice IMAGE [DOSSIER] (J2): invoice field extraction on the recognised pages (ProcessText):
-        /// firm, number, date, totals, VAT and table lines as result fields and tables.</summary>
+        /// <summary>enginvoice IMAGE [DOSSIER] [VATRATES] (J2): invoice field extraction on the recognised pages (ProcessText):
+        /// firm, number, date, totals, VAT and table lines as result fields and tables. The host's part: the dossier's
+        /// VAT rates (VATRATES, comma-separated, default 21,9,0) answer the engine's dossier event.</summary>
         static int Verb_enginvoice(string[] args)
         {
             System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.ConsoleTraceListener(true));
             var engine = new OcrEngine(EngineKey);
+            var rates = (args.Length > 2 ? args[2] : "21,9,0").Split(',').Select(r => (object)double.Parse(r, System.Globalization.CultureInfo.InvariantCulture)).ToArray();
+            engine.InvoiceFirm.OcrLibDossier += (s, e) => e.VATPercentages = new ArrayList(rates);
             var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.English, args[0]);
             var results = engine.ProcessText(pages, args.Length > 1 ? args[1] : "1", true, false);
             foreach (OcrEngineResultField f in results.Fields) Console.WriteLine(f.Name + " = " + f.Value);

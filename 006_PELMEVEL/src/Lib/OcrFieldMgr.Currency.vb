@@ -67,7 +67,7 @@ Namespace [Lib]
         End Function
 
         ''' <summary>
-        ''' Collects the amounts of every page (pages and lines from 1) into oGlobals.CurrencyList,
+        ''' Collects the amounts of every page (page and line indexes from 0, as callers index obPages(p).Lines(l)) into oGlobals.CurrencyList,
         ''' marking those inside the page's table or transfer-form rectangle.
         ''' </summary>
         Friend Sub GetAllAmounts(ByVal oGlobals As OcrLibGlobals, ByVal obPages As OcrEngineDocumentPageCollection)
@@ -77,7 +77,7 @@ Namespace [Lib]
                 Dim obPage As OcrEngineDocumentPage = obPages(iPage)
                 For iLine As Integer = 0 To obPage.Lines.Count - 1
                     For Each obWord As OcrEngineRecognizedWord In obPage.Lines(iLine).Words
-                        AddCurrencyInWord(oGlobals, obWord, iPage + 1, iLine + 1, _
+                        AddCurrencyInWord(oGlobals, obWord, iPage, iLine, _
                             Not obPage.RecognizedTableRectangle.IsEmpty AndAlso obPage.RecognizedTableRectangle.IntersectsWith(obWord.RecognizedRectangle), _
                             Not obPage.RecognizedTransferFormRectangle.IsEmpty AndAlso obPage.RecognizedTransferFormRectangle.IntersectsWith(obWord.RecognizedRectangle))
                     Next
@@ -96,8 +96,8 @@ Namespace [Lib]
                     For Each obWord As OcrEngineRecognizedWord In obLines(iLine).Words
                         Dim fld As New CalcNumberField
                         If ExistsPercInWord(oGlobals, obWord, obLines, iLine, fld, VATPercentages) Then
-                            fld.PageNumber = iPage + 1
-                            fld.LineNumber = iLine + 1
+                            fld.PageNumber = iPage
+                            fld.LineNumber = iLine
                             oGlobals.PercentageList.Add(fld)
                         End If
                     Next

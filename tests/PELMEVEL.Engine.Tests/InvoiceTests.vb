@@ -1,0 +1,92 @@
+Imports System.Drawing
+Imports System.Drawing.Imaging
+Imports System.IO
+Imports PELMEVEL.OcrResults
+Imports PELMEVEL.Wrapper
+Imports Xunit
+
+' Invoice field extraction (J2) and the rules it rests on: totals and VAT checks, OCR character correction.
+Public Class InvoiceTests
+
+    Private ReadOnly m_sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))
+
+    Private Shared ReadOnly s_Invoice As String() = {
+        "Bakkerij De Molen BV", "Kerkstraat 12", "1012 AB Amsterdam", "", "FACTUUR", "",
+        "Factuurnummer: 2024-0117", "Factuurdatum: 05-03-2024", "",
+        "Omschrijving        Aantal  Prijs   Bedrag",
+        "Brood wit              10    2,50    25,00",
+        "Croissant              20    1,25    25,00", "",
+        "Subtotaal                            50,00",
+        "BTW 21%                              10,50",
+        "Totaal                               60,50"}
+
+    ' The engine as a host drives it, rooted where DB/ is: the dossier's VAT rates answer the dossier event.
+    Private Shared Function NewEngine() As PELMEVEL.Lib.OcrEngine
+        Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
+        AddHandler engine.InvoiceFirm.OcrLibDossier, Sub(s, e) e.VATPercentages = New ArrayList From {21.0, 9.0, 0.0}
+        Return engine
+    End Function
+
+    Private Shared Function Field(ByVal results As OcrEngineProcessingResults, ByVal sName As String) As String
+        Return CType(results.Fields.Find(sName), OcrEngineResultField).Value
+    End Function
+
+    Private Shared Function TextInvoice(ByVal ParamArray lines() As String) As OcrEngineProcessingResults
+        Dim engine As PELMEVEL.Lib.OcrEngine = NewEngine()
+        Return engine.ProcessText(engine.CreateTxtDigitalDocument(String.Join(vbLf, lines)), "1", True, False)
+    End Function
+
+    <Fact>
+    Public Sub J2_InvoiceImageGivesNumberDateAndTotals()
+        Directory.CreateDirectory(m_sDir)
+        Dim sFile As String = Path.Combine(m_sDir, "invoice.tif")
+        Using bmp As New Bitmap(1700, 1900, PixelFormat.Format24bppRgb)
+            bmp.SetResolution(200, 200)
+            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans Mono", 34, GraphicsUnit.Pixel)
+                g.Clear(Color.White)
+                For i As Integer = 0 To s_Invoice.Length - 1
+                    g.DrawString(s_Invoice(i), f, Brushes.Black, 120, 120 + 55 * i)
+                Next
+            End Using
+            bmp.Save(sFile, ImageFormat.Tiff)
+        End Using
+
+        Dim engine As PELMEVEL.Lib.OcrEngine = NewEngine()
+        Dim pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, sFile)
+        Dim results As OcrEngineProcessingResults = engine.ProcessText(pages, "1", True, False)
+
+        Assert.Equal("2024-0117", Field(results, "Invoice Number"))
+        Assert.Equal("05-03-2024", Field(results, "Invoice Date"))
+        Assert.Equal(50D, Decimal.Parse(Field(results, "Total Amount (VAT excl.)")))
+        Assert.Equal(10.5D, Decimal.Parse(Field(results, "Total VAT")))
+        Assert.Equal(60.5D, Decimal.Parse(Field(results, "Total Amount")))
+    End Sub
+
+    <Fact>
+    Public Sub VatAmountFollowsNetTotalAndRateWhenMisreadOrMissing()
+        ' A VAT line that does not fit net + VAT = total at a dossier rate is not taken.
+        Dim misread = TextInvoice(s_Invoice.Select(Function(l) l.Replace("10,50", "12,00")).ToArray())
+        Assert.Equal(10.5D, Decimal.Parse(Field(misread, "Total VAT")))
+        Assert.Equal(60.5D, Decimal.Parse(Field(misread, "Total Amount")))
+
+        ' Without a VAT line the VAT amount is the difference of the totals.
+        Dim missing = TextInvoice(s_Invoice.Where(Function(l) Not l.StartsWith("BTW")).ToArray())
+        Assert.Equal(10.5D, Decimal.Parse(Field(missing, "Total VAT")))
+        Assert.Equal(50D, Decimal.Parse(Field(missing, "Total Amount (VAT excl.)")))
+    End Sub
+
+    <Fact>
+    Public Sub OcrCharacterCorrectionUsesTheShippedMapping()
+        Dim oGlobals As New PELMEVEL.Engine.OcrLibGlobals(False) With {.StartupPath = AppDomain.CurrentDomain.BaseDirectory}
+        Dim util As New PELMEVEL.Util.DbUtil()
+        Dim conversion = util.OpenOCRCharacterConversionXML(oGlobals)
+        Assert.Equal("10.554,87", util.CorrectNumericValue(conversion, "1O.5S4,B7"))
+        Assert.Equal("0123", util.CorrectNumericValue(conversion, "OlZ3"))
+
+        ' A mapping entry without "::" is reported as a mapping fault.
+        conversion.ValueToBeReplaced = {"O"}
+        Dim ex = Assert.Throws(Of Exception)(Function() util.CorrectNumericValue(conversion, "1O"))
+        Assert.Contains("OCRCharacterConversion.xml", ex.Message)
+    End Sub
+
+End Class
