@@ -12,12 +12,10 @@ namespace XMultiViewer
 {
     public partial class XViewer : Form
     {
-        [System.Runtime.InteropServices.DllImport("user32")]
-        static extern bool GetWindowPlacement(IntPtr handle, ref WindowPlacement wp);
-        [System.Runtime.InteropServices.DllImport("user32")]
-        static extern bool SetWindowPlacement(IntPtr handle, ref WindowPlacement lwp);
-        [System.Runtime.InteropServices.DllImport("user32")]
-        static extern int GetForegroundWindow();
+        // user32 is not there on Mono: the managed User32 stands in for it.
+        static bool GetWindowPlacement(IntPtr handle, ref WindowPlacement wp) => User32.GetWindowPlacement(handle, ref wp);
+        static bool SetWindowPlacement(IntPtr handle, ref WindowPlacement lwp) => User32.SetWindowPlacement(handle, ref lwp);
+        static int GetForegroundWindow() => User32.GetForegroundWindow();
 
        
         PDFWrapper _PdfDoc;

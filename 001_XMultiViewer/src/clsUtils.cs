@@ -449,7 +449,9 @@ namespace XMultiViewer
                         // A GUID in each temporary name keeps the frame files from colliding with
                         // each other or with earlier runs.
                         name = originalNameFileName + Guid.NewGuid() + originalExtensionFile;
-                        image.Save(name, ImageFormat.Tiff);
+                        // The active frame is copied out and saved alone: libgdiplus (Mono) crashes
+                        // saving a multi-frame image.
+                        using (var frame = new System.Drawing.Bitmap(image)) frame.Save(name, ImageFormat.Tiff);
                         fileNamesList.Add(name);
                     }
                 }

@@ -738,6 +738,7 @@ namespace MultiViewer
         {
             try
             {
+                if (_Utils == null) return;
                 _Utils.RecalcPageLocation(ref _PictureBox);
             }
             catch (UnexpectedViewException ex)
@@ -1185,14 +1186,12 @@ namespace MultiViewer
 
         #region Call dll
 
-        [DllImport("user32")]
-        private static extern bool GetWindowPlacement(IntPtr handle, ref WindowPlacement wp);
+        // user32 is not there on Mono: 001's managed User32 stands in for it.
+        private static bool GetWindowPlacement(IntPtr handle, ref WindowPlacement wp) => User32.GetWindowPlacement(handle, ref wp);
 
-        [DllImport("user32")]
-        private static extern bool SetWindowPlacement(IntPtr handle, ref WindowPlacement lwp);
+        private static bool SetWindowPlacement(IntPtr handle, ref WindowPlacement lwp) => User32.SetWindowPlacement(handle, ref lwp);
 
-        [DllImport("user32")]
-        private static extern int GetForegroundWindow();
+        private static int GetForegroundWindow() => User32.GetForegroundWindow();
 
         #endregion
 

@@ -16,6 +16,16 @@ namespace Host
             return viewer.InError ? 1 : 0;
         }
 
+        /// <summary>multiview [--lang=fr|nl|en] FILE...: part 002's MultiView on the files (product 0).</summary>
+        static int Verb_multiview(string[] args)
+        {
+            var viewer = new MultiViewer.MultiView(ViewerLanguage(ref args), 0) { ViewFileName = true };
+            foreach (var file in args) viewer.AddFile(file);
+            Application.Run(viewer);
+            if (viewer.Error != "") Console.Error.WriteLine(viewer.Error);
+            return viewer.Error == "" ? 0 : 1;
+        }
+
         static int ViewerLanguage(ref string[] args)
         {
             var option = args.FirstOrDefault(a => a.StartsWith("--lang="));
