@@ -191,6 +191,28 @@ namespace Host
             return 0;
         }
 
+        /// <summary>engpageinfo IMAGE [OWNERVAT] [VATNUMBER=FIRMID,NAME ...] (J8): supplier and invoice information of one
+        /// recognised page (DocComparePages.ProcessDocPages.FindInvoiceInfo). The host's part: the dossier owner's VAT
+        /// number answers the dossier event; the firm event is answered from the VATNUMBER=FIRMID,NAME pairs.</summary>
+        static int Verb_engpageinfo(string[] args)
+        {
+            var engine = new OcrEngine(EngineKey);
+            var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, args[0]);
+            var firms = args.Skip(2).Select(a => a.Split('=')).ToDictionary(a => a[0], a => a[1].Split(','), StringComparer.OrdinalIgnoreCase);
+            var info = new PELMEVEL.DocComparePages.ProcessDocPages();
+            info.OcrLibDossier += (s, e) => e.VATNumber = args.Length > 1 ? args[1] : "";
+            info.OcrLibFirm += (s, e) =>
+            {
+                string[] f;
+                if (e.VATNumber != "" && firms.TryGetValue(e.VATNumber, out f)) { e.FirmID = f[0]; e.FirmName = f[1]; e.FirmCount = 1; }
+            };
+            var results = new OcrEngineProcessingResults();
+            var firm = info.FindInvoiceInfo(Defines.DocumentLanguage.Dutch, pages[0], "1", ref results);
+            Console.WriteLine("firm: " + firm.ID + " " + firm.Name);
+            foreach (OcrEngineResultField f in results.Fields) Console.WriteLine(f.Name + " = " + f.Value);
+            return 0;
+        }
+
         /// <summary>engscan FOLDER (J14): the scan engine lists the scanners and scans into FOLDER; no scanner can be
         /// reached here (TWAIN), so the list is empty and scanning reports that.</summary>
         static int Verb_engscan(string[] args)

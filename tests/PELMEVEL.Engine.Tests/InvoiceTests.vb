@@ -76,6 +76,34 @@ Public Class InvoiceTests
     End Sub
 
     <Fact>
+    Public Sub J8_PageGivesSupplierByVatNumberAndInvoiceInfo()
+        Dim lines As New List(Of String)(s_Invoice)
+        lines.Insert(3, "BTW NL123456789B01")
+        Dim page = New PELMEVEL.Lib.OcrEngine().CreateTxtDigitalDocument(String.Join(vbLf, lines))(0)
+        Dim formats As New PELMEVEL.Engine.InvEngine.DB.TSearchFormat() With {.DataSetName = "tSearchDS"}
+        formats.ReadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DB", "TSearchFormat.xml"))
+
+        ' The host's part: search formats, the dossier owner's own VAT number and the firm lookup.
+        Dim info As New PELMEVEL.DocComparePages.ProcessDocPages()
+        AddHandler info.OcrLibSearch, Sub(s, e) e.SearchFormatDS = formats._TSearchFormat
+        AddHandler info.OcrLibDossier, Sub(s, e) e.VATNumber = "NL999999999B01"
+        Dim asked As New List(Of String)
+        AddHandler info.OcrLibFirm, Sub(s, e)
+                                        asked.Add(e.VATNumber)
+                                        If e.VATNumber = "nl123456789b01" Then e.FirmID = "4711" : e.FirmName = "Bakkerij De Molen BV" : e.FirmCount = 1
+                                    End Sub
+        Dim results As New OcrEngineProcessingResults()
+        Dim firm = info.FindInvoiceInfo(Defines.DocumentLanguage.Dutch, page, "1", results)
+
+        Assert.Equal({"nl123456789b01"}, asked)
+        Assert.Equal("4711", firm.ID)
+        Assert.Equal("Bakkerij De Molen BV", Field(results, "FirmName"))
+        Assert.Equal("nl123456789b01", Field(results, "VATNumber"))
+        Assert.Equal("2024-0117", Field(results, "Invoice Number"))
+        Assert.Equal("05/03/2024", Field(results, "Invoice Date"))
+    End Sub
+
+    <Fact>
     Public Sub OcrCharacterCorrectionUsesTheShippedMapping()
         Dim oGlobals As New PELMEVEL.Engine.OcrLibGlobals(False) With {.StartupPath = AppDomain.CurrentDomain.BaseDirectory}
         Dim util As New PELMEVEL.Util.DbUtil()
