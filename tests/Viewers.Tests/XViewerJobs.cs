@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.Drawing.Imaging;
+using System.Drawing.Printing;
 using System.IO;
 using System.Windows.Forms;
 using Microsoft.Win32;
@@ -159,6 +160,29 @@ public class XViewerJobs : IDisposable
         Assert.Equal(clsEnum.enumZoom.FitToWidth, Get<ToolStripComboBox>(again, "uxZoomDocument").SelectedItem);
     }
 
+    /// <summary>
+    /// The print job as far as Mono goes: the dialog's print-to-file settings reach printDocument1 and Print starts.
+    /// Mono prints through CUPS printers only, so with none installed Print stops at the paper size.
+    /// </summary>
+    [Fact]
+    public void PrintsTheImagePageToAFilePrinter()
+    {
+        string tiff = samples.Tiff();
+        var viewer = Open(2, tiff);
+        var asked = Answer(DialogResult.OK, dialog =>
+        {
+            var settings = Get<PrintDialog>(dialog, "owner").PrinterSettings;
+            settings.PrintToFile = true;
+            settings.PrintFileName = Path.Combine(samples.Dir, "page.ps");
+        });
+        var error = Record.Exception(() => Click(viewer, "uxPrint"));
+        Assert.StartsWith("Print|", asked());
+        var document = Get<PrintDocument>(viewer, "printDocument1");
+        Assert.Equal(tiff, document.DocumentName);
+        Assert.True(document.PrinterSettings.PrintToFile);
+        Assert.True(PrinterSettings.InstalledPrinters.Count > 0 ? error == null : error is InvalidPrinterException, error?.ToString());
+    }
+
     [Theory]
     [InlineData(0, "Premier document", "1 / 1 Page", "Vous êtes sur le point de supprimer la page.")]
     [InlineData(1, "Eerste document", "1 / 1 Pagina", "U staat op het punt om de pagina te verwijderen.")]
@@ -170,5 +194,36 @@ public class XViewerJobs : IDisposable
         Assert.Equal(first, Get<ToolStripItem>(viewer, "uxFirstDocument").Text);
         Assert.Equal(pages, Get<ToolStripItem>(viewer, "uxPagesCount").Text);
         Assert.StartsWith(confirm, clsTranslations.GetTranslatedString("IDS_CONFIRM_DELETE_PAGE"));
+    }
+
+    [Fact]
+    public void HandsUnreadableFilesToTheSystemAndMovesOn()
+    {
+        string broken = Path.Combine(samples.Dir, "broken.pdf");
+        File.WriteAllText(broken, "not a pdf");
+        var asked = Answer(DialogResult.OK);
+        var viewer = Open(2, Path.Combine(samples.Dir, "missing.png"), broken, samples.Png());
+        // Mono has no shell to open the file with, so the viewer says so and shows the next file.
+        Assert.Contains("The view document lost", asked());
+        Assert.Equal("2 / 2 Document | 1 / 1 Page", Counts(viewer));
+        Assert.True(Near(Color.Orange, Mean(Shown(viewer))));
+    }
+
+    [Theory]
+    [InlineData("a.TIFF", clsEnum.enumFileType.Tif)]
+    [InlineData("a.jpg", clsEnum.enumFileType.Tif)]
+    [InlineData("a.png", clsEnum.enumFileType.Tif)]
+    [InlineData("a.Pdf", clsEnum.enumFileType.Pdf)]
+    [InlineData("a.gif", clsEnum.enumFileType.Gif)]
+    [InlineData("a.xps", clsEnum.enumFileType.XPS)]
+    [InlineData("a.doc", clsEnum.enumFileType.Other)]
+    public void ChoosesTheWayToShowAFileByItsExtension(string name, clsEnum.enumFileType type) =>
+        Assert.Equal(type, new clsUtils().GetFileType(name));
+
+    [Fact]
+    public void UnknownTextsReadNotFound()
+    {
+        clsTranslations.InitializeTransalations();
+        Assert.Equal("NOT FOUND", clsTranslations.GetTranslatedString("IDS_NO_SUCH_TEXT"));
     }
 }
