@@ -213,6 +213,27 @@ namespace Host
             return 0;
         }
 
+        /// <summary>engsharepoint upload URL SITE LIBRARY FILE [ID=N FIELD=VALUE ...] | engsharepoint download URL SITE LIBRARY
+        /// NAME DIR (J15): SharePointEngine against a SharePoint server (stubs/SharePointServer on 127.0.0.1:8741 here;
+        /// uploads take the site under URL, e.g. http://127.0.0.1:8741/sites, downloads the server root). The metadata
+        /// pairs update the uploaded item (the first must be ID).</summary>
+        static int Verb_engsharepoint(string[] args)
+        {
+            System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.ConsoleTraceListener(true));
+            var sp = new PELMEVEL.Engine.SharePoint.SharePointEngine();
+            if (args[0] == "upload")
+            {
+                var meta = new PELMEVEL.Engine.SharePoint.MetaDataCollection();
+                foreach (var a in args.Skip(5))
+                    meta.Add(new PELMEVEL.Engine.SharePoint.MetaData { FieldName = a.Split('=')[0], FieldValue = a.Substring(a.IndexOf('=') + 1) });
+                Console.WriteLine("upload status: " + sp.UploadFile(args[1], args[2], args[3], "user", "password", args[4], meta.Count > 0 ? meta : null));
+                return 0;
+            }
+            Directory.CreateDirectory(args[5]);
+            Console.WriteLine("download: " + sp.DownloadFile(args[1], args[2], args[3], "", "user", "password", args[5], args[4]));
+            return 0;
+        }
+
         /// <summary>engscan FOLDER (J14): the scan engine lists the scanners and scans into FOLDER; no scanner can be
         /// reached here (TWAIN), so the list is empty and scanning reports that.</summary>
         static int Verb_engscan(string[] args)
