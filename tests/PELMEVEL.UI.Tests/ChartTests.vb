@@ -22,6 +22,7 @@ Public Class ChartTests
     <InlineData("PieChart3D")>
     <InlineData("XYLineChart2D")>
     <InlineData("XYLineChart3D")>
+    <InlineData("XYPointChart2D")>
     Public Sub ChartVerbRendersAPicture(ByVal type As String)
         Dim data = Csv("Region,Q1,Q2,Q3,Q4" & vbLf & "North,40,30,20,10" & vbLf & "South,25,25,25,25" & vbLf)
         Dim png = Path.ChangeExtension(data, ".png")

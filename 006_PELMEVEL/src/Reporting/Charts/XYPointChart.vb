@@ -381,6 +381,11 @@ Namespace Reporting.Charts
     End Sub
 
     Friend Overrides Sub RenderSeriesLegends()
+      ' Without Draw no legend rectangle was laid out, so there is nothing to draw into.
+      If Not SeriesLegends.Draw Then
+        Trace.Write("SeriesLegend Draw Options not set.")
+        Exit Sub
+      End If
       'Call the corresponding base class method depending upon the orientation 
       'of the legends
       Select Case Me.SeriesLegends.LegendAlignment
