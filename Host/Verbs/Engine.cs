@@ -234,6 +234,18 @@ namespace Host
             return 0;
         }
 
+        /// <summary>engbank IMAGE BANKTYPE (J5): a scanned bank statement to XML (OcrEngine.ProcessBankForms); BANKTYPE is
+        /// the scan document type (1 ABN AMRO, 2 ING, 3 Rabo, ... 10 KBC), whose statement layouts are read from
+        /// Users/&lt;bank&gt;/*.xml beside the program.</summary>
+        static int Verb_engbank(string[] args)
+        {
+            System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.ConsoleTraceListener(true));
+            var engine = new OcrEngine(EngineKey);
+            var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, args[0]);
+            Console.WriteLine(engine.ProcessBankForms(pages, args[0], int.Parse(args[1]), false));
+            return 0;
+        }
+
         /// <summary>engscan FOLDER (J14): the scan engine lists the scanners and scans into FOLDER; no scanner can be
         /// reached here (TWAIN), so the list is empty and scanning reports that.</summary>
         static int Verb_engscan(string[] args)

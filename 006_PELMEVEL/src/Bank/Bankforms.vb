@@ -544,7 +544,7 @@ Friend Class Bankforms
                                 If rowRectangles.Count >= 1 Then
                                     Dim previousItem As Rectangle = CType(rowRectangles(rowRectangles.Count - 1), Rectangle)
                                     If previousItem.Y + previousItem.Height > assembleRectangle.Y Then
-                                        previousItem.Y = assembleRectangle.Y - 5
+                                        previousItem.Height = assembleRectangle.Y - 5 - previousItem.Y
                                         rowRectangles(rowRectangles.Count - 1) = previousItem
                                     End If
                                 End If
@@ -570,7 +570,7 @@ Friend Class Bankforms
                                     If rowRectangles.Count >= 1 Then
                                         Dim previousItem As Rectangle = CType(rowRectangles(rowRectangles.Count - 1), Rectangle)
                                         If (previousItem.Y + previousItem.Height) > assembleRectangle.Y Then
-                                            previousItem.Y = assembleRectangle.Y - 5
+                                            previousItem.Height = assembleRectangle.Y - 5 - previousItem.Y
                                             rowRectangles(rowRectangles.Count - 1) = previousItem
                                         End If
                                     End If

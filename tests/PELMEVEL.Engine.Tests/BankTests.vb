@@ -1,0 +1,54 @@
+Imports System.Drawing
+Imports System.Drawing.Imaging
+Imports System.IO
+Imports System.Xml.Linq
+Imports PELMEVEL.Wrapper
+Imports Xunit
+
+' Bank statement forms to XML (J5): the statement layout of the bank (Users/ING/Statement.xml) read on a scanned page.
+Public Class BankTests
+
+    <Fact>
+    Public Sub J5_StatementPageBecomesXmlWithHeaderAndTransactions()
+        Dim lines As String() = {
+            "ING Bank N.V.", "REKENINGAFSCHRIFT", "Rekeningnummer 12.34.56.789", "Datum afschrift 31-03-2024",
+            "Vorig saldo 1.000,00", "",
+            "Datum      Omschrijving           Af       Bij",
+            "01-03-2024 Bakkerij De Molen BV   60,50",
+            "15-03-2024 Salaris Janssen                 2.500,00",
+            "28-03-2024 Huur april Woonstede   850,00", "",
+            "Nieuw saldo 2.589,50"}
+        Dim sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sDir)
+        Dim sFile As String = Path.Combine(sDir, "statement.tif")
+        Using bmp As New Bitmap(1700, 1000, PixelFormat.Format24bppRgb)
+            bmp.SetResolution(200, 200)
+            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans Mono", 30, GraphicsUnit.Pixel)
+                g.Clear(Color.White)
+                For i As Integer = 0 To lines.Length - 1
+                    g.DrawString(lines(i), f, Brushes.Black, 120, 90 + 36 * i)
+                Next
+            End Using
+            bmp.Save(sFile, ImageFormat.Tiff)
+        End Using
+
+        Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
+        Dim pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, sFile)
+        Dim statement As XElement = XElement.Parse(engine.ProcessBankForms(pages, sFile, 2, False))
+
+        Assert.Equal("ING", statement.Element("BankName").Value)
+        Assert.Equal("12.34.56.789", statement.Element("AccountNumber").Value)
+        Assert.Equal("2024-03-31T00:00:00", statement.Element("DateOfStatement").Value)
+        Assert.Equal(1000D, CDec(statement.Element("PreviousBalance").Value))
+        Assert.Equal(2589.5D, CDec(statement.Element("NewBalance").Value))
+        Dim rows = statement.Element("BankStatementLine").Elements("BankStatementLine").ToList()
+        Assert.Equal(3, rows.Count)
+        Assert.Equal("Salaris Janssen", rows(1).Element("Description").Value.Trim())
+        Assert.Equal("2024-03-15T00:00:00", rows(1).Element("TransactionDate").Value)
+        Assert.Equal("true", rows(1).Element("IsCredit").Value)
+        Assert.Equal(2500D, CDec(rows(1).Element("Amount").Value))
+        Assert.Equal("true", rows(2).Element("IsDebit").Value)
+        Assert.Equal(850D, Math.Abs(CDec(rows(2).Element("Amount").Value)))
+    End Sub
+
+End Class
