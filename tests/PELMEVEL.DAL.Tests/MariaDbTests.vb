@@ -50,6 +50,16 @@ Public Class MariaDbTests
     End Sub
 
     <Fact>
+    Public Sub ObjectJustCreatedCanBeUpdated()
+        Dim c = TestCustomer.Make("N1", "New")
+        c.Save()
+        c.Name = "Renamed"
+        c.Save()
+        Assert.Equal("Renamed", CType(m.FindId(c.CustomerId.Value), TestCustomer).Name.Value)
+        c.Delete()
+    End Sub
+
+    <Fact>
     Public Sub SaveWithoutRequiredFieldShowsValidationMessage()
         Dim c = TestCustomer.Make("V1", Nothing)
         Dim ex = Assert.Throws(Of BLLException)(Sub() c.Save())

@@ -51,6 +51,11 @@ Namespace DAL
 
       Next
       insert.Execute()
+
+      ' As after an update, the saved values become the originals the next update checks against
+      For Each item As BLL.FieldValue In fieldValues
+        item.OriginalValue = item.CurrentValue
+      Next
     End Sub
 
     Public Overridable Sub Read(ByVal metaObject As MetaData.MetaObject, ByVal fieldValues As BLL.FieldValueCollection, ByVal id As BLL.IOptionalValue)
