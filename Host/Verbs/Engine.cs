@@ -246,6 +246,45 @@ namespace Host
             return 0;
         }
 
+        /// <summary>engmatch ORDER.tif INVOICE.tif OUTDIR (J6): order matching. Both pages go through OcrEngine.ProcessMatching
+        /// (the order first, then the invoice, which asks for the comparison); the lines of each are read under their
+        /// column headings, and OUTDIR gets each page's results XML and "ordermatching _INVOICE.xml" with the
+        /// differences and the lines both hold.</summary>
+        static int Verb_engmatch(string[] args)
+        {
+            var engine = new OcrEngine(EngineKey);
+            Directory.CreateDirectory(args[2]);
+            Hashtable invoices = new Hashtable(), orders = new Hashtable(), infos = new Hashtable { { "iNumber", "" }, { "oNumber", "" }, { "tAmount", "" } };
+            for (int i = 0; i < 2; i++)
+            {
+                var doc = new PELMEVEL.DocumentLib.Document { DocumentName = Path.GetFileNameWithoutExtension(args[i]) };
+                var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, args[i]);
+                bool compare = i == 1;
+                engine.ProcessMatching(pages, args[i], doc, args[2], "", "XML", false, 0, false, ref invoices, ref orders, ref compare, ref infos, false);
+            }
+            Console.WriteLine($"orders {orders.Count}, invoices {invoices.Count}");
+            foreach (DictionaryEntry d in orders.Cast<DictionaryEntry>().Concat(invoices.Cast<DictionaryEntry>()))
+                foreach (DictionaryEntry line in (Hashtable)d.Value)
+                    Console.WriteLine($"{d.Key} line {line.Key}: " + string.Join("; ", ((System.Collections.Generic.List<string>)line.Value).Select(c => c.Replace("~:~:~", "="))));
+            foreach (var f in Directory.GetFiles(args[2], "ordermatching*")) Console.WriteLine(File.ReadAllText(f));
+            return 0;
+        }
+
+        /// <summary>engwages IMAGE [INDUSTRY] (J7): an ADP payroll report to wage records (Wages.ConvertADPPages). The report
+        /// layout is read from a keyword file whose name, like the column names, is one of the hidden strings, so the
+        /// conversion stops there (no records, error code -1).</summary>
+        static int Verb_engwages(string[] args)
+        {
+            var engine = new OcrEngine(EngineKey);
+            var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, args[0]);
+            var wages = new PELMEVEL.Wages.Wages();
+            string period = "", client = "";
+            int error = 0;
+            var records = wages.ConvertADPPages("1", args.Length > 1 ? int.Parse(args[1]) : 0, pages, ref period, ref client, args[0], ref error);
+            Console.WriteLine(records == null ? $"no wage records (error code {error}): the wages keyword file could not be read" : $"{records.Count} wage records, period {period}, client {client}");
+            return 0;
+        }
+
         /// <summary>engscan FOLDER (J14): the scan engine lists the scanners and scans into FOLDER; no scanner can be
         /// reached here (TWAIN), so the list is empty and scanning reports that.</summary>
         static int Verb_engscan(string[] args)

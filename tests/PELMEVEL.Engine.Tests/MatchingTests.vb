@@ -1,0 +1,55 @@
+Imports System.Drawing
+Imports System.Drawing.Imaging
+Imports System.IO
+Imports PELMEVEL.Wrapper
+Imports Xunit
+
+' Order matching (J6): an order page, then an invoice page that asks for the comparison.
+Public Class MatchingTests
+
+    Private Shared Function Page(ByVal engine As PELMEVEL.Lib.OcrEngine, ByVal sDir As String, ByVal sName As String, ByVal lines() As String) As PELMEVEL.OcrResults.OcrEngineDocumentPageCollection
+        Dim sFile As String = Path.Combine(sDir, sName & ".tif")
+        Using bmp As New Bitmap(1700, 600, PixelFormat.Format24bppRgb)
+            bmp.SetResolution(200, 200)
+            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans Mono", 30, GraphicsUnit.Pixel)
+                g.Clear(Color.White)
+                For i As Integer = 0 To lines.Length - 1
+                    g.DrawString(lines(i), f, Brushes.Black, 120, 90 + 36 * i)
+                Next
+            End Using
+            bmp.Save(sFile, ImageFormat.Tiff)
+        End Using
+        Return engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, sFile)
+    End Function
+
+    ' A page is taken for an invoice when "factuur" stands in its first five lines and it has more than five.
+    <Fact>
+    Public Sub J6_InvoiceLinesAreReadUnderTheirHeadingsAndCompared()
+        Dim sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sDir)
+        Dim order As String() = {"Bakkerij De Molen BV", "BESTELLING 4711", "",
+            "Artikel nr.  Beschrijving      Aantal eenheid", "1001         Brood             10 stuks", "1002         Croissant         20 stuks"}
+        Dim invoice As String() = {"Bakkerij De Molen BV", "FACTUUR 2024-0117", "Factuurnummer 2024-0117", "",
+            "Artikelnr  Omschrijving   Aantal  Totaal", "1001       Brood          10      25,00", "1004       Koffie         1       12,00"}
+
+        Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
+        Dim invoices As New Hashtable, orders As New Hashtable
+        Dim infos As New Hashtable From {{"iNumber", ""}, {"oNumber", ""}, {"tAmount", ""}}
+        Dim bCompare As Boolean = False
+        engine.ProcessMatching(Page(engine, sDir, "order", order), "", New PELMEVEL.DocumentLib.Document With {.DocumentName = "order"},
+                               sDir, "", "XML", False, 0, False, invoices, orders, bCompare, infos, False)
+        bCompare = True
+        engine.ProcessMatching(Page(engine, sDir, "invoice", invoice), "", New PELMEVEL.DocumentLib.Document With {.DocumentName = "invoice"},
+                               sDir, "", "XML", False, 0, False, invoices, orders, bCompare, infos, False)
+
+        Dim lines As Hashtable = CType(Assert.Single(invoices.Values.Cast(Of Object)()), Hashtable)
+        Dim cells = lines.Values.Cast(Of List(Of String)).SelectMany(Function(l) l).ToList()
+        Assert.Contains("artikelnr~:~:~1004", cells)
+        Assert.Contains("omschrijving~:~:~Koffie", cells)
+        Assert.Contains("totaal~:~:~12,00", cells)
+        Assert.False(bCompare)
+        Assert.True(File.Exists(Path.Combine(sDir, "ordermatching _invoice.xml")))
+        Assert.True(File.Exists(Path.Combine(sDir, "invoice.xml")))
+    End Sub
+
+End Class
