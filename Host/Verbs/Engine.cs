@@ -285,6 +285,51 @@ namespace Host
             return 0;
         }
 
+        /// <summary>engdocument IMAGE TYPE=SELECT[;SELECT...][!NOTSELECT[;NOTSELECT...]] ... TYPE.FIELD=KEYWORD ... (J4): document
+        /// typing and field search. The host's part: the candidate document types with their select/not-select keywords
+        /// answer the DocumentUtil event; the fields of each type and their keywords answer the keyword event. The engine's
+        /// licence check refuses the image run (ProcessDocumentPages); on the recognised pages the type is then found as
+        /// that run does it, and its fields are searched (ProcessDocument): the text block under each field's keyword.</summary>
+        static int Verb_engdocument(string[] args)
+        {
+            var engine = new OcrEngine(EngineKey);
+            var defs = args.Skip(1).Select(a => a.Split(new[] { '=' }, 2)).ToList();
+            var types = defs.Where(d => !d[0].Contains(".")).Select(d => new PELMEVEL.TrainerLib.DocumentType
+            { DocumentTypeId = d[0], SelectKeywords = d[1].Split('!')[0], NotSelectKeywords = d[1].Contains("!") ? d[1].Split('!')[1] : "", TemplateXmlFile = "" }).ToList();
+            engine.DocumentUtil.OcrLibDocument += (s, e) =>
+            {
+                if (e.ReadAll) types.ForEach(t => e.DocumentTypes.Add(t));
+                else e.DocumentType = types.First(t => t.DocumentTypeId.Equals(e.DocumentType.DocumentTypeId));
+            };
+            var fields = new PELMEVEL.Engine.DocEngine.DB.TKeyword().Tables[0];
+            var keywords = new PELMEVEL.Engine.DocEngine.DB.TSearchKeyword().Tables[0];
+            foreach (var d in defs.Where(d => d[0].Contains(".")).Select(d => new { Type = d[0].Split('.')[0], Field = d[0].Split('.')[1], Keyword = d[1] }))
+            {
+                var f = fields.NewRow();
+                f["Id"] = f["SeqNumber"] = fields.Rows.Count + 1; f["DocType"] = d.Type.ToLower(); f["FieldName"] = d.Field; f["IsHaveMultiValue"] = false;
+                fields.Rows.Add(f);
+                var k = keywords.NewRow();
+                k["DocType"] = d.Type; k["Language"] = "All"; k["FieldName"] = d.Field; k["Format"] = d.Keyword; k["Type"] = 4; k["Length"] = d.Keyword.Length; k["Words"] = 1; k["IsNumeric"] = false;
+                keywords.Rows.Add(k);
+            }
+            engine.OcrLibSearchKeyword += (s, e) => { e.KeywordDS = fields; e.SearchKeywordDS = keywords; };
+            try { engine.ProcessDocumentPages("", args[0]); }
+            catch (OcrEngineNotInitializedException e) { Console.WriteLine("licence: " + e.Message); }
+            var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.English, args[0]);
+            object typeId = "";
+            string template = "";
+            var typing = new OcrEngineProcessingResults();
+            if (!engine.DocumentUtil.FindDocumentTemplate(new PELMEVEL.Engine.OcrLibGlobals(false), pages, ref typeId, ref template, ref typing))
+            {
+                Console.WriteLine("document type: none");
+                return 1;
+            }
+            Console.WriteLine("document type: " + typeId);
+            var results = engine.ProcessDocument(pages, typeId.ToString(), args[0], false, false, false, new ArrayList(), "", false);
+            foreach (OcrEngineResultField f in results.Fields) Console.WriteLine(f.Name + " = " + f.Value);
+            return 0;
+        }
+
         /// <summary>engscan FOLDER (J14): the scan engine lists the scanners and scans into FOLDER; no scanner can be
         /// reached here (TWAIN), so the list is empty and scanning reports that.</summary>
         static int Verb_engscan(string[] args)

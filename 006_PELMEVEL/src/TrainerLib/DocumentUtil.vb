@@ -158,8 +158,8 @@ Namespace TrainerLib
                             spText = spText.Replace("|", "l")
                             spText = spText.Replace("[", "l")
                             spText = spText.Replace("]", "l")
-                            spText = spText.Replace(ChrW(110), "0")
-                            spText = spText.Replace(ChrW(37), "%")
+                            spText = spText.Replace(ChrW(&H13D), "0")
+                            spText = spText.Replace(ChrW(&HE014), "%")
                             spText = spText.Replace(ChrW(36), "3")
 
                             If objhelper.ContainsKeywords(spText, sKeyword, 20) Then
