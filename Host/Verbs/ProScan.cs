@@ -44,9 +44,9 @@ namespace Host
             try { engine = new ProSCANEngine(p); }
             catch (Talsatro.Software.ProSCAN.Exceptions.ExpectedProSCANException e)
             {
-                // The host shows the add-on's error dialog.
-                Console.WriteLine("error: " + e.Message);
-                Talsatro.Software.ProSCAN.Internal_Classes.clsException.ShowException(e);
+                // The error job shows it as the host does, in the add-on's error dialog.
+                Console.WriteLine("error: " + e.GetType().Name + ": " + e.Message);
+                if (job == "error") Talsatro.Software.ProSCAN.Internal_Classes.clsException.ShowException(e);
                 return 1;
             }
             using (engine)

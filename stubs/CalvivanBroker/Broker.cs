@@ -171,7 +171,7 @@ namespace CalvivanBroker
         static int Main(string[] args)
         {
             Func<string, string> opt = n => args.Where(a => a.StartsWith("--" + n + "=")).Select(a => a.Substring(n.Length + 3)).FirstOrDefault();
-            using (var b = new Broker(opt("dir"), int.Parse(opt("port") ?? "8731"), opt("user"), opt("password")))
+            using (var b = new Broker(opt("dir"), int.Parse(opt("port") ?? "8733"), opt("user"), opt("password")))
             {
                 b.Start();
                 Console.WriteLine("Calvivan broker stand-in at " + b.Url + " serving " + opt("dir"));

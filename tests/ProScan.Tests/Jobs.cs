@@ -1,0 +1,163 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Reflection;
+using System.Windows.Forms;
+using Mono.Data.Sqlite;
+using Talsatro.Software.ProSCAN;
+using Talsatro.Software.ProSCAN.Exceptions;
+using Xunit;
+
+namespace ProScan.Tests
+{
+    /// <summary>The jobs of part 004 through the Host verb `proscan`, on dossiers made from the sample.</summary>
+    [Collection("ProSCAN")]
+    public class Jobs
+    {
+        internal static readonly string Bin = AppDomain.CurrentDomain.BaseDirectory;
+        internal static readonly string Sample = Path.Combine(Bin, "proscan-sample");
+
+        /// <summary>Runs `mono Host.exe proscan ARGS` (the program's folder is this one, with the engine files) and
+        /// returns its exit code and what it printed.</summary>
+        internal static (int Code, string Output) Verb(params string[] args)
+        {
+            var psi = new System.Diagnostics.ProcessStartInfo("mono", "\"" + Path.Combine(Bin, "Host.exe") + "\" proscan " + string.Join(" ", args.Select(a => "\"" + a + "\"")))
+            { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
+            psi.EnvironmentVariables["MONO_IOMAP"] = "all";
+            using (var p = System.Diagnostics.Process.Start(psi))
+            {
+                var err = p.StandardError.ReadToEndAsync();
+                string output = p.StandardOutput.ReadToEnd();
+                if (!p.WaitForExit(240000)) { p.Kill(); throw new TimeoutException("proscan " + string.Join(" ", args)); }
+                return (p.ExitCode, output + err.Result);
+            }
+        }
+
+        /// <summary>A new sample dossier (Jet form DIR/001soc.mdb, SQL Server form DIR/PW0001SOC.db), data added after the sample's.</summary>
+        internal static string NewDossier(bool sql, string moreData = null)
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "proscan-" + Guid.NewGuid().ToString("N"));
+            string dossier = Path.Combine(dir, sql ? "PW0001SOC.db" : "001soc.mdb");
+            Verb("dossier", dossier, "--data=" + Path.Combine(Sample, "dossier-data.sql"));
+            if (moreData != null) Exec(dossier, moreData);
+            return dossier;
+        }
+
+        internal static void Exec(string file, string sql)
+        {
+            using (var c = new SqliteConnection("Data Source=" + file)) { c.Open(); using (var k = c.CreateCommand()) { k.CommandText = sql; k.ExecuteNonQuery(); } }
+        }
+
+        internal static object Scalar(string file, string sql)
+        {
+            using (var c = new SqliteConnection("Data Source=" + file)) { c.Open(); using (var k = c.CreateCommand()) { k.CommandText = sql; return k.ExecuteScalar(); } }
+        }
+
+        /// <summary>The broker stand-in on a free port of this machine, serving the batch files of dir.</summary>
+        internal static CalvivanBroker.Broker StartBroker(string dir)
+        {
+            var l = new TcpListener(IPAddress.Loopback, 0);
+            l.Start();
+            int port = ((IPEndPoint)l.LocalEndpoint).Port;
+            l.Stop();
+            var b = new CalvivanBroker.Broker(dir, port, "SAMPLEJV", "secret");
+            b.Start();
+            return b;
+        }
+
+        internal static (int Code, string Output) Fetch(string dossier, CalvivanBroker.Broker broker, string job = "fetch", params string[] more)
+        {
+            return Verb(new[] { job, dossier, "--broker=" + broker.Url, "--user=SAMPLEJV", "--password=secret" }.Concat(more).ToArray());
+        }
+
+        [Fact]
+        public void StartOnDossierChecksVersionAndYear()
+        {
+            string dossier = NewDossier(false);
+            Assert.Contains("engine started on dossier 1, year 1: initialized True", Verb("start", dossier).Output);
+            Assert.Contains("error: ExpectedParamException: Invalid AccountingYear 2", Verb("start", dossier, "--year=2").Output);
+            Exec(dossier, "UPDATE D_Version SET Build = 3000");
+            Assert.Contains("error: ExpectedParamException: This component can only be used for Jallavio version", Verb("start", dossier).Output);
+        }
+
+        [Fact]
+        public void FetchMakesProposalsAndStoresThem()
+        {
+            string dossier = NewDossier(true);
+            using (var broker = StartBroker(Path.Combine(Sample, "broker")))
+            {
+                string output = Fetch(dossier, broker).Output;
+                Assert.Contains("invoices processed 1, failed 0", output);
+                Assert.Contains("batch 1 invoice 1: firm PAPERCO, journal AAN, period 3, piece INV-2024-004, date 2024-03-12, total 121", output);
+                Assert.Contains("line Copy paper A4 80g: Debit 100 VAT 21% code A21 account 604000", output);
+                // The batch is in the dossier with its image and proposal, and the broker has it as exported.
+                Assert.Equal(1L, Scalar(dossier, "SELECT COUNT(*) FROM D_ProScan_Batch"));
+                Assert.Equal(1L, Scalar(dossier, "SELECT COUNT(*) FROM D_ProScan_InvoiceImage WHERE Processed = 1 AND length(file_bin) > 0 AND length(ResultSet) > 0"));
+                Assert.Contains("invoices processed 0, failed 0", Fetch(dossier, broker).Output);
+            }
+        }
+
+        [Fact]
+        public void ReprocessMakesTheProposalAgainFromTheStoredInvoice()
+        {
+            string dossier = NewDossier(true);
+            using (var broker = StartBroker(Path.Combine(Sample, "broker"))) Fetch(dossier, broker);
+            Exec(dossier, "UPDATE A_01_ProScanVatCodes SET VATCode = 'A21X' WHERE VATCode = 'A21'");
+            string output = Verb("reprocess", dossier, "--invoices=1").Output;
+            Assert.Contains("batch 1 invoice 1: firm PAPERCO, journal AAN, period 3", output);
+            Assert.Contains("VAT 21% code A21X account 604000", output);
+        }
+
+        [Fact]
+        public void ScanSplitsThePagesAndStoresTheBatchUpToTheEngineLicence()
+        {
+            string dossier = NewDossier(false);
+            // The wizard is pressed through; pages are split at the blank page and the batch row is written. Making
+            // each invoice's PDF needs the imaging engine, whose licence check refuses: the job stops there.
+            Assert.Contains("UnexpectedProSCANException: Error ProSCAN : Error converting Tiff To Pdf", Verb("scan", dossier, "--source=" + Path.Combine(Sample, "scanner"), "--auto").Output);
+            Assert.Equal("100|1|1", Scalar(dossier, "SELECT Type || '|' || BatchType || '|' || Accting FROM D_ProScan_Batch"));
+            string work = Directory.GetDirectories(Path.Combine(Path.GetDirectoryName(dossier), "ProSCAN", "Processing")).Single(d => Directory.GetFiles(d).Length > 0);
+            // Three pages, the second blank: two invoices of one page each.
+            var invoices = Directory.GetFiles(work).Where(f => !System.Text.RegularExpressions.Regex.IsMatch(f, @"\.\d{4}\.TIF$")).ToList();
+            Assert.Equal(2, invoices.Count);
+            foreach (string invoice in invoices)
+                using (var img = System.Drawing.Image.FromFile(invoice))
+                    Assert.Equal(1, img.GetFrameCount(System.Drawing.Imaging.FrameDimension.Page));
+        }
+
+        [Fact]
+        public void ExportToPdfIsRefusedByTheEngineLicence()
+        {
+            string dossier = NewDossier(false);
+            string tiff = Path.Combine(Path.GetDirectoryName(dossier), "invoice.tif");
+            File.Copy(Path.Combine(Sample, "scanner", "page1.tif"), tiff);
+            Assert.Contains("UnexpectedProSCANException: Error ProSCAN : Error converting Tiff To Pdf", Verb("export", dossier, "--tiff=" + tiff).Output);
+            Assert.False(File.Exists(Path.ChangeExtension(tiff, ".pdf")));
+        }
+
+        [Fact]
+        public void MissingParameterShowsTheErrorDialog()
+        {
+            // What the host does with the engine's parameter error: the add-on's error dialog with the message.
+            var p = new ProSCANEngineParameters { DBConnectType = enumDatabaseConnectionType.Access, JallavioDirectory = "/tmp/", JallavioDossierID = 1 };
+            var error = Assert.Throws<ExpectedParamException>(() => p.ValidateParameters());
+            string shown = null;
+            var timer = new Timer { Interval = 300 };
+            timer.Tick += (s, e) =>
+            {
+                var f = Application.OpenForms.OfType<Talsatro.Software.ProSCAN.UI.Error>().FirstOrDefault(x => x.Visible);
+                if (f == null) return;
+                timer.Stop();
+                shown = f.ErrorBox.Text;
+                f.btn3.PerformClick();
+            };
+            timer.Start();
+            if (Environment.GetEnvironmentVariable("TMP") == null) Environment.SetEnvironmentVariable("TMP", Path.GetTempPath());
+            Talsatro.Software.ProSCAN.Internal_Classes.clsException.ShowException(error);
+            Assert.Equal("Error ProSCAN -- Param :AccountingYear is missing", shown);
+        }
+    }
+}
