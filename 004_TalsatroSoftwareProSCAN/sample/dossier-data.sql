@@ -17,7 +17,7 @@ INSERT INTO A_NN_ProScanVatCodes (AcctType, JrnlType, JrnlSubType, VatRate, Acct
     (0, 2, 1, 0, '', 'A00', '604000'), (0, 2, 1, 0, '', 'A00D', '604000'),
     (0, 1, 1, 21, '', 'V21', '700000'), (0, 1, 1, 21, '', 'V21D', '700000'), (0, 1, 1, 6, '', 'V06', '700000'), (0, 1, 1, 6, '', 'V06D', '700000'),
     (0, 1, 1, 0, '', 'V00', '700000'), (0, 1, 1, 0, '', 'V00D', '700000'),
-    (20, 2, 1, 21, 'OFFICE%', 'A21O', '612000');
+    (20, 2, 1, 21, 'OFFICEPRO', 'A21F', '612000');
 INSERT INTO A_NN_CrcyRate (CrcyID, Rate) VALUES ('EUR', 1), ('USD', 1.08);
 INSERT INTO D_AcctGeneral (GeneralID, Name, VATCode) VALUES ('604000', 'Purchases of goods', 'A21'), ('612000', 'Office supplies', 'A21'), ('700000', 'Sales', 'V21');
 INSERT INTO D_AcctSupplier (SuppID, Company, InputID, VATCode, VATNum, VATFormat, DueDateID, BankNum, PhoneBusiness, URL, email, firm_special) VALUES
