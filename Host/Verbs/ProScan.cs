@@ -20,7 +20,8 @@ namespace Host
         ///             presses its Next button as a user would
         ///   reprocess make the invoice proposals again for stored invoice images (--invoices=ID,ID...)
         ///   verify    book the stored invoice image --invoice=ID into the year's waiting list (what the accounting
-        ///             program does with a proposal) and open the verification window on it
+        ///             program does with a proposal) and open the verification window on it; --auto takes the
+        ///             invoice's firm through ADD INFO as a user would and closes the window
         ///   export    export a TIFF file (--tiff=FILE) to PDF
         ///   error     start the engine without an accounting year: the error dialog on the missing parameter
         /// </summary>
@@ -80,7 +81,18 @@ namespace Host
                     RunSql(dossier, "INSERT INTO A_" + p.AccountingYear.ToString("00") + "_WaitingHistoric (RecordID, DocType, PDFFile, OCR_Result)"
                         + " SELECT ID, 300, file_bin, ResultSet FROM D_ProScan_InvoiceImage WHERE ID = " + id);
                     var window = engine.OpenVerificationWindow(enumDocumentBatchType.Purchases);
-                    window.Shown += (s, e) => window.ShowInvoiceForRecordID(id);
+                    window.OnSetFirmEvent += (s, e) => Console.WriteLine("firm set: {0}, VAT {1}, {2} {3}", e.Firm.FirmName, e.Firm.FirmVat, e.Firm.FirmZipCode, e.Firm.FirmCity);
+                    window.Shown += (s, e) =>
+                    {
+                        window.ShowInvoiceForRecordID(id);
+                        var bar = (System.Windows.Forms.ToolStrip)window.Controls["tsMenu"];
+                        Console.WriteLine("verification window: invoice {0}, {1}", id, bar.Items["lblPageCount"].Text);
+                        if (!args.Contains("--auto")) return;
+                        // As a user would: ADD INFO, take the firm the dialog offers, close the window.
+                        PressWhenShown("AddInfo", null);
+                        bar.Items["cmdImportFirm"].PerformClick();
+                        window.Close();
+                    };
                     System.Windows.Forms.Application.Run(window);
                 }
                 if (job == "reprocess")
@@ -103,14 +115,14 @@ namespace Host
             return 0;
         }
 
-        /// <summary>Presses a button of a form once the form is shown (what a user does in the wizard).</summary>
+        /// <summary>Presses a button of a form (by name, or its accept button) once the form is shown (what a user does).</summary>
         static void PressWhenShown(string form, string button)
         {
             var timer = new System.Windows.Forms.Timer { Interval = 500 };
             timer.Tick += (s, e) =>
             {
-                var f = System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().FirstOrDefault(x => x.Name == form && x.Visible);
-                var b = f?.Controls.Find(button, true).OfType<System.Windows.Forms.Button>().FirstOrDefault();
+                var f = System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().FirstOrDefault(x => (x.Name == form || x.GetType().Name == form) && x.Visible);
+                var b = button == null ? f?.AcceptButton as System.Windows.Forms.Button : f?.Controls.Find(button, true).OfType<System.Windows.Forms.Button>().FirstOrDefault();
                 if (b == null) return;
                 timer.Stop();
                 b.PerformClick();

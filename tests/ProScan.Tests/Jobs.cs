@@ -112,6 +112,17 @@ namespace ProScan.Tests
         }
 
         [Fact]
+        public void VerificationWindowShowsTheStoredInvoiceAndOffersItsFirm()
+        {
+            string dossier = NewDossier(true);
+            using (var broker = StartBroker(Path.Combine(Sample, "broker"))) Fetch(dossier, broker);
+            // The window opens on the stored image; ADD INFO offers the firm of the stored OCR result, the host gets it.
+            string output = Verb("verify", dossier, "--invoice=1", "--auto").Output;
+            Assert.Contains("verification window: invoice 1, Page 1 of 1", output);
+            Assert.Contains("firm set: Paper Company SA, VAT 0412345678, 2000 Antwerpen", output);
+        }
+
+        [Fact]
         public void ScanSplitsThePagesAndStoresTheBatchUpToTheEngineLicence()
         {
             string dossier = NewDossier(false);

@@ -152,7 +152,7 @@ Public Class InvoiceFieldMgr
             InvoiceTableColumnDisplayNames(i) = obTabView.Item(i).Row(PELMEVEL_INV_TEMP_TABLE_COL_DISPLAY_NAME).ToString
             InvoiceTableColumnNames(i) = obTabView.Item(i).Row(PELMEVEL_INV_TEMP_TABLE_COL_NAME).ToString
             InvoiceTableDbColumnFieldNames(i) = obTabView.Item(i).Row(PELMEVEL_INV_TEMP_DB_TABLE_COL_NAME).ToString
-            InvoiceTableDbTableNames(i) = obTabView.Item(i).Row(PELMEVEL_INV_TEMP_DB_TABLE_NAME).ToString
+            InvoiceTableDbTableNames(i) = obTabView.Item(i).Row(PELMEVEL_INV_TEMP_TABLE_DB_TABLE_NAME).ToString
             TableFieldTypes(i) = OcrFieldType.TableField
 
             Select Case obTabView.Item(i).Row(PELMEVEL_INV_TEMP_TABLE_COL_DATATYPE).ToString
