@@ -2,8 +2,13 @@ Namespace Engine.eBank.RaboBankCSV
 
     ''' <summary>
     ''' Names of the Rabobank CSV processing. The read fields take the names the shared CSV reader
-    ''' maps (entrydate, amount, indication, ownaccountnumber, currency, description) in the order
-    ''' this processor indexes them; every grouping is one statement record.
+    ''' maps (entrydate, amount, indication, ownaccountnumber, description); the date is read twice, so
+    ''' the first field (cut to YYMMDD) is the one the statement line finds. Every grouping is one
+    ''' statement record, and only the record's first value under its own name (the statement line)
+    ''' can be reached by that name, so the temporary file's lines per record are: the statement
+    ''' line (before the first tag), the :20:, :28C: and :61: lines built from it, ":86:" followed by
+    ''' the description (a line without a tag joins the tag line above it in the MT940 reader) and
+    ''' the :62F: closing balance.
     ''' </summary>
     Friend NotInheritable Class MagicStrings
         ' Reading
@@ -11,17 +16,17 @@ Namespace Engine.eBank.RaboBankCSV
         Friend Const RaboStatement As String = "RABOCSV"
         Friend Const Statement As String = RaboStatement
         Friend Const RaboStatementAccountnummer As String = "entrydate"
-        Friend Const RaboStatementAfschriftnummer As String = "amount"
+        Friend Const RaboStatementAfschriftnummer As String = "entrydate"
         Friend Const RaboStatementValutadatum As String = "indication"
-        Friend Const RaboStatementBedrag As String = "ownaccountnumber"
-        Friend Const RaboSchuldCredit As String = "currency"
+        Friend Const RaboStatementBedrag As String = "amount"
+        Friend Const RaboSchuldCredit As String = "ownaccountnumber"
         Friend Const Omschrijving As String = "description"
-        Friend Const RaboStatementDescription As String = Omschrijving
+        Friend Const RaboStatementDescription As String = "amount"
         Friend Const RaboStatementDate As String = "valuedate"
-        Friend Const RaboStatementValueDate As String = "valuedate"
+        Friend Const RaboStatementValueDate As String = "indication"
 
         ' Built lines (per record)
-        Friend Const MT940 As String = ":61:"
+        Friend Const MT940 As String = ":20:RABOBANK" & vbCrLf & ":28C:1" & vbCrLf & ":61:"
         Friend Const MTHeader As String = "header"
         Friend Const MT49 As String = RaboStatement
         Friend Const MT61 As String = RaboStatement
@@ -29,23 +34,23 @@ Namespace Engine.eBank.RaboBankCSV
         Friend Const MT20_TransactionReference As String = ":20:"
         Friend Const MT25 As String = RaboStatement
         Friend Const MT25_AccountNumber As String = ":25:"
-        Friend Const MT25_BankCode As String = "tag20"
-        Friend Const MT25_BankCodeValue As String = ":20:RABOBANK"
+        Friend Const MT25_BankCode As String = "tag86"
+        Friend Const MT25_BankCodeValue As String = ":86:"
         Friend Const MT28C As String = RaboStatement
-        Friend Const MT28C_SequenceNumber As String = "tag28"
-        Friend Const MT28C_SequenceNumberValue As String = ":28C:1"
+        Friend Const MT28C_SequenceNumber As String = "tag62"
+        Friend Const MT28C_SequenceNumberValue As String = ":62F:C000000EUR0,00"
         Friend Const MT60F_OpeningBalance As String = "mt60f"
         Friend Const MT60F_OpeningBalanceStart As String = ":60F:"
         Friend Const MT60F_OpeningBalanceEnd As String = ""
         Friend Const MT62F_OpeningBalance As String = "mt62f"
         Friend Const MT62F_OpeningBalanceStart As String = ":62F:"
         Friend Const MT62F_OpeningBalanceEnd As String = ""
-        Friend Const MT86 As String = "tag20"
-        Friend Const MT82 As String = "tag28"
-        Friend Const MT83 As String = "header"
-        Friend Const MT84 As String = "description"
-        Friend Const MT85 As String = "tag28"
-        Friend Const MT64 As String = "tag28"
+        Friend Const MT86 As String = MTHeader
+        Friend Const MT82 As String = MT25_BankCode
+        Friend Const MT83 As String = Omschrijving
+        Friend Const MT84 As String = MT28C_SequenceNumber
+        Friend Const MT85 As String = RaboStatementValutadatum
+        Friend Const MT64 As String = RaboSchuldCredit
         Friend Const MT65 As String = ":65:"
     End Class
 
