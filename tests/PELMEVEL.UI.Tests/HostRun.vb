@@ -1,6 +1,9 @@
 Imports System.Diagnostics
 Imports System.IO
 
+' Charts and forms draw through libgdiplus in this process, which is not made for several threads: one test at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>Runs a Host verb as the program itself is started: mono Host.exe VERB ARGS (windows on the test display).</summary>
 Friend Module HostRun
     Friend ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
