@@ -330,13 +330,13 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engscan FOLDER (J14): the scan engine lists the scanners and scans into FOLDER; no scanner can be
-        /// reached here (TWAIN), so the list is empty and scanning reports that.</summary>
+        /// <summary>engscan FOLDER (J14): the scan engine lists the scanners and scans into FOLDER. TWAIN can't be had
+        /// here: the stand-in scanner takes the pages from the folder named by PELMEVEL_SCAN_SOURCE_DIR.</summary>
         static int Verb_engscan(string[] args)
         {
             var scan = new PELMEVEL.Scan.ScanEngine(EngineKey, Defines.OcrEngineType.None);
-            Console.WriteLine("scanners: " + scan.GetScanners().Count);
-            try { scan.StartScanning(args[0], 300, false, ScanEngineBase.ScanPictureMode.BlackAndWhite); }
+            foreach (var s in scan.GetScanners()) Console.WriteLine("scanner: " + s);
+            try { foreach (var f in scan.StartScanning(args[0], 300, false, ScanEngineBase.ScanPictureMode.BlackAndWhite)) Console.WriteLine(f); }
             catch (InvalidOperationException e) { Console.WriteLine("scan: " + e.Message); }
             return 0;
         }

@@ -1,5 +1,5 @@
 ' Stand-in (PELMEVEL.Wrapper): engine base classes of the OCR, image, barcode and scan engines. The
-' recognition engines of parts 014/018 and the TWAIN scanner cannot be had here: OCR hands on to tesseract,
+' recognition engines of parts 014/018 and the TWAIN scanner cannot be had here: OCR hands on to tesseract, scanning to a folder of images,
 ' images to System.Drawing, PDF to poppler-utils/tesseract, barcodes to ZXing.Net (barcode types named as in VALMENO.Barcode, 009).
 ' ActivateLicense is the engines' licence check: it always refuses.
 Imports System.Drawing.Imaging
@@ -202,9 +202,14 @@ Namespace Wrapper
         End Function
     End Class
 
-    ''' <summary>No scanner can be reached here (TWAIN): none is listed and a scan yields no files.</summary>
+    ''' <summary>No scanner can be reached here (TWAIN). One scanner, "Folder scanner", exists when the setting
+    ''' PELMEVEL_SCAN_SOURCE_DIR (environment) names a folder: a scan takes the folder's image files in name order
+    ''' (every TIFF frame a page) as the pages and stores each in the storage folder as a TIFF at the resolution
+    ''' and picture mode asked.</summary>
     Public Class ScanEngineBase
         Inherits EngineBase
+
+        Public Const ScannerName As String = "Folder scanner"
 
         Public Enum ScanPictureMode
             BlackAndWhite = 0
@@ -212,12 +217,39 @@ Namespace Wrapper
             Color = 2
         End Enum
 
+        Private Shared ReadOnly Property SourceFolder As String
+            Get
+                Return Environment.GetEnvironmentVariable("PELMEVEL_SCAN_SOURCE_DIR")
+            End Get
+        End Property
+
         Protected Function _getScanners() As ArrayList
-            Return New ArrayList
+            Dim lst As New ArrayList
+            If Directory.Exists(If(SourceFolder, "")) Then lst.Add(ScannerName)
+            Return lst
         End Function
 
+        ''' <summary>Scans every page of the source into sStorageFolder; the stored files in page order.</summary>
         Protected Function _startScanning(ByVal sStorageFolder As String, ByVal iResolution As Integer, ByVal bDuplexMode As Boolean, ByVal oColorType As ScanPictureMode) As StringCollection
-            Throw New InvalidOperationException("No scanner available")
+            If _getScanners().Count = 0 Then Throw New InvalidOperationException("No scanner available")
+            Dim coll As New StringCollection
+            Dim ext() As String = {".tif", ".tiff", ".png", ".jpg", ".jpeg", ".bmp", ".gif"}
+            Dim sStamp As String = DateTime.Now.ToString("yyyyMMdd_HHmmss")
+            Directory.CreateDirectory(sStorageFolder)
+            For Each sFile As String In Directory.GetFiles(SourceFolder).Where(Function(f) ext.Contains(Path.GetExtension(f).ToLowerInvariant())).OrderBy(Function(f) f, StringComparer.Ordinal)
+                Using img As System.Drawing.Image = System.Drawing.Image.FromFile(sFile)
+                    For i As Integer = 0 To img.GetFrameCount(FrameDimension.Page) - 1
+                        img.SelectActiveFrame(FrameDimension.Page, i)
+                        Using bmp As Bitmap = ImageEngineBase.Convert(img, CType(oColorType, ImageEngineBase.colorType))
+                            bmp.SetResolution(iResolution, iResolution)
+                            Dim sOut As String = Path.Combine(sStorageFolder, String.Format("Scan_{0}_{1:0000}.tif", sStamp, coll.Count + 1))
+                            TiffWriter.WritePages({bmp}, sOut, oColorType <> ScanPictureMode.Color)
+                            coll.Add(sOut)
+                        End Using
+                    Next
+                End Using
+            Next
+            Return coll
         End Function
     End Class
 

@@ -28,7 +28,7 @@ Namespace Wrapper
             autoRotateAll = 3
         End Enum
 
-        Private Shared Function Convert(ByVal img As System.Drawing.Image, ByVal oType As colorType) As Bitmap
+        Friend Shared Function Convert(ByVal img As System.Drawing.Image, ByVal oType As colorType) As Bitmap
             Dim bmp As New Bitmap(img.Width, img.Height, PixelFormat.Format24bppRgb)
             If img.HorizontalResolution > 0 AndAlso img.VerticalResolution > 0 Then bmp.SetResolution(img.HorizontalResolution, img.VerticalResolution)
             Using g As Graphics = Graphics.FromImage(bmp)

@@ -89,4 +89,32 @@ Public Class EngineJobTests
         Assert.Equal("", New PELMEVEL.Barcode.BarcodeEngine("ANY-KEY").ReadBarcode(sFile, False))
     End Sub
 
+    <Fact>
+    Public Sub J14_ScannerStoresThePagesOfItsSourceInOrder()
+        Dim sSource As String = Path.Combine(m_sDir, "feeder")
+        Directory.CreateDirectory(sSource)
+        For Each w As Integer In {300, 200}
+            Using bmp As New Bitmap(w, 100)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.Red)
+                End Using
+                bmp.Save(Path.Combine(sSource, If(w = 300, "a.png", "b.png")), ImageFormat.Png)
+            End Using
+        Next
+        Environment.SetEnvironmentVariable("PELMEVEL_SCAN_SOURCE_DIR", sSource)
+        Dim scan As New PELMEVEL.Scan.ScanEngine("ANY-KEY")
+        Assert.Equal(1, scan.GetScanners().Count)
+        Dim files = scan.StartScanning(Path.Combine(m_sDir, "out"), 200, False, ScanEngineBase.ScanPictureMode.Grayscale)
+        Assert.Equal(2, files.Count)
+        Using img As System.Drawing.Image = System.Drawing.Image.FromFile(files(0))
+            Assert.Equal(300, img.Width)
+            Assert.Equal(200, CInt(img.HorizontalResolution))
+            Dim c As Color = CType(img, Bitmap).GetPixel(5, 5)
+            Assert.True(c.R = c.G AndAlso c.G = c.B)
+        End Using
+        Using img As System.Drawing.Image = System.Drawing.Image.FromFile(files(1))
+            Assert.Equal(200, img.Width)
+        End Using
+    End Sub
+
 End Class
