@@ -5,6 +5,9 @@ Imports System.Xml.Linq
 Imports PELMEVEL.Wrapper
 Imports Xunit
 
+' Pictures go through libgdiplus in this process, which is not made for several threads: one test at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Bank statement forms to XML (J5): the statement layout of the bank (Users/ING/Statement.xml) read on a scanned page.
 Public Class BankTests
 

@@ -1,6 +1,9 @@
 Imports System.Diagnostics
 Imports System.Drawing
 
+' Pictures go through libgdiplus in this process, which is not made for several threads: one test at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' One test per WebScan job, each running its Host verb (mono Host.exe VERB ...) as the program does.
 ''' </summary>

@@ -9,6 +9,9 @@ using CrystalDecisions.Shared;
 using PrintEngine;
 using Xunit;
 
+// Pictures go through libgdiplus in this process, which is not made for several threads: one test at a time.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 // The jobs of 005's CCReport on the sample report (samples/Reports/Admin/USERS.RPT) and dossier, through the report
 // engine stand-in, then the rules they rest on. One class: the printer spool is shared.
 public unsafe class ReportTests : IDisposable

@@ -11,6 +11,9 @@ using Talsatro.Software.ProSCAN;
 using Talsatro.Software.ProSCAN.Exceptions;
 using Xunit;
 
+// Pictures go through libgdiplus in this process, which is not made for several threads: one test at a time.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 namespace ProScan.Tests
 {
     /// <summary>The jobs of part 004 through the Host verb `proscan`, on dossiers made from the sample.</summary>

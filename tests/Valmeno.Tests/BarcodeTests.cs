@@ -7,6 +7,9 @@ using Xunit;
 using BarcodeFormat = ZXing.BarcodeFormat;
 using static Fixtures;
 
+// Pictures go through libgdiplus in this process, which is not made for several threads: one test at a time.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 public class BarcodeTests
 {
     static string fourCodes;
