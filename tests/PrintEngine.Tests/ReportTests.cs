@@ -53,7 +53,13 @@ public unsafe class ReportTests : IDisposable
 
     private static string Formula(ReportDocument doc, string name) => doc.DataDefinition.FormulaFields[name].Text;
 
-    private static string Spool(string printer) => File.ReadAllText(Path.Combine(Path.GetTempPath(), "CrystalSpool", printer + ".prn"));
+    // read while the print thread may be writing: share the file with the writer
+    private static string Spool(string printer)
+    {
+        using (var f = new FileStream(Path.Combine(Path.GetTempPath(), "CrystalSpool", printer + ".prn"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite | FileShare.Delete))
+        using (var r = new StreamReader(f))
+            return r.ReadToEnd();
+    }
 
     [Fact]
     public void OpenReadsTheReport()
@@ -147,7 +153,7 @@ public unsafe class ReportTests : IDisposable
         Assert.Contains("Copies: 2\nPages: 1-3\n", Spool("ReportTests"));
         Assert.Contains("USERS: 2 | Bob | 1", Spool("ReportTests"));
         Assert.True(cr.PrintByThread());
-        for (int i = 0; i < 100 && !Spool("ReportTests").Contains("Copies: 1\n"); i++) Thread.Sleep(50);
+        for (int i = 0; i < 400 && !Spool("ReportTests").Contains("Copies: 1\nPages: all\n"); i++) Thread.Sleep(50);
         Assert.Contains("Copies: 1\nPages: all\n", Spool("ReportTests"));
     }
 
