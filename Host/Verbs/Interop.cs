@@ -67,7 +67,9 @@ namespace Host
             Console.WriteLine("sinks after one unsubscribe: " + CountSinks(engine));
             try { batchEvents.remove_OnPageProgress(onPage2); }
             // the last unsubscribe releases the connection point with Marshal.ReleaseComObject, which only a COM object takes
-            catch (ArgumentException) { Console.WriteLine("connection point released (not a COM object here)"); }
+            catch (ArgumentException) { Console.WriteLine("batch connection point released (not a COM object here)"); }
+            try { projectEvents.remove_OnError(onError); }
+            catch (ArgumentException) { Console.WriteLine("project connection point released (not a COM object here)"); }
             Console.WriteLine("sinks after unsubscribe: " + CountSinks(engine));
             return 0;
         }

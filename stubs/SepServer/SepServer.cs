@@ -1,7 +1,9 @@
 // Stand-in for the SEP e-invoicing web service (JallavioSepInterfaces), which can't be had: a SOAP server on
-// loopback (SepServer.exe [prefix], default http://127.0.0.1:8731/) serving the operations the SEP classes
-// call. It keeps in memory what it is sent: accounts (by guid, one per VAT number, with the serials allowed on
-// them), master data, and invoices passed from seller to buyer by VAT number, with their statuses. Credits are
+// loopback (SepServer.exe [prefix] [accounts file], default http://127.0.0.1:8731/) serving the operations the SEP
+// classes call. Creating an account needs the maker's SEP licence validated, which can't be done here: the stand-in
+// refuses every creation. The accounts it knows are given at its start, a line each in the accounts file:
+// GUID;PASSWORD;VATNUMBER;SERIAL,... (the serials allowed on it; '#' starts a comment). It keeps in memory what it is
+// sent: master data, and invoices passed from seller to buyer by VAT number, with their statuses. Credits are
 // sold by the real service only: the stand-in reports none. An unknown account answers a SOAP fault.
 using System;
 using System.Collections.Generic;
@@ -36,7 +38,7 @@ namespace Stubs
 
         static int Main(string[] args)
         {
-            using (Start(args.Length > 0 ? args[0] : "http://127.0.0.1:8731/"))
+            using (Start(args.Length > 0 ? args[0] : "http://127.0.0.1:8731/", args.Length > 1 ? args[1] : null))
             {
                 Console.WriteLine("SEP stand-in listening; Enter ends it.");
                 Console.ReadLine();
@@ -44,7 +46,20 @@ namespace Stubs
             return 0;
         }
 
-        public static IDisposable Start(string prefix) => new SoapListener(prefix, new SepServer(), Namespace);
+        public static IDisposable Start(string prefix, string accountsFile = null)
+        {
+            var server = new SepServer();
+            foreach (string line in accountsFile == null ? new string[0] : System.IO.File.ReadAllLines(accountsFile))
+            {
+                string[] f = line.Split(';');
+                if (f.Length < 4 || line.StartsWith("#"))
+                    continue;
+                var account = new Account { Guid = f[0], Password = f[1], VatNumber = f[2] };
+                account.Serials.UnionWith(f[3].Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries));
+                server.m_accounts.Add(account.Guid, account);
+            }
+            return new SoapListener(prefix, server, Namespace);
+        }
 
         static T Ok<T>(T response) where T : ResponseBase
         {
@@ -77,16 +92,9 @@ namespace Stubs
 
         const string NotAllowed = "Serial or password not allowed on this account";
 
-        public AccountResponse CreateAccount(AccountRequest request)
-        {
-            if (string.IsNullOrEmpty(request.VatNumber))
-                return Refused(new AccountResponse(), "VAT number missing");
-            if (m_accounts.Values.Any(a => a.VatNumber == request.VatNumber))
-                return Refused(new AccountResponse(), "An account exists for VAT number " + request.VatNumber);
-            var account = new Account { Guid = Guid.NewGuid().ToString(), Password = request.License.Password };
-            m_accounts.Add(account.Guid, account);
-            return UpdateAccount(request, account);
-        }
+        // the SEP licence can't be validated here: no account is created
+        public AccountResponse CreateAccount(AccountRequest request) =>
+            Refused(new AccountResponse(), "SEP licence refused: accounts can't be created here");
 
         public AccountResponse UpdateAccount(AccountRequest request)
         {

@@ -8,17 +8,12 @@ using ZenneBex;
 
 namespace Sep.Tests
 {
-    /// <summary>Both server stand-ins, on the loopback addresses the SEP settings name, for all the tests.</summary>
+    /// <summary>The ZenneBex stand-in, on the loopback address the settings name, for all the tests.</summary>
     public sealed class Servers : IDisposable
     {
-        readonly IDisposable m_sep = Stubs.SepServer.Start("http://127.0.0.1:8731/");
         readonly IDisposable m_zenneBex = Stubs.ZenneBexServer.Start("http://127.0.0.1:61828/");
 
-        public void Dispose()
-        {
-            m_sep.Dispose();
-            m_zenneBex.Dispose();
-        }
+        public void Dispose() => m_zenneBex.Dispose();
     }
 
     /// <summary>A dossier of the sample opened by the host, its pointer handed to the SEP classes.</summary>
@@ -38,9 +33,18 @@ namespace Sep.Tests
         public void Dispose() => CDossier.Close(P);
     }
 
-    public unsafe class SepJobs : IClassFixture<Servers>
+    public unsafe class SepJobs : IClassFixture<Servers>, IDisposable
     {
-        // copy of the sample seller and buyer dossiers, with VAT numbers of their own (the server is shared)
+        // each test: a copy of the sample, and the SEP stand-in on the loopback address the settings name, started
+        // with the copy's accounts
+        readonly string m_root = Sample();
+        readonly IDisposable m_sep;
+
+        public SepJobs() => m_sep = Stubs.SepServer.Start("http://127.0.0.1:8731/", Path.Combine(m_root, "accounts.txt"));
+
+        public void Dispose() => m_sep.Dispose();
+
+        // copy of the sample seller and buyer dossiers, with VAT numbers of their own
         static string Sample()
         {
             string dir = AppContext.BaseDirectory;
@@ -61,45 +65,33 @@ namespace Sep.Tests
             return root;
         }
 
-        static bool CreateAccount(Dossier d, string serial, bool bWithAuthorized, out CSEPCreateAccount job)
+        // seller and buyer on their given accounts; the seller has sent its invoices
+        (Dossier seller, Dossier buyer) SentInvoices()
         {
-            CLicenceTmpSep* lic = CLicenceTmpSep.Create(serial, "LIC-" + serial, "pw-" + serial);
-            job = new CSEPCreateAccount(d.P, lic);
-            bool ok = job.ExecuteCreate(bWithAuthorized);
-            CLicenceTmpSep.Free(lic);
-            return ok;
-        }
-
-        // seller and buyer with authorized accounts; the seller has sent its invoices
-        static (Dossier seller, Dossier buyer) SentInvoices()
-        {
-            string root = Sample();
-            var seller = new Dossier(Path.Combine(root, "seller"));
-            var buyer = new Dossier(Path.Combine(root, "buyer"));
-            Assert.True(CreateAccount(seller, "S1", true, out _));
-            Assert.True(CreateAccount(buyer, "B1", true, out _));
+            var seller = new Dossier(Path.Combine(m_root, "seller"));
+            var buyer = new Dossier(Path.Combine(m_root, "buyer"));
             Assert.True(new CSEPSendInvoice().Execute(seller.P, enumEnvironment.Sales));
             return (seller, buyer);
         }
 
         [Fact]
-        public void CreateAccount_keeps_the_account_in_the_dossier_and_update_keeps_it()
+        public void CreateAccount_is_refused_for_any_licence_and_update_keeps_the_given_account()
         {
-            using (var d = new Dossier(Path.Combine(Sample(), "seller")))
+            using (var d = new Dossier(Path.Combine(m_root, "seller")))
             {
+                string guid = d.Common("SepGuid");
                 var noLicence = new CSEPCreateAccount(d.P, null);
                 Assert.False(noLicence.ExecuteCreate(true));
                 Assert.Equal("Licence", noLicence.m_SEPError.GetCode());
 
-                Assert.True(CreateAccount(d, "S1", true, out _));
-                string guid = d.Common("SepGuid");
-                Assert.NotEqual("", guid);
-                Assert.Equal("S1", d.Common("SepSerial"));
+                CLicenceTmpSep* lic = CLicenceTmpSep.Create("S9", "LIC-S9", "pw-S9");
+                var create = new CSEPCreateAccount(d.P, lic);
+                Assert.False(create.ExecuteCreate(true));
+                Assert.Contains("licence refused", create.m_SEPError.GetMessage());
+                Assert.Equal(guid, d.Common("SepGuid"));
+                CLicenceTmpSep.Free(lic);
 
-                Assert.False(CreateAccount(d, "S1", true, out CSEPCreateAccount again));
-                Assert.Contains("exists", again.m_SEPError.GetMessage());
-
-                CLicenceTmpSep* lic = CLicenceTmpSep.Create("S1", "LIC-S1", "pw-S1");
+                lic = CLicenceTmpSep.Create("S1", "LIC-S1", "pw-seller");
                 Assert.True(new CSEPCreateAccount(d.P, lic).ExecuteUpdate(false));
                 Assert.Equal(guid, d.Common("SepGuid"));
                 CLicenceTmpSep.Free(lic);
@@ -109,14 +101,14 @@ namespace Sep.Tests
         [Fact]
         public void AuthorizeUser_lets_a_serial_use_the_account()
         {
-            using (var d = new Dossier(Path.Combine(Sample(), "buyer")))
+            using (var d = new Dossier(Path.Combine(m_root, "buyer")))
             {
-                Assert.True(CreateAccount(d, "B1", false, out _));
+                Module1.dam(d.P)->SetAt("SepSerial", "B2");
                 var action = new CSEPAction();
                 Assert.False(action.Execute(d.P));
                 Assert.Contains("not allowed", action.m_SEPError.GetMessage());
 
-                Assert.True(new CSEPAuthorizedAccount(d.P, null).ExecuteAuthorization("B1"));
+                Assert.True(new CSEPAuthorizedAccount(d.P, null).ExecuteAuthorization("B2"));
                 Assert.True(action.Execute(d.P));
             }
         }
@@ -160,10 +152,9 @@ namespace Sep.Tests
         [Fact]
         public void SendInvoice_sends_the_unsent_sales_with_their_PDF_and_keeps_refused_ones()
         {
-            string root = Sample();
+            string root = m_root;
             using (var seller = new Dossier(Path.Combine(root, "seller")))
             {
-                Assert.True(CreateAccount(seller, "S1", true, out _));
                 File.WriteAllText(Path.Combine(root, "seller", "pdf", "bad.pdf"), "not a PDF");
                 File.AppendAllText(Path.Combine(root, "seller", "sales.csv"), "2026-004;2026-12-05;X1;Other;10.00;Invoice;pdf/bad.pdf\n");
 
@@ -196,15 +187,13 @@ namespace Sep.Tests
         [Fact]
         public void ReceiveInvoice_pages_until_the_last_invoice()
         {
-            string root = Sample();
+            string root = m_root;
             string sales = Path.Combine(root, "seller", "sales.csv");
             string line = File.ReadAllLines(sales)[1];
             File.AppendAllLines(sales, Enumerable.Range(10, 11).Select(n => "2026-0" + n + line.Substring("2026-001".Length)));
             using (var seller = new Dossier(Path.Combine(root, "seller")))
             using (var buyer = new Dossier(Path.Combine(root, "buyer")))
             {
-                Assert.True(CreateAccount(seller, "S1", true, out _));
-                Assert.True(CreateAccount(buyer, "B1", true, out _));
                 Assert.True(new CSEPSendInvoice().Execute(seller.P, enumEnvironment.Sales));
 
                 var receive = new CSEPReceiveInvoice();
@@ -278,8 +267,9 @@ namespace Sep.Tests
         [Fact]
         public void A_SOAP_fault_or_a_dossier_without_account_ends_in_SEPError()
         {
-            using (var d = new Dossier(Path.Combine(Sample(), "buyer")))
+            using (var d = new Dossier(Path.Combine(m_root, "buyer")))
             {
+                Module1.dam(d.P)->SetAt("SepGuid", "");
                 var action = new CSEPAction();
                 Assert.False(action.Execute(d.P));
                 Assert.Equal("Account", action.m_SEPError.GetCode());
@@ -294,7 +284,7 @@ namespace Sep.Tests
         [Fact]
         public void JallavioLight_sends_and_gets_the_dossier_in_chunks()
         {
-            string dir = Path.Combine(Sample(), "zb");
+            string dir = Path.Combine(m_root, "zb");
             Directory.CreateDirectory(dir);
             var big = new byte[2 * CJallavioLight.ChunkSize + 5];
             new Random(1).NextBytes(big);
@@ -325,7 +315,7 @@ namespace Sep.Tests
         [Fact]
         public void JallavioLight_sends_gets_and_deletes_a_scanned_image()
         {
-            string dir = Sample();
+            string dir = m_root;
             string scan = Path.Combine(dir, "seller", "pdf", "2026-003.pdf");
             var light = new CJallavioLight(Guid.NewGuid().ToString());
             string guid = light.SendScannedImage(scan);
