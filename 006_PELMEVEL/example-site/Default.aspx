@@ -1,7 +1,9 @@
 <%@ Page Language="C#" Inherits="PELMEVEL.Web.PELMEVELWebPage" %>
 <%@ Register TagPrefix="pel" Namespace="PELMEVEL.Reporting.Charts" Assembly="PELMEVEL.Engine" %>
+<%@ Register TagPrefix="dig" Namespace="Conductor.Web.UI.WebControls" Assembly="PELMEVEL.Engine" %>
 <script runat="server">
-// The overview: sales per region as an HTML table (TableRenderer) and as a chart (ChartWebControl).
+// The overview: sales per region as an HTML table (TableRenderer), as a chart (ChartWebControl) and as an XML data
+// island with its table (DataIslandGrid).
 System.Data.DataTable Sales()
 {
     var t = new System.Data.DataTable("sales");
@@ -21,9 +23,13 @@ void Page_Load(object sender, EventArgs e)
     chart.ChartDataSource.UseEachRowAsSet = true;
     chart.ChartDataSource.UseFirstColumnAsIslandLegend = true;
     chart.ChartDataSource.Source = Sales();
+    island.DataSet = new System.Data.DataSet("overview");
+    island.DataSet.Tables.Add(Sales());
 }
 </script>
 <% BeginPage("Overview", "home"); %>
 <%= SalesTable() %>
-<form runat="server"><pel:ChartWebControl id="chart" runat="server" ChartType="ColumnChart2D" Width="560" Height="320" /></form>
+<form runat="server"><pel:ChartWebControl id="chart" runat="server" ChartType="ColumnChart2D" Width="560" Height="320" />
+<dig:DataIslandGrid id="island" runat="server" PageSize="2"><dig:BoundColumn DataField="Region" HeaderText="Region" />
+<dig:BoundColumn DataField="Q1" HeaderText="Q1" /><dig:BoundColumn DataField="Q2" HeaderText="Q2" /><dig:BoundColumn DataField="Q3" HeaderText="Q3" /></dig:DataIslandGrid></form>
 <% EndPage(); %>

@@ -12,6 +12,7 @@ public class WebGroup : BOBase
     public static readonly BOManager Manager = new BOManager(typeof(WebGroup));
     public WebGroup() : base(Meta) { }
     public WebGroup(object id) : base(Meta, new OptionalInt(id)) { }
+    public WebGroup(CrudBase crud) : base(Meta, crud) { }
     public WebGroup(IDataReader reader) : base(Meta, reader) { }
     public OptionalInt GroupId { get { return (OptionalInt)this["GroupId"]; } set { FieldValues["GroupId"].CurrentValue = value; } }
     public OptionalString Code { get { return (OptionalString)this["Code"]; } set { FieldValues["Code"].CurrentValue = value; } }

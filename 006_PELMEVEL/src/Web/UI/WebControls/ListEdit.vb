@@ -115,11 +115,11 @@ Namespace Web.UI.WebControls
     End Property
 
     ''' <summary>
-    ''' A "Caption" entry in view state selects the edit view instead of the list. An Id of -1 marks
+    ''' An "Id" entry in view state selects the edit view instead of the list. An Id of -1 marks
     ''' a new record, as stored by AddLink_Click.
     ''' </summary>
     Protected Overrides Sub CreateChildControls()
-        If (ViewState("Caption") IsNot Nothing) Then
+        If (ViewState("Id") IsNot Nothing) Then
             Dim itemId As Integer = CInt(ViewState("Id"))
             If itemId = -1 Then
                 _bo = _
@@ -347,7 +347,7 @@ Namespace Web.UI.WebControls
             dcc = New ButtonColumn()
             dcc.ItemStyle.Width = Unit.Pixel(10)
             dcc.Text = AttachmentText
-            dcc.CommandName = "ATTACHMENT"
+            dcc.CommandName = "FILE"
             _grid.Columns.Add(dcc)
         End If
 
@@ -768,7 +768,7 @@ Namespace Web.UI.WebControls
     ''' Leaves the edit state and shows the list again.
     ''' </summary>
     Protected Sub BoundForm_Closed(ByVal sender As Object, ByVal e As EventArgs)
-        ViewState("Action") = Nothing
+        ViewState("Id") = Nothing
 
         FillGrid()
     End Sub
