@@ -97,13 +97,13 @@ namespace Host
             return crud;
         }
 
-        /// <summary>Runs action on the first open form of type T once it is shown (after SECONDS), as the user would.</summary>
-        static void UiWhenShown<T>(double seconds, Action<T> action) where T : Form
+        /// <summary>Runs action on the first open form of type T (whose title ends with TITLE, if given) once it is shown (after SECONDS), as the user would.</summary>
+        static void UiWhenShown<T>(double seconds, Action<T> action, string title = "") where T : Form
         {
             var timer = new Timer { Interval = Math.Max(100, (int)(seconds * 1000)) };
             timer.Tick += (s, e) =>
             {
-                var form = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible);
+                var form = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible && f.Text.EndsWith(title));
                 if (form == null) return;
                 timer.Stop();
                 try { action(form); } catch (Exception ex) { Console.WriteLine("error: " + ex); form.Close(); }
@@ -126,7 +126,8 @@ namespace Host
             => parent.Controls.OfType<T>().First(c => c.AccessibleName == accessibleName);
 
         /// <summary>editform [CONN] [SECONDS]: 006's GenericEditForm adds a customer (typed in its bound controls; the group
-        /// found by FKLookupBox from the typed "Whole"), then edits it again; prints what was saved.</summary>
+        /// found by FKLookupBox from the typed "Whole"), then edits it again (a new group "Export" added through the lookup's
+        /// Nieuw button), then GenericDetailForm checks a changed balance and the verb saves it; prints what was saved.</summary>
         static int Verb_editform(string[] args)
         {
             UiDefine(args.Length > 0 && args[0] != "-" ? args[0] : null);
@@ -157,10 +158,41 @@ namespace Host
             {
                 Console.WriteLine("form: " + f.Text);
                 UiControl<TextBox>(f, "Name").Text = "Acme Ltd";
+                var fk = UiControl<FKLookupBox>(f, "Group");
+                UiWhenShown<Form>(seconds, lookup =>
+                {
+                    var add = lookup.Controls.OfType<Button>().First(b => b.Text == "Nieuw");
+                    Console.WriteLine("lookup: " + lookup.Text + ", new-record button " + (add.Enabled ? "enabled" : "disabled"));
+                    if (!add.Enabled) { lookup.CancelButton.PerformClick(); return; }
+                    UiWhenShown<GenericEditForm>(seconds, g =>
+                    {
+                        Console.WriteLine("form: " + g.Text);
+                        UiControl<TextBox>(g, "Code").Text = "Export";
+                        UiControl<TextBox>(g, "Name").Text = "Export customers";
+                        g.ValidateChildren();
+                        g.AcceptButton.PerformClick();
+                    }, "Group");
+                    add.PerformClick();
+                }, "Zoeken");
+                fk.Controls.OfType<Button>().First().PerformClick();
+                Console.WriteLine("group from the lookup: " + fk.Text + " = " + fk.Value);
                 f.ValidateChildren();
                 f.AcceptButton.PerformClick();
             });
             Console.WriteLine("edit: " + new GenericEditForm().ShowBO(UiCustomer.Manager.FindId(customer.CustomerId.Value)));
+            Console.WriteLine("saved: " + UiCustomer.Manager.FindId(customer.CustomerId.Value));
+
+            UiWhenShown<GenericDetailForm>(seconds, f =>
+            {
+                Console.WriteLine("detail form: " + f.Text);
+                UiControl<NumberBox>(f, "Balance").Text = "99";
+                f.ValidateChildren();
+                f.AcceptButton.PerformClick();
+            });
+            customer = (UiCustomer)UiCustomer.Manager.FindId(customer.CustomerId.Value);
+            bool checkedOk = new GenericDetailForm().ShowBO(customer);
+            Console.WriteLine("detail: " + checkedOk + ", unsaved: " + UiCustomer.Manager.FindId(customer.CustomerId.Value));
+            if (checkedOk) customer.Save();
             Console.WriteLine("saved: " + UiCustomer.Manager.FindId(customer.CustomerId.Value));
             return 0;
         }

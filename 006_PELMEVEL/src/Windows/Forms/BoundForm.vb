@@ -157,6 +157,7 @@ Namespace Windows.Forms
                             fkcb.Location = location
                             fkcb.Size = New Size(mf.DisplayEdit.Width, 20)
                             fkcb.TabIndex = i
+                            fkcb.EditForm = New GenericEditForm
                             parent.Controls.Add(fkcb)
                             boundForm.AddBinding(New FKLookupBoxBindingManager(fkcb, bo, mf.PropertyName))
                         Case ControlTypes.CheckBox
