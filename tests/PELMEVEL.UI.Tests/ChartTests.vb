@@ -6,12 +6,18 @@ Imports Xunit
 ''' <summary>The chart job (Host verb chart) and the value-axis scaling it rests on.</summary>
 Public Class ChartTests
 
-    Private Shared Function Csv(ByVal text As String) As String
-        Dim file = Path.Combine(Path.GetTempPath(), "ui-" & Guid.NewGuid().ToString("N") & ".csv")
-        IO.File.WriteAllText(file, text)
-        Return file
+    ''' <summary>The verb's picture of the data, from a file data.csv in a folder of its own (the title is the file's name).</summary>
+    Private Shared Function Render(ByVal type As String, ByVal text As String) As Bitmap
+        Dim folder = Path.Combine(Path.GetTempPath(), "ui-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim data = Path.Combine(folder, "data.csv")
+        IO.File.WriteAllText(data, text)
+        Dim png = Path.ChangeExtension(data, ".png")
+        Assert.Contains(type & ": ", HostRun.Run("chart", type, data, png))
+        Return New Bitmap(png)
     End Function
 
+    ''' <summary>The same values in another order (the same axes, legends and title) give another picture: the series are drawn.</summary>
     <Theory>
     <InlineData("BarChart2D")>
     <InlineData("BarChart3D")>
@@ -23,20 +29,17 @@ Public Class ChartTests
     <InlineData("XYLineChart2D")>
     <InlineData("XYLineChart3D")>
     <InlineData("XYPointChart2D")>
-    Public Sub ChartVerbRendersAPicture(ByVal type As String)
-        Dim data = Csv("Region,Q1,Q2,Q3,Q4" & vbLf & "North,40,30,20,10" & vbLf & "South,25,25,25,25" & vbLf)
-        Dim png = Path.ChangeExtension(data, ".png")
-        Dim output = HostRun.Run("chart", type, data, png)
-        Assert.Contains(type & ": ", output)
-        Using bmp As New Bitmap(png)
-            Assert.Equal(New Size(640, 480), bmp.Size)
-            Dim colours As New HashSet(Of Integer)
-            For x = 0 To bmp.Width - 1 Step 8
-                For y = 0 To bmp.Height - 1 Step 8
-                    colours.Add(bmp.GetPixel(x, y).ToArgb())
+    Public Sub ChartVerbDrawsTheData(ByVal type As String)
+        Using first = Render(type, "Region,Q1,Q2,Q3,Q4" & vbLf & "North,40,30,20,10" & vbLf & "South,25,25,25,25" & vbLf),
+              second = Render(type, "Region,Q1,Q2,Q3,Q4" & vbLf & "North,10,20,30,40" & vbLf & "South,25,25,25,25" & vbLf)
+            Assert.Equal(New Size(640, 480), first.Size)
+            Dim differ As Integer = 0
+            For x = 0 To first.Width - 1 Step 4
+                For y = 0 To first.Height - 1 Step 4
+                    If first.GetPixel(x, y) <> second.GetPixel(x, y) Then differ += 1
                 Next
             Next
-            Assert.True(colours.Count > 20, type & ": " & colours.Count & " colours")
+            Assert.True(differ > 20, type & ": " & differ & " sampled pixels differ")
         End Using
     End Sub
 

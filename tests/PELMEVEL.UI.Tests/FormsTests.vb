@@ -53,6 +53,18 @@ Public Class FormsTests
         Assert.Contains("group looked up: Wholesale = 2", output)
         Assert.Contains("saved: #1 C1 Acme 12.50 active=True since=" & New DateTime(2024, 3, 1).ToString() & " group=2", output)
         Assert.Contains("saved: #1 C1 Acme Ltd 12.50", output)
+        Assert.Contains("detail: True, unsaved: #1 C1 Acme Ltd 12.50", output)
+        Assert.Contains("saved: #1 C1 Acme Ltd 99.00", output)
+    End Sub
+
+    ''' <summary>The lookup's Nieuw button opens the edit form that BoundForm handed the FKLookupBox; the group added there is chosen.</summary>
+    <Fact>
+    Public Sub LookupNewButtonAddsTheGroupItChooses()
+        Dim output = HostRun.Run("editform", "-", "0.3")
+        Assert.Contains("lookup: Zoeken, new-record button enabled", output)
+        Assert.Contains("form: Add Group", output)
+        Assert.Contains("group from the lookup: Export = 3", output)
+        Assert.Contains("saved: #1 C1 Acme Ltd 12.50 active=True since=" & New DateTime(2024, 3, 1).ToString() & " group=3", output)
     End Sub
 
     <Fact>

@@ -1,43 +1,159 @@
+Imports System.Collections.Specialized
+Imports System.Data.Odbc
 Imports System.IO
 Imports System.Net
+Imports System.Text.RegularExpressions
 Imports System.Xml
 Imports PELMEVEL.Web
 Imports PELMEVEL.Web.Rendering
 Imports PELMEVEL.Web.Security
 Imports Xunit
 
+''' <summary>The example site served once by the Host verb website (006_PELMEVEL/example-site on 127.0.0.1:8093) for the
+''' web tests, its pages asked for and posted as a browser does, and its tables on MariaDB.</summary>
+Public Class ExampleSite
+    Implements IDisposable
+
+    Public Const Url As String = "http://127.0.0.1:8093/"
+    Private ReadOnly _server As Process = HostRun.Start("website", """" & Path.Combine(HostRun.Root, "006_PELMEVEL", "example-site") & """", "8093", "600")
+    Public ReadOnly Home As String = WaitForHome()
+
+    Private Shared Function WaitForHome() As String
+        For attempt = 1 To 60
+            Try
+                Return New WebClient().DownloadString(Url & "Default.aspx")
+            Catch ex As WebException
+                Threading.Thread.Sleep(1000)
+            End Try
+        Next
+        Return Nothing
+    End Function
+
+    Public Function [Get](ByVal page As String) As String
+        Return New WebClient().DownloadString(Url & page)
+    End Function
+
+    ''' <summary>Posts the form of the page given (its hidden fields) with the fields given; the answer after redirects.</summary>
+    Public Function Post(ByVal page As String, ByVal form As String, ByVal ParamArray fields() As String) As String
+        Dim values As New NameValueCollection()
+        For Each m As Match In Regex.Matches(form, "<input type=""hidden"" name=""([^""]+)"" id=""[^""]*"" value=""([^""]*)""")
+            values(m.Groups(1).Value) = m.Groups(2).Value
+        Next
+        For i = 0 To fields.Length - 1 Step 2
+            values(fields(i)) = fields(i + 1)
+        Next
+        Return Text.Encoding.UTF8.GetString(New WebClient().UploadValues(Url & page, values))
+    End Function
+
+    ''' <summary>Runs SQL with ? parameters on the site's database; the first column of the first row.</summary>
+    Public Shared Function Sql(ByVal text As String, ByVal ParamArray values() As Object) As Object
+        Using connection As New OdbcConnection(HostRun.Db), command As New OdbcCommand(text, connection)
+            For Each v In values
+                command.Parameters.AddWithValue("p" & command.Parameters.Count, v)
+            Next
+            connection.Open()
+            Return command.ExecuteScalar()
+        End Using
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _server.Kill()
+        _server.Dispose()
+    End Sub
+End Class
+
 ''' <summary>The web application on the example site (Host verb website), and the table rendering and menu token
 ''' filtering its pages rest on.</summary>
 Public Class WebTests
+    Implements IClassFixture(Of ExampleSite)
+
+    Private ReadOnly site As ExampleSite
+
+    Public Sub New(ByVal site As ExampleSite)
+        Me.site = site
+    End Sub
+
+    Private Shared Function NewCode() As String
+        Return "T" & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
 
     <Fact>
     Public Sub ExampleSiteServesTableChartAndTokenFilteredMenu()
-        Dim site = Path.Combine(HostRun.Root, "006_PELMEVEL", "example-site")
-        Using server = HostRun.Start("website", """" & site & """", "8093", "100")
-            Try
-                Dim page As String = Nothing
-                For attempt = 1 To 60
-                    Try
-                        page = New WebClient().DownloadString("http://127.0.0.1:8093/Default.aspx")
-                        Exit For
-                    Catch ex As WebException
-                        Threading.Thread.Sleep(1000)
-                    End Try
-                Next
-                Assert.Contains("<div class=""p-pagetitle"">Overview</div>", page)
-                Assert.Contains("<a href=""Customers.aspx?region=North"">North</a></td><td>120</td>", page)
-                Assert.Contains(">Customers</a>", page)
-                Assert.DoesNotContain("Administration", page)
-                Dim img = Text.RegularExpressions.Regex.Match(page, "<img src=""(ChartCache\.axd\?\w+)""").Groups(1).Value
-                Dim png = New WebClient().DownloadData("http://127.0.0.1:8093/" & img)
-                Assert.Equal(New Byte() {&H89, &H50, &H4E, &H47}, png.Take(4).ToArray())
-                Dim list = New WebClient().DownloadString("http://127.0.0.1:8093/Customers.aspx")
-                Assert.Contains("id=""list_GridList""", list)
-                Assert.Contains("<td align=""left"">Customer since</td>", list)
-            Finally
-                server.Kill()
-            End Try
-        End Using
+        Dim page As String = site.Home
+        Assert.Contains("<div class=""p-pagetitle"">Overview</div>", page)
+        Assert.Contains("<a href=""Customers.aspx?region=North"">North</a></td><td>120</td>", page)
+        Assert.Contains(">Customers</a>", page)
+        Assert.DoesNotContain("Administration", page)
+        Dim img = Regex.Match(page, "<img src=""(ChartCache\.axd\?\w+)""").Groups(1).Value
+        Dim png = New WebClient().DownloadData(ExampleSite.Url & img)
+        Assert.Equal(New Byte() {&H89, &H50, &H4E, &H47}, png.Take(4).ToArray())
+        Assert.Matches("<xml id=""dsn_island"">\s*<overview>\s*<sales>\s*<Region>North</Region>\s*<Q1>120</Q1>", page)
+        Assert.Contains("<table id=""dig_island"" classId=""island""", page)
+    End Sub
+
+    <Fact>
+    Public Sub CustomersListShowsTheRowsOfTheDatabase()
+        Dim code = NewCode()
+        ExampleSite.Sql("INSERT INTO web_customer (Code, Name, Balance, Active, GroupId) VALUES (?, ?, ?, 'true', 2)", code, "Listed " & code, 77.25D)
+        Try
+            Dim list = site.Get("Customers.aspx")
+            Assert.Contains("<td align=""left"">" & code & "</td><td align=""left"">Listed " & code & "</td><td align=""left"">77.25</td>", list)
+        Finally
+            ExampleSite.Sql("DELETE FROM web_customer WHERE Code = ?", code)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CustomerFormRequiresANameAndAddsTheRow()
+        Dim code = NewCode()
+        Try
+            Dim form = site.Get("Customer.aspx")
+            Dim refused = site.Post("Customer.aspx", form, "Code", code, "Name", "", "Balance", "3.5", "GroupId", "2", "btnOK", "Opslaan")
+            Assert.Contains("<span style=""color:Red;"">Verplicht!</span>", refused)
+            Assert.Equal(0L, Convert.ToInt64(ExampleSite.Sql("SELECT COUNT(*) FROM web_customer WHERE Code = ?", code)))
+
+            Dim list = site.Post("Customer.aspx", form, "Code", code, "Name", "Added " & code, "Balance", "3.5", "Active", "on", "GroupId", "2", "btnOK", "Opslaan")
+            Assert.Contains("id=""list_GridList""", list)
+            Assert.Equal("Added " & code & " 3.50 true 2", ExampleSite.Sql("SELECT CONCAT_WS(' ', Name, Balance, Active, GroupId) FROM web_customer WHERE Code = ?", code))
+        Finally
+            ExampleSite.Sql("DELETE FROM web_customer WHERE Code = ?", code)
+        End Try
+    End Sub
+
+    ''' <summary>A row's edit opens that customer's form; its delete removes the row from the database and the list.</summary>
+    <Fact>
+    Public Sub CustomersListEditsAndDeletesARow()
+        Dim code = NewCode()
+        ExampleSite.Sql("INSERT INTO web_customer (Code, Name, Balance, Active, GroupId) VALUES (?, 'Row', 1, 'true', 1)", code)
+        Try
+            Dim list = site.Get("Customers.aspx")
+            Dim row = Regex.Match(list, "__doPostBack\(&#39;(list\$GridList\$ctl\d+\$)ctl01&#39;,&#39;&#39;\)""><image[^>]*></a></td><td align=""left"">" & code & "<")
+            Assert.True(row.Success)
+            Dim edit = site.Post("Customers.aspx", list, "__EVENTTARGET", row.Groups(1).Value & "ctl00")
+            Assert.Contains("<input type=""text"" value=""" & code & """ maxlength=""10"" name=""Code""", edit)
+
+            Dim after = site.Post("Customers.aspx", list, "__EVENTTARGET", row.Groups(1).Value & "ctl01")
+            Assert.Equal(0L, Convert.ToInt64(ExampleSite.Sql("SELECT COUNT(*) FROM web_customer WHERE Code = ?", code)))
+            Assert.Contains("id=""list_GridList""", after)
+            Assert.DoesNotContain(code, after)
+        Finally
+            ExampleSite.Sql("DELETE FROM web_customer WHERE Code = ?", code)
+        End Try
+    End Sub
+
+    ''' <summary>Groups.aspx edits inside the list: Add shows the bound form in the list's place, Opslaan saves the group.</summary>
+    <Fact>
+    Public Sub GroupsListSavesAGroupAddedInsideTheList()
+        Dim code = NewCode()
+        Try
+            Dim form = site.Post("Groups.aspx", site.Get("Groups.aspx"), "__EVENTTARGET", "list$ctl01")
+            Assert.Contains("name=""list$Code""", form)
+            Dim list = site.Post("Groups.aspx", form, "list$Code", code, "list$btnOK", "Opslaan")
+            Assert.Equal(1L, Convert.ToInt64(ExampleSite.Sql("SELECT COUNT(*) FROM web_group WHERE Code = ?", code)))
+            Assert.Contains("<td align=""left"">" & code & "</td>", list)
+        Finally
+            ExampleSite.Sql("DELETE FROM web_group WHERE Code = ?", code)
+        End Try
     End Sub
 
     Private Shared Function Page() As PELMEVELWebPage
