@@ -821,6 +821,9 @@ Namespace [Lib].Controls
                     obColumnFld.IsAnchor = obFieldMgr.IsAnchorColumn(sFieldData)
                 End If
                 obColumnFld.ColumnField.FieldDataType = eFieldType
+                ' The template file is written from RegionField, so it carries the column's name and type too.
+                obColumnFld.RegionField.Name = obColumnFld.ColumnField.Name
+                obColumnFld.RegionField.FieldDataType = eFieldType
                 obColumnFld.RegionLocation.From(column.Area)
 
                 m_obTrainerFieldMgr.CurrentMarkedColumns.Add(obColumnFld)

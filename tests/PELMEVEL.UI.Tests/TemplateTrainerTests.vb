@@ -1,0 +1,28 @@
+Imports System.Drawing
+Imports System.IO
+Imports Xunit
+
+''' <summary>006's template trainer (Host verb engtrain): TemplatePanel beside the canvas, a field and a table marked,
+''' the template saved and its group and document added to the catalogue.</summary>
+Public Class TemplateTrainerTests
+
+    <Fact>
+    Public Sub MarkedFieldAndTableAreSavedInTemplateAndCatalogue()
+        Dim dir = Path.Combine(Path.GetTempPath(), "ui-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim image = Path.Combine(dir, "invoice.png"), template = Path.Combine(dir, "acme.xml")
+        Using bmp As New Bitmap(800, 600), g = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            g.DrawString("INVOICE 2024-117", New Font(FontFamily.GenericSansSerif, 20), Brushes.Black, 300, 60)
+            bmp.Save(image, Imaging.ImageFormat.Png)
+        End Using
+        Dim output = HostRun.Run("engtrain", """" & image & """", "invoice", """" & template & """", "0")
+        Assert.Contains("field marked: Invoice number {X=300,Y=60,Width=180,Height=30}", output)
+        Assert.Contains("panel: Templates(invoice(acme)); Fields(Invoice number) Tables(Lines(Article no.)) Images", output)
+        Assert.Contains("fields InvoiceNumber Text {X=300,Y=60,Width=180,Height=30}; tables Lines {X=40,Y=200,Width=480,Height=200} columns ArticleNumber Text {X=400,Y=210,Width=100,Height=180}", output)
+        Dim catalogue As New Xml.XmlDocument()
+        catalogue.Load(Path.Combine(dir, "catalogue.xml"))
+        Assert.Equal(template, catalogue.SelectSingleNode("ocrtemplate/group[name='invoice']/documents/document[name='acme']/templatefile").InnerText)
+    End Sub
+
+End Class
