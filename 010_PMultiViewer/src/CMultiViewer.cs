@@ -516,7 +516,7 @@ namespace PMultiViewer
         //--------------------------------------------------------------------------
         private void OnDelete(object sender, System.EventArgs e)
         {
-            // Rebuilds the list without the current entry. The kept names are stored lower-cased.
+            // Rebuilds the list without the current entry.
             int i;
             string[] strTempFileList = null;
             int nIndex = 0;
@@ -529,7 +529,7 @@ namespace PMultiViewer
                     // Grows the new array by one for each kept entry. If only the current file
                     // existed, it stays null.
                     System.Array.Resize(ref strTempFileList, nIndex + 1);
-                    strTempFileList.SetValue(((string)m_FileList.GetValue(i)).ToLower(), nIndex);
+                    strTempFileList.SetValue((string)m_FileList.GetValue(i), nIndex);
                     nIndex += 1;
                 }
             }
@@ -833,9 +833,7 @@ namespace PMultiViewer
             m_btnNextPage.Enabled = true;
             m_btnPreviousPage.Enabled = true;
             
-            // Delete is never enabled by this method, so OnDelete cannot be reached from the
-            // toolbar once this has run.
-            m_btnDelete.Enabled = false;
+            m_btnDelete.Enabled = true;
           
             if(m_nIndex == 0)
             {    

@@ -103,6 +103,24 @@ public sealed class CMultiViewerJobs : IDisposable
     }
 
     [Fact]
+    public void DeletesTheShownFileFromTheListOnly()
+    {
+        string first = Picture("a.bmp", "red");
+        var viewer = (CMultiViewer)Open(first, Picture("b.jpg", "teal"), Picture("c.bmp", "orange"));
+        Assert.True(Enabled(viewer, "m_btnDelete"));
+        Click(viewer, "m_btnDelete");
+        Assert.Equal(2, viewer.GetFileList().Length);
+        AssertColor("Teal", Shown(viewer));
+        Assert.True(File.Exists(first));
+        Click(viewer, "m_btnDelete");
+        AssertColor("Orange", Shown(viewer));
+        Assert.True(Enabled(viewer, "m_btnDelete"));
+        Click(viewer, "m_btnDelete");
+        Assert.Empty(viewer.GetFileList());
+        Assert.False(Enabled(viewer, "m_btnDelete"));
+    }
+
+    [Fact]
     public void ZoomsInOutToScreenAndToWidth()
     {
         var viewer = Open(Picture("big.jpg", "teal"));
