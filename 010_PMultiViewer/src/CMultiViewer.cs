@@ -584,7 +584,7 @@ namespace PMultiViewer
            
                 // Opens the file at the current index. An index outside the list throws
                 // IndexOutOfRangeException, which is not caught here.
-                strFileName = ((string)m_FileList.GetValue(m_nIndex)).ToLower();
+                strFileName = (string)m_FileList.GetValue(m_nIndex);
                 m_pProcess = Process.Start(strFileName);
             }
             catch(System.ArgumentException)
@@ -633,7 +633,7 @@ namespace PMultiViewer
                 }
                 
                 //open document
-                strFileName = ((string)m_FileList.GetValue(m_nIndex)).ToLower();
+                strFileName = (string)m_FileList.GetValue(m_nIndex);
                 m_pProcess = Process.Start(strFileName);
             }
             catch(System.ArgumentException)
@@ -689,9 +689,7 @@ namespace PMultiViewer
             if(m_nIndex > m_FileList.GetUpperBound(0))
                 m_nIndex = m_FileList.GetUpperBound(0);
 
-            // Lower-casing is safe for opening files because Windows file names are not
-            // case-sensitive.
-            strFileName = ((string)m_FileList.GetValue(m_nIndex)).ToLower();
+            strFileName = (string)m_FileList.GetValue(m_nIndex);
 
             m_Text1.Text = "";
             m_Text2.Text = "";

@@ -16,7 +16,7 @@ using Xunit;
 /// <summary>The jobs of 010 CMultiViewer, driven as the pview verb sets it going: new CMultiViewer(language, readOnly, productId), AddFile, show.</summary>
 public sealed class CMultiViewerJobs : IDisposable
 {
-    readonly string dir = Path.Combine(Path.GetTempPath(), "pviewer-" + Guid.NewGuid().ToString("N"));
+    readonly string dir = Path.Combine(Path.GetTempPath(), "PViewer-" + Guid.NewGuid().ToString("N"));
     public CMultiViewerJobs() { Directory.CreateDirectory(dir); }
     public void Dispose() { foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) f.Dispose(); Directory.Delete(dir, true); }
 
@@ -143,26 +143,40 @@ public sealed class CMultiViewerJobs : IDisposable
     }
 
     [Fact]
-    public void HandsAPdfToTheProgramOutside()
+    public void HandsPdfsToTheDesktopsProgramForThemOneAtATime()
     {
-        // The desktop's opener, replaced for the test by a script that writes down what it is given.
-        string bin = Path.Combine(dir, "bin"), opened = Path.Combine(dir, "opened.txt"), path = Environment.GetEnvironmentVariable("PATH");
-        Directory.CreateDirectory(bin);
-        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh\necho \"$@\" > " + opened + "\n");
-        using (var p = Process.Start(new ProcessStartInfo("chmod", "+x " + Path.Combine(bin, "xdg-open")) { UseShellExecute = false })) p.WaitForExit();
-        Environment.SetEnvironmentVariable("PATH", bin + ":" + path);
+        // The desktop's program for PDFs, made for the test: it writes down what it is given and shows it until closed.
+        string apps = Path.Combine(dir, "Data", "applications"), show = Path.Combine(dir, "show"), opened = Path.Combine(dir, "opened.txt");
+        Directory.CreateDirectory(apps);
+        File.WriteAllText(show, "#!/bin/sh\necho \"$$ $1\" >> " + opened + "\nexec sleep 60\n");
+        using (var p = Process.Start(new ProcessStartInfo("chmod", "+x " + show) { UseShellExecute = false })) p.WaitForExit();
+        File.WriteAllText(Path.Combine(apps, "show.desktop"), "[Desktop Entry]\nType=Application\nName=Show\nExec=" + show + " %f\nMimeType=application/pdf;\n");
+        File.WriteAllText(Path.Combine(apps, "mimeapps.list"), "[Default Applications]\napplication/pdf=show.desktop\n");
+        string data = Environment.GetEnvironmentVariable("XDG_DATA_HOME");
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(dir, "Data"));
         try
         {
-            string pdf = Path.Combine(dir, "doc.pdf");
-            File.WriteAllText(pdf, "%PDF-1.4\n%%EOF\n");
-            var viewer = Open(pdf, Picture("b.jpg", "teal"));
-            for (int i = 0; i < 50 && !File.Exists(opened); i++) System.Threading.Thread.Sleep(100);
-            Assert.Equal(pdf, File.ReadAllText(opened).Trim());
+            string first = Path.Combine(dir, "Invoice.PDF"), second = Path.Combine(dir, "Order.pdf");
+            File.WriteAllText(first, "%PDF-1.4\n%%EOF\n");
+            File.WriteAllText(second, "%PDF-1.4\n%%EOF\n");
+            var viewer = Open(first, second, Picture("Scan.JPG", "teal"));
+            Func<int, string[]> shown = n =>
+            {
+                for (int i = 0; i < 50 && (!File.Exists(opened) || File.ReadAllLines(opened).Length < n); i++) System.Threading.Thread.Sleep(100);
+                return File.ReadAllLines(opened).Select(l => l.Substring(l.IndexOf(' ') + 1)).ToArray();
+            };
+            Assert.Equal(new[] { first }, shown(1));
             Assert.False(Box(viewer).Visible);
+            string showing = "/proc/" + File.ReadAllLines(opened)[0].Split(' ')[0];
+            Click(viewer, "m_btnNext");
+            Assert.Equal(new[] { first, second }, shown(2));
+            for (int i = 0; i < 50 && Directory.Exists(showing); i++) System.Threading.Thread.Sleep(100);
+            Assert.False(Directory.Exists(showing), "the first PDF is still shown");
             Click(viewer, "m_btnNext");
             AssertColor("Teal", Shown(viewer));
+            Get<Process>(viewer, "m_pProcess").Kill();
         }
-        finally { Environment.SetEnvironmentVariable("PATH", path); }
+        finally { Environment.SetEnvironmentVariable("XDG_DATA_HOME", data); }
     }
 
     const string Key = @"Software\Talsatro\Software 3.0\Settings\MultiViewer\";

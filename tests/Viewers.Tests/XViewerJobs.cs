@@ -161,26 +161,32 @@ public class XViewerJobs : IDisposable
     }
 
     /// <summary>
-    /// The print job as far as Mono goes: the dialog's print-to-file settings reach printDocument1 and Print starts.
-    /// Mono prints through CUPS printers only, so with none installed Print stops at the paper size.
+    /// Prints the page shown to the CUPS printer "PDF" (cups-pdf, set up by .ci/run), which writes each job as a PDF into
+    /// ~/PDF: the PDF holds the red first page of the TIFF, scaled to the paper from its top left corner.
     /// </summary>
     [Fact]
     public void PrintsTheImagePageToAFilePrinter()
     {
-        string tiff = samples.Tiff();
+        string tiff = samples.Tiff(), printed = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF");
+        var since = DateTime.Now.AddSeconds(-1);
         var viewer = Open(2, tiff);
-        var asked = Answer(DialogResult.OK, dialog =>
-        {
-            var settings = Get<PrintDialog>(dialog, "owner").PrinterSettings;
-            settings.PrintToFile = true;
-            settings.PrintFileName = Path.Combine(samples.Dir, "page.ps");
-        });
-        var error = Record.Exception(() => Click(viewer, "uxPrint"));
+        var asked = Answer(DialogResult.OK, dialog => Get<PrintDialog>(dialog, "owner").PrinterSettings.PrinterName = "PDF");
+        Click(viewer, "uxPrint");
         Assert.StartsWith("Print|", asked());
-        var document = Get<PrintDocument>(viewer, "printDocument1");
-        Assert.Equal(tiff, document.DocumentName);
-        Assert.True(document.PrinterSettings.PrintToFile);
-        Assert.True(PrinterSettings.InstalledPrinters.Count > 0 ? error == null : error is InvalidPrinterException, error?.ToString());
+        Assert.Equal(tiff, Get<PrintDocument>(viewer, "printDocument1").DocumentName);
+        string page = Path.Combine(samples.Dir, "page");
+        for (int i = 0; i < 100 && !File.Exists(page + ".png"); i++)
+        {
+            System.Threading.Thread.Sleep(200);
+            foreach (var pdf in Directory.Exists(printed) ? Directory.GetFiles(printed, "*.pdf") : new string[0])
+                if (File.GetLastWriteTime(pdf) >= since)
+                    using (var p = System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("pdftoppm", $"-r 20 -png -singlefile \"{pdf}\" \"{page}\"") { UseShellExecute = false, RedirectStandardError = true })) p.WaitForExit();
+        }
+        using (var shot = new Bitmap(page + ".png"))
+        {
+            Assert.True(Near(Color.Red, shot.GetPixel(shot.Width / 3, shot.Height / 3)), shot.GetPixel(shot.Width / 3, shot.Height / 3).ToString());
+            Assert.True(Near(Color.White, shot.GetPixel(shot.Width - 2, shot.Height - 2)));
+        }
     }
 
     [Theory]
