@@ -1,7 +1,10 @@
 using System;
 using System.ComponentModel;
+using System.Drawing;
+using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using VALMENO.Barcode;
 using VALMENO.Image;
 
@@ -53,6 +56,41 @@ namespace Host
                 }
                 Console.WriteLine($"{op}{shows}: page {img.CurrentPage} of {img.PageCount}, {img.Width}x{img.Height}, {img.Bpp} bpp{(img.GrayScale ? ", gray" : "")}");
             }
+            return 0;
+        }
+
+        /// <summary>imageview FILE [zoom=N|fitwidth|fitheight] [page=N] [rect=X,Y,W,H ...] [SECONDS]: 003's VALMENOImageViewer on a
+        /// form with the image, zoomed (zoom=1: own size; default fit to width), its rectangle annotations (page pixels) outlined;
+        /// page=N moves CurrentPage (from 0) once the window is up; SECONDS closes the window.</summary>
+        static int Verb_imageview(string[] args)
+        {
+            var img = new VALMENOImage(args[0], FormatOf(args[0]));
+            var viewer = new VALMENOImageViewer { Dock = DockStyle.Fill, ShowAnnotations = true };
+            int page = -1;
+            foreach (var op in args.Skip(1).Where(a => a.Contains("=") || a.StartsWith("fit")))
+            {
+                var v = op.Substring(op.IndexOf('=') + 1);
+                switch (op.Split('=')[0])
+                {
+                    case "zoom": viewer.FitToWidth = false; viewer.ZoomFactor = float.Parse(v, CultureInfo.InvariantCulture); break;
+                    case "fitwidth": viewer.FitToWidth = true; break;
+                    case "fitheight": viewer.FitToHeight = true; break;
+                    case "page": page = int.Parse(v); break;
+                    case "rect":
+                        var r = v.Split(',').Select(int.Parse).ToArray();
+                        img.Annotations.Add(new AnnotationRect(r[0], r[1], r[2], r[3])); break;
+                    default: Console.Error.WriteLine("unknown option " + op); return 2;
+                }
+            }
+            viewer.Image = img;
+            var form = WebScanForm("imageview " + Path.GetFileName(args[0]), viewer, args.Skip(1).Where(a => !a.Contains("=") && !a.StartsWith("fit")).ToArray(), 0);
+            form.Shown += (s, e) =>
+            {
+                if (page >= 0) img.CurrentPage = page;
+                viewer.Refresh();
+                Console.WriteLine($"page {img.CurrentPage} of {img.PageCount}, {img.Width}x{img.Height}, zoom {viewer.ZoomFactor:0.###}, {img.Annotations.Count} annotation(s)");
+            };
+            Application.Run(form);
             return 0;
         }
 

@@ -3,11 +3,14 @@
  * VALMENO.Image.dll.config. Every operation is handed on to ImageMagick's MagickWand (Debian's
  * libmagickwand). An image handle holds one MagickWand (first field: the barcode stand-in reads it from
  * there) whose images are the pages, counted from 0; operations act on the current page.
- * ImageDraw paints nothing; ImageSetRegCode takes no code (the licence check stays in force). */
+ * ImageDraw paints the current page into the caller's device context: on Mono the HDC of a Graphics is
+ * libgdiplus's own graphics handle, drawn on through libgdiplus's exported Gdip* functions. ImageSetRegCode
+ * takes no code (the licence check stays in force). */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <math.h>
+#include <dlfcn.h>
 #include <wand/MagickWand.h>
 
 typedef struct {
@@ -305,8 +308,53 @@ int ImageIsBlank(VImage *im, int threshold)
     return (1.0 - mean / QuantumRange) * 10000.0 < threshold;
 }
 
-/* The plain part: nothing is painted into the caller's device context. */
-int ImageDraw(VImage *im, void *hdc, int x, int y, int w, int h, int stretch, int smooth, int annot) { return 0; }
+/* libgdiplus, which Mono has loaded already; its functions are found by name. */
+static void *gdip(const char *name)
+{
+    static void *lib;
+    if (!lib) lib = dlopen("libgdiplus.so.0", RTLD_LAZY);
+    return lib ? dlsym(lib, name) : NULL;
+}
+
+/* Draws the current page at x,y in w x h (-1: the page's own size), smoothed or not, and the outlines of
+ * the rectangle annotations (page pixels, scaled as the page) when annot is set. */
+int ImageDraw(VImage *im, void *hdc, int x, int y, int w, int h, int stretch, int smooth, int annot)
+{
+    int (*fromHdc)(void *, void **) = gdip("GdipCreateFromHDC");
+    int (*fromScan0)(int, int, int, int, unsigned char *, void **) = gdip("GdipCreateBitmapFromScan0");
+    int (*drawImage)(void *, void *, int, int, int, int) = gdip("GdipDrawImageRectI");
+    int (*drawRect)(void *, void *, int, int, int, int) = gdip("GdipDrawRectangleI");
+    int (*pen1)(unsigned int, float, int, void **) = gdip("GdipCreatePen1");
+    int (*interpolation)(void *, int) = gdip("GdipSetInterpolationMode");
+    int (*release)(void *) = gdip("GdipDeletePen"), (*dispose)(void *) = gdip("GdipDisposeImage"), (*end)(void *) = gdip("GdipDeleteGraphics");
+    if (!fromHdc || !fromScan0 || !drawImage || !drawRect || !pen1 || !interpolation || !release || !dispose || !end) {
+        snprintf(im->err, sizeof im->err, "Draw: libgdiplus not found");
+        return -1;
+    }
+    int iw = ImageGetWidth(im), ih = ImageGetHeight(im);
+    if (w < 0) w = iw;
+    if (h < 0) h = ih;
+    unsigned char *px = malloc((size_t)iw * ih * 4);
+    void *g = NULL, *bmp = NULL, *pen = NULL;
+    int rc = -1;
+    if (px && MagickExportImagePixels(im->wand, 0, 0, iw, ih, "BGRA", CharPixel, px)
+        && fromHdc(hdc, &g) == 0 && fromScan0(iw, ih, iw * 4, 0x0026200A /* 32bpp ARGB */, px, &bmp) == 0) {
+        interpolation(g, smooth ? 7 /* high quality bicubic */ : 5 /* nearest neighbour */);
+        rc = drawImage(g, bmp, x, y, w, h) == 0 ? 0 : -1;
+        if (rc == 0 && annot && im->nrects && pen1(0xFFFF0000 /* red */, 2, 2 /* pixels */, &pen) == 0) {
+            for (int i = 0; i < im->nrects; i++) {
+                int *r = im->rects[i];
+                drawRect(g, pen, x + r[0] * w / iw, y + r[1] * h / ih, r[2] * w / iw, r[3] * h / ih);
+            }
+            release(pen);
+        }
+    }
+    if (rc) snprintf(im->err, sizeof im->err, "Draw failed");
+    if (bmp) dispose(bmp);
+    if (g) end(g);
+    free(px);
+    return rc;
+}
 
 int ImageAddAnnotationRect(VImage *im, int x, int y, int w, int h)
 {

@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using VALMENO.Image;
 using Xunit;
 using static Fixtures;
@@ -86,6 +87,45 @@ public class ImageTests
         Assert.False(img.GrayScale);
         img.ConvertToGrayScale();
         Assert.True(img.GrayScale);
+    }
+
+    [Fact]
+    public void Viewer_draws_the_current_page_zoomed_with_its_annotation_outlines()
+    {
+        Bitmap Block(int x, int y)
+        {
+            var p = Page(400, 300);
+            using (var g = Graphics.FromImage(p)) g.FillRectangle(Brushes.Black, x, y, 100, 50);
+            return p;
+        }
+        var img = Load(Tiff("view", Block(100, 100), Block(250, 200)));
+        img.Annotations.Add(new AnnotationRect(50, 50, 300, 200));
+        using (var viewer = new VALMENOImageViewer { Size = new Size(500, 400), FitToWidth = false, ZoomFactor = 0.5f, ShowAnnotations = true, Image = img })
+        {
+            Color[,] Shot()
+            {
+                using (var b = new Bitmap(500, 400))
+                {
+                    viewer.Controls[0].DrawToBitmap(b, new Rectangle(0, 0, 500, 400));   // the inner panel the control paints on
+                    var c = new Color[500, 400];
+                    for (int x = 0; x < 500; x++) for (int y = 0; y < 400; y++) c[x, y] = b.GetPixel(x, y);
+                    return c;
+                }
+            }
+            bool Dark(Color c) => c.R < 60 && c.G < 60 && c.B < 60;
+            var shown = Shot();
+            bool RedNear(int x, int y) => Enumerable.Range(-1, 3).Any(d => shown[x + d, y].R > 200 && shown[x + d, y].G < 80 || shown[x, y + d].R > 200 && shown[x, y + d].G < 80);
+            // the page's black block 100,100 100x50 at half size
+            Assert.True(Dark(shown[75, 62]) && Dark(shown[98, 73]));
+            Assert.False(Dark(shown[102, 62]) || Dark(shown[75, 78]) || Dark(shown[150, 112]));
+            // the outline of the annotation 50,50 300x200 at half size: 25,25 150x100
+            Assert.True(RedNear(25, 60) && RedNear(175, 60) && RedNear(100, 25) && RedNear(100, 125));
+            Assert.False(RedNear(100, 100) || RedNear(40, 60));
+            img.CurrentPage = 1;
+            shown = Shot();
+            Assert.False(Dark(shown[75, 62]));
+            Assert.True(Dark(shown[150, 112]));
+        }
     }
 
     [Fact]
