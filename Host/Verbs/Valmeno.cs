@@ -24,9 +24,10 @@ namespace Host
             }
         }
 
-        /// <summary>image FILE OP...: 003's VALMENOImage loads FILE and runs the operations in order, one line each:
-        /// page=N delete=N split=N,FILE1,FILE2 gray rotate=DEG flip mirror negative binarize despeck blank skew save=FILE
-        /// (pages from 0).</summary>
+        /// <summary>image FILE OP...: 003's VALMENOImage loads FILE and runs the operations in order, one line each with the page,
+        /// size, bpp, DPI and TIFF compression: page=N delete=N split=N,FILE1,FILE2 gray brightness=B,C dilate erode rotate=DEG
+        /// flip mirror negative binarize despeck blank skew add=FILE[,AFTER] copy=FILE xdpi=N ydpi=N save=FILE[,CODEC]
+        /// (pages from 0; CODEC: a TIFF compression code, or the JPG quality).</summary>
         static int Verb_image(string[] args)
         {
             var img = new VALMENOImage(args[0], FormatOf(args[0]));
@@ -43,6 +44,9 @@ namespace Host
                         part1.SaveAs(v[1], FormatOf(v[1])); part2.SaveAs(v[2], FormatOf(v[2]));
                         shows = $" -> {part1.PageCount} + {part2.PageCount} pages"; break;
                     case "gray": img.ConvertToGrayScale(); break;
+                    case "brightness": img.BrightnessContrast(int.Parse(v[0]), int.Parse(v[1])); break;
+                    case "dilate": img.Dilate(); break;
+                    case "erode": img.Erode(); break;
                     case "rotate": img.Rotate(float.Parse(v[0], System.Globalization.CultureInfo.InvariantCulture)); break;
                     case "flip": img.Flip(); break;
                     case "mirror": img.Mirror(); break;
@@ -51,10 +55,19 @@ namespace Host
                     case "despeck": img.Despeck(); break;
                     case "blank": shows = " -> " + (img.IsBlank() ? "blank" : "not blank"); break;
                     case "skew": shows = $" -> {img.GetSkewAngle():0.0} degrees"; break;
-                    case "save": img.SaveAs(v[0], FormatOf(v[0])); break;
+                    case "add":
+                        var added = new VALMENOImage(v[0], FormatOf(v[0]));
+                        if (v.Length > 1) img.AddPage(added, int.Parse(v[1])); else img.AddPage(added); break;
+                    case "copy":
+                        var copy = img.MakeCopy();
+                        copy.SaveAs(v[0], FormatOf(v[0]));
+                        shows = $" -> {copy.PageCount} pages"; break;
+                    case "xdpi": img.XDPI = int.Parse(v[0]); break;
+                    case "ydpi": img.YDPI = int.Parse(v[0]); break;
+                    case "save": img.SaveAs(v[0], FormatOf(v[0]), v.Length > 1 ? int.Parse(v[1]) : 0); break;
                     default: Console.Error.WriteLine("unknown operation " + op); return 2;
                 }
-                Console.WriteLine($"{op}{shows}: page {img.CurrentPage} of {img.PageCount}, {img.Width}x{img.Height}, {img.Bpp} bpp{(img.GrayScale ? ", gray" : "")}");
+                Console.WriteLine($"{op}{shows}: page {img.CurrentPage} of {img.PageCount}, {img.Width}x{img.Height}, {img.Bpp} bpp{(img.GrayScale ? ", gray" : "")}, {img.XDPI}x{img.YDPI} dpi, {img.TiffCompression}");
             }
             return 0;
         }

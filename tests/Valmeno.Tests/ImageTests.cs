@@ -129,7 +129,7 @@ public class ImageTests
     }
 
     [Fact]
-    public void Rotate_flip_mirror_and_negative_move_and_invert_the_pixels()
+    public void Rotate_flip_mirror_negative_brightness_erode_and_dilate_change_the_pixels()
     {
         var page = Page(200, 100);
         using (var g = Graphics.FromImage(page)) g.FillRectangle(Brushes.Black, 0, 0, 20, 20);
@@ -150,6 +150,16 @@ public class ImageTests
         var negative = Do(i => i.Negative(), "negative");
         Assert.Equal(255, Pixel(negative, 5, 5).R);
         Assert.Equal(0, Pixel(negative, 100, 50).R);
+
+        // through the image verb: brighter, then eroded (the black grows by a pixel), then dilated twice (it shrinks past where it was)
+        using (var g = Graphics.FromImage(page)) { g.Clear(Color.White); g.FillRectangle(Brushes.Black, 40, 40, 20, 20); }
+        string bright = Path.Combine(Dir, "bright.png"), eroded = Path.Combine(Dir, "eroded.png"), dilated = Path.Combine(Dir, "dilated.png");
+        RunHost("image", Png(page, "block"), "brightness=40,0", "save=" + bright, "erode", "save=" + eroded, "dilate", "dilate", "save=" + dilated);
+        Assert.InRange(Pixel(bright, 50, 50).R, 60, 160);
+        Assert.Equal(255, Pixel(bright, 39, 50).R);
+        Assert.True(Pixel(eroded, 39, 50).R < 160 && Pixel(eroded, 50, 39).R < 160);
+        Assert.Equal(255, Pixel(dilated, 40, 50).R);
+        Assert.True(Pixel(dilated, 50, 50).R < 160);
     }
 
     [Fact]
