@@ -243,7 +243,9 @@ public unsafe class ReportTests : IDisposable
         var cr = Opened();
         cr.SetCopies(3);
         cr.SetPagesSelection(2, 4);
-        var settings = new PrinterSettings { Copies = 5, FromPage = 1, ToPage = 9 };   // no printer on this machine
+        var settings = new PrinterSettings { Copies = 5, FromPage = 1, ToPage = 9 };
+        // a printer that is not installed (.ci/run installs one); Mono takes the name, then fails looking it up
+        try { settings.PrinterName = "NoSuchPrinter"; } catch (NullReferenceException) { }
         Assert.False(settings.IsValid);
         cr.SetPrinterSetting(settings, null);
         cr.SetPrinterName("ReportTests2");
