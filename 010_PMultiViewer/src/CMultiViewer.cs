@@ -516,7 +516,7 @@ namespace PMultiViewer
         //--------------------------------------------------------------------------
         private void OnDelete(object sender, System.EventArgs e)
         {
-            // Rebuilds the list without the current entry. The kept names are stored lower-cased.
+            // Rebuilds the list without the current entry.
             int i;
             string[] strTempFileList = null;
             int nIndex = 0;
@@ -529,7 +529,7 @@ namespace PMultiViewer
                     // Grows the new array by one for each kept entry. If only the current file
                     // existed, it stays null.
                     System.Array.Resize(ref strTempFileList, nIndex + 1);
-                    strTempFileList.SetValue(((string)m_FileList.GetValue(i)).ToLower(), nIndex);
+                    strTempFileList.SetValue((string)m_FileList.GetValue(i), nIndex);
                     nIndex += 1;
                 }
             }
@@ -584,7 +584,7 @@ namespace PMultiViewer
            
                 // Opens the file at the current index. An index outside the list throws
                 // IndexOutOfRangeException, which is not caught here.
-                strFileName = ((string)m_FileList.GetValue(m_nIndex)).ToLower();
+                strFileName = (string)m_FileList.GetValue(m_nIndex);
                 m_pProcess = Process.Start(strFileName);
             }
             catch(System.ArgumentException)
@@ -633,7 +633,7 @@ namespace PMultiViewer
                 }
                 
                 //open document
-                strFileName = ((string)m_FileList.GetValue(m_nIndex)).ToLower();
+                strFileName = (string)m_FileList.GetValue(m_nIndex);
                 m_pProcess = Process.Start(strFileName);
             }
             catch(System.ArgumentException)
@@ -689,9 +689,7 @@ namespace PMultiViewer
             if(m_nIndex > m_FileList.GetUpperBound(0))
                 m_nIndex = m_FileList.GetUpperBound(0);
 
-            // Lower-casing is safe for opening files because Windows file names are not
-            // case-sensitive.
-            strFileName = ((string)m_FileList.GetValue(m_nIndex)).ToLower();
+            strFileName = (string)m_FileList.GetValue(m_nIndex);
 
             m_Text1.Text = "";
             m_Text2.Text = "";
@@ -833,9 +831,7 @@ namespace PMultiViewer
             m_btnNextPage.Enabled = true;
             m_btnPreviousPage.Enabled = true;
             
-            // Delete is never enabled by this method, so OnDelete cannot be reached from the
-            // toolbar once this has run.
-            m_btnDelete.Enabled = false;
+            m_btnDelete.Enabled = true;
           
             if(m_nIndex == 0)
             {    
