@@ -2065,7 +2065,7 @@ namespace Talsatro.Software.ProSCAN
 
                 #region Merge
                 #region Local Variables
-                System.Drawing.Bitmap img = null;
+                MonoBitmap.Bitmap img = null;
                 System.Drawing.Image imgBase = null;
                 MemoryStream currentimg = null;
                 #endregion
@@ -2081,7 +2081,7 @@ namespace Talsatro.Software.ProSCAN
                         msTemp = new MemoryStream();
                         imgBase.Save(msTemp, System.Drawing.Imaging.ImageFormat.Jpeg);
                         imgBase.Dispose();
-                        img = (System.Drawing.Bitmap)System.Drawing.Image.FromStream(msTemp);
+                        img = (MonoBitmap.Bitmap)System.Drawing.Image.FromStream(msTemp);
                         img.Save(sOriginalFile, myImageCodecInfo, myEncoderParameters);
                         msTemp.Close();
                     }

@@ -2,8 +2,8 @@
 // operations part 004 calls. It answers from the batch files it is given: each *.xml file of its folder is one
 // OCR batch, a DataSet (TBatch, TBatchInvoiceHeader, TBatchInvoiceLine, TFirm, TDossier, TDossierFirm) written
 // with its schema. Login accepts the one user and password it is started with. ReceiveBatchesPerHeader returns
-// the first batch (in file name order) that still has invoice headers not yet exported, with those headers only,
-// or an empty DataSet; UpdateBatchHeaders marks the headers whose IDs it gets ("id|id|...") as exported.
+// the first batch (in file name order) that still has invoice headers not yet exported, with the first of those
+// headers only, its lines and its firm, or an empty DataSet; UpdateBatchHeaders marks the headers whose IDs it gets ("id|id|...") as exported.
 // The document type asked for is not used: every batch is served for any type.
 // Usage: CalvivanBroker.exe --dir=BATCHES --port=N --user=U --password=P
 using System;
@@ -108,7 +108,7 @@ namespace CalvivanBroker
                 if (user != _user || password != _password || !_logged.Contains(user)) throw new UnauthorizedAccessException("Not logged in.");
         }
 
-        /// <summary>The first batch with headers not yet exported, holding only those headers and their lines.</summary>
+        /// <summary>The first batch with headers not yet exported, holding the first of them, its lines and its firm.</summary>
         DataSet NextBatch()
         {
             foreach (string file in Directory.GetFiles(_dir, "*.xml").OrderBy(f => f, StringComparer.Ordinal))
@@ -120,16 +120,23 @@ namespace CalvivanBroker
                     foreach (DataRow h in headers.Select().Where(h => _exported.Contains(h["ID"].ToString()))) h.Delete();
                 ds.AcceptChanges();
                 if (headers.Rows.Count == 0) continue;
-                var lines = ds.Tables["TBatchInvoiceLine"];
-                if (lines != null)
-                {
-                    var ids = new HashSet<string>(headers.Rows.Cast<DataRow>().Select(h => h["ID"].ToString()));
-                    foreach (DataRow l in lines.Select().Where(l => !ids.Contains(l["fk_header_id"].ToString()))) l.Delete();
-                    ds.AcceptChanges();
-                }
+                // One header a reply, as the client reads it: its lines and its firm.
+                foreach (DataRow h in headers.Select().Skip(1)) h.Delete();
+                ds.AcceptChanges();
+                DataRow header = headers.Rows[0];
+                Keep(ds.Tables["TBatchInvoiceLine"], "fk_header_id", header["ID"]);
+                Keep(ds.Tables["TFirm"], "id", header["fk_firm_id"]);
                 return ds;
             }
             return new DataSet("NewDataSet");
+        }
+
+        /// <summary>Deletes the rows of table whose column is not value.</summary>
+        static void Keep(DataTable table, string column, object value)
+        {
+            if (table == null) return;
+            foreach (DataRow r in table.Select().Where(r => r[column].ToString() != value.ToString())) r.Delete();
+            table.AcceptChanges();
         }
 
         bool MarkExported(IEnumerable<string> ids)

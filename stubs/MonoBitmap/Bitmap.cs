@@ -1,7 +1,7 @@
-// Stand-in for System.Drawing.Bitmap, used by 001 through a global using alias (Bitmap = MonoBitmap.Bitmap):
-// libgdiplus (Mono) has no Image.SaveAdd, so the multi-frame TIFF save sequence (Save, SaveAdd per page,
-// SaveAdd with Flush) collects the pages and writes them with BitMiracle.LibTiff.NET as RGB/LZW pages.
-// Every other member hands on to the framework Bitmap. Only the members 001 calls are here.
+// Stand-in for System.Drawing.Bitmap, used by 001 through a global using alias (Bitmap = MonoBitmap.Bitmap) and by
+// 004's TIFF merge (MergeTiffFiles): libgdiplus (Mono) has no Image.SaveAdd, so the multi-frame TIFF save sequence
+// (Save, SaveAdd per page, SaveAdd with Flush) collects the pages and writes them with BitMiracle.LibTiff.NET as
+// RGB/LZW pages. Every other member hands on to the framework Bitmap. Only the members 001 and 004 call are here.
 using System;
 using System.Collections.Generic;
 using System.Drawing;

@@ -104,6 +104,44 @@ namespace ProScan.Tests
         }
 
         [Fact]
+        public void EachInvoiceOfOneBatchFileBecomesItsOwnProposal()
+        {
+            // One batch file of two invoices: 9201 from the known firm with three lines, 9202 a credit note from a firm
+            // the dossier doesn't know, with two lines.
+            var ds = new DataSet();
+            ds.ReadXml(Path.Combine(Sample, "broker", "batch-0501.xml"), XmlReadMode.ReadSchema);
+            var headers = ds.Tables["TBatchInvoiceHeader"];
+            headers.Rows[0]["ID"] = "9201";
+            var credit = headers.Rows.Add(headers.Rows[0].ItemArray);
+            credit["ID"] = "9202"; credit["fk_firm_id"] = "8"; credit["invoice_type"] = "C"; credit["invoice_number"] = "CN-2024-0007";
+            credit["invoice_total_with_vat"] = "60.50"; credit["invoice_total_without_vat"] = "50.00"; credit["invoice_vat"] = "10.50";
+            var lines = ds.Tables["TBatchInvoiceLine"];
+            lines.Clear();
+            lines.Rows.Add("1", "9201", "Copy paper A4", "21", "50.00");
+            lines.Rows.Add("2", "9201", "Envelopes", "21", "30.00");
+            lines.Rows.Add("3", "9201", "Staples", "21", "20.00");
+            lines.Rows.Add("4", "9202", "Returned paper", "21", "30.00");
+            lines.Rows.Add("5", "9202", "Returned toner", "21", "20.00");
+            ds.Tables["TFirm"].Rows.Add("8", "Unknown Trading BV", "NL123456789B01", "Kade 5", "1000", "Amsterdam", "", "", "", "");
+            ds.Tables["TBatch"].Rows[0]["headercount"] = "2";
+            string dir = Path.Combine(Path.GetTempPath(), "proscan-batches-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            ds.WriteXml(Path.Combine(dir, "batch-0601.xml"), XmlWriteMode.WriteSchema);
+            string dossier = NewDossier(true);
+            using (var broker = StartBroker(dir))
+            {
+                string output = Fetch(dossier, broker).Output;
+                Assert.Contains("invoices processed 2, failed 0", output);
+                Assert.Contains("invoice 1: firm PAPERCO, journal AAN, period 3, piece INV-2024-004, date 2024-03-12, total 121\n"
+                    + "  line Copy paper A4: Debit 50 VAT 21% code A21 account 604000\n  line Envelopes: Debit 30 VAT 21% code A21 account 604000\n"
+                    + "  line Staples: Debit 20 VAT 21% code A21 account 604000\nbatch", output);
+                Assert.Contains("invoice 2: firm , journal AANCN, period 3, piece CN-2024-0007, date 2024-03-12, total 60.5\n"
+                    + "  line Returned paper: Credit 30 VAT 21% code  account 604000\n  line Returned toner: Credit 20 VAT 21% code  account 604000\n", output);
+                Assert.Equal(2L, Scalar(dossier, "SELECT COUNT(*) FROM D_ProScan_InvoiceImage WHERE Processed = 1"));
+            }
+        }
+
+        [Fact]
         public void ReprocessMakesTheProposalAgainFromTheStoredInvoice()
         {
             string dossier = NewDossier(true);
@@ -140,6 +178,22 @@ namespace ProScan.Tests
             foreach (string invoice in invoices)
                 using (var img = System.Drawing.Image.FromFile(invoice))
                     Assert.Equal(1, img.GetFrameCount(System.Drawing.Imaging.FrameDimension.Page));
+        }
+
+        [Fact]
+        public void ScanStoresATwoPageInvoiceAsOneTwoPageTiff()
+        {
+            string dossier = NewDossier(false);
+            // An invoice of two pages, the blank separator page, an invoice of one page.
+            string source = Path.Combine(Path.GetDirectoryName(dossier), "scanner");
+            Directory.CreateDirectory(source);
+            string[] pages = { "page1.tif", "page3.tif", "page2.tif", "page3.tif" };
+            for (int i = 0; i < pages.Length; i++) File.Copy(Path.Combine(Sample, "scanner", pages[i]), Path.Combine(source, "p" + i + ".tif"));
+            Assert.Contains("UnexpectedProSCANException: Error ProSCAN : Error converting Tiff To Pdf", Verb("scan", dossier, "--source=" + source, "--auto").Output);
+            string work = Directory.GetDirectories(Path.Combine(Path.GetDirectoryName(dossier), "ProSCAN", "Processing")).Single(d => Directory.GetFiles(d).Length > 0);
+            var frames = Directory.GetFiles(work).Where(f => !System.Text.RegularExpressions.Regex.IsMatch(f, @"\.\d{4}\.TIF$"))
+                .Select(f => { using (var img = System.Drawing.Image.FromFile(f)) return img.GetFrameCount(System.Drawing.Imaging.FrameDimension.Page); });
+            Assert.Equal(new[] { 1, 2 }, frames.OrderBy(n => n));
         }
 
         [Fact]

@@ -23,7 +23,7 @@ namespace ProScan.Tests
                 "invoice_payment_reference", "invoice_date", "invoice_duedate", "invoice_vat_percentage", "invoice_vat", "invoice_total_with_vat", "invoice_total_without_vat",
                 "invoice_total_discount", "invoice_ocr_results", "batch_processed", "batch_bookdateType" });
             h.Columns.Add("ImageFile", typeof(byte[]));
-            h.Rows.Add(id * 10, id, "1", "7", "SAMPLEJV", "True", type, "EUR", "N" + id, "", date, "", "0.21", "21.00", "121.00", "100.00", "0", "", "True", "0",
+            h.Rows.Add(id * 10, id, "1", firmId, "SAMPLEJV", "True", type, "EUR", "N" + id, "", date, "", "0.21", "21.00", "121.00", "100.00", "0", "", "True", "0",
                 File.ReadAllBytes(Path.Combine(Sample, "scanner", "page1.tif")));
             T("TBatchInvoiceLine", new[] { "ID", "fk_header_id", "invoice_item_description", "vat_percentage", "invoice_line_total" }).Rows.Add("1", id * 10, "Goods", "21", type == "C" ? "-100.00" : "100.00");
             T("TFirm", new[] { "id", "firm_name", "firm_vatnumber", "firm_address", "firm_zipcode", "firm_city", "firm_phone", "firm_email", "firm_internet", "firm_accountnumber" })
@@ -47,9 +47,9 @@ namespace ProScan.Tests
         {
             string output = FetchBatches(dir =>
             {
-                WriteBatch(dir, 1, "PAPERCO-REF", "BE0477123456", "I", "2024-03-12");   // reference of PAPERCO, VAT number of OFFICEPRO
-                WriteBatch(dir, 2, "99", "BE0477123456", "I", "2024-03-12");            // unknown reference: the VAT number decides
-            });
+                WriteBatch(dir, 1, "41", "BE0477123456", "I", "2024-03-12");   // reference of PAPERCO, VAT number of OFFICEPRO
+                WriteBatch(dir, 2, "99", "BE0477123456", "I", "2024-03-12");   // unknown reference: the VAT number decides
+            }, "UPDATE D_AcctSupplier SET firm_special = '41' WHERE SuppID = 'PAPERCO'");
             Assert.Contains("invoice 1: firm PAPERCO,", output);
             Assert.Contains("invoice 2: firm OFFICEPRO,", output);
         }
