@@ -21,7 +21,8 @@ namespace Host
         ///   reprocess make the invoice proposals again for stored invoice images (--invoices=ID,ID...)
         ///   verify    book the stored invoice image --invoice=ID into the year's waiting list (what the accounting
         ///             program does with a proposal) and open the verification window on it; --auto takes the
-        ///             invoice's firm through ADD INFO as a user would and closes the window
+        ///             invoice's firm through ADD INFO as a user would, marks the rectangle --rect=X,Y,W,H (page pixels)
+        ///             and chooses --field=TEXT from its menu (what the host receives is printed), and closes the window
         ///   export    export a TIFF file (--tiff=FILE) to PDF
         ///   error     start the engine without an accounting year: the error dialog on the missing parameter
         /// </summary>
@@ -81,6 +82,7 @@ namespace Host
                     RunSql(dossier, "INSERT INTO A_" + p.AccountingYear.ToString("00") + "_WaitingHistoric (RecordID, DocType, PDFFile, OCR_Result)"
                         + " SELECT ID, 300, file_bin, ResultSet FROM D_ProScan_InvoiceImage WHERE ID = " + id);
                     var window = engine.OpenVerificationWindow(enumDocumentBatchType.Purchases);
+                    window.OnOCROnTheFly += (s, e) => Console.WriteLine("OCR on the fly: {0} = '{1}' ({2})", e.OCRField, e.OCRValue, e.ValueType);
                     window.OnSetFirmEvent += (s, e) => Console.WriteLine("firm set: {0}, VAT {1}, {2} {3}", e.Firm.FirmName, e.Firm.FirmVat, e.Firm.FirmZipCode, e.Firm.FirmCity);
                     window.Shown += (s, e) =>
                     {
@@ -91,6 +93,7 @@ namespace Host
                         // As a user would: ADD INFO, take the firm the dialog offers, close the window.
                         PressWhenShown("AddInfo", null);
                         bar.Items["cmdImportFirm"].PerformClick();
+                        MarkAndChoose(window, opt("rect", "135,200,130,25"), opt("field", "Invoice number"));
                         window.Close();
                     };
                     System.Windows.Forms.Application.Run(window);
@@ -113,6 +116,41 @@ namespace Host
                 }
             }
             return 0;
+        }
+
+        /// <summary>
+        /// Marks the rectangle X,Y,W,H of the page shown (page pixels) on the verification window's picture as a user drags the
+        /// mouse, and chooses the menu item named field for it. With no recognised words in the invoice's OCR result, the text
+        /// under the rectangle could only come from the OCR engine reading the image, which its licence refuses: shown.
+        /// </summary>
+        static void MarkAndChoose(Talsatro.Software.ProSCAN.UI.ProSCANVerification window, string rect, string field)
+        {
+            var box = (PELMEVEL.Lib.Controls.ScrollPictureBox)window.Controls.Find("m_ctlPagePictureBox", true)[0];
+            int[] r = rect.Split(',').Select(int.Parse).ToArray();
+            Func<int, int, System.Drawing.Point> at = (x, y) => new System.Drawing.Point(x * box.CurrentZoomValue / 100 + box.ImageOffset.X + box.AutoScrollPosition.X,
+                y * box.CurrentZoomValue / 100 + box.ImageOffset.Y + box.AutoScrollPosition.Y);
+            System.Drawing.Point a = at(r[0], r[1]), b = at(r[0] + r[2], r[1] + r[3]);
+            foreach (var step in new[] { Tuple.Create("OnMouseDown", a), Tuple.Create("OnMouseMove", b), Tuple.Create("OnMouseUp", b) })
+                typeof(System.Windows.Forms.Control).GetMethod(step.Item1, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                    .Invoke(box, new object[] { new System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, step.Item2.X, step.Item2.Y, 0) });
+            var items = box.ContextMenu.MenuItems.Cast<System.Windows.Forms.MenuItem>().ToList();
+            Console.WriteLine("rectangle marked: {0}, menu: {1}", rect, string.Join(" | ", items.Select(m => m.Text + (m.MenuItems.Count > 0 ? " (" + m.MenuItems.Count + " items)" : ""))));
+            items.First(m => m.Text == field).PerformClick();
+            var pages = box.DocumentPages;
+            if (pages != null && pages.Count > 0 && pages[0].Lines.Count > 0) return;
+            // The OCR engine reading the rectangle from the page shown, with the add-on's key.
+            string page = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".tif");
+            box.Image.Save(page, System.Drawing.Imaging.ImageFormat.Tiff);
+            try
+            {
+                new PELMEVEL.Lib.OcrEngine(PELMEVEL.Engine.OcrLibGlobals.g_sLicenseKey, PELMEVEL.Wrapper.Defines.OcrEngineType.FormRecognition)
+                    .ProcessRectangle(page, 0, new System.Drawing.Rectangle(r[0], r[1], r[2], r[3]));
+            }
+            catch (Exception e)
+            {
+                Console.WriteLine("text under the rectangle: the invoice's OCR result holds no recognised words; the OCR engine reading the image stops: " + e.Message);
+            }
+            File.Delete(page);
         }
 
         /// <summary>Presses a button of a form (by name, or its accept button) once the form is shown (what a user does).</summary>

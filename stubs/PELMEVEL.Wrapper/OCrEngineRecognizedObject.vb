@@ -23,10 +23,14 @@ Namespace OcrResults
         End Set
     End Property
 
-    Public ReadOnly Property RecognizedText() As String
+    ''' <summary>Settable so that an OCR result stored as XML (XmlSerializer) keeps its text.</summary>
+    Public Property RecognizedText() As String
         Get
             Return Me.m_RecognizedText.ToString
         End Get
+        Set(ByVal Value As String)
+            Me.m_RecognizedText = New StringBuilder(Value)
+        End Set
     End Property
 
     ''' <summary>

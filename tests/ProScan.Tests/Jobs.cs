@@ -6,6 +6,7 @@ using System.Net;
 using System.Net.Sockets;
 using System.Reflection;
 using System.Windows.Forms;
+using System.Xml.Serialization;
 using Mono.Data.Sqlite;
 using Talsatro.Software.ProSCAN;
 using Talsatro.Software.ProSCAN.Exceptions;
@@ -161,6 +162,38 @@ namespace ProScan.Tests
             string output = Verb("verify", dossier, "--invoice=1", "--auto").Output;
             Assert.Contains("verification window: invoice 1, Page 1 of 1", output);
             Assert.Contains("firm set: Paper Company SA, VAT 0412345678, 2000 Antwerpen", output);
+            // The broker's OCR result holds no words: the text under the marked rectangle stops at the OCR engine's licence.
+            Assert.Contains("OCR on the fly: InvoiceNumber = '' (System.String)", output);
+            Assert.Contains("the OCR engine reading the image stops: Could not activate OCR Engine", output);
+        }
+
+        [Fact]
+        public void MarkedRectangleHandsTheHostItsTextAsTheFieldChosen()
+        {
+            string dossier = NewDossier(true);
+            using (var broker = StartBroker(Path.Combine(Sample, "broker"))) Fetch(dossier, broker);
+            // The invoice's words as the OCR engine reads them behind its licence check (this test's own call), in its OCR result.
+            var pages = new PELMEVEL.Lib.OcrEngine("").CreateFRDigitalDocument(PELMEVEL.Wrapper.Defines.OcrTextType.Normal,
+                PELMEVEL.Wrapper.Defines.DocumentLanguage.English, Path.Combine(Sample, "scanner", "page1.tif"));
+            var serializer = new XmlSerializer(typeof(InvoicesResultWebService));
+            var stored = Scalar(dossier, "SELECT ResultSet FROM D_ProScan_InvoiceImage WHERE ID = 1");
+            var result = (InvoicesResultWebService)serializer.Deserialize(new MemoryStream(stored as byte[] ?? System.Text.Encoding.UTF8.GetBytes((string)stored)));
+            result.EngineOCRResult.DocumentPages = pages;
+            var xml = new MemoryStream();
+            serializer.Serialize(xml, result);
+            using (var c = new SqliteConnection("Data Source=" + dossier))
+            {
+                c.Open();
+                using (var k = c.CreateCommand())
+                {
+                    k.CommandText = "UPDATE D_ProScan_InvoiceImage SET ResultSet = @r WHERE ID = 1";
+                    k.Parameters.AddWithValue("@r", xml.ToArray());
+                    k.ExecuteNonQuery();
+                }
+            }
+            // The rectangle round the invoice number, taken as the invoice number.
+            string output = Verb("verify", dossier, "--invoice=1", "--auto", "--rect=135,200,130,25", "--field=Invoice number").Output;
+            Assert.Contains("OCR on the fly: InvoiceNumber = 'INV-2024-0042' (System.String)", output);
         }
 
         [Fact]

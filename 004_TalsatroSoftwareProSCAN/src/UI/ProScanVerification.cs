@@ -194,6 +194,10 @@ namespace Talsatro.Software.ProSCAN.UI
 				this.m_ctlPagePictureBox.MouseUp += this.m_ctlPagePictureBox_MouseUp;
 				this.m_ctlPagePictureBox.MouseDown += this.m_ctlPagePictureBox_MouseDown;
 				this.m_ctlPagePictureBox.KeyDown += this.m_ctlPagePictureBox_KeyDown;
+				this.m_ctlPagePictureBox.MouseOnMarkedField += this.m_ctlPagePictureBox_MouseOnMarkedField;
+				this.m_ctlPagePictureBox.ClickMenuContext += this.m_ctlPagePictureBox_ClickMenuContext;
+				this.m_ctlPagePictureBox.ClickAddField += this.m_ctlPagePictureBox_ClickAddField;
+				this.m_ctlPagePictureBox.ClickAddDataToField += this.m_ctlPagePictureBox_ClickAddDataToField;
 				this.pnlImage.Controls.Add(this.m_ctlPagePictureBox);
 				// Each window gets its own GUID-named folder under the temp path. Cached invoice
 				// TIFFs and exported files go there, so two windows never share file names.
@@ -2697,12 +2701,75 @@ namespace Talsatro.Software.ProSCAN.UI
 			}
 		}
 
+		/// <summary>
+		/// A marked rectangle (the mouse released on it, or a right click in it) offers the fields
+		/// whose value the host takes from the text under it, and the template commands. The picture
+		/// box empties the menu before it asks for the items.
+		/// </summary>
 		private void m_ctlPagePictureBox_ClickMenuContext(object sender, ContextMenuEventArgs e)
 		{
+			try
+			{
+				if (e.ActionCode != "Add key fld" && e.ActionCode != "Add data field")
+				{
+					return;
+				}
+				MenuItem menuItem = new MenuItem("Template");
+				menuItem.MenuItems.AddRange(new MenuItem[]
+				{
+					new MenuItem("Invoice number", this.mnuTemplateSubMenuInvoiceNumber),
+					new MenuItem("Invoice date", this.mnuTemplateSubMenuInvoiceDate),
+					new MenuItem("Due date", this.mnuTemplateSubMenuInvoiceDueDate),
+					new MenuItem("Comment", this.mnuTemplateSubMenuInvoiceComment),
+					new MenuItem("Structured communication", this.mnuTemplateSubMenuInvoiceVCS),
+					new MenuItem("Total", this.mnuTemplateSubMenuInvoiceTotal),
+					new MenuItem("Total excl. VAT", this.mnuTemplateSubMenuInvoiceSubTotal),
+					new MenuItem("Total VAT", this.mnuTemplateSubMenuInvoiceVATTotal),
+					new MenuItem("Table", this.mnuTemplateSubMenuInvoiceTable),
+					new MenuItem("Table column description", this.mnuTemplateSubMenuInvoiceTableDescription),
+					new MenuItem("Table column total", this.mnuTemplateSubMenuInvoiceTableTotal)
+				});
+				e.contextMenu.MenuItems.AddRange(new MenuItem[]
+				{
+					new MenuItem("Invoice number", this.mnuOCROnTheFlyInvoiceNumber),
+					new MenuItem("Invoice date", this.mnuOCROnTheFlyInvoiceDate),
+					new MenuItem("Due date", this.mnuOCROnTheFlyInvoiceDueDate),
+					new MenuItem("Comment", this.mnuOCROnTheFlyInvoiceComment),
+					new MenuItem("Structured communication", this.mnuOCROnTheFlyInvoiceVCS),
+					new MenuItem("Total", this.mnuOCROnTheFlyInvoiceTotal),
+					new MenuItem("Total excl. VAT", this.mnuOCROnTheFlyInvoiceTotalHTVA),
+					new MenuItem("Total VAT", this.mnuOCROnTheFlyInvoiceTotalTVA),
+					new MenuItem("-"),
+					new MenuItem("Company name", this.mnuOCROnTheFlyCompanyName),
+					new MenuItem("VAT number", this.mnuOCROnTheFlyCompanyVATNumber),
+					new MenuItem("Web VAT number", this.mnuOCROnTheFlyCompanyWebVATNumber),
+					new MenuItem("Account number", this.mnuOCROnTheFlyCompanyAccountNumber),
+					new MenuItem("IBAN", this.mnuOCROnTheFlyCompanyIBAN),
+					new MenuItem("BIC", this.mnuOCROnTheFlyCompanyBIC),
+					new MenuItem("Address", this.mnuOCROnTheFlyCompanyAddress),
+					new MenuItem("Zip code", this.mnuOCROnTheFlyCompanyZipCode),
+					new MenuItem("City", this.mnuOCROnTheFlyCompanyCity),
+					new MenuItem("Phone number", this.mnuOCROnTheFlyCompanyPhoneNumber),
+					new MenuItem("Fax number", this.mnuOCROnTheFlyCompanyFaxNumber),
+					new MenuItem("Email", this.mnuOCROnTheFlyCompanyEmail),
+					new MenuItem("Internet address", this.mnuOCROnTheFlyCompanyInternetAdress),
+					new MenuItem("Special field", this.mnuOCROnTheFlySpecialField),
+					new MenuItem("-"),
+					menuItem
+				});
+			}
+			catch (Exception ex)
+			{
+				clsException.ShowException(new UnexpectedProSCANException(ex));
+			}
 		}
 
+		/// <summary>
+		/// The text read under the marked rectangle, which the menu items hand to the host.
+		/// </summary>
 		private void m_ctlPagePictureBox_ClickAddField(object sender, AddFieldEventArgs e)
 		{
+			this.m_sOCRText = e.FieldValue;
 		}
 
 		private void cmdZoomIn_Click(object sender, EventArgs e)
@@ -2986,13 +3053,14 @@ namespace Talsatro.Software.ProSCAN.UI
 			this.toolStripSeparator4.Size = new Size(6, 25);
 			this.chkRecognizedFields.Name = "chkRecognizedFields";
 			this.chkRecognizedFields.Size = new Size(23, 22);
-			this.chkRecognizedFields.Visible = false;
+			this.chkRecognizedFields.Text = "Recognized fields";
+			this.chkRecognizedFields.Click += this.chkRecognizedFields_Click;
 			this.toolStripSeparator5.Name = "toolStripSeparator5";
 			this.toolStripSeparator5.Size = new Size(6, 25);
-			this.toolStripSeparator5.Visible = false;
 			this.chkTemplateFields.Name = "chkTemplateFields";
 			this.chkTemplateFields.Size = new Size(23, 22);
-			this.chkTemplateFields.Visible = false;
+			this.chkTemplateFields.Text = "Template fields";
+			this.chkTemplateFields.Click += this.chkTemplateFields_Click;
 			ToolStripItemCollection items = this.tsMenu.Items;
 			ToolStripItem[] array = new ToolStripItem[]
 			{
