@@ -20,7 +20,7 @@ namespace Host
             Meta.MetaFields.Add(new MetaField("id", "CustomerId", "Id", MetaType.AutoNumber, 10, true) { PrimaryKey = true });
             Meta.MetaFields.Add(new MetaField("code", "Code", "Code", MetaType.VarChar, 10, 10, true));
             Meta.MetaFields.Add(new MetaField("name", "Name", "Name", MetaType.VarChar, 50, 50, true));
-            Meta.MetaFields.Add(new MetaField("balance", "Balance", "Balance", MetaType.Decimal, 10, false));
+            Meta.MetaFields.Add(new MetaField("balance", "Balance", "Balance", MetaType.Decimal, 10, false) { Validator = new BetweenValidator("Balance must lie between -1000 and 1000.", -1000m, 1000m) });
             Manager.MetaObject = Meta;
         }
 
@@ -54,6 +54,11 @@ namespace Host
             a.Name = "Acme Ltd"; a.Save();
             Console.WriteLine("update: " + m.FindId(c.CustomerId.Value));
             b.Name = "Stale"; try { b.Save(); } catch (OptimisticLockingException e) { Console.WriteLine("update of a stale copy: " + e.Message); }
+            a.Name = "Edited"; a.Undo();
+            Console.WriteLine("undo an edit (name set to 'Edited', then Undo): " + a);
+            a.Balance = 5000m;
+            try { a.Save(); } catch (BLLException e) { Console.WriteLine("balance 5000 (range -1000..1000): " + e.Message.Trim()); }
+            a.Undo();
             var d = (DalCustomer)m.CreateNew(); d.Code = "C2"; d.Name = "Beta"; d.Save();
             foreach (BOBase bo in m.FindWhere(new ConditionLike("name", new Constant("A%")))) Console.WriteLine("find-where name like 'A%': " + bo);
             foreach (DataRow r in m.GetDataTable(new SortList("name"), false).Rows) Console.WriteLine("GetDataTable: " + string.Join(" | ", r.ItemArray));
@@ -70,6 +75,9 @@ namespace Host
             var dup = (DalCustomer)m.CreateNew(); dup.Code = "C1"; dup.Name = "Duplicate";
             try { dup.Save(); } catch (DALException e) { Console.WriteLine("unique key: " + e.GetType().Name + ": " + e.Message); }
 
+            foreach (var code in new[] { "D1", "D2" }) { var x = (DalCustomer)m.CreateNew(); x.Code = code; x.Name = "Delta " + code; x.Save(); }
+            int deleted = m.DeleteWhere(new ConditionLike("name", new Constant("Delta%")));
+            Console.WriteLine("delete where name like 'Delta%': " + deleted + " deleted, left in MariaDB: " + crud.Connection.ExecuteScalar(new OdbcCommand("SELECT COUNT(*) FROM dal_customer WHERE name LIKE 'Delta%'")));
             a.Delete();
             Console.WriteLine("delete: found after delete: " + (m.FindId(c.CustomerId.Value)?.ToString() ?? "none") + ", rows: " + m.GetDataTable().Rows.Count);
             return 0;
@@ -84,6 +92,14 @@ namespace Host
             DalPrint("SQL Server", DalStatements(sql.CreateSelect, sql.CreateInsert, sql.CreateUpdate, sql.CreateDelete));
             DalPrint("Oracle", DalStatements(ora.CreateSelect, ora.CreateInsert, ora.CreateUpdate, ora.CreateDelete));
             DalPrint("MySQL", DalStatements(my.CreateSelect, my.CreateInsert, my.CreateUpdate, my.CreateDelete));
+            ConnectionBase odbc = new PELMEVEL.DAL.OdbcConnection("Driver={MariaDB Unicode};Server=127.0.0.1");
+            DalPrint("ODBC", DalStatements(odbc.CreateSelect, odbc.CreateInsert, odbc.CreateUpdate, odbc.CreateDelete));
+            Console.WriteLine("== stored procedures");
+            var proc = sql.CreateStoredProc("customer_balance");
+            var ps = new[] { proc.AddParameter("@id", 1), proc.AddParameter("@balance", ParameterDirection.Output, DbType.Decimal, (byte)10, (byte)2) };
+            Console.WriteLine("SQL Server: exec " + proc.Name + " " + string.Join(", ", Array.ConvertAll(ps, p => p.ParameterName + " " + p.DbType + " " + p.Direction + (p.Value == null ? "" : "=" + p.Value))));
+            foreach (var (name, conn) in new[] { ("Oracle", ora), ("MySQL", my), ("ODBC", odbc) })
+                Console.WriteLine(name + ": " + (conn.CreateStoredProc("customer_balance") == null ? "no stored procedures" : "stored procedure"));
             return 0;
         }
 

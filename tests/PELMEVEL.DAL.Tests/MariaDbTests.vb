@@ -91,4 +91,43 @@ Public Class MariaDbTests
         c.Delete()
     End Sub
 
+    <Fact>
+    Public Sub UndoRestoresTheLoadedValues()
+        Dim c = TestCustomer.Make("E1", "Loaded")
+        c.Balance = 5D
+        c.Save()
+        c.Name = "Edited"
+        c.Balance = 7D
+        c.Undo()
+        Assert.Equal("Loaded", c.Name.Value)
+        Assert.Equal(5D, c.Balance.Value)
+        c.Delete()
+    End Sub
+
+    <Fact>
+    Public Sub BalanceOutsideItsRangeIsRefused()
+        Dim c = TestCustomer.Make("R1", "Range")
+        c.Balance = 1000.01D
+        Dim ex = Assert.Throws(Of BLLException)(Sub() c.Save())
+        Assert.Equal("Balance must lie between -1000 and 1000.", ex.Message.Trim())
+        Assert.False(c.Existing)
+        c.Balance = 1000D
+        c.Save()
+        Assert.Equal(1000D, CType(m.FindId(c.CustomerId.Value), TestCustomer).Balance.Value)
+        c.Delete()
+    End Sub
+
+    <Fact>
+    Public Sub DeleteWhereRemovesEveryMatchingRow()
+        TestCustomer.Make("W1", "Wipe one").Save()
+        TestCustomer.Make("W2", "Wipe two").Save()
+        Dim keep = TestCustomer.Make("W3", "Keep")
+        keep.Save()
+        Assert.Equal(2, m.DeleteWhere(New ConditionLike("name", New Constant("Wipe%"))))
+        Dim count = Function(where As String) TestCustomer.Crud.Connection.ExecuteScalar(New Odbc.OdbcCommand("SELECT COUNT(*) FROM dal_test_customer WHERE " & where))
+        Assert.Equal(0L, CLng(count("name LIKE 'Wipe%'")))
+        Assert.Equal(1L, CLng(count("code = 'W3'")))
+        keep.Delete()
+    End Sub
+
 End Class

@@ -24,7 +24,9 @@ Public Class TestCustomer
         m.MetaFields.Add(pk)
         m.MetaFields.Add(New MetaField("code", "Code", "Code", MetaType.VarChar, 10, 10, True))
         m.MetaFields.Add(New MetaField("name", "Name", "Name", MetaType.VarChar, 50, 50, True))
-        m.MetaFields.Add(New MetaField("balance", "Balance", "Balance", MetaType.Decimal, 10, False))
+        Dim balance As New MetaField("balance", "Balance", "Balance", MetaType.Decimal, 10, False)
+        balance.Validator = New BetweenValidator("Balance must lie between -1000 and 1000.", -1000D, 1000D)
+        m.MetaFields.Add(balance)
         Manager.MetaObject = m
         Return m
     End Function
