@@ -65,17 +65,20 @@ namespace Host
         }
 
         /// <summary>webtrain IMAGE invoice|document OUT.xml [SECONDS]: the training canvas on IMAGE; marks a field
-        /// (answered with OnAddField), then a table with a column, and saves the template made so to OUT.xml.</summary>
+        /// (answered with OnAddField), marks a second one and deletes it (OnDeleteField), then a table with a column,
+        /// and saves the template made so to OUT.xml.</summary>
         static int Verb_webtrain(string[] args)
         {
             bool invoice = args[1] == "invoice";
             if (invoice) Console.WriteLine("field definitions loaded: " + OcrFieldMgr.LoadTemplateField(null, null));
-            string field = invoice ? "TotalAmount" : "Total", column = invoice ? "LineAmount" : "Amount";
+            string field = invoice ? "TotalAmount" : "Total", column = invoice ? "LineAmount" : "Amount", field2 = invoice ? "InvoiceNumber" : "Reference";
             var canvas = new TrainCanvas(invoice) { Dock = DockStyle.Fill };
             var doc = new OcrTemplateDocument();
             canvas.ClickMenuContext += (s, e) =>
             {
                 if (e.ActionCode == scr.CREATE_FIELD_1) e.contextMenu.MenuItems.Add("Add field " + field, (o, a) => canvas.OnAddField(field, 1));
+                if (e.ActionCode == scr.CREATE_FIELD_2) e.contextMenu.MenuItems.Add("Add field " + field2, (o, a) => canvas.OnAddField(field2, 1));
+                if (e.ActionCode == scr.DELETE_FIELD) e.contextMenu.MenuItems.Add("Delete \"" + e.ActionValue + "\" from template", (o, a) => canvas.OnDeleteField((MenuItem)o));
                 if (e.ActionCode == scr.ADD_TABLE) e.contextMenu.MenuItems.Add("Add table", (o, a) => canvas.OnAddTable());
                 if (e.ActionCode == scr.CREATE_COLUMN_1) e.contextMenu.MenuItems.Add("Add column " + column, (o, a) => canvas.OnAddColumn());
                 if (e.ActionCode == scr.SAVE_COLUMN) e.contextMenu.MenuItems.Add("Save table", (o, a) => canvas.OnSaveTable());
@@ -88,6 +91,11 @@ namespace Host
                 doc.FieldRegions.Add(region);
                 canvas.PipeLine.AddDrawRectangle(new DrawingRectangle { ObjectId = e.FieldName, Area = e.Field, DrawType = RectangleDrawType.Outline, OutlineColor = Color.Red });
                 Console.WriteLine("add field: " + e.FieldName + " " + e.Field);
+            };
+            canvas.ClickDeleteField += (s, e) =>
+            {
+                ((System.Collections.IList)doc.FieldRegions).Remove(doc.FieldRegions.FindTemplateRegion(e.FieldId));
+                Console.WriteLine("delete field: " + e.FieldId + ", rectangle removed: " + canvas.PipeLine.RemoveDrawRectangle(e.FieldId) + ", fields " + doc.FieldRegions.Count);
             };
             canvas.ClickShowDialog += (s, e) => { e.ActionValue = column; e.FieldType = OcrFieldDataType.Currency; e.ReturnCode = 1; };
             canvas.ClickSaveTable += (s, e) =>
@@ -106,7 +114,12 @@ namespace Host
                 canvas.Redraw();
                 canvas.Drag(new Point(300, 60), new Point(480, 90));
                 Console.WriteLine("field marked: " + canvas.TempRectangle + ", menu: " + string.Join(" | ", canvas.ContextMenu.MenuItems.Cast<MenuItem>().Select(m => m.Text)));
-                canvas.Choose("Add field");
+                canvas.Choose("Add field " + field);
+                canvas.Drag(new Point(50, 110), new Point(250, 140));
+                canvas.Choose("Add field " + field2);
+                canvas.RightClick(new Point(100, 120));
+                Console.WriteLine("menu on " + field2 + ": " + string.Join(" | ", canvas.ContextMenu.MenuItems.Cast<MenuItem>().Select(m => m.Text)));
+                canvas.Choose("Delete");
                 canvas.Drag(new Point(40, 200), new Point(520, 400));
                 Console.WriteLine("table area chosen: " + canvas.Choose("Add table"));
                 canvas.Drag(new Point(400, 210), new Point(500, 390));
@@ -135,13 +148,41 @@ namespace Host
             return same ? 0 : 1;
         }
 
-        /// <summary>catalogue CATALOGUE.xml: the template catalogue (groups and their documents); reports documents whose file is missing.</summary>
+        /// <summary>catalogue CATALOGUE.xml [add=GROUP,GROUPID,DOCUMENT,DOCID,IMAGE,TEMPLATE] [delete=GROUP]...: the template
+        /// catalogue (groups and their documents); reports documents whose file is missing. With options it adds and deletes
+        /// groups, saves the catalogue to CATALOGUE.xml and reads it back.</summary>
         static int Verb_catalogue(string[] args)
         {
             var xml = new XmlDocument();
             xml.Load(args[0]);
             var groups = new OcrGroupCollection();
             groups.Load(xml.DocumentElement);
+            foreach (var op in args.Skip(1))
+            {
+                var v = op.Substring(op.IndexOf('=') + 1).Split(',');
+                if (op.StartsWith("add="))
+                {
+                    var g = new OcrGroup(v[0], v[1]);
+                    g.AddDocument(new OcrDocument { Name = v[2], Id = v[3], DocumentImagePath = v[4], TemplateFilePath = v[5], GroupName = v[0] });
+                    groups.Add(g);
+                    Console.WriteLine("add group " + v[0] + " with document " + v[2]);
+                }
+                else if (op.StartsWith("delete="))
+                {
+                    var g = groups.Find(v[0]);
+                    if (g != null) groups.DeleteGroup(g);
+                    Console.WriteLine("delete group " + v[0] + ": " + (g != null ? "deleted" : "not found"));
+                }
+            }
+            if (args.Length > 1)
+            {
+                xml.ReplaceChild(groups.CreateXmlNode(xml), xml.DocumentElement);
+                xml.Save(args[0]);
+                Console.WriteLine("saved: " + args[0]);
+                xml.Load(args[0]);
+                groups = new OcrGroupCollection();
+                groups.Load(xml.DocumentElement);
+            }
             int missing = 0;
             foreach (OcrGroup g in groups)
                 foreach (OcrDocument d in g.GroupDocuments)

@@ -75,6 +75,18 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub TrainingCanvasDeletesAMarkedField()
+        Dim sXml As String = Path.Combine(m_sDir, "t.xml")
+        Dim sOut As String = RunVerb("webtrain", MakePage("page.png", "Page one"), "invoice", sXml)
+        Assert.Contains("add field: InvoiceNumber {X=50,Y=110,Width=200,Height=30}", sOut)
+        Assert.Contains("menu on InvoiceNumber: Delete ""InvoiceNumber"" from template" & Environment.NewLine, sOut)
+        Assert.Contains("delete field: InvoiceNumber, rectangle removed: True, fields 1", sOut)
+        Dim sSaved As String = File.ReadAllText(sXml)
+        Assert.Contains("TotalAmount", sSaved)
+        Assert.DoesNotContain("InvoiceNumber", sSaved)
+    End Sub
+
+    <Fact>
     Public Sub TrainedTemplateSavedLoadsBackEqual()
         Dim sXml As String = Path.Combine(m_sDir, "t.xml")
         RunVerb("webtrain", MakePage("page.png", "Page one"), "document", sXml)
@@ -94,6 +106,22 @@ Public Class JobTests
         Assert.Contains("Suppliers (1) / Acme: template acme.xml, image acme.png" & Environment.NewLine, sOut)
         Assert.Contains("Suppliers (1) / Beta: template , image beta.png  MISSING FILE", sOut)
         Assert.Contains("groups 2, missing documents 1", sOut)
+    End Sub
+
+    <Fact>
+    Public Sub CatalogueAddsAndDeletesGroupsAndSaves()
+        Dim sXml As String = Path.Combine(m_sDir, "catalogue.xml")
+        File.WriteAllText(sXml, "<groups><group><name>Suppliers</name><id>1</id><documents>" &
+            "<document><name>Acme</name><id>10</id><image>acme.png</image><templatefile>acme.xml</templatefile></document>" &
+            "</documents></group><group><name>Letters</name><id>2</id><documents /></group></groups>")
+        Dim sOut As String = RunVerb("catalogue", sXml, "add=Banks,3,Fortis,30,fortis.png,fortis.xml", "delete=letters")
+        Assert.Contains("delete group letters: deleted", sOut)
+        Assert.Contains("groups 2, missing documents 0", sOut)
+        Dim xml As New System.Xml.XmlDocument()
+        xml.Load(sXml)
+        Assert.Equal("Suppliers|Banks", String.Join("|", xml.SelectNodes("/groups/group/name").Cast(Of System.Xml.XmlNode)().Select(Function(n) n.InnerText)))
+        Dim doc = xml.SelectSingleNode("/groups/group[id='3']/documents/document")
+        Assert.Equal("Fortis|30|fortis.png|fortis.xml", String.Join("|", doc.ChildNodes.Cast(Of System.Xml.XmlNode)().Select(Function(n) n.InnerText)))
     End Sub
 
     <Fact>
