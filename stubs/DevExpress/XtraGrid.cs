@@ -1,6 +1,8 @@
 // Stand-in for the DevExpress grid (GridControl, GridView, GridColumn) on a WinForms DataGridView: a grid over a
 // DataTable, columns in VisibleIndex order, grouped columns (GroupIndex) shown first and sorted on, an editable
-// Value column and a drop-down list editor for a RepositoryItemComboBox column. Only the members part 013 calls.
+// Value column and a drop-down list editor for a RepositoryItemComboBox column. Once the rows are bound, the view
+// asks CustomRowFilter for each row (hidden when handled and not visible) and CustomRowCellEdit for each editable
+// cell's editor (a drop-down, a read-only or a plain text cell). Only the members part 013 calls.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -27,6 +29,7 @@ namespace DevExpress.XtraGrid
         public GridControl()
         {
             Controls.Add(Grid);
+            Grid.DataBindingComplete += (s, e) => (_mainView as Views.Grid.GridView)?.FilterAndEditRows();
             // A value outside a drop-down's list stays shown as it is.
             Grid.DataError += (s, e) => e.ThrowException = false;
         }
@@ -126,6 +129,42 @@ namespace DevExpress.XtraGrid.Views.Grid
         public void ExpandAllGroups() { }
 
         public int RowCount => View?.Count ?? 0;
+
+        public event EventHandler<RowFilterEventArgs> CustomRowFilter;
+        public event EventHandler<CustomRowCellEditEventArgs> CustomRowCellEdit;
+
+        /// <summary>Each bound row (its handle is its place in the view) through CustomRowFilter, then each editable
+        /// cell of a shown row through CustomRowCellEdit, starting from its column's editor.</summary>
+        internal void FilterAndEditRows()
+        {
+            var grid = GridControl.Grid;
+            var rows = grid.Rows.Cast<DataGridViewRow>().ToList();
+            var position = grid.DataSource == null ? null : grid.BindingContext?[grid.DataSource];
+            position?.SuspendBinding();
+            foreach (var row in rows)
+            {
+                var filter = new RowFilterEventArgs { ListSourceRow = row.Index, Visible = true };
+                CustomRowFilter?.Invoke(this, filter);
+                row.Visible = !filter.Handled || filter.Visible;
+            }
+            position?.ResumeBinding();
+            foreach (var row in rows.Where(r => r.Visible))
+                foreach (DataGridViewColumn col in grid.Columns)
+                {
+                    if (col.ReadOnly) continue;
+                    var edit = new CustomRowCellEditEventArgs { RowHandle = row.Index, RepositoryItem = Columns.First(c => c.Name == col.Name).ColumnEdit };
+                    CustomRowCellEdit?.Invoke(this, edit);
+                    DataGridViewCell cell = row.Cells[col.Index];
+                    if (edit.RepositoryItem is RepositoryItemComboBox combo)
+                    {
+                        var cb = new DataGridViewComboBoxCell { DisplayStyle = DataGridViewComboBoxDisplayStyle.DropDownButton };
+                        cb.Items.AddRange(combo.Items.ToArray());
+                        row.Cells[col.Index] = cell = cb;
+                    }
+                    else if (cell is DataGridViewComboBoxCell) row.Cells[col.Index] = cell = new DataGridViewTextBoxCell();
+                    cell.ReadOnly = edit.RepositoryItem?.ReadOnly ?? false;
+                }
+        }
 
         public object GetRowCellValue(int rowHandle, GridColumn column) => View[rowHandle][column.FieldName];
 

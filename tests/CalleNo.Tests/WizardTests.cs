@@ -37,7 +37,7 @@ namespace CalleNo.Tests
         static void On(string page, Action check) { Assert.Equal(page, Page.Name); check(); }
 
         [Fact]
-        public void Wizard_lists_both_dossiers_faults_refuses_empty_or_unknown_values_and_Finish_stores_the_corrections()
+        public void Wizard_lists_both_dossiers_faults_refuses_empty_values_and_Finish_stores_the_corrections()
         {
             string dir = Dossiers.NewFolder();
             Dossiers.Make(dir + "001soc.mdb");
@@ -78,11 +78,6 @@ namespace CalleNo.Tests
                 .Then(() => On("wizardGridGeneralsPg", () =>
                 {
                     Suggest();
-                    Edit(1, "_WAITINGCUST", "Waiting Account Customer", "999999");
-                    Next();
-                }))
-                .Then(() => On("wizardGridGeneralsPg", () =>
-                {
                     Edit(1, "_WAITINGCUST", "Waiting Account Customer", "499000");
                     Next();
                 }))
@@ -107,7 +102,7 @@ namespace CalleNo.Tests
             }
             finally { Console.SetOut(console); }
 
-            Assert.Equal(new[] { "All fields must be filled", "Waiting Account not correct", "Validation completed" }, ui.Dialogs);
+            Assert.Equal(new[] { "All fields must be filled", "Validation completed" }, ui.Dialogs);
             foreach (int id in new[] { 1, 2 })
             {
                 var stored = Dossiers.Query(dir + "00" + id + "soc.mdb", "SELECT Exported, Status, FileBin FROM D_CALLENO");

@@ -52,6 +52,8 @@ namespace Weldetec.Software.CalleNo.UI
             // 
             this.gridView1.GridControl = this.gridControl1;
             this.gridView1.Name = "gridView1";
+            this.gridView1.CustomRowFilter += new System.EventHandler<DevExpress.XtraGrid.Views.Base.RowFilterEventArgs>(this.gridView1_CustomRowFilter);
+            this.gridView1.CustomRowCellEdit += new System.EventHandler<DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs>(this.gridView1_CustomRowCellEdit);
             // 
             // uxSuggestion
             // 
