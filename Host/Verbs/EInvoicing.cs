@@ -12,6 +12,7 @@ namespace Host
         /// <summary>
         /// einvoice info FILE.xml | pdf FILE.xml OUT.pdf | read FILE.xml | write PARAMS.txt OUT.xml
         ///        | peppol FILE.xml [SCHEMEID=VALUE ...]  (the receivers the access point stand-in knows)
+        ///        | peppol-account FILE.xml... [SCHEMEID=VALUE ...]  (uploads, then the account: licences, quota, token, search, clients)
         /// </summary>
         static int Verb_einvoice(string[] args)
         {
@@ -53,8 +54,33 @@ namespace Host
                         Console.WriteLine("show: created {0}, state {1} (0 sent, 1 not-sent, 2 other), sent {2}", peppol.GetCreatedDate(), peppol.GetSentState(), peppol.GetSentDate());
                     }
                     return 0;
+                case "peppol-account":
+                    string[] files = args.Skip(1).Where(a => !a.Contains("=")).ToArray();
+                    using (var ap = new PeppolAccessPoint.AccessPoint("host", "host-password", args.Skip(1).Where(a => a.Contains("=")).ToArray()))
+                    {
+                        var peppol = new UtilsPeppol();
+                        peppol.SetURL(ap.Url);
+                        peppol.SetCompanyKey("Host");
+                        peppol.SetLogin("host");
+                        peppol.SetPWD("host-password");
+                        string email = efff.ReadXML(new MemoryStream(File.ReadAllBytes(files[0]))).EInvoicingHeader.AccountingSupplierParty_Contact_ElectronicMail;
+                        string licence = peppol.createLicence(email);
+                        foreach (string f in files)
+                            Console.WriteLine("upload {0}: {1}; id {2}, state {3} (0 sent, 1 not-sent, 2 other)", Path.GetFileName(f), peppol.uploadUBL(licence, f), peppol.GetSendID(), peppol.GetSentState());
+                        Func<string, string> answer = a => a.Substring(0, a.IndexOf("\n\nMethod: ")).Replace("\n\n", " ");  // the request dump left out
+                        Console.WriteLine("licences: " + answer(peppol.getLicences()));
+                        Console.WriteLine("licence {0}: {1}", licence, peppol.getALicence(licence));
+                        Console.WriteLine("update (invoice quantity 0): " + answer(peppol.updateALicence(licence, "active", email, "0")));
+                        Console.WriteLine("upload {0} again: {1}", Path.GetFileName(files[0]), peppol.uploadUBL(licence, files[0]));
+                        string token = peppol.requestLicenceToken(licence);
+                        peppol.getCredentials(token);
+                        Console.WriteLine("token {0}: credentials of user {1} ({2})", token, peppol.GetUserLogin(), string.IsNullOrEmpty(peppol.GetUserPWD()) ? "no password" : "password received");
+                        Console.WriteLine("sent invoices, newest first: " + answer(peppol.searchUBL(licence, "sent", "created_date", "DESC", "", "")));
+                        Console.WriteLine("clients: " + answer(peppol.getInvoices(licence)));
+                    }
+                    return 0;
             }
-            Console.Error.WriteLine("einvoice info|pdf|read|write|peppol ...");
+            Console.Error.WriteLine("einvoice info|pdf|read|write|peppol|peppol-account ...");
             return 2;
         }
 

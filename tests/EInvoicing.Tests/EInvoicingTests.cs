@@ -228,4 +228,38 @@ public class EInvoicingTests
             Assert.Null(stranger.createLicence("x@example"));
         }
     }
+
+    [Fact]
+    public void PeppolUploadRefusedOnceUpdateALicenceLowersTheQuota()
+    {
+        using (var ap = new PeppolAccessPoint.AccessPoint("host", "secret"))
+        {
+            var peppol = new UtilsPeppol();
+            peppol.SetURL(ap.Url);
+            peppol.SetLogin("host");
+            peppol.SetPWD("secret");
+            string licence = peppol.createLicence("factures@dupont.example");
+            Assert.Equal("TRUE", peppol.uploadUBL(licence, Path.Combine(Samples, "invoice.xml")));
+            peppol.updateALicence(licence, "", "", "0");
+            Assert.Contains("no invoices left", peppol.uploadUBL(licence, Path.Combine(Samples, "invoice.xml")));
+            Assert.Equal("0", peppol.GetSendID());
+            Assert.Equal("factures@dupont.example|active|0", string.Join("|", new[] { "email", "state", "invoice_quantity" }.Select(f => ap.Licences[licence][f])));
+        }
+    }
+
+    [Fact]
+    public void PeppolSearchUBLSendsOnlyTheGivenFiltersAndDescendingOrderWithAMinus()
+    {
+        using (var ap = new PeppolAccessPoint.AccessPoint("host", "secret"))
+        {
+            var peppol = new UtilsPeppol();
+            peppol.SetURL(ap.Url);
+            peppol.SetLogin("host");
+            peppol.SetPWD("secret");
+            peppol.searchUBL("L1", "sent", "created_date", "DESC", "10", "20");
+            peppol.searchUBL("", "not-sent", "sent_date", "ASC", "", "");
+            Assert.Equal(new[] { "GET /v2/peppol/ubl/?licence_id=L1&sent_state=sent&ordering=-created_date&limit=10&offset=20 []",
+                "GET /v2/peppol/ubl/?sent_state=not-sent&ordering=sent_date []" }, ap.Requests.Select(r => r.Key));
+        }
+    }
 }
