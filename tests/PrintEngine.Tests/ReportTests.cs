@@ -243,7 +243,7 @@ public unsafe class ReportTests : IDisposable
         var cr = Opened();
         cr.SetCopies(3);
         cr.SetPagesSelection(2, 4);
-        var settings = new PrinterSettings { Copies = 5, FromPage = 1, ToPage = 9 };   // no printer on this machine
+        var settings = new PrinterSettings { PrinterName = null, Copies = 5, FromPage = 1, ToPage = 9 };   // no such printer, whether or not the machine has one
         Assert.False(settings.IsValid);
         cr.SetPrinterSetting(settings, null);
         cr.SetPrinterName("ReportTests2");
