@@ -97,13 +97,11 @@ Namespace Engine.Import.eBank
             row = New RowInfo(MT940Constants.ROW_33, MT940Constants.ROW_33_NAME)
             mt940config.ConfigRows.Add(row)
 
-            ' The cursor stays on a matched line rather than moving past it. The first 61/86 pair
-            ' is therefore taken by these single rows, and the repeater starts searching at that
-            ' 86 line, so it picks up only the pairs that follow.
-            row = New RowInfo(MT940Constants.ROW_61, MT940Constants.ROW_61_NAME)
+            ' The statement number and the opening balance, before the first 61/86 pair.
+            row = New RowInfo(MT940Constants.ROW_28, MT940Constants.ROW_28_NAME)
             mt940config.ConfigRows.Add(row)
 
-            row = New RowInfo(MT940Constants.ROW_86, MT940Constants.ROW_86_NAME)
+            row = New RowInfo(MT940Constants.ROW_60, MT940Constants.ROW_60_NAME)
             mt940config.ConfigRows.Add(row)
 
             ' Every 61 line immediately followed by an 86 line becomes one child node under the

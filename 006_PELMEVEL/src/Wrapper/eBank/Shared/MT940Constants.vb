@@ -11,10 +11,14 @@ Namespace Wrapper.eBank.Shared
 
         Public Const ROW_START As String = "*:20:*"
         Public Const ROW_START_NAME As String = "20"
-        ' The account line (:25:), or the statement number line (:28:, :28C:) where a converted file
-        ' has no account line.
-        Public Const ROW_33 As String = "*:2[58]*"
+        ' The account line (:25:) and the statement number line (:28:, :28C:) when they hold a
+        ' value, and the opening balance (:60F:, :60M:).
+        Public Const ROW_33 As String = "*:25:?*"
         Public Const ROW_33_NAME As String = "25"
+        Public Const ROW_28 As String = "*:28[:C]*#*"
+        Public Const ROW_28_NAME As String = "28"
+        Public Const ROW_60 As String = "*:60[FM]:*"
+        Public Const ROW_60_NAME As String = "60"
         Public Const ROW_61 As String = "*:61:*"
         Public Const ROW_61_NAME As String = "61"
         Public Const ROW_86 As String = "*:86:*"
@@ -36,10 +40,11 @@ Namespace Wrapper.eBank.Shared
     End Class
 
     ''' <summary>
-    ''' The :61: line that heads the transactions MatchAndEditProcessor groups under it.
+    ''' The statement's account line (:25:) that heads the transactions MatchAndEditProcessor groups
+    ''' under it.
     ''' </summary>
     Public NotInheritable Class Line61
-        Public Const GROUPING_NAME_TRANSACTION_HEADER As String = MT940Constants.ROW_61_NAME
+        Public Const GROUPING_NAME_TRANSACTION_HEADER As String = MT940Constants.ROW_33_NAME
     End Class
 
     Partial Public Class Line86

@@ -90,7 +90,7 @@ Public Class MT940ToNVPTransformer
 
     ''' <summary>
     ''' Matches with Like from the cursor on and leaves the cursor on the matching line, so the next
-    ''' row can match that same line again.
+    ''' row can match that same line again. A row that is not found gives "" and leaves the cursor.
     ''' </summary>
     Private Function FindInRealData(ByVal signToFind As String, ByVal realData As MT940Record) As String
         Dim currentStr As String
@@ -103,14 +103,14 @@ Public Class MT940ToNVPTransformer
             currentStr = realData.Lines(currentIndex)
 
             If currentStr.ToString Like signToFind Then 'it will verify that the row should be added to the temporary NVPrecord variable
-                Exit While
+                mCurrentPosition = currentIndex
+                Return currentStr
             End If
 
             currentIndex = currentIndex + 1
         End While
 
-        mCurrentPosition = currentIndex
-        Return currentStr
+        Return ""
 
     End Function
 

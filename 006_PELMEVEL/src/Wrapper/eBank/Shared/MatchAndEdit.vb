@@ -234,7 +234,7 @@ Public Class MatchAndEditProcessor
         ' -----------------------------------------
         If Not transactionLine.Parent Is Nothing Then
             line86.IsCredit = True
-            ownerAccNr = transactionLine.Parent.Value.Replace("/", "")
+            ownerAccNr = transactionLine.Parent.Value.Substring(transactionLine.Parent.Value.LastIndexOf(":"c) + 1).Replace("/", "")
             line86.OwnerAccount = ownerAccNr
             ownerAccNr = ownerAccNr.Replace(" ", "")
             ownerAccNr = ownerAccNr.Replace("-", "")
@@ -539,7 +539,7 @@ Public Class MatchAndEditProcessor
         ' -----------------------------------------
         If Not transactionLine.Parent Is Nothing Then
             line86.IsCredit = False
-            ownerAccNr = transactionLine.Parent.Value.Replace("/", "")
+            ownerAccNr = transactionLine.Parent.Value.Substring(transactionLine.Parent.Value.LastIndexOf(":"c) + 1).Replace("/", "")
             line86.OwnerAccount = ownerAccNr
             ownerAccNr = ownerAccNr.Replace(" ", "")
             ownerAccNr = ownerAccNr.Replace("-", "")
