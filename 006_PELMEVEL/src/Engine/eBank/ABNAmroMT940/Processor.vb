@@ -48,11 +48,10 @@ Namespace Engine.eBank.ABNAmroMT940
 		End Sub
 		Private Overloads Sub SaveNewMT940File()
 			Dim lines As New List(Of HeaderLine)
-			' MT940 header tags: :20 transaction reference, :25 account identification, :28
-			' statement number.
-			lines.Add(New HeaderLine(":20"))
-			lines.Add(New HeaderLine(":25"))
-			lines.Add(New HeaderLine(":28"))
+			' The bank's header: BIC, message type, BIC.
+			lines.Add(New HeaderLine("ABNANL2A"))
+			lines.Add(New HeaderLine("940"))
+			lines.Add(New HeaderLine("ABNANL2A"))
 			SaveNewMT940File(lines)
 		End Sub
 	End Class

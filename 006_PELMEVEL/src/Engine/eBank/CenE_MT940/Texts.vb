@@ -25,12 +25,9 @@ Namespace Engine.eBank.CenE_MT940
         Friend Shared ReadOnly cenEDateYear As String = "20"
         Friend Shared ReadOnly cenEAddYear As String = "0: 20"
         Friend Shared ReadOnly cenEsinceGirotoPost As String = "sind GIROTOPOST/"
-        Friend Shared ReadOnly partialDescriptionHeader As String = ""
+        Friend Shared ReadOnly partialDescriptionHeader As String = Chr(13) & Chr(10)
         Friend Shared ReadOnly partialDescription As String = " "
-        ''' <summary>
-        ''' Line feed followed by carriage return, in that order.
-        ''' </summary>
-        Friend Shared ReadOnly lineEnder As String = Chr(10) & Chr(13)
+        Friend Shared ReadOnly lineEnder As String = Chr(13) & Chr(10)
 
         Friend Shared ReadOnly part20fixed As String = ":20:Statement 1"
         Friend Shared ReadOnly fixed61Tag As String = ":21:NONREF"

@@ -18,6 +18,8 @@ Namespace Engine.eBank.INGBankASC
         Friend Const CISOCurrencyCode As String = "currency"
         Friend Const CAmount As String = "amount"
         Friend Const CStatementNumber As String = "statementnumber"
+        ' The description with the account number, the :86: remark.
+        Friend Const CRemark As String = "remark"
         Friend Const CDataCreditIndication As String = "BIJ"
         Friend Const CDataDebitIndication As String = "AF"
         Friend Const CGiroIndication As String = "GIRO "
@@ -25,8 +27,10 @@ Namespace Engine.eBank.INGBankASC
         ' Groupings (each transaction record)
         Friend Const CDataLine As String = CData
         Friend Const CFiller As String = CData
-        Friend Const CAccountHolderInfo As String = CData
-        Friend Const CBalanceIdentification As String = CData
+        ' The layout has no account holder or balance records: their lines are built on the
+        ' currency field, which holds no account or description, so they get the fixed tags only.
+        Friend Const CAccountHolderInfo As String = CISOCurrencyCode
+        Friend Const CBalanceIdentification As String = CISOCurrencyCode
         Friend Const CHeader As String = CData
         Friend Const CBody As String = CData
         Friend Const CMT940File As String = CData
@@ -44,12 +48,12 @@ Namespace Engine.eBank.INGBankASC
         Friend Const C28CTag As String = C28C
         Friend Const C60MTag As String = ":60M:"
         Friend Const C60MTagValue As String = ":60M:C000000EUR0,00"
-        Friend Const C60FTag As String = ":62F:"
+        Friend Const C60FTag As String = ":62F:C000000EUR0,00"
         Friend Const COpeningBalance As String = "closing"
         Friend Const C61 As String = ":61:"
         Friend Const C61Tag As String = C61
         Friend Const C61TagValue As String = ""
-        ' The line after the statement line carries the description as its :86: remark.
+        ' The line after the statement line carries the remark.
         Friend Const C62FTag As String = ":86:"
         Friend Const CClosingBalance As String = C62FTag
         Friend Const C62FTagEnding As String = ""

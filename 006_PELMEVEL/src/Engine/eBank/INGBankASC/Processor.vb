@@ -121,7 +121,7 @@ Namespace Engine.eBank.INGBankASC
         End Sub
 
         ''' <summary>
-        ''' Per statement line, the description becomes the description, one space, then the account
+        ''' Per statement line, the remark becomes the description, one space, then the account
         ''' number.
         ''' </summary>
         Private Sub ConcatenateAccountToDescription()
@@ -132,7 +132,7 @@ Namespace Engine.eBank.INGBankASC
             lGroupingConfiguration = New ConcatenatorProcessor.Configuration
             With lGroupingConfiguration
                 .GroupingLevel = NVPConstants.CDataLine
-                .Name = NVPConstants.CDescription
+                .Name = NVPConstants.CRemark
                 .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CDescription))
                 .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CAccountNumber))
             End With
@@ -198,8 +198,7 @@ Namespace Engine.eBank.INGBankASC
         End Sub
 
         ''' <summary>
-        ''' Only the first character of the currency code field is kept, and it is placed after the
-        ''' indication in the statement line.
+        ''' Only the first character of the currency code field is kept.
         ''' </summary>
         Private Sub AddValueDate()
 
@@ -212,8 +211,8 @@ Namespace Engine.eBank.INGBankASC
         End Sub
 
         ''' <summary>
-        ''' Depends on the trimming steps above: date, indication, currency and amount are joined
-        ''' with no separator, then CDifference is added.
+        ''' Depends on the trimming steps above: date, indication and amount are joined with no
+        ''' separator, then CDifference is added.
         ''' </summary>
         Private Sub StatementLineCombiner()
             Dim lTransformer As ConcatenatorProcessor.ConcatenatorTransformer = Nothing
@@ -225,7 +224,6 @@ Namespace Engine.eBank.INGBankASC
                 .Name = NVPConstants.CStatementLine
                 .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CValueDate)) 'DatePart of ValueDate
                 .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CIndication)) 'IndicatorField
-                .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CISOCurrencyCode)) 'CurrencyPart of ValueDate
                 .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CAmount)) 'Amount
             End With
             lTransformer = New ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, lGroupingConfiguration)
@@ -300,9 +298,9 @@ Namespace Engine.eBank.INGBankASC
 
             lGroupingConfiguration = New ConcatenatorProcessor.Configuration
             With lGroupingConfiguration
-                .GroupingLevel = NVPConstants.CBalanceIdentification
+                .GroupingLevel = NVPConstants.CDataLine
                 .Name = NVPConstants.CClosingBalance
-                .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CDescription))
+                .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CRemark))
             End With
             lTransformer = New ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, lGroupingConfiguration)
             lTransformer.FixedStart = NVPConstants.C62FTag
@@ -451,7 +449,7 @@ Namespace Engine.eBank.INGBankASC
             Next
 
             ' Save output
-            Dim writer As New IO.StreamWriter(mOutputFile, True)
+            Dim writer As New IO.StreamWriter(mTemporaryFile, True)
             ' The stream was opened with append set to True, so repeated runs add to an existing
             ' output file.
             writer.Write(output)
