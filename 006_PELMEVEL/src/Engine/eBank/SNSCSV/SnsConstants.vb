@@ -41,7 +41,8 @@ Namespace Engine.eBank.SNSCSV
         Friend Const MT940SourceLine As String = "sourceline"
         Friend Const OmschrijvingConversion As String = "indication"
         Friend Const Pagenumber As String = "pagenumber"
-        Friend Const Reference As String = "entrydate"
+        ' No field of the export holds a statement reference: :20: gets the fixed text only.
+        Friend Const Reference As String = "statementreference"
         Friend Const ReferenceMT940 As String = "reference"
         Friend Const Relationship As String = "accountnumber"
         Friend Const RelationshipMT940 As String = "relationship"
@@ -67,7 +68,7 @@ Namespace Engine.eBank.SNSCSV
     End Class
 
     Friend NotInheritable Class SnsMT940
-        Friend Const Reference As String = ":20:"
+        Friend Const Reference As String = ":20:SNS"
         Friend Const Relationship As String = ":25:"
         Friend Const Indication As String = ":28C:1"
         Friend Const SourceLineStart As String = ":62F:C000000EUR0,00"

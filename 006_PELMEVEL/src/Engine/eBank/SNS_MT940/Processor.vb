@@ -187,9 +187,9 @@ Namespace Engine.eBank.SNS_MT940
                         strTextLine = ""
                         ' Text from column 14 on is the amount part, with "NOK " removed.
                         strAmountLine = strDatas(i).Substring(14).Replace("NOK ", "")
-                        ' Characters 5 to 14 hold either a reference or a keyword such as "BERI
+                        ' Characters 4 to 13 hold either a reference or a keyword such as "BERI
                         ' Mottaker" or "KID".
-                        strDate = strDatas(i).Substring(5, 10)
+                        strDate = strDatas(i).Substring(4, 10)
 
                         If strDate = "BERI" & " " & "Mottaker" Then
                             strTextLine = strAmountLine.TrimStart(" "c)
@@ -216,10 +216,9 @@ Namespace Engine.eBank.SNS_MT940
                                 strAmountLine.TrimStart(" "c)
                         End If
 
-                        strCompleted &= vbCrLf & ":86:/MTRF-" & Manager.TrimSpaces(strDatas(i).Substring(0, 4) & strTextLine.TrimEnd(" "c))
+                        strCompleted &= vbCrLf & ":86:/MTRF-" & Manager.TrimSpaces(strTextLine.TrimEnd(" "c))
                     ElseIf strDatas(i).Substring(0, 1) = ":" Then
-                        ' Any other tagged line is marked with "SEPARATE".
-                        strCompleted &= vbCrLf & "SEPARATE" & Manager.TrimSpaces(strDatas(i)).TrimEnd(" "c)
+                        strCompleted &= vbCrLf & Manager.TrimSpaces(strDatas(i)).TrimEnd(" "c)
                     Else
                         ' Untagged lines continue the previous field and are joined to it with a
                         ' space.

@@ -433,7 +433,7 @@ Public Class FixedPatternInputTranslator
                         newField.Value = separatedItems(7).Replace("'", "")
                     Case "indication"
                         ' The indication comes from the sign of the amount: a leading '-' gives D
-                        ' and anything else gives C. The amount itself keeps its sign.
+                        ' and anything else gives C.
                         Dim myCol As String = separatedItems(10).Replace("'", "")
                         If myCol.Substring(0, 1) = "-" Then
                             newField.Value = "D"
@@ -441,7 +441,7 @@ Public Class FixedPatternInputTranslator
                             newField.Value = "C"
                         End If
                     Case "amount"
-                        newField.Value = separatedItems(10).Replace("'", "")
+                        newField.Value = separatedItems(10).Replace("'", "").TrimStart("-"c)
                     Case "description"
                         ' Items 2 and 17 are joined with no separator.
                         newField.Value = separatedItems(2).Replace("'", "") & _
