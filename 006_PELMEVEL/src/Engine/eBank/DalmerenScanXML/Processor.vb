@@ -121,7 +121,7 @@ Namespace Engine.eBank.DalmerenScanXML
       Dim amountValue As Decimal
 
       balanceInfo.Append(STR_60F)
-      If bankStatement.PreviousBalance >= 0 Then
+      If bankStatement.PreviousBalance < 0 Then
         balanceInfo.Append("D")
       Else
         balanceInfo.Append("C")
@@ -145,7 +145,7 @@ Namespace Engine.eBank.DalmerenScanXML
       Dim amountValue As Decimal
 
       balanceInfo.Append(STR_62F)
-      If bankStatement.NewBalance >= 0 Then
+      If bankStatement.NewBalance < 0 Then
         balanceInfo.Append("D")
       Else
         balanceInfo.Append("C")

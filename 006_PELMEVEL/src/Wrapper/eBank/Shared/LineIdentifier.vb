@@ -50,7 +50,7 @@ Namespace Wrapper.eBank.Shared
         Public Const POSTBANK_ASC_FIRST_WORD_ENDING As String = "valuedate"
         ' PostBank CSV: groupings (each record) and built lines
         ' The temporary file's lines per record: the description (before the first tag), the :20: and
-        ' :25: lines, an empty line, ":61:" followed by the statement line (a line without a tag joins
+        ' :25: tags followed by the own account, ":61:" followed by the statement line (a line without a tag joins
         ' the tag line above it in the MT940 reader), the :86: line built from the description (the
         ' record's first value under the record's own name) and the :62F: closing balance.
         Public Const NVP_POSTBANK_ASC_GROUP As String = NVP_POSTBANK_ASC_RECORD
@@ -67,7 +67,7 @@ Namespace Wrapper.eBank.Shared
         Public Const INVOICE_ADMIN_AMOUNT As String = "indication"
         Public Const INVOICE_ADMIN_L3 As String = "amount"
         Public Const CONFIG_ING_ASC_PATTERN_CHAR As String = "NTRF"
-        Public Const NVP_SL61 As String = NVP_POSTBANK_ASC_AUFTRAGSGEBER_EMPFANGER
+        Public Const NVP_SL61 As String = NVP_POSTBANK_ASC_BLZ
         Public Const INVOICE_ADMIN_LED_CODE As String = "tag86"
         Public Const NVP_XLS_LED_CODE As String = ":86:"
         Public Const NVP_SL86 As String = "tag61"
@@ -75,7 +75,7 @@ Namespace Wrapper.eBank.Shared
         Public Const NVP_SL20 As String = NVP_POSTBANK_ASC_RECORD
         Public Const NVP_SL21 As String = "tag20"
         Public Const NVP_STATEMENT_LINE As String = "tag20"
-        Public Const NVP_STATEMENT_LINE_FIX_TAG As String = ":20:POSTBANK" & vbCrLf & ":25:POSTBANK"
+        Public Const NVP_STATEMENT_LINE_FIX_TAG As String = ":20:POSTBANK" & vbCrLf & ":25:"
         Public Const NVP_STATEMENT_REFERENCE As String = "tag25"
         Public Const NVP_XLS_BANK_REF As String = ":25:POSTBANK"
         Public Const NVP_SL62F As String = INVOICE_ADMIN_ORIGINAL_SL
