@@ -5,10 +5,11 @@ Namespace Engine.eBank.RaboBankCSV
     ''' maps (entrydate, amount, indication, ownaccountnumber, description); the date is read twice, so
     ''' the first field (cut to YYMMDD) is the one the statement line finds. Every grouping is one
     ''' statement record, and only the record's first value under its own name (the statement line)
-    ''' can be reached by that name, so the temporary file's lines per record are: the statement
-    ''' line (before the first tag), the :20:, :28C: and :61: lines built from it, ":86:" followed by
-    ''' the description (a line without a tag joins the tag line above it in the MT940 reader) and
-    ''' the :62F: closing balance.
+    ''' can be reached by that name. The temporary file's lines per record: the statement line
+    ''' (before the first tag), the :20: line and the :25: line with the own account, ":28C:1" and
+    ''' ":61:" followed by the statement line, ":86:" followed by the description (a line without a
+    ''' tag joins the tag line above it in the MT940 reader), the :86: tag once more (left out by the
+    ''' reader) and the :62F: closing balance.
     ''' </summary>
     Friend NotInheritable Class MagicStrings
         ' Reading
@@ -26,7 +27,7 @@ Namespace Engine.eBank.RaboBankCSV
         Friend Const RaboStatementValueDate As String = "indication"
 
         ' Built lines (per record)
-        Friend Const MT940 As String = ":20:RABOBANK" & vbCrLf & ":28C:1" & vbCrLf & ":61:"
+        Friend Const MT940 As String = ":20:RABOBANK" & vbCrLf & ":25:"
         Friend Const MTHeader As String = "header"
         Friend Const MT49 As String = RaboStatement
         Friend Const MT61 As String = RaboStatement
@@ -35,23 +36,26 @@ Namespace Engine.eBank.RaboBankCSV
         Friend Const MT25 As String = RaboStatement
         Friend Const MT25_AccountNumber As String = ":25:"
         Friend Const MT25_BankCode As String = "tag86"
-        Friend Const MT25_BankCodeValue As String = ":86:"
+        Friend Const MT25_BankCodeValue As String = ":28C:1" & vbCrLf & ":61:"
         Friend Const MT28C As String = RaboStatement
         Friend Const MT28C_SequenceNumber As String = "tag62"
-        Friend Const MT28C_SequenceNumberValue As String = ":62F:C000000EUR0,00"
-        Friend Const MT60F_OpeningBalance As String = "mt60f"
+        Friend Const MT28C_SequenceNumberValue As String = ":86:"
+        ' The names of the balance groups are also the header lines of the converted file (BIC, 940,
+        ' BIC); the export holds no balance records.
+        Friend Const MT60F_OpeningBalance As String = "RABONL2U"
         Friend Const MT60F_OpeningBalanceStart As String = ":60F:"
         Friend Const MT60F_OpeningBalanceEnd As String = ""
-        Friend Const MT62F_OpeningBalance As String = "mt62f"
+        Friend Const MT62F_OpeningBalance As String = "940"
         Friend Const MT62F_OpeningBalanceStart As String = ":62F:"
         Friend Const MT62F_OpeningBalanceEnd As String = ""
         Friend Const MT86 As String = MTHeader
         Friend Const MT82 As String = MT25_BankCode
-        Friend Const MT83 As String = Omschrijving
+        Friend Const MT83 As String = RaboStatement
         Friend Const MT84 As String = MT28C_SequenceNumber
-        Friend Const MT85 As String = RaboStatementValutadatum
-        Friend Const MT64 As String = RaboSchuldCredit
-        Friend Const MT65 As String = ":65:"
+        Friend Const MT85 As String = Omschrijving
+        Friend Const MT64 As String = MT28C_SequenceNumber
+        Friend Const MT65 As String = "RABONL2U"
+        Friend Const MT62F_Closing As String = ":62F:C000000EUR0,00"
     End Class
 
 End Namespace

@@ -225,7 +225,7 @@ Public Class Processor
                   .GroupingLevel = MagicStrings.Statement
                   .Name = MagicStrings.MTHeader
 
-                  .Fields.Add(New ConcatenatorProcessor.Field(MagicStrings.RaboStatement))
+                  .Fields.Add(New ConcatenatorProcessor.Field(MagicStrings.RaboSchuldCredit))
 
             End With
             ct = New ConcatenatorTransformer(mMainNVP, cc)
@@ -335,6 +335,7 @@ Public Class Processor
             gl.Configuration.Headers.Add(MagicStrings.MT25)
 
             'set the seperator which will seperate each record
+            gl.Configuration.Trailers.Add(MagicStrings.MT62F_Closing)
             gl.Configuration.Trailers.Add("-")
 
             gl.Process(mMainNVP)

@@ -288,10 +288,10 @@ Public Class FixedPatternInputTranslator
                             newField.Value = separatedItems(3)
                         Case "description"
 
-                            ' Items 5 and 6 are joined with no space; items 10 to 13 follow, each
-                            ' after one space.
+                            ' Items 5 (counter account) and 6 (name), then items 10 to 13, each after
+                            ' one space.
                             newField.Value = _
-                                separatedItems(5) & separatedItems(6) & " " & _
+                                separatedItems(5) & " " & separatedItems(6) & " " & _
                                 separatedItems(10) & " " & _
                                 separatedItems(11) & " " & _
                                 separatedItems(12) & " " & _
