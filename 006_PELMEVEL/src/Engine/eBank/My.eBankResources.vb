@@ -17,7 +17,7 @@ Namespace My.Resources
         Friend ReadOnly Property VanLanschot_TransactionValueDate As String = vbCrLf
         Friend ReadOnly Property VanLanschot_RecordClosing_StartPattern As String = "^:62[FM]:"
         Friend ReadOnly Property VanLanschot_RecordClosing_MT940Tag As String = vbCrLf
-        Friend ReadOnly Property VanLanschot_RecordClosing_EndPattern As String = "^:62[FM]:"
+        Friend ReadOnly Property VanLanschot_RecordClosing_EndPattern As String = "^:6[02][FM]:"
         Friend ReadOnly Property VanLanschot_RecordClosing_End As String = vbCrLf
         Friend ReadOnly Property VanLanschot_AttributeCodeKey As String = ":61:"
         Friend ReadOnly Property VanLanschot_AttributeValueInitialKey As String = ":25:"
