@@ -121,8 +121,8 @@ Namespace Engine.eBank.INGBankASC
         End Sub
 
         ''' <summary>
-        ''' Per statement line, the remark becomes the description, one space, then the account
-        ''' number.
+        ''' Per statement line, the remark becomes the account number, one space, then the
+        ''' description: the matching reads the account from the remark's first words.
         ''' </summary>
         Private Sub ConcatenateAccountToDescription()
 
@@ -133,8 +133,8 @@ Namespace Engine.eBank.INGBankASC
             With lGroupingConfiguration
                 .GroupingLevel = NVPConstants.CDataLine
                 .Name = NVPConstants.CRemark
-                .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CDescription))
                 .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CAccountNumber))
+                .Fields.Add(New ConcatenatorProcessor.Field(NVPConstants.CDescription))
             End With
 
             lTransformer = New ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, lGroupingConfiguration)
