@@ -3,17 +3,26 @@ Imports PELMEVEL.InvoiceLib
 Imports PELMEVEL.Wrapper.eBank.Shared
 Imports Xunit
 
-''' <summary>Manager.ProcessFile with ledger matching: the engine asks the host about the accounts in the :86: remarks
-''' and rewrites the remarks from the patterns.</summary>
+''' <summary>Manager.ProcessFile with ledger matching: the engine asks the host about the account in every :86: remark
+''' of the statement, the first one included, and rewrites the remarks: a known firm keeps its remark, a pattern
+''' rewrites its section, and an unmatched credit on an own account gets that account's ledger.</summary>
 Public Class LedgerMatchingTests
 
-    <Fact>
-    Public Sub KnownFirmIsTakenAndPatternRewritesTheRemark()
+    ' The three transactions of each sample: 0987654321 a known firm, 1122334455 a credit with an invoice and no firm
+    ' or pattern, 5544332211 a remark the pattern *HUUR* rewrites. ING ASC exports hold no own account.
+    <Theory>
+    <InlineData("ABNAMRO", "MT940", "abnamro.mt940", "123456789", ":86:=8000 1122334455 PIETERS FACTUUR 2024-001")>
+    <InlineData("ING", "ASC", "ing.asc", "", ":86:1122334455 PIETERS FACTUUR 2024-001")>
+    <InlineData("ING", "ING MT940", "ing.mt940", "NL69INGB0123456789", ":86:=8000 1122334455 PIETERS FACTUUR 2024-001")>
+    <InlineData("Rabobank", "CSV", "rabobank.csv", "0123456789", ":86:=8000 1122334455 PIETERS FACTUUR 2024-001")>
+    Public Sub EveryTransactionIsMatchedAndRewritten(ByVal bank As String, ByVal format As String, ByVal sample As String, ByVal ownAccount As String, ByVal invoiceRemark As String)
         Dim m = Run.NewManager()
+        If ownAccount <> "" Then m.PrivateAccounts.Add(New PrivateAccount(ownAccount, "8000"))
         m.GeneralPatterns.Add(New Patterns("*HUUR*", "HUUR", "HUUR 4100", "", "", 0, False))
         Dim asked As New List(Of String)
         AddHandler m.OcrLibBank, Sub(s As Object, e As OcrLibBankAccountEventArgs)
                                       asked.Add(e.ActionType & " " & e.BankAccount)
+                                      e.HasInvoice = e.BankAccount = "1122334455"
                                       If e.ActionType = "SearchFirm" AndAlso e.BankAccount = "0987654321" Then
                                           e.HasFirm = True
                                           e.FirmId = 42
@@ -21,16 +30,16 @@ Public Class LedgerMatchingTests
                                   End Sub
         Dim output = Run.NewOutput()
 
-        Assert.True(m.ProcessFile("ABNAMRO", "MT940", Run.Sample("abnamro.mt940"), "", output))
+        Assert.True(m.ProcessFile(bank, format, Run.Sample(sample), "", output))
 
-        Assert.Contains("HasInvoice 0987654321", asked)
-        Assert.Contains("SearchInvoice 1122334455", asked)
-        Dim byFirm = m.Lines86.Cast(Of Line86).Single(Function(l) l.ThirdPartyAccount = "0987654321")
-        Assert.Equal(42, byFirm.FirmId)
-        Assert.Equal(0, byFirm.PatternUsed)
-        Dim byPattern = m.Lines86.Cast(Of Line86).Single(Function(l) l.ThirdPartyAccount = "1122334455")
-        Assert.Equal(3, byPattern.PatternUsed)
-        Assert.Contains(":86:1122334455 VERHUUR 4100 BV HUUR 4100 FEBRUARI", File.ReadAllText(output))
+        Assert.Equal({"0987654321", "1122334455", "5544332211"}, m.Lines86.Cast(Of Line86).Select(Function(l) l.ThirdPartyAccount).ToArray())
+        Assert.Equal({"HasInvoice 0987654321", "HasInvoice 1122334455", "HasInvoice 5544332211"}, asked.Where(Function(a) a.StartsWith("HasInvoice")).ToArray())
+        Dim remarks = m.Lines86.Cast(Of Line86).Select(Function(l) l.LineInfoAfter.TrimEnd()).ToArray()
+        Assert.Equal({":86:0987654321 JANSEN HUUR JANUARI", invoiceRemark, ":86:5544332211 VERHUUR 4100 BV HUUR 4100 FEBRUARI"}, remarks)
+        Assert.Equal({42, 0, 3}, m.Lines86.Cast(Of Line86).Select(Function(l) If(l.FirmId = 42, 42, l.PatternUsed)).ToArray())
+        Assert.Equal(ownAccount <> "", asked.Contains("FallBackLedger 8000"))
+        Dim written = File.ReadAllLines(output).Select(Function(l) l.TrimEnd())
+        Assert.True(remarks.All(Function(r) written.Contains(r)))
     End Sub
 
     <Fact>

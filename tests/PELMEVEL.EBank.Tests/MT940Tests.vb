@@ -46,14 +46,14 @@ Public Class MT940Tests
     End Sub
 
     <Fact>
-    Public Sub TreeHoldsTheFirstPairAndRepeatsTheFollowingOnes()
-        Dim reader = Read(":20:A", ":25:123", ":28C:1", ":61:240105D1,00NTRF", ":86:ONE", ":61:240106D2,00NTRF", ":86:TWO",
+    Public Sub EveryPairIsRepeatedAndAMissingLineLosesNothingAfterIt()
+        Dim reader = Read(":20:A", ":28C:1", ":60F:C240104EUR6,00", ":61:240105D1,00NTRF", ":86:ONE", ":61:240106D2,00NTRF", ":86:TWO",
                           ":61:240107D3,00NTRF", ":86:THREE", ":62F:C240107EUR0,00")
         Dim config As New MT940Configuration With {.MainName = "main", .RecordName = MT940Constants.RECORD}
         config.ConfigRows.Add(New RowInfo(MT940Constants.ROW_START, MT940Constants.ROW_START_NAME))
         config.ConfigRows.Add(New RowInfo(MT940Constants.ROW_33, MT940Constants.ROW_33_NAME))
-        config.ConfigRows.Add(New RowInfo(MT940Constants.ROW_61, MT940Constants.ROW_61_NAME))
-        config.ConfigRows.Add(New RowInfo(MT940Constants.ROW_86, MT940Constants.ROW_86_NAME))
+        config.ConfigRows.Add(New RowInfo(MT940Constants.ROW_28, MT940Constants.ROW_28_NAME))
+        config.ConfigRows.Add(New RowInfo(MT940Constants.ROW_60, MT940Constants.ROW_60_NAME))
         Dim repeater As New RepeaterInfo(MT940Constants.REPEATOR_PARENT_WITH_REMARKS_NAME, MT940Constants.REPEATOR_PARENT_WITH_REMARKS_NAME_CHILD)
         repeater.Rows.Add(MT940Constants.ROW_61, MT940Constants.ROW_61_NAME)
         repeater.Rows.Add(MT940Constants.ROW_86, MT940Constants.ROW_86_NAME)
@@ -62,8 +62,8 @@ Public Class MT940Tests
 
         Dim record = New MT940ToNVPTransformer().Transform(reader.Records, config).NameValueTypes(0)
 
-        Assert.Equal({":20:A", ":25:123", ":61:240105D1,00NTRF", ":86:ONE", Nothing, ":62F:C240107EUR0,00"}, record.NameValueTypes.Select(Function(p) p.Value).ToArray())
-        Dim pairs = record.NameValueTypes(4).NameValueTypes
-        Assert.Equal({":86:TWO", ":86:THREE"}, pairs.Select(Function(p) p.NameValueTypes(1).Value).ToArray())
+        Assert.Equal({":20:A", ":28C:1", ":60F:C240104EUR6,00", Nothing, ":62F:C240107EUR0,00"}, record.NameValueTypes.Select(Function(p) p.Value).ToArray())
+        Dim pairs = record.NameValueTypes(3).NameValueTypes
+        Assert.Equal({":86:ONE", ":86:TWO", ":86:THREE"}, pairs.Select(Function(p) p.NameValueTypes(1).Value).ToArray())
     End Sub
 End Class

@@ -16,7 +16,7 @@ Public Class MalformedInputTests
     <Fact>
     Public Sub LinesOutsideTheLayoutAreLeftOut()
         Dim text = Convert("ING", "ASC", "0987654321 240105 JANSEN HUUR JANUARI AF EUR 12,50", "NOT AN ING LINE", "1122334455 2401 SHORT DATE BIJ EUR 1,00")
-        Assert.Contains(":61:240105DE12,50NTRFNONREF", text)
+        Assert.Contains(":61:240105D12,50NTRFNONREF", text)
         Assert.DoesNotContain("NOT AN ING LINE", text)
         Assert.DoesNotContain("SHORT DATE", text)
     End Sub
