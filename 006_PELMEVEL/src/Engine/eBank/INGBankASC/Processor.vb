@@ -448,10 +448,9 @@ Namespace Engine.eBank.INGBankASC
                 End If
             Next
 
-            ' Save output
+            ' Save the temporary MT940 file that MT940Start reads back
             Dim writer As New IO.StreamWriter(mTemporaryFile, True)
-            ' The stream was opened with append set to True, so repeated runs add to an existing
-            ' output file.
+            ' The stream was opened with append set to True, so text already in the file is kept.
             writer.Write(output)
             writer.Close()
         End Sub
