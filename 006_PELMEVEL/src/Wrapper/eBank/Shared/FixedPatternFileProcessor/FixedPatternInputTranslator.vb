@@ -288,10 +288,10 @@ Public Class FixedPatternInputTranslator
                             newField.Value = separatedItems(3)
                         Case "description"
 
-                            ' Items 5 and 6 are joined with no space; items 10 to 13 follow, each
-                            ' after one space.
+                            ' Items 5 (counter account) and 6 (name), then items 10 to 13, each after
+                            ' one space.
                             newField.Value = _
-                                separatedItems(5) & separatedItems(6) & " " & _
+                                separatedItems(5) & " " & separatedItems(6) & " " & _
                                 separatedItems(10) & " " & _
                                 separatedItems(11) & " " & _
                                 separatedItems(12) & " " & _
@@ -433,7 +433,7 @@ Public Class FixedPatternInputTranslator
                         newField.Value = separatedItems(7).Replace("'", "")
                     Case "indication"
                         ' The indication comes from the sign of the amount: a leading '-' gives D
-                        ' and anything else gives C. The amount itself keeps its sign.
+                        ' and anything else gives C.
                         Dim myCol As String = separatedItems(10).Replace("'", "")
                         If myCol.Substring(0, 1) = "-" Then
                             newField.Value = "D"
@@ -441,7 +441,7 @@ Public Class FixedPatternInputTranslator
                             newField.Value = "C"
                         End If
                     Case "amount"
-                        newField.Value = separatedItems(10).Replace("'", "")
+                        newField.Value = separatedItems(10).Replace("'", "").TrimStart("-"c)
                     Case "description"
                         ' Items 2 and 17 are joined with no separator.
                         newField.Value = separatedItems(2).Replace("'", "") & _
