@@ -25,9 +25,11 @@ namespace Host
         }
 
         /// <summary>engocr IMAGE (J1): the OCR engine on an image (TIFF/JPG/PNG/PDF). Its licence check refuses, so the
-        /// recognition behind it runs next: page, line, word and character model printed.</summary>
+        /// recognition behind it runs next: page, line, word and character model printed.
+        /// engocr --text FILE.pdf: the pages of the PDF's own text layer (OcrEngine.GetPdfText), no recognition.</summary>
         static int Verb_engocr(string[] args)
         {
+            if (args[0] == "--text") { PrintPages(new OcrEngine(EngineKey).GetPdfText(args[1])); return 0; }
             var engine = new OcrEngine(EngineKey);
             try { engine.GetOcrResultPage(args[0]); }
             catch (OcrEngineNotInitializedException e) { Console.WriteLine("licence: " + e.Message); }
@@ -141,11 +143,13 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engsplit SEPARATOR OUTDIR TEMPDIR FILE... (J12): batch scan splitting into one TIFF per document;
+        /// <summary>engsplit SEPARATOR OUTDIR TEMPDIR FILE... (J12): batch scan splitting into one TIFF per document
+        /// (options --invoice and --text: Engine.2.cs);
         /// SEPARATOR: BlankPage, BarcodeOnPage, BarcodeOnSinglePage, OneDocFile, DalmerenBarcode, ...
         /// (barcode separators go through the barcode engine, whose licence check refuses).</summary>
         static int Verb_engsplit(string[] args)
         {
+            if (args[0] == "--invoice" || args[0] == "--text") return EngSplitOption(args);
             System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.ConsoleTraceListener(true));
             var sep = (PELMEVEL.DocumentLib.DocumentScanning.SeperatorType)Enum.Parse(typeof(PELMEVEL.DocumentLib.DocumentScanning.SeperatorType), args[0]);
             Directory.CreateDirectory(args[1]);
@@ -173,17 +177,31 @@ namespace Host
             return 0;
         }
 
-        /// <summary>enginvoice IMAGE [DOSSIER] [VATRATES] (J2): invoice field extraction on the recognised pages (ProcessText):
-        /// firm, number, date, totals, VAT and table lines as result fields and tables. The host's part: the dossier's
-        /// VAT rates (VATRATES, comma-separated, default 21,9,0) answer the engine's dossier event.</summary>
+        /// <summary>enginvoice IMAGE [DOSSIER] [VATRATES] [VATNUMBER=FIRMID,NAME ...] [--delivery] [--template=TEMPLATE.xml] (J2):
+        /// invoice field extraction on the recognised pages (ProcessText): firm, number, date, totals, VAT and table lines as
+        /// result fields and tables. The host's part: the dossier's VAT rates (VATRATES, comma-separated, default 21,9,0)
+        /// answer the engine's dossier event, the VATNUMBER=FIRMID,NAME pairs its firm event. --delivery reads a delivery
+        /// note (ProcessDeliveryNoteImage); --template gives the supplier's firm template (ProcessInvoiceImageTemplate,
+        /// with --delivery ProcessDeliveryNoteImageTemplate).</summary>
         static int Verb_enginvoice(string[] args)
         {
             System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.ConsoleTraceListener(true));
             var engine = new OcrEngine(EngineKey);
-            var rates = (args.Length > 2 ? args[2] : "21,9,0").Split(',').Select(r => (object)double.Parse(r, System.Globalization.CultureInfo.InvariantCulture)).ToArray();
+            var pos = args.Where(a => !a.StartsWith("--") && !a.Contains("=")).ToArray();
+            var rates = (pos.Length > 2 ? pos[2] : "21,9,0").Split(',').Select(r => (object)double.Parse(r, System.Globalization.CultureInfo.InvariantCulture)).ToArray();
             engine.InvoiceFirm.OcrLibDossier += (s, e) => e.VATPercentages = new ArrayList(rates);
-            var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.English, args[0]);
-            var results = engine.ProcessText(pages, args.Length > 1 ? args[1] : "1", true, false);
+            var firms = args.Where(a => a.Contains("=") && !a.StartsWith("--")).Select(a => a.Split('=')).ToDictionary(a => a[0], a => a[1].Split(','), StringComparer.OrdinalIgnoreCase);
+            engine.InvoiceFirm.OcrLibFirm += (s, e) =>
+            {
+                string[] f;
+                if (e.VATNumber != "" && firms.TryGetValue(e.VATNumber, out f)) { e.FirmID = f[0]; e.FirmName = f[1]; e.FirmCount = 1; }
+            };
+            var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.English, pos[0]);
+            string dossier = pos.Length > 1 ? pos[1] : "1", template = args.FirstOrDefault(a => a.StartsWith("--template="));
+            bool delivery = args.Contains("--delivery");
+            var firm = template == null ? null : new PELMEVEL.InvoiceLib.OcrFirmInfo { TemplateXmlStream = File.ReadAllText(template.Substring(11)), m_bHasTemplate = true };
+            var results = firm != null ? (delivery ? engine.ProcessDeliveryNoteImageTemplate(pages, firm, pos[0], dossier, true, false) : engine.ProcessInvoiceImageTemplate(pages, firm, pos[0], dossier, true, false))
+                : delivery ? engine.ProcessDeliveryNoteImage(pages, pos[0], dossier, true, false, false) : engine.ProcessText(pages, dossier, true, false);
             foreach (OcrEngineResultField f in results.Fields) Console.WriteLine(f.Name + " = " + f.Value);
             foreach (OcrEngineResultTable t in results.Tables)
                 foreach (OcrEngineResultTableRow r in t.Rows)

@@ -127,10 +127,10 @@ Namespace Wrapper
             Return oPages
         End Function
 
-        ''' <summary>Pages made from plain text: a page per form feed, a line per text line, words split on blanks.</summary>
+        ''' <summary>Pages made from plain text: a page per form feed (one that ends the text starts none), a line per text line, words split on blanks.</summary>
         Friend Function TextPages(ByVal sText As String) As OcrEngineDocumentPageCollection
             Dim oPages As New OcrEngineDocumentPageCollection
-            For Each sPageText As String In sText.Split(ControlChars.FormFeed)
+            For Each sPageText As String In sText.TrimEnd(ControlChars.FormFeed).Split(ControlChars.FormFeed)
                 Dim oPage As New OcrEngineDocumentPage
                 Dim y As Integer = 0
                 For Each sLine As String In sPageText.Replace(ControlChars.Cr, "").Split(ControlChars.Lf)

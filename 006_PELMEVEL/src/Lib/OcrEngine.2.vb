@@ -501,6 +501,7 @@ Partial Public NotInheritable Class OcrEngine
             ' Documents run in batches of at most one per processor. With 10 entries and 4
             ' processors, iCount is 4, 4 and then 2, and p takes the values 0, 4 and 8.
             Dim iCount As Integer = IIf((p + iProcessors <= oInvoiceList.Count), iProcessors, oInvoiceList.Count - p)
+            Dim iStarted As Integer = 0
             ' ----------------------------------------
 
             ' Process thread
@@ -543,10 +544,11 @@ Partial Public NotInheritable Class OcrEngine
                 If (Not oDocsInfo.DocPageCollection Is Nothing) Then
                     Dim oWorker As WorkerBatchMgr = New WorkerBatchMgr(iDoc_Id, oDossier, fiTemplate, oDocsInfo.DocPageCollection, bIsPdf, bUseSFS)
                     ' The handler must be attached before Start so that a worker finishing quickly
-                    ' is still counted. The wait loop below only ends once this handler has run
-                    ' iCount times.
+                    ' is still counted. The wait loop below ends once this handler has run for
+                    ' every worker started.
                     AddHandler oWorker.OnWorkComplete, AddressOf oWorker_OnWorkComplete
                     oWorker.Start()
+                    iStarted += 1
                 End If
                 ' -------------------------------------------------------------------------------------------------------------------------------------------------------------
             Next
@@ -554,7 +556,7 @@ Partial Public NotInheritable Class OcrEngine
             ' Waiting for all threads to complete
             ' -------------------------------------------------------------------------------------------------------------------------------------------------------------
             Do
-            Loop While m_counter < iCount
+            Loop While Threading.Volatile.Read(m_counter) < iStarted
 
 
             ' -------------------------------------------------------------------------------------------------------------------------------------------------------------
@@ -580,8 +582,11 @@ Partial Public NotInheritable Class OcrEngine
     ''' advances m_counter, which the batch loop waits on.
     ''' </summary>
     Private Sub oWorker_OnWorkComplete(ByVal oWork As WorkerBatchMgr)
-        m_oDocInfoList.Add(oWork.DocumentInfo)
-        m_counter += 1
+        ' Workers finish on thread-pool threads, so the list and the count are updated under a lock.
+        SyncLock m_oDocInfoList
+            m_oDocInfoList.Add(oWork.DocumentInfo)
+            m_counter += 1
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -954,15 +959,15 @@ Partial Public NotInheritable Class OcrEngine
             ' Read the text of the PDF
             ' ------------------------
             Dim oPdfWvnEngine As PELMEVEL.Image.PdfWvnEngine = New PELMEVEL.Image.PdfWvnEngine(OcrLibGlobals.g_sDevLicKey)
-            ' The PDF's text is extracted into sPdfText before the pages are built from it.
+            ' The PDF's text is extracted into a text file, whose path comes back in sPdfText.
             oPdfWvnEngine.ExtractText2File(sPdfFile, sPdfText)
             ' The extraction engine is released before the pages are built, because only the
-            ' extracted string is needed afterwards.
+            ' extracted text file is needed afterwards.
             oPdfWvnEngine.Dispose()
 
             ' Index Document from PDF
             ' -----------------------
-            oPages = MyBase.CreateTxtDigitalDocument(sPdfText)
+            oPages = MyBase.CreateTxtDigitalDocument(File.ReadAllText(sPdfText))
         Catch ex As Exception
             ' Failures in extraction or page building are traced, and Nothing is returned.
             Trace.WriteLine(ex.Message, "Error")
