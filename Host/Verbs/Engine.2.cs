@@ -12,7 +12,7 @@ namespace Host
     {
         /// <summary>engbatch [--delivery] [--bank=SCANDOCTYPE] [--pdf] FILE[@FIRMID@TEMPLATE] ... (J2/J5 in batches): the
         /// engine processes the files on worker threads, one per processor at a time (StartProcessInvoices; with --bank
-        /// StartProcessDocs, bank statements of that scan document type). The host's part: the DocumentInfo event is
+        /// StartProcessDocs, bank statements of that scan document type, as engbank: 2 = ING). The host's part: the DocumentInfo event is
         /// answered with the recognised pages of each file (--pdf: the PDFs' own text layers), and each document's result
         /// is printed as it comes back. The dossier's VAT rates are 21, 9 and 0.</summary>
         static int Verb_engbatch(string[] args)

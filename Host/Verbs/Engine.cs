@@ -41,7 +41,8 @@ namespace Host
 
         /// <summary>engimage OP ARGS (J11): image utilities of PELMEVEL.Image.ImageEngine.
         /// OP: pages FILE | size FILE | rotate FILE ANGLE | gray FILE | blank FILE | split FILE TEMPDIR |
-        /// join OUT.tif FILE... | pdf2tif FILE.pdf | half FILE | archivepdf OUT.pdf IMAGE.tif TEMPDIR</summary>
+        /// join OUT.tif FILE... | pdf2tif FILE.pdf | half FILE | archivepdf OUT.pdf IMAGE.tif TEMPDIR |
+        /// signpdf OUT.pdf IMAGE.tif TEMPDIR CERT.pfx PASSWORD (the archive PDF signed with the certificate)</summary>
         static int Verb_engimage(string[] args)
         {
             var img = new PELMEVEL.Image.ImageEngine(EngineKey);
@@ -59,6 +60,7 @@ namespace Host
                 case "pdf2tif": img.SwitchPDFtoTIF(args[1], false, false); break;
                 case "half": foreach (var f in img.SplitImageInTwo(args[1])) Console.WriteLine(f); break;
                 case "archivepdf": img.CreateArchivePDF(args[3], args[2], ImageEngineBase.colorType.Bw, args[1]); break;
+                case "signpdf": img.CreateArchivePDFSigned(args[4], args[5], args[3], args[2], ImageEngineBase.colorType.Bw, args[1]); break;
                 default: Console.Error.WriteLine("unknown op " + args[0]); return 2;
             }
             return 0;

@@ -1,6 +1,6 @@
 ' Stand-in (PELMEVEL.Wrapper): the imaging engine under 006's ImageEngine. TIFF pages, rotation, greyscale,
 ' blank-page tests through System.Drawing; PDF pages through poppler-utils (pdftoppm/pdfinfo); PDFs with
-' a text layer through tesseract's PDF output. Signing needs the imaging engine's signer: not available.
+' a text layer through tesseract's PDF output, signed with a .pfx certificate through PDFsharp.
 Imports System.Drawing.Imaging
 Imports System.IO
 Imports PELMEVEL.OcrResults
@@ -265,15 +265,32 @@ Namespace Wrapper
         End Sub
 
         Protected Sub _createPDFSigned(ByVal sCertFile As String, ByVal sPassword As String, ByVal sTempPath As String, ByVal imageList As ArrayList, ByVal oType As colorType, ByVal sOutPutFile As String, ByVal sPdfText As String)
-            Throw New NotSupportedException("PDF signing is not available")
+            Dim sUnsigned As String = Tesseract.TempFile(".pdf")
+            _createPDF(sTempPath, imageList, oType, sUnsigned, sPdfText)
+            SignPdf(sCertFile, sPassword, sUnsigned, sOutPutFile)
         End Sub
 
         Protected Sub _createArchivePDFSigned(ByVal sCertFile As String, ByVal sPassword As String, ByVal sTempPath As String, ByVal imageList As ArrayList, ByVal oType As colorType, ByVal sOutPutFile As String, ByVal sPdfText As String)
-            Throw New NotSupportedException("PDF signing is not available")
+            Dim sUnsigned As String = Tesseract.TempFile(".pdf")
+            _createArchivePDF(sTempPath, imageList, oType, sUnsigned, sPdfText)
+            SignPdf(sCertFile, sPassword, sUnsigned, sOutPutFile)
         End Sub
 
         Protected Sub _createArchivePDFSigned(ByVal sCertFile As String, ByVal sPassword As String, ByVal oImgList As ArrayList, ByVal obPages As OcrEngineDocumentPageCollection, ByVal sFile As String)
-            Throw New NotSupportedException("PDF signing is not available")
+            Dim sUnsigned As String = Tesseract.TempFile(".pdf")
+            _createArchivePDF(oImgList, obPages, sUnsigned)
+            SignPdf(sCertFile, sPassword, sUnsigned, sFile)
+        End Sub
+
+        ''' <summary>Signs the PDF into sOutPutFile (an invisible signature, SHA-256) with the certificate and private key
+        ''' of the .pfx file, and deletes the unsigned one.</summary>
+        Private Shared Sub SignPdf(ByVal sCertFile As String, ByVal sPassword As String, ByVal sPdfFile As String, ByVal sOutPutFile As String)
+            Dim oCert As New Security.Cryptography.X509Certificates.X509Certificate2(sCertFile, sPassword)
+            Using oDoc As PdfSharp.Pdf.PdfDocument = PdfSharp.Pdf.IO.PdfReader.Open(sPdfFile, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Modify)
+                PdfSharp.Pdf.Signatures.DigitalSignatureHandler.ForDocument(oDoc, New PdfSharp.Pdf.Signatures.PdfSharpDefaultSigner(oCert, PdfSharp.Pdf.Signatures.PdfMessageDigestType.SHA256, Nothing), New PdfSharp.Pdf.Signatures.DigitalSignatureOptions())
+                oDoc.Save(sOutPutFile)
+            End Using
+            File.Delete(sPdfFile)
         End Sub
     End Class
 
