@@ -31,6 +31,7 @@ namespace Host
             var engine = new OcrEngine(EngineKey);
             try { engine.GetOcrResultPage(args[0]); }
             catch (OcrEngineNotInitializedException e) { Console.WriteLine("licence: " + e.Message); }
+            catch (OcrEngineImageReadException e) { Console.WriteLine("format: " + e.Message); }
             var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Block, Defines.DocumentLanguage.English, args[0]);
             if (pages == null) { Console.Error.WriteLine(engine.ErrorMessage); return 1; }
             PrintPages(pages);
@@ -63,7 +64,7 @@ namespace Host
         }
 
         /// <summary>engbarcode create TEXT OUT.png | engbarcode read IMAGE (J13). Reading goes through the barcode engine,
-        /// whose licence check refuses; the reading behind it (ZXing) is what the engine would return.</summary>
+        /// whose licence check refuses: its answer is printed.</summary>
         static int Verb_engbarcode(string[] args)
         {
             var engine = new PELMEVEL.Barcode.BarcodeVALMENOEngine(EngineKey);
@@ -73,10 +74,7 @@ namespace Host
                 Console.WriteLine("written " + args[2]);
                 return 0;
             }
-            Console.WriteLine("engine: '" + engine.ReadBarcode(args[1], false) + "' (licence refused)");
-            var reader = new ZXing.BarcodeReader();
-            using (var bmp = new Bitmap(args[1]))
-                foreach (var r in reader.DecodeMultiple(bmp) ?? new ZXing.Result[0]) Console.WriteLine(r.BarcodeFormat + ": " + r.Text);
+            Console.WriteLine("engine: '" + engine.ReadBarcode(args[1], false) + "'" + (OcrWrapperGlobals.g_bActivated ? "" : " (licence refused)"));
             return 0;
         }
 

@@ -181,14 +181,15 @@ Namespace Wrapper
             End Try
         End Function
 
-        ''' <summary>Turns the image clockwise by 90, 180 or 270 degrees (into a new bitmap).</summary>
+        ''' <summary>Turns the image clockwise by 90, 180 or 270 degrees (into a new bitmap); other angles give an
+        ''' unturned copy, so the caller never saves the decoded image itself (libgdiplus breaks on that).</summary>
         Protected Sub _imageRotate(ByRef oImg As Bitmap, ByVal iAngle As Integer)
             Dim emFlip As RotateFlipType
             Select Case ((iAngle Mod 360) + 360) Mod 360
                 Case 90 : emFlip = RotateFlipType.Rotate90FlipNone
                 Case 180 : emFlip = RotateFlipType.Rotate180FlipNone
                 Case 270 : emFlip = RotateFlipType.Rotate270FlipNone
-                Case Else : Return
+                Case Else : emFlip = RotateFlipType.RotateNoneFlipNone
             End Select
             Dim bmp As New Bitmap(oImg)
             bmp.RotateFlip(emFlip)

@@ -376,9 +376,9 @@ Namespace DocumentLib
                 Dim iCount As Integer = 1
                 Dim sFileName As String = sOcrFile
                 Dim ofFile As New IO.FileInfo(sFileName)
-                ' Name collisions get a counter: if X.TIF exists, X_1.TIF is tried, then X_2.TIF,
-                ' and so on.
-                Do While ofFile.Exists
+                ' Name collisions get a counter: if X.TIF (or X.PDF, the name a PDF is written
+                ' under) exists, X_1.TIF is tried, then X_2.TIF, and so on.
+                Do While ofFile.Exists OrElse IO.File.Exists(sFileName.Replace(".TIF", ".PDF"))
                     sFileName = sOcrFile.Replace(".TIF", "_" & iCount.ToString & ".TIF")
                     ofFile = New IO.FileInfo(sFileName)
                     iCount += 1

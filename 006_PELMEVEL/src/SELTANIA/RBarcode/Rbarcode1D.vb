@@ -11,6 +11,48 @@ Namespace Global.SELTANIA.RBarcode
 ''' </summary>
 Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
 
+    ''' <summary>
+    ''' Defaults for Code 128: 2-pixel modules, 100-pixel black bars on white, set B with its check
+    ''' symbol. The Code 128 tables follow the symbology standard: set128 holds the bar and space
+    ''' widths (in modules) of each symbol value 0 to 105, then the stop; set128A, set128B and set128C
+    ''' hold the data of each value in that set, and set128C's value 100 switches to set B.
+    ''' </summary>
+    Public Sub New()
+        X = 2
+        barHeightValue = 100
+        barColor = System.Drawing.Color.Black
+        backColor = System.Drawing.Color.White
+        Code128Set = "B"c
+        checkCharacter = True
+        set128 = New String() { _
+        "212222", "222122", "222221", "121223", "121322", "131222", "122213", "122312", "132212", "221213", "221312", "231212", _
+        "112232", "122132", "122231", "113222", "123122", "123221", "223211", "221132", "221231", "213212", "223112", "312131", _
+        "311222", "321122", "321221", "312212", "322112", "322211", "212123", "212321", "232121", "111323", "131123", "131321", _
+        "112313", "132113", "132311", "211313", "231113", "231311", "112133", "112331", "132131", "113123", "113321", "133121", _
+        "313121", "211331", "231131", "213113", "213311", "213131", "311123", "311321", "331121", "312113", "312311", "332111", _
+        "314111", "221411", "431111", "111224", "111422", "121124", "121421", "141122", "141221", "112214", "112412", "122114", _
+        "122411", "142112", "142211", "241211", "221114", "413111", "241112", "134111", "111242", "121142", "121241", "114212", _
+        "124112", "124211", "411212", "421112", "421211", "212141", "214121", "412121", "111143", "111341", "131141", "114113", _
+        "114311", "411113", "411311", "113141", "114131", "311141", "411131", "211412", "211214", "211232", "2331112"}
+        ReDim set128A(95)
+        ReDim set128B(95)
+        ReDim set128C(100)
+        Dim v As Integer
+        For v = 0 To 95
+            set128B(v) = ChrW(32 + v).ToString
+            ' Set A: space to underscore, then the control characters NUL to US.
+            If v < 64 Then
+                set128A(v) = ChrW(32 + v).ToString
+            Else
+                set128A(v) = ChrW(v - 64).ToString
+            End If
+        Next v
+        For v = 0 To 99
+            set128C(v) = v.ToString("00")
+        Next v
+        set128C(100) = "CODEB"
+    End Sub
+
 
 
 #Region "Declare Constants"
@@ -562,13 +604,13 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
             checksum = 105
         End If
         If Code128Set = "B"c Then
-            paintChar(g, "", "")
+            paintChar(g, "bwbwbw", "211214")
         End If
         If Code128Set = "C"c Then
-            paintChar(g, "", "")
+            paintChar(g, "bwbwbw", "211232")
         End If
         If Code128Set <> "B"c AndAlso Code128Set <> "C"c Then
-            paintChar(g, "", "")
+            paintChar(g, "bwbwbw", "211412")
         End If
         Dim weight As Integer = 1
         Dim i As Integer
@@ -583,21 +625,21 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
                 If i < code.Length Then
                     chr2 = chr2 & code.Chars(i)
                 Else
-                    chk = findInArray(set128C, "")
+                    chk = findInArray(set128C, "CODEB")
                     checksum += chk * weight
                     weight += 1
-                    paintChar(g, "", set128(chk))
+                    paintChar(g, "bwbwbw", set128(chk))
                     chr2 = (Convert.ToInt16(chr2) + 16).ToString()
                 End If
                 chk = findInArray(set128C, chr2)
                 If chk >= 0 Then
-                    paintChar(g, "", set128(chk))
+                    paintChar(g, "bwbwbw", set128(chk))
                     checksum += chk * weight
                 End If
             Else
                 chk = findInArray(set1, chr)
                 If chk >= 0 Then
-                    paintChar(g, "", set128(chk))
+                    paintChar(g, "bwbwbw", set128(chk))
                     checksum += chk * weight
                 End If
             End If
@@ -607,9 +649,9 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
             ' The check symbol is the weighted sum mod 103. set128 holds the patterns indexed by
             ' symbol value.
             checkDigit = CInt(rbarcode1D.mod(checksum, 103))
-            paintChar(g, "", set128(checkDigit))
+            paintChar(g, "bwbwbw", set128(checkDigit))
         End If
-        paintChar(g, "", "")
+        paintChar(g, "bwbwbwb", "2331112")
     End Sub
 
     Protected Sub paintEAN128(ByVal g As Graphics)
