@@ -101,10 +101,11 @@ Namespace OrderMatching
                         For ik = 0 To iWordNum - 1
                             Dim value As String = CType(fPage.Lines(i).Words(ik), OcrEngineRecognizedObject).RecognizedText.ToString.ToLower.Trim
                             For Each s1 As String In fColumnNames
-                                ' Each name is compared for equality with one recognized word, so
-                                ' a name that contains a space matches only when the OCR engine
-                                ' returns it as one word.
-                                If s1.Equals(value) Then
+                                ' Each name is compared with as many recognized words, from this
+                                ' one on, as it has words; the column starts at this word.
+                                Dim sHeading As String = String.Join(" ", Enumerable.Range(ik, Math.Min(s1.Split(" "c).Length, iWordNum - ik)).Select(Function(w) CType(fPage.Lines(i).Words(w), OcrEngineRecognizedObject).RecognizedText.ToString.ToLower.Trim))
+                                If s1.Equals(sHeading) Then
+                                    value = s1
                                     Dim words_y As Integer() = New Integer(3) {}
                                     words_y(0) = CType(fPage.Lines(i).Words(ik), OcrEngineRecognizedObject).RecognizedRectangle.X
                                     words_y(1) = CType(fPage.Lines(i).Words(ik), OcrEngineRecognizedObject).RecognizedRectangle.Y
@@ -492,8 +493,7 @@ Namespace OrderMatching
             Dim count_item As Integer = 1
             Dim count_item1 As Integer = 1
             Dim count_item2 As Integer = 1
-            mList.Add("artikelnr")
-            mList.Add("beschrijving")
+            mList.Add("artikel")
             Dim iarticelnr As String = String.Empty
             Dim oarticelnr As String = String.Empty
             Dim lastarticelnr As String = String.Empty
@@ -502,10 +502,9 @@ Namespace OrderMatching
                     For Each oHashtable As Hashtable In finishOrderInfos.Values
                         For Each oList As List(Of String) In oHashtable.Values
                             ' An entry counts when its whole "column~:~:~text" string contains the
-                            ' name. The column part of "artikel nr." and "omschrijving" entries
-                            ' contains neither name, so invoice lines give their key through
-                            ' artikelnr and order lines through beschrijving. Keys are compared
-                            ' with case-sensitive equality.
+                            ' name, so invoice lines give their key through "artikelnr" and order
+                            ' lines through "artikel nr.". Keys are compared with case-sensitive
+                            ' equality.
                             For Each s1 As String In mList
                                 If iarticelnr.Equals(String.Empty) Then
                                     For Each s2 As String In iList
