@@ -181,8 +181,9 @@ Namespace Wrapper
             End Try
         End Function
 
-        ''' <summary>Turns the image clockwise by 90, 180 or 270 degrees (into a new bitmap); other angles give an
-        ''' unturned copy, so the caller never saves the decoded image itself (libgdiplus breaks on that).</summary>
+        ''' <summary>Turns every page clockwise by 90, 180 or 270 degrees; other angles leave the pages unturned. The
+        ''' result is a new bitmap of all pages, read back from a TIFF written here, so that saving it is safe
+        ''' (libgdiplus breaks saving some decoded TIFFs, and a plain copy keeps only the first page).</summary>
         Protected Sub _imageRotate(ByRef oImg As Bitmap, ByVal iAngle As Integer)
             Dim emFlip As RotateFlipType
             Select Case ((iAngle Mod 360) + 360) Mod 360
@@ -191,10 +192,18 @@ Namespace Wrapper
                 Case 270 : emFlip = RotateFlipType.Rotate270FlipNone
                 Case Else : emFlip = RotateFlipType.RotateNoneFlipNone
             End Select
-            Dim bmp As New Bitmap(oImg)
-            bmp.RotateFlip(emFlip)
+            Dim lst As New List(Of Bitmap)
+            For iPage As Integer = 0 To oImg.GetFrameCount(FrameDimension.Page) - 1
+                oImg.SelectActiveFrame(FrameDimension.Page, iPage)
+                Dim bmp As New Bitmap(oImg)
+                bmp.RotateFlip(emFlip)
+                lst.Add(bmp)
+            Next
+            Dim sTemp As String = Path.GetTempFileName()
+            SaveMultiTif(lst, sTemp)
             oImg.Dispose()
-            oImg = bmp
+            oImg = New Bitmap(New MemoryStream(File.ReadAllBytes(sTemp)))
+            File.Delete(sTemp)
         End Sub
 
         Protected Sub _convertToGrayScale(ByRef oImg As Bitmap)
