@@ -34,6 +34,7 @@ Public Class EngineJobTests
         Dim sPage As String = MakePage("ocr.tif", "INVOICE 2024-117", "Total amount EUR 1.234,56")
         Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY")
         Assert.Throws(Of OcrEngineNotInitializedException)(Function() engine.GetOcrResultPage(sPage))
+        Assert.Throws(Of OcrEngineImageReadException)(Function() engine.GetOcrResultPage(Path.ChangeExtension(sPage, ".png")))
         Dim pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Block, Defines.DocumentLanguage.English, sPage)
         Assert.Equal(1, pages.Count)
         Assert.Equal(2, pages(0).Lines.Count)

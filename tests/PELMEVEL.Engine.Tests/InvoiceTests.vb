@@ -36,8 +36,11 @@ Public Class InvoiceTests
         Return engine.ProcessText(engine.CreateTxtDigitalDocument(String.Join(vbLf, lines)), "1", True, False)
     End Function
 
-    <Fact>
-    Public Sub J2_InvoiceImageGivesNumberDateAndTotals()
+    <Theory>
+    <InlineData("Factuurnummer: 2024-0117", "2024-0117")>
+    <InlineData("Invoice: 7734521", "7734521")>
+    <InlineData("Facture: 20240517", "20240517")>
+    Public Sub J2_InvoiceImageGivesNumberDateAndTotals(ByVal sNumberLine As String, ByVal sNumber As String)
         Directory.CreateDirectory(m_sDir)
         Dim sFile As String = Path.Combine(m_sDir, "invoice.tif")
         Using bmp As New Bitmap(1700, 1900, PixelFormat.Format24bppRgb)
@@ -45,7 +48,7 @@ Public Class InvoiceTests
             Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans Mono", 34, GraphicsUnit.Pixel)
                 g.Clear(Color.White)
                 For i As Integer = 0 To s_Invoice.Length - 1
-                    g.DrawString(s_Invoice(i), f, Brushes.Black, 120, 120 + 55 * i)
+                    g.DrawString(s_Invoice(i).Replace("Factuurnummer: 2024-0117", sNumberLine), f, Brushes.Black, 120, 120 + 55 * i)
                 Next
             End Using
             bmp.Save(sFile, ImageFormat.Tiff)
@@ -55,7 +58,7 @@ Public Class InvoiceTests
         Dim pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, sFile)
         Dim results As OcrEngineProcessingResults = engine.ProcessText(pages, "1", True, False)
 
-        Assert.Equal("2024-0117", Field(results, "Invoice Number"))
+        Assert.Equal(sNumber, Field(results, "Invoice Number"))
         Assert.Equal("05-03-2024", Field(results, "Invoice Date"))
         Assert.Equal(50D, Decimal.Parse(Field(results, "Total Amount (VAT excl.)")))
         Assert.Equal(10.5D, Decimal.Parse(Field(results, "Total VAT")))

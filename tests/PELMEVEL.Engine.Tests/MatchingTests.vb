@@ -28,9 +28,11 @@ Public Class MatchingTests
         Dim sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sDir)
         Dim order As String() = {"Bakkerij De Molen BV", "BESTELLING 4711", "",
-            "Artikel nr.  Beschrijving      Aantal eenheid", "1001         Brood             10 stuks", "1002         Croissant         20 stuks"}
+            "Artikel nr.  Beschrijving      Aantal eenheid", "1001         Brood             10 stuks", "1002         Croissant         20 stuks",
+            "1003         Melk              5 pak"}
         Dim invoice As String() = {"Bakkerij De Molen BV", "FACTUUR 2024-0117", "Factuurnummer 2024-0117", "",
-            "Artikelnr  Omschrijving   Aantal  Totaal", "1001       Brood          10      25,00", "1004       Koffie         1       12,00"}
+            "Artikelnr  Omschrijving   Aantal  Totaal", "1001       Brood          10      25,00", "1002       Croissant      20      25,00",
+            "1004       Koffie         1       12,00"}
 
         Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
         Dim invoices As New Hashtable, orders As New Hashtable
@@ -47,8 +49,18 @@ Public Class MatchingTests
         Assert.Contains("artikelnr~:~:~1004", cells)
         Assert.Contains("omschrijving~:~:~Koffie", cells)
         Assert.Contains("totaal~:~:~12,00", cells)
+        Dim orderLines As Hashtable = CType(Assert.Single(orders.Values.Cast(Of Object)()), Hashtable)
+        Assert.Equal(3, orderLines.Count)
+        Assert.Contains("artikel nr.~:~:~1003", orderLines.Values.Cast(Of List(Of String)).SelectMany(Function(l) l))
+        Assert.Contains("aantal eenheid~:~:~5 pak", orderLines.Values.Cast(Of List(Of String)).SelectMany(Function(l) l))
         Assert.False(bCompare)
-        Assert.True(File.Exists(Path.Combine(sDir, "ordermatching _invoice.xml")))
+        ' The comparison: the invoice's line 1004 and the order's line 1003 differ, 1001 and 1002 are the same.
+        Dim sReport As String = File.ReadAllText(Path.Combine(sDir, "ordermatching _invoice.xml"))
+        Dim iOnlyOrder As Integer = sReport.IndexOf("Order has but Invoice don't"), iSame As Integer = sReport.IndexOf("the same infos")
+        Assert.True(sReport.IndexOf("Invoice has but Order don't") >= 0 AndAlso iOnlyOrder > 0 AndAlso iSame > iOnlyOrder, sReport)
+        Assert.Equal("artikelnr  :  1004", sReport.Substring(0, iOnlyOrder).Split({vbLf}, StringSplitOptions.None).Select(Function(l) l.Trim()).Single(Function(l) l.StartsWith("artikel")))
+        Assert.Equal("artikel nr.  :  1003", sReport.Substring(iOnlyOrder, iSame - iOnlyOrder).Split({vbLf}, StringSplitOptions.None).Select(Function(l) l.Trim()).Single(Function(l) l.StartsWith("artikel")))
+        Assert.Equal(2, sReport.Substring(iSame).Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.Trim().StartsWith("artikelnr")))
         Assert.True(File.Exists(Path.Combine(sDir, "invoice.xml")))
     End Sub
 
