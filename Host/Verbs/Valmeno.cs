@@ -101,6 +101,7 @@ namespace Host
             {
                 if (page >= 0) img.CurrentPage = page;
                 viewer.Refresh();
+                Application.DoEvents(); // the panel paints, which sets the zoom of the fit modes
                 Console.WriteLine($"page {img.CurrentPage} of {img.PageCount}, {img.Width}x{img.Height}, zoom {viewer.ZoomFactor:0.###}, {img.Annotations.Count} annotation(s)");
             };
             Application.Run(form);
