@@ -29,7 +29,15 @@ namespace Host
         /// engocr --text FILE.pdf: the pages of the PDF's own text layer (OcrEngine.GetPdfText), no recognition.</summary>
         static int Verb_engocr(string[] args)
         {
-            if (args[0] == "--text") { PrintPages(new OcrEngine(EngineKey).GetPdfText(args[1])); return 0; }
+            if (args[0] == "--text")
+            {
+                // GetPdfText traces why it read no text layer (a missing, empty or broken PDF) and returns none.
+                System.Diagnostics.Trace.Listeners.Add(new System.Diagnostics.ConsoleTraceListener(true));
+                var text = new OcrEngine(EngineKey).GetPdfText(args[1]);
+                if (text == null) return 1;
+                PrintPages(text);
+                return 0;
+            }
             var engine = new OcrEngine(EngineKey);
             try { engine.GetOcrResultPage(args[0]); }
             catch (OcrEngineNotInitializedException e) { Console.WriteLine("licence: " + e.Message); }
@@ -197,6 +205,7 @@ namespace Host
                 if (e.VATNumber != "" && firms.TryGetValue(e.VATNumber, out f)) { e.FirmID = f[0]; e.FirmName = f[1]; e.FirmCount = 1; }
             };
             var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.English, pos[0]);
+            if (pages == null) { Console.Error.WriteLine(engine.ErrorMessage); return 1; }
             string dossier = pos.Length > 1 ? pos[1] : "1", template = args.FirstOrDefault(a => a.StartsWith("--template="));
             bool delivery = args.Contains("--delivery");
             var firm = template == null ? null : new PELMEVEL.InvoiceLib.OcrFirmInfo { TemplateXmlStream = File.ReadAllText(template.Substring(11)), m_bHasTemplate = true };
@@ -277,6 +286,7 @@ namespace Host
             {
                 var doc = new PELMEVEL.DocumentLib.Document { DocumentName = Path.GetFileNameWithoutExtension(args[i]) };
                 var pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, args[i]);
+                if (pages == null) { Console.Error.WriteLine(engine.ErrorMessage); return 1; }
                 bool compare = i == 1;
                 engine.ProcessMatching(pages, args[i], doc, args[2], "", "XML", false, 0, false, ref invoices, ref orders, ref compare, ref infos, false);
             }
