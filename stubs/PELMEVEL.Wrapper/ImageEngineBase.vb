@@ -241,13 +241,12 @@ Namespace Wrapper
             Dim sList As String = Tesseract.TempFile(".txt")
             Dim lstTmp As New List(Of String)
             For Each sImg As String In imageList
-                Dim sPng As String = Tesseract.TempFile(".png")
-                Using img As System.Drawing.Image = System.Drawing.Image.FromFile(sImg)
-                    Using bmp As Bitmap = Convert(img, oType)
-                        bmp.Save(sPng, ImageFormat.Png)
-                    End Using
-                End Using
-                lstTmp.Add(sPng)
+                For Each bmp As Bitmap In LoadPages(sImg, oType)
+                    Dim sPng As String = Tesseract.TempFile(".png")
+                    bmp.Save(sPng, ImageFormat.Png)
+                    bmp.Dispose()
+                    lstTmp.Add(sPng)
+                Next
             Next
             File.WriteAllLines(sList, lstTmp)
             Dim sBase As String = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(sOutPutFile)), Path.GetFileNameWithoutExtension(sOutPutFile))

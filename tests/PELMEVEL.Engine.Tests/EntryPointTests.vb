@@ -141,11 +141,13 @@ Public Class EntryPointTests
         Assert.Equal({1, 1}, batch.Documents.Cast(Of PELMEVEL.DocumentLib.Document).Select(Function(d) d.DocumentPages.Count).ToArray())
 
         Dim files As New Specialized.StringCollection()
-        files.Add(MakePage("c.tif"))
+        ' A two-page file keeps both pages in its PDF.
+        files.Add(Path.Combine(m_sDir, "c.tif"))
+        Call New PELMEVEL.Util.TiffManager().JoinTiffImages(New ArrayList({MakePage("c1.tif"), MakePage("c2.tif")}), files(0), EncoderValue.CompressionLZW)
         Dim docs = New PELMEVEL.DocumentLib.DocumentScanning("ANY-KEY").ProcessText(files, m_sDir, Path.Combine(m_sDir, "out2"))
         Assert.Equal(1, docs.Count)
         Assert.Equal(".PDF", Path.GetExtension(docs(0).FileName))
-        Assert.Equal(1, New PELMEVEL.Image.ImageEngine("ANY-KEY").GetNumberOfPages(docs(0).FileName))
+        Assert.Equal(2, New PELMEVEL.Image.ImageEngine("ANY-KEY").GetNumberOfPages(docs(0).FileName))
         Assert.Empty(files)
     End Sub
 
