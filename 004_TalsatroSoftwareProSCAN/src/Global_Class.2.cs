@@ -1127,7 +1127,8 @@ namespace Talsatro.Software.ProSCAN
                 Guid objGuid = img.FrameDimensionsList[0];
                 FrameDimension objDimension = new FrameDimension(objGuid);
                 img.SelectActiveFrame(objDimension, pageNumber);
-                img.Save(YourImageStream, ImageFormat.Tiff);
+                // Saved through a copy of the frame: libgdiplus writes no readable TIFF from one frame of a multi-page image.
+                using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(img)) page.Save(YourImageStream, ImageFormat.Tiff);
                 img.Dispose();
                 return YourImageStream;
             }

@@ -66,7 +66,12 @@ namespace Host
                         oSeparatorType = (enumScanProfileSeparatorType)Enum.Parse(typeof(enumScanProfileSeparatorType), opt("separator", "BlankPage")),
                         sSpecialBarcode = opt("barcode", ""),
                     }.SavePresetToRegistry();
-                    if (args.Contains("--auto")) PressWhenShown("ScanProfileUI", "cmdNext");
+                    // The wizard opens on the blank-page separator whatever the preset holds: as a user does, choose the one asked for.
+                    if (args.Contains("--auto")) PressWhenShown("ScanProfileUI", "cmdNext", f =>
+                    {
+                        ((System.Windows.Forms.ComboBox)f.Controls.Find("cboSeparator", true)[0]).SelectedValue = (int)Enum.Parse(typeof(enumScanProfileSeparatorType), opt("separator", "BlankPage"));
+                        f.Controls.Find("txtBarCode", true)[0].Text = opt("barcode", "");
+                    });
                     var result = engine.StartScanning();
                     Console.WriteLine("pages scanned {0}, files {1}, invoices detected {2}, batch {3}", result.ScanningResults.PagesScanned,
                         result.ScanningResults.FilesScanned, result.ScanningResults.InvoicesDetected, result.ScanningResults.BatchID);
@@ -154,7 +159,7 @@ namespace Host
         }
 
         /// <summary>Presses a button of a form (by name, or its accept button) once the form is shown (what a user does).</summary>
-        static void PressWhenShown(string form, string button)
+        static void PressWhenShown(string form, string button, Action<System.Windows.Forms.Form> before = null)
         {
             var timer = new System.Windows.Forms.Timer { Interval = 500 };
             timer.Tick += (s, e) =>
@@ -163,6 +168,7 @@ namespace Host
                 var b = button == null ? f?.AcceptButton as System.Windows.Forms.Button : f?.Controls.Find(button, true).OfType<System.Windows.Forms.Button>().FirstOrDefault();
                 if (b == null) return;
                 timer.Stop();
+                before?.Invoke(f);
                 b.PerformClick();
             };
             timer.Start();

@@ -214,19 +214,19 @@ namespace ProScan.Tests
         }
 
         [Fact]
-        public void ScanStoresATwoPageInvoiceAsOneTwoPageTiff()
+        public void ScanStoresAFourPageInvoiceAsOneFourPageTiff()
         {
             string dossier = NewDossier(false);
-            // An invoice of two pages, the blank separator page, an invoice of one page.
+            // An invoice of four pages (its last merged into a file of three), the blank separator page, an invoice of one page.
             string source = Path.Combine(Path.GetDirectoryName(dossier), "scanner");
             Directory.CreateDirectory(source);
-            string[] pages = { "page1.tif", "page3.tif", "page2.tif", "page3.tif" };
+            string[] pages = { "page1.tif", "page3.tif", "page1.tif", "page3.tif", "page2.tif", "page3.tif" };
             for (int i = 0; i < pages.Length; i++) File.Copy(Path.Combine(Sample, "scanner", pages[i]), Path.Combine(source, "p" + i + ".tif"));
             Assert.Contains("UnexpectedProSCANException: Error ProSCAN : Error converting Tiff To Pdf", Verb("scan", dossier, "--source=" + source, "--auto").Output);
             string work = Directory.GetDirectories(Path.Combine(Path.GetDirectoryName(dossier), "ProSCAN", "Processing")).Single(d => Directory.GetFiles(d).Length > 0);
             var frames = Directory.GetFiles(work).Where(f => !System.Text.RegularExpressions.Regex.IsMatch(f, @"\.\d{4}\.TIF$"))
                 .Select(f => { using (var img = System.Drawing.Image.FromFile(f)) return img.GetFrameCount(System.Drawing.Imaging.FrameDimension.Page); });
-            Assert.Equal(new[] { 1, 2 }, frames.OrderBy(n => n));
+            Assert.Equal(new[] { 1, 4 }, frames.OrderBy(n => n));
         }
 
         [Fact]
