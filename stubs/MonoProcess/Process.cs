@@ -2,7 +2,8 @@
 // (Process = MonoProcess.Process). Mono 6.8's shell execute on Linux fails for every non-executable file, even with an
 // opener installed ("Access denied"). As the Windows shell starts the program registered for the file's type, this
 // starts the desktop's default application for it (xdg-mime, Debian xdg-utils: the type, then its .desktop entry's
-// Exec line) and returns that process, the one that shows the document, so that killing it closes the document.
+// Exec line) and returns that process, the one that shows the document, so that killing it closes the document;
+// where that program ends at once, having handed the document on, no process is returned.
 // A type with no application goes to xdg-open, which tries its other openers; then, as Process.Start does when the
 // shell hands a document to a program it does not start, no process is returned.
 using System.IO;
@@ -30,7 +31,9 @@ namespace MonoProcess
             var words = exec.Split(' ').Where(w => w != "").ToList();
             var args = words.Skip(1).Where(w => !w.StartsWith("%") || "fFuU".Contains(w.Substring(1))).Select(w => w.StartsWith("%") ? quoted : w).ToList();
             if (!args.Contains(quoted)) args.Add(quoted);
-            return Run(words[0], string.Join(" ", args));
+            // A program that hands the document on and ends at once (a launcher, or one already running) shows it elsewhere: no process.
+            var shown = Run(words[0], string.Join(" ", args));
+            return shown.WaitForExit(500) ? null : shown;
         }
 
         static System.Diagnostics.Process Run(string program, string arguments) =>
