@@ -25,16 +25,6 @@ Public Class EntryPointTests
         Directory.CreateDirectory(m_sDir)
     End Sub
 
-    Private Shared Function NewEngine() As PELMEVEL.Lib.OcrEngine
-        Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
-        AddHandler engine.InvoiceFirm.OcrLibDossier, Sub(s, e) e.VATPercentages = New ArrayList From {21.0, 9.0, 0.0}
-        Return engine
-    End Function
-
-    Private Shared Function Field(ByVal results As OcrEngineProcessingResults, ByVal sName As String) As String
-        Return CType(results.Fields.Find(sName), OcrEngineResultField).Value
-    End Function
-
     Private Function MakePage(ByVal sName As String) As String
         Dim sFile As String = Path.Combine(m_sDir, sName)
         Using bmp As New Bitmap(1700, 1100, PixelFormat.Format24bppRgb)
@@ -61,10 +51,10 @@ Public Class EntryPointTests
 
     <Fact>
     Public Sub J2_DeliveryNoteAndFirmTemplateOnRecognisedPages()
-        Dim engine As PELMEVEL.Lib.OcrEngine = NewEngine()
+        Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()
         Dim delivery = engine.ProcessDeliveryNoteImage(engine.CreateTxtDigitalDocument(String.Join(vbLf, s_Invoice)), "", "1", True, False, False)
-        Assert.Equal("2024-0117", Field(delivery, "Invoice Number"))
-        Assert.Equal("05-03-2024", Field(delivery, "Invoice Date"))
+        Assert.Equal("2024-0117", InvoiceTests.Field(delivery, "Invoice Number"))
+        Assert.Equal("05-03-2024", InvoiceTests.Field(delivery, "Invoice Date"))
 
         ' The supplier's template, made on this page: its reference rectangle is the page content as the engine measures
         ' it, one zone over the invoice number's digits. The zone's text is cleaned by the invoice field list beside the
@@ -89,7 +79,7 @@ Public Class EntryPointTests
 
     <Fact>
     Public Sub J2_SupplierIsAnsweredFromTheHostsFirmTable()
-        Dim engine As PELMEVEL.Lib.OcrEngine = NewEngine()
+        Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()
         Dim asked As New List(Of String)
         AddHandler engine.InvoiceFirm.OcrLibFirm, Sub(s, e)
                                                       asked.Add(e.VATNumber)
@@ -97,14 +87,14 @@ Public Class EntryPointTests
                                                   End Sub
         Dim results = engine.ProcessText(engine.CreateTxtDigitalDocument(String.Join(vbLf, s_Invoice)), "1", True, False)
         Assert.Contains("nl123456789b01", asked)
-        Assert.Equal("4711", Field(results, "FirmID"))
-        Assert.Equal("Bakkerij De Molen BV", Field(results, "FirmName"))
-        Assert.Equal("1", Field(results, "CountFirms"))
+        Assert.Equal("4711", InvoiceTests.Field(results, "FirmID"))
+        Assert.Equal("Bakkerij De Molen BV", InvoiceTests.Field(results, "FirmName"))
+        Assert.Equal("1", InvoiceTests.Field(results, "CountFirms"))
     End Sub
 
     <Fact>
     Public Sub J2_BatchRunsOnWorkerThreadsAndEndsWhenADocumentHasNoPages()
-        Dim engine As PELMEVEL.Lib.OcrEngine = NewEngine()
+        Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()
         Dim done As New List(Of PELMEVEL.Lib.DocumentBatch)
         AddHandler engine.DocumentInfo, Sub(s, e)
                                             If e.DocInfo IsNot Nothing Then
@@ -124,8 +114,8 @@ Public Class EntryPointTests
         Assert.Equal({1, 2}, done.Select(Function(d) d.HeaderId).OrderBy(Function(i) i).ToArray())
         For Each d As PELMEVEL.Lib.DocumentBatch In done
             Assert.Equal(PELMEVEL.InvoiceLib.InvoiceLibResult.Ok, CType(d.ReturnValue, PELMEVEL.InvoiceLib.InvoiceLibResult))
-            Assert.Equal("2024-011" & d.HeaderId, Field(d.Results, "Invoice Number"))
-            Assert.Equal(60.5D, Decimal.Parse(Field(d.Results, "Total Amount")))
+            Assert.Equal("2024-011" & d.HeaderId, InvoiceTests.Field(d.Results, "Invoice Number"))
+            Assert.Equal(60.5D, Decimal.Parse(InvoiceTests.Field(d.Results, "Total Amount")))
         Next
     End Sub
 

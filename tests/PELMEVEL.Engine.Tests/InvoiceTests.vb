@@ -21,13 +21,13 @@ Public Class InvoiceTests
         "Totaal                               60,50"}
 
     ' The engine as a host drives it, rooted where DB/ is: the dossier's VAT rates answer the dossier event.
-    Private Shared Function NewEngine() As PELMEVEL.Lib.OcrEngine
+    Friend Shared Function NewEngine() As PELMEVEL.Lib.OcrEngine
         Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
         AddHandler engine.InvoiceFirm.OcrLibDossier, Sub(s, e) e.VATPercentages = New ArrayList From {21.0, 9.0, 0.0}
         Return engine
     End Function
 
-    Private Shared Function Field(ByVal results As OcrEngineProcessingResults, ByVal sName As String) As String
+    Friend Shared Function Field(ByVal results As OcrEngineProcessingResults, ByVal sName As String) As String
         Return CType(results.Fields.Find(sName), OcrEngineResultField).Value
     End Function
 
