@@ -21,8 +21,9 @@ namespace Host
         ///   reprocess make the invoice proposals again for stored invoice images (--invoices=ID,ID...)
         ///   verify    book the stored invoice image --invoice=ID into the year's waiting list (what the accounting
         ///             program does with a proposal) and open the verification window on it; --auto takes the
-        ///             invoice's firm through ADD INFO as a user would, marks the rectangle --rect=X,Y,W,H (page pixels)
-        ///             and chooses --field=TEXT from its menu (what the host receives is printed), and closes the window
+        ///             invoice's firm through ADD INFO as a user would, marks the rectangles --rect=X,Y,W,H[;...] (page
+        ///             pixels; one of no size: a click, then a right click there) and chooses --field=TEXT from its menu
+        ///             (what the host receives is printed), and closes the window
         ///   export    export a TIFF file (--tiff=FILE) to PDF
         ///   error     start the engine without an accounting year: the error dialog on the missing parameter
         /// </summary>
@@ -125,21 +126,27 @@ namespace Host
 
         /// <summary>
         /// Marks the rectangle X,Y,W,H of the page shown (page pixels) on the verification window's picture as a user drags the
-        /// mouse, and chooses the menu item named field for it. With no recognised words in the invoice's OCR result, the text
-        /// under the rectangle could only come from the OCR engine reading the image, which its licence refuses: shown.
+        /// mouse (one of no size: a click, then a right click there; ';' between rectangles marks each in turn), and chooses the
+        /// menu item named field for it. With no recognised words in the invoice's OCR result, the text under the rectangle
+        /// could only come from the OCR engine reading the image, which its licence refuses: shown.
         /// </summary>
         static void MarkAndChoose(Talsatro.Software.ProSCAN.UI.ProSCANVerification window, string rect, string field)
         {
+            if (rect.Contains(";")) { foreach (string one in rect.Split(';')) MarkAndChoose(window, one, field); return; }
             var box = (PELMEVEL.Lib.Controls.ScrollPictureBox)window.Controls.Find("m_ctlPagePictureBox", true)[0];
             int[] r = rect.Split(',').Select(int.Parse).ToArray();
             Func<int, int, System.Drawing.Point> at = (x, y) => new System.Drawing.Point(x * box.CurrentZoomValue / 100 + box.ImageOffset.X + box.AutoScrollPosition.X,
                 y * box.CurrentZoomValue / 100 + box.ImageOffset.Y + box.AutoScrollPosition.Y);
             System.Drawing.Point a = at(r[0], r[1]), b = at(r[0] + r[2], r[1] + r[3]);
-            foreach (var step in new[] { Tuple.Create("OnMouseDown", a), Tuple.Create("OnMouseMove", b), Tuple.Create("OnMouseUp", b) })
+            var left = System.Windows.Forms.MouseButtons.Left;
+            var steps = new[] { Tuple.Create("OnMouseDown", a, left), Tuple.Create("OnMouseMove", b, left), Tuple.Create("OnMouseUp", b, left),
+                Tuple.Create("OnMouseDown", b, System.Windows.Forms.MouseButtons.Right) };
+            foreach (var step in steps.Take(r[2] == 0 && r[3] == 0 ? 4 : 3))
                 typeof(System.Windows.Forms.Control).GetMethod(step.Item1, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
-                    .Invoke(box, new object[] { new System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, step.Item2.X, step.Item2.Y, 0) });
+                    .Invoke(box, new object[] { new System.Windows.Forms.MouseEventArgs(step.Item3, 1, step.Item2.X, step.Item2.Y, 0) });
             var items = box.ContextMenu.MenuItems.Cast<System.Windows.Forms.MenuItem>().ToList();
             Console.WriteLine("rectangle marked: {0}, menu: {1}", rect, string.Join(" | ", items.Select(m => m.Text + (m.MenuItems.Count > 0 ? " (" + m.MenuItems.Count + " items)" : ""))));
+            if (!items.Any(m => m.Text == field)) { Console.WriteLine("no '{0}' in the menu", field); return; }
             items.First(m => m.Text == field).PerformClick();
             var pages = box.DocumentPages;
             if (pages != null && pages.Count > 0 && pages[0].Lines.Count > 0) return;

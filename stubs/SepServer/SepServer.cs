@@ -2,7 +2,7 @@
 // loopback (SepServer.exe [prefix] [accounts file], default http://127.0.0.1:8731/) serving the operations the SEP
 // classes call. Creating an account needs the maker's SEP licence validated, which can't be done here: the stand-in
 // refuses every creation. The accounts it knows are given at its start, a line each in the accounts file:
-// GUID;PASSWORD;VATNUMBER;SERIAL,... (the serials allowed on it; '#' starts a comment). It keeps in memory what it is
+// GUID;PASSWORD;VATNUMBER;NAME;EMAIL;SERIAL,... (the serials allowed on it; '#' starts a comment). It keeps in memory what it is
 // sent: master data, and invoices passed from seller to buyer by VAT number, with their statuses. Credits are
 // sold by the real service only: the stand-in reports none. An unknown account answers a SOAP fault.
 using System;
@@ -52,10 +52,10 @@ namespace Stubs
             foreach (string line in accountsFile == null ? new string[0] : System.IO.File.ReadAllLines(accountsFile))
             {
                 string[] f = line.Split(';');
-                if (f.Length < 4 || line.StartsWith("#"))
+                if (f.Length < 6 || line.StartsWith("#"))
                     continue;
-                var account = new Account { Guid = f[0], Password = f[1], VatNumber = f[2] };
-                account.Serials.UnionWith(f[3].Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries));
+                var account = new Account { Guid = f[0], Password = f[1], VatNumber = f[2], Name = f[3], Email = f[4] };
+                account.Serials.UnionWith(f[5].Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries));
                 server.m_accounts.Add(account.Guid, account);
             }
             return new SoapListener(prefix, server, Namespace);

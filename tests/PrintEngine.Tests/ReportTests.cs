@@ -162,12 +162,14 @@ public unsafe class ReportTests : IDisposable
     {
         var cr = Opened();
         string file = Path.Combine(m_dir, "users.doc");
+        string mail = Path.Combine(Path.GetTempPath(), "CrystalMail", "Dummy@mail.com.txt");
+        if (File.Exists(mail)) File.Delete(mail);
         Assert.True(cr.ExportToWord(file, true, true));
         string text = File.ReadAllText(file);
         Assert.StartsWith("Format: WordForWindows\n", text);
         // rows in the order of the group field; the subreport follows
         Assert.Matches("Bob[^\n]*\n[^\n]*Alice[^\n]*\n[^\n]*Carol(.|\n)*Subreport Groups", text);
-        Assert.Contains("Format: WordForWindows", File.ReadAllText(Path.Combine(Path.GetTempPath(), "CrystalMail", "Dummy@mail.com.txt")));
+        Assert.Contains("Format: WordForWindows", File.ReadAllText(mail));
     }
 
     [Fact]

@@ -170,6 +170,23 @@ namespace ProScan.Tests
         [Fact]
         public void MarkedRectangleHandsTheHostItsTextAsTheFieldChosen()
         {
+            // The rectangle round the invoice number, taken as the invoice number.
+            string output = Verb("verify", DossierWithWords(), "--invoice=1", "--auto", "--rect=135,200,130,25", "--field=Invoice number").Output;
+            Assert.Contains("OCR on the fly: InvoiceNumber = 'INV-2024-0042' (System.String)", output);
+        }
+
+        [Fact]
+        public void ClickOnBlankPageAfterAMarkHandsTheHostNoEarlierText()
+        {
+            // The invoice number marked and taken, then a click on blank page and a right click there: no field for it.
+            string output = Verb("verify", DossierWithWords(), "--invoice=1", "--auto", "--rect=135,200,130,25;20,20,0,0", "--field=Invoice number").Output;
+            Assert.Single(output.Split('\n'), l => l.StartsWith("OCR on the fly: InvoiceNumber"));
+            Assert.Contains("no 'Invoice number' in the menu", output);
+        }
+
+        /// <summary>A dossier with the sample invoice fetched, its OCR result holding the invoice's words.</summary>
+        static string DossierWithWords()
+        {
             string dossier = NewDossier(true);
             using (var broker = StartBroker(Path.Combine(Sample, "broker"))) Fetch(dossier, broker);
             // The invoice's words as the OCR engine reads them behind its licence check (this test's own call), in its OCR result.
@@ -191,9 +208,7 @@ namespace ProScan.Tests
                     k.ExecuteNonQuery();
                 }
             }
-            // The rectangle round the invoice number, taken as the invoice number.
-            string output = Verb("verify", dossier, "--invoice=1", "--auto", "--rect=135,200,130,25", "--field=Invoice number").Output;
-            Assert.Contains("OCR on the fly: InvoiceNumber = 'INV-2024-0042' (System.String)", output);
+            return dossier;
         }
 
         [Fact]

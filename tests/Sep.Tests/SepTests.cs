@@ -179,6 +179,7 @@ namespace Sep.Tests
             Assert.True(receive.Execute(buyer.P));
             Assert.Equal(2, receive.GetNbrInvoices());
             Assert.Equal(new[] { "2026-001", "2026-002" }, buyer.Lines("purchases").Skip(1).Select(l => l.Split(';')[1]));
+            Assert.All(buyer.Lines("purchases").Skip(1), l => Assert.Equal(seller.Common("Name"), l.Split(';')[4]));
 
             Assert.True(receive.Execute(buyer.P));
             Assert.Equal(0, receive.GetNbrInvoices());

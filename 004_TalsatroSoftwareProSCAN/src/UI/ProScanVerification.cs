@@ -2703,14 +2703,14 @@ namespace Talsatro.Software.ProSCAN.UI
 
 		/// <summary>
 		/// A marked rectangle (the mouse released on it, or a right click in it) offers the fields
-		/// whose value the host takes from the text under it, and the template commands. The picture
-		/// box empties the menu before it asks for the items.
+		/// whose value the host takes from the text under it, and the template commands; a mark of
+		/// no size (a click) offers none. The picture box empties the menu before it asks for the items.
 		/// </summary>
 		private void m_ctlPagePictureBox_ClickMenuContext(object sender, ContextMenuEventArgs e)
 		{
 			try
 			{
-				if (e.ActionCode != "Add key fld" && e.ActionCode != "Add data field")
+				if ((e.ActionCode != "Add key fld" && e.ActionCode != "Add data field") || this.m_ctlPagePictureBox.TempRectangle.Size.IsEmpty)
 				{
 					return;
 				}
