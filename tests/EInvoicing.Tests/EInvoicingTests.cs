@@ -13,6 +13,16 @@ public class EInvoicingTests
     static readonly XNamespace Cbc = "urn:oasis:names:specification:ubl:schema:xsd:CommonBasicComponents-2";
     static readonly XNamespace Cac = "urn:oasis:names:specification:ubl:schema:xsd:CommonAggregateComponents-2";
 
+    // the host's client of the access point, logged in as the stand-in's user
+    static UtilsPeppol Peppol(string url, string password = "secret")
+    {
+        var peppol = new UtilsPeppol();
+        peppol.SetURL(url);
+        peppol.SetLogin("host");
+        peppol.SetPWD(password);
+        return peppol;
+    }
+
     static MemoryStream Sample(string name) { return new MemoryStream(File.ReadAllBytes(Path.Combine(Samples, name))); }
 
     static EInvoicingParameters Read(MemoryStream ms) { return new efffXML(new EInvoicingParameters()).ReadXML(ms); }
@@ -188,11 +198,8 @@ public class EInvoicingTests
     {
         using (var ap = new PeppolAccessPoint.AccessPoint("host", "secret", "BE:CBE=0987654321"))
         {
-            var peppol = new UtilsPeppol();
-            peppol.SetURL(ap.Url);
+            var peppol = Peppol(ap.Url);
             peppol.SetCompanyKey("Host");
-            peppol.SetLogin("host");
-            peppol.SetPWD("secret");
             string licence = peppol.createLicence("factures@dupont.example");
             Assert.True(peppol.checkPresence("BE:CBE", "0987654321"));
             Assert.False(peppol.checkPresence("BE:CBE", "0111111111"));
@@ -211,20 +218,14 @@ public class EInvoicingTests
     {
         using (var ap = new PeppolAccessPoint.AccessPoint("host", "secret"))
         {
-            var peppol = new UtilsPeppol();
-            peppol.SetURL(ap.Url);
-            peppol.SetLogin("host");
-            peppol.SetPWD("secret");
+            var peppol = Peppol(ap.Url);
             string licence = peppol.createLicence("factures@dupont.example");
             Assert.Contains("Not a UBL", peppol.uploadUBL(licence, Path.Combine(Samples, "order.xml")));
             Assert.Equal("0", peppol.GetSendID());
             Assert.Equal("TRUE", peppol.uploadUBL(licence, Path.Combine(Samples, "creditnote.xml")));
             peppol.showAnUBL(peppol.GetSendID());
             Assert.Equal(1, peppol.GetSentState());
-            var stranger = new UtilsPeppol();
-            stranger.SetURL(ap.Url);
-            stranger.SetLogin("host");
-            stranger.SetPWD("wrong");
+            var stranger = Peppol(ap.Url, "wrong");
             Assert.Null(stranger.createLicence("x@example"));
         }
     }
@@ -234,10 +235,7 @@ public class EInvoicingTests
     {
         using (var ap = new PeppolAccessPoint.AccessPoint("host", "secret"))
         {
-            var peppol = new UtilsPeppol();
-            peppol.SetURL(ap.Url);
-            peppol.SetLogin("host");
-            peppol.SetPWD("secret");
+            var peppol = Peppol(ap.Url);
             string licence = peppol.createLicence("factures@dupont.example");
             Assert.Equal("TRUE", peppol.uploadUBL(licence, Path.Combine(Samples, "invoice.xml")));
             peppol.updateALicence(licence, "", "", "0");
@@ -252,10 +250,7 @@ public class EInvoicingTests
     {
         using (var ap = new PeppolAccessPoint.AccessPoint("host", "secret"))
         {
-            var peppol = new UtilsPeppol();
-            peppol.SetURL(ap.Url);
-            peppol.SetLogin("host");
-            peppol.SetPWD("secret");
+            var peppol = Peppol(ap.Url);
             peppol.searchUBL("L1", "sent", "created_date", "DESC", "10", "20");
             peppol.searchUBL("", "not-sent", "sent_date", "ASC", "", "");
             Assert.Equal(new[] { "GET /v2/peppol/ubl/?licence_id=L1&sent_state=sent&ordering=-created_date&limit=10&offset=20 []",
