@@ -23,17 +23,8 @@ Public Class BankTests
             "Nieuw saldo 2.589,50"}
         Dim sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sDir)
-        Dim sFile As String = Path.Combine(sDir, "statement.tif")
-        Using bmp As New Bitmap(1700, 1000, PixelFormat.Format24bppRgb)
-            bmp.SetResolution(200, 200)
-            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans Mono", 30, GraphicsUnit.Pixel)
-                g.Clear(Color.White)
-                For i As Integer = 0 To lines.Length - 1
-                    g.DrawString(lines(i), f, Brushes.Black, 120, 90 + 36 * i)
-                Next
-            End Using
-            bmp.Save(sFile, ImageFormat.Tiff)
-        End Using
+        Dim sFile As String = DrawPage(Path.Combine(sDir, "statement.tif"), New Size(1700, 1000), 200,
+                                       "DejaVu Sans Mono", 30, New Point(120, 90), 36, lines)
 
         Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
         Dim pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, sFile)

@@ -64,17 +64,8 @@ Public Class DocumentTests
     Public Sub J4_DocumentImageIsTypedAndItsFieldsFound()
         Dim lines As String() = {"SERVICE CONTRACT", "Contract number C-2024-117", "", "Parties", "Bakkerij De Molen BV",
                                  "Hoofdstraat 12 Utrecht", "", "", "Subject", "Cleaning of the shop floor", "", "", "Signed in Utrecht"}
-        Dim sFile As String = Path.Combine(Path.GetTempPath(), "engine-doc-" & Guid.NewGuid().ToString("N") & ".tif")
-        Using bmp As New Bitmap(1700, 1000, PixelFormat.Format24bppRgb)
-            bmp.SetResolution(200, 200)
-            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans", 30, GraphicsUnit.Pixel)
-                g.Clear(Color.White)
-                For i As Integer = 0 To lines.Length - 1
-                    g.DrawString(lines(i), f, Brushes.Black, 120, 90 + 50 * i)
-                Next
-            End Using
-            bmp.Save(sFile, ImageFormat.Tiff)
-        End Using
+        Dim sFile As String = DrawPage(Path.Combine(Path.GetTempPath(), "engine-doc-" & Guid.NewGuid().ToString("N") & ".tif"), New Size(1700, 1000), 200,
+                                       "DejaVu Sans", 30, New Point(120, 90), 50, lines)
         Dim engine = NewEngine({"invoice=invoice;vat", "contract=contract;parties!invoice"},
                                {"contract.Parties=parties", "contract.Subject=subject"})
 

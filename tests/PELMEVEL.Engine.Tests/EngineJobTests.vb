@@ -15,18 +15,8 @@ Public Class EngineJobTests
 
     ' A 300 dpi page with the given text lines.
     Private Function MakePage(ByVal sName As String, ByVal ParamArray lines() As String) As String
-        Dim sFile As String = Path.Combine(m_sDir, sName)
-        Using bmp As New Bitmap(1400, 140 + 100 * lines.Length, PixelFormat.Format24bppRgb)
-            bmp.SetResolution(300, 300)
-            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans", 36, GraphicsUnit.Pixel)
-                g.Clear(Color.White)
-                For i As Integer = 0 To lines.Length - 1
-                    g.DrawString(lines(i), f, Brushes.Black, 50, 60 + 100 * i)
-                Next
-            End Using
-            bmp.Save(sFile, ImageFormat.Tiff)
-        End Using
-        Return sFile
+        Return DrawPage(Path.Combine(m_sDir, sName), New Size(1400, 140 + 100 * lines.Length), 300,
+                        "DejaVu Sans", 36, New Point(50, 60), 100, lines)
     End Function
 
     <Fact>

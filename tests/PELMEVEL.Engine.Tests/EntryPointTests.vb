@@ -26,18 +26,8 @@ Public Class EntryPointTests
     End Sub
 
     Private Function MakePage(ByVal sName As String) As String
-        Dim sFile As String = Path.Combine(m_sDir, sName)
-        Using bmp As New Bitmap(1700, 1100, PixelFormat.Format24bppRgb)
-            bmp.SetResolution(200, 200)
-            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans Mono", 34, GraphicsUnit.Pixel)
-                g.Clear(Color.White)
-                For i As Integer = 0 To 11
-                    g.DrawString(s_Invoice(i), f, Brushes.Black, 120, 80 + 55 * i)
-                Next
-            End Using
-            bmp.Save(sFile, ImageFormat.Tiff)
-        End Using
-        Return sFile
+        Return DrawPage(Path.Combine(m_sDir, sName), New Size(1700, 1100), 200,
+                        "DejaVu Sans Mono", 34, New Point(120, 80), 55, s_Invoice.Take(12))
     End Function
 
     Private Shared Function Run(ByVal sFile As String, ByVal sArgs As String) As String

@@ -42,17 +42,9 @@ Public Class InvoiceTests
     <InlineData("Facture: 20240517", "20240517")>
     Public Sub J2_InvoiceImageGivesNumberDateAndTotals(ByVal sNumberLine As String, ByVal sNumber As String)
         Directory.CreateDirectory(m_sDir)
-        Dim sFile As String = Path.Combine(m_sDir, "invoice.tif")
-        Using bmp As New Bitmap(1700, 1900, PixelFormat.Format24bppRgb)
-            bmp.SetResolution(200, 200)
-            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans Mono", 34, GraphicsUnit.Pixel)
-                g.Clear(Color.White)
-                For i As Integer = 0 To s_Invoice.Length - 1
-                    g.DrawString(s_Invoice(i).Replace("Factuurnummer: 2024-0117", sNumberLine), f, Brushes.Black, 120, 120 + 55 * i)
-                Next
-            End Using
-            bmp.Save(sFile, ImageFormat.Tiff)
-        End Using
+        Dim sFile As String = DrawPage(Path.Combine(m_sDir, "invoice.tif"), New Size(1700, 1900), 200,
+                                       "DejaVu Sans Mono", 34, New Point(120, 120), 55,
+                                       s_Invoice.Select(Function(l) l.Replace("Factuurnummer: 2024-0117", sNumberLine)))
 
         Dim engine As PELMEVEL.Lib.OcrEngine = NewEngine()
         Dim pages = engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, sFile)

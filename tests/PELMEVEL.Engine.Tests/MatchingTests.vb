@@ -8,17 +8,8 @@ Imports Xunit
 Public Class MatchingTests
 
     Private Shared Function Page(ByVal engine As PELMEVEL.Lib.OcrEngine, ByVal sDir As String, ByVal sName As String, ByVal lines() As String) As PELMEVEL.OcrResults.OcrEngineDocumentPageCollection
-        Dim sFile As String = Path.Combine(sDir, sName & ".tif")
-        Using bmp As New Bitmap(1700, 600, PixelFormat.Format24bppRgb)
-            bmp.SetResolution(200, 200)
-            Using g As Graphics = Graphics.FromImage(bmp), f As New Font("DejaVu Sans Mono", 30, GraphicsUnit.Pixel)
-                g.Clear(Color.White)
-                For i As Integer = 0 To lines.Length - 1
-                    g.DrawString(lines(i), f, Brushes.Black, 120, 90 + 36 * i)
-                Next
-            End Using
-            bmp.Save(sFile, ImageFormat.Tiff)
-        End Using
+        Dim sFile As String = DrawPage(Path.Combine(sDir, sName & ".tif"), New Size(1700, 600), 200,
+                                       "DejaVu Sans Mono", 30, New Point(120, 90), 36, lines)
         Return engine.CreateFRDigitalDocument(Defines.OcrTextType.Normal, Defines.DocumentLanguage.Dutch, sFile)
     End Function
 
