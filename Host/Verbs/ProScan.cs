@@ -146,8 +146,9 @@ namespace Host
                     .Invoke(box, new object[] { new System.Windows.Forms.MouseEventArgs(step.Item3, 1, step.Item2.X, step.Item2.Y, 0) });
             var items = box.ContextMenu.MenuItems.Cast<System.Windows.Forms.MenuItem>().ToList();
             Console.WriteLine("rectangle marked: {0}, menu: {1}", rect, string.Join(" | ", items.Select(m => m.Text + (m.MenuItems.Count > 0 ? " (" + m.MenuItems.Count + " items)" : ""))));
-            if (!items.Any(m => m.Text == field)) { Console.WriteLine("no '{0}' in the menu", field); return; }
-            items.First(m => m.Text == field).PerformClick();
+            var item = items.FirstOrDefault(m => m.Text == field);
+            if (item == null) { Console.WriteLine("no '{0}' in the menu", field); return; }
+            item.PerformClick();
             var pages = box.DocumentPages;
             if (pages != null && pages.Count > 0 && pages[0].Lines.Count > 0) return;
             // The OCR engine reading the rectangle from the page shown, with the add-on's key.
