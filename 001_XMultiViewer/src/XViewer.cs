@@ -1050,6 +1050,13 @@ namespace XMultiViewer
                             {
                                 // A failure to delete the file from disk is ignored. The file is
                                 // still taken out of the list.
+                                if (_FileStream != null)
+                                {
+                                    _PdfDoc.raise_RenderFinished();
+                                    _FileStream.Close();
+                                    _FileStream.Dispose();
+                                    _FileStream = null;
+                                }
                                 File.Delete(_CurrentDocumentName);
                             }
                             catch (Exception)
@@ -1334,22 +1341,29 @@ namespace XMultiViewer
 
                     Process myProcess = new Process();
                     myProcess.StartInfo = info;
-                    myProcess.Start();
-                    myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden;
-                    // The fixed sleeps give the external application time to start and send the
-                    // job before its window is closed. If it does not close when asked, the
-                    // process is killed.
-                    System.Threading.Thread.Sleep(7000);
-                    //waits for the process to be ready to recieve input 
-                    myProcess.WaitForInputIdle();
+                    try
+                    {
+                        myProcess.Start();
+                        myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden;
+                        // The fixed sleeps give the external application time to start and send the
+                        // job before its window is closed. If it does not close when asked, the
+                        // process is killed.
+                        System.Threading.Thread.Sleep(7000);
+                        //waits for the process to be ready to recieve input 
+                        myProcess.WaitForInputIdle();
                     
                     
-                    myProcess.EnableRaisingEvents = true;
-                    System.Threading.Thread.Sleep(3000);
-                       if (!myProcess.CloseMainWindow())
-                        {
-                            myProcess.Kill();
-                        }
+                        myProcess.EnableRaisingEvents = true;
+                        System.Threading.Thread.Sleep(3000);
+                           if (!myProcess.CloseMainWindow())
+                            {
+                                myProcess.Kill();
+                            }
+                    }
+                    catch (Exception ex)
+                    {
+                        Trace.WriteLine(ex.Message);
+                    }
 
                 }
 
