@@ -26,7 +26,7 @@ namespace XMultiViewer
             // Keys are matched in upper case with a language suffix, so "ids_page" in French
             // becomes "IDS_PAGE_FR".
             string sKeyWork = sKey.ToUpper();
-            string sKeyDefault = "";
+            string sKeyDefault = sKeyWork;
             try
             {
                 // A language with no case here leaves the key without a suffix.
