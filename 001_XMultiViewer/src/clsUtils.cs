@@ -95,26 +95,28 @@ namespace XMultiViewer
         {
             try
             {
-                // The stream is closed only on the success path; after an exception the file stays
-                // open.
-                FileStream oMemoryStream = System.IO.File.Open(sFileName, FileMode.Open, FileAccess.Read);
-                Bitmap orgImage = (Bitmap)Image.FromStream(oMemoryStream);
-                // currentPage is zero-based; an index past the last frame throws and comes back as
-                // UnexpectedViewException.
-                orgImage.SelectActiveFrame(FrameDimension.Page, currentPage);
+                // The stream and the source image are released by the using blocks, on success and
+                // after an exception.
+                using (FileStream oMemoryStream = System.IO.File.Open(sFileName, FileMode.Open, FileAccess.Read))
+                using (Bitmap orgImage = (Bitmap)Image.FromStream(oMemoryStream))
+                {
+                    // currentPage is zero-based; an index past the last frame throws and comes back as
+                    // UnexpectedViewException.
+                    orgImage.SelectActiveFrame(FrameDimension.Page, currentPage);
 
-                Bitmap bitmap = new Bitmap(orgImage.Width, orgImage.Height);
-                Graphics g = Graphics.FromImage(bitmap);
+                    Bitmap bitmap = new Bitmap(orgImage.Width, orgImage.Height);
+                    Graphics g = Graphics.FromImage(bitmap);
 
-                // Nearest-neighbour keeps bilevel scanned pixels sharp when the frame is copied at
-                // the same size.
-                g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.NearestNeighbor;
-                g.DrawImage(orgImage, 0, 0, orgImage.Width, orgImage.Height);
+                    // Nearest-neighbour keeps bilevel scanned pixels sharp when the frame is copied at
+                    // the same size.
+                    g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.NearestNeighbor;
+                    g.DrawImage(orgImage, 0, 0, orgImage.Width, orgImage.Height);
 
-                g.Dispose();
-                oMemoryStream.Close();
+                    g.Dispose();
+                    oMemoryStream.Close();
 
-                return bitmap;
+                    return bitmap;
+                }
             }
             catch (UnexpectedViewException)
             {
@@ -545,7 +547,7 @@ namespace XMultiViewer
                 ep.Param[0] = new EncoderParameter(enc, (long)EncoderValue.MultiFrame);
                 // The CCITT3 and CCITT4 compressions are for bilevel images, so they expect
                 // 1-bit-per-pixel frames.
-                ep.Param[1] = new EncoderParameter(enc, (long)EncoderValue.CompressionCCITT3);
+                ep.Param[1] = new EncoderParameter(System.Drawing.Imaging.Encoder.Compression, (long)EncoderValue.CompressionCCITT3);
 
                 Bitmap masterBitmap = null;
                 Image tempImage = null;
@@ -559,9 +561,9 @@ namespace XMultiViewer
                         tempImage = Image.FromFile(Frame);
                         tempImage.SelectActiveFrame(FrameDimension.Page, 0);
 
-                        // Frame 0 goes through a JPEG round-trip in memory, so it is re-encoded
+                        // Frame 0 goes through a PNG round-trip in memory, so it is re-encoded
                         // before it becomes the master bitmap.
-                        tempImage.Save(oMemoryStream, ImageFormat.Jpeg);
+                        tempImage.Save(oMemoryStream, ImageFormat.Png);
                         tempImage.Dispose();
 
 
@@ -572,7 +574,7 @@ namespace XMultiViewer
                     else
                     {
                         ep.Param[0] = new EncoderParameter(enc, (long)EncoderValue.FrameDimensionPage);
-                        ep.Param[1] = new EncoderParameter(enc, (long)EncoderValue.CompressionCCITT3);
+                        ep.Param[1] = new EncoderParameter(System.Drawing.Imaging.Encoder.Compression, (long)EncoderValue.CompressionCCITT3);
 
                         Image bmpToAdd = GetImageFromTiff(Frame, frame);
                         masterBitmap.SaveAdd(bmpToAdd, ep);
@@ -580,7 +582,7 @@ namespace XMultiViewer
                 }
 
                 ep.Param[0] = new EncoderParameter(enc, (long)EncoderValue.FrameDimensionPage);
-                ep.Param[1] = new EncoderParameter(enc, (long)EncoderValue.CompressionCCITT4);
+                ep.Param[1] = new EncoderParameter(System.Drawing.Imaging.Encoder.Compression, (long)EncoderValue.CompressionCCITT4);
 
                 // The new page is encoded with CCITT4, while the existing pages use CCITT3.
                 masterBitmap.SaveAdd(GetImageFromTiff(sFileToAdd, 0), ep);
