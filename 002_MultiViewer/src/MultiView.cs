@@ -386,7 +386,11 @@ namespace MultiViewer
                     // The saved placement is applied only after a document has been shown, because
                     // doing it earlier leaves the window at the wrong size; a failed display never
                     // reaches this point.
-                    LoadPositionRegistry();//apres l'affichage du document sinon la fenêtre n'est pas à la bonne taille
+                    if (!_PositionLoaded)
+                    {
+                        LoadPositionRegistry();//apres l'affichage du document sinon la fenêtre n'est pas à la bonne taille
+                        _PositionLoaded = true;
+                    }
 
                     _ZoomPic = -1;
                 }
@@ -1182,6 +1186,7 @@ namespace MultiViewer
         /// </summary>
         private int _ZoomPic;
         private bool _ViewFileName;
+        private bool _PositionLoaded;
         #endregion
 
         #region Call dll
