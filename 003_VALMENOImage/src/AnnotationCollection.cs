@@ -33,8 +33,9 @@ namespace VALMENO.Image {
 		}
 
 		public virtual void Clear() {
-			// Only the native list is cleared; the managed list keeps its items.
+			// Both the native list and the managed list are cleared.
 			VALMENOImageDLL.ImageClearAnnotations(img.GetHandle());
+			List.Clear();
 		}
 
 
@@ -47,18 +48,34 @@ namespace VALMENO.Image {
 		}
 
 		public virtual void Insert(int index, Annotation value) {
-			// Insert, Remove and the setter change only the managed list, so what is drawn can
-			// differ from the contents.
+			// Insert, Remove and the setter rebuild the native list from the managed list, so
+			// what is drawn matches the contents.
 			List.Insert(index,value);
+			if(value is AnnotationRect) {
+				SyncNative();
+			}
+		}
+
+		private void SyncNative() {
+			VALMENOImageDLL.ImageClearAnnotations(img.GetHandle());
+			foreach(Annotation a in List) {
+				if(a is AnnotationRect) {
+					VALMENOImageDLL.ImageAddAnnotationRect(img.GetHandle(), a.X,
+						a.Y, ((AnnotationRect)a).Width, ((AnnotationRect)a).Height);
+				}
+			}
 		}
 
 		public virtual Annotation this[int index] {
-			set { List[index] = value; }
+			set { List[index] = value; SyncNative(); }
 			get { return((Annotation) List[index]); }
 		}
 
 		public virtual void Remove(Annotation value) {
 			List.Remove(value);
+			if(value is AnnotationRect) {
+				SyncNative();
+			}
 		}
 		
 		/// <summary>

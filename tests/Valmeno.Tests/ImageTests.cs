@@ -121,6 +121,10 @@ public class ImageTests
             // the outline of the annotation 50,50 300x200 at half size: 25,25 150x100
             Assert.True(RedNear(25, 60) && RedNear(175, 60) && RedNear(100, 25) && RedNear(100, 125));
             Assert.False(RedNear(100, 100) || RedNear(40, 60));
+            // a removed annotation is no longer drawn
+            img.Annotations.Remove(img.Annotations[0]);
+            shown = Shot();
+            Assert.False(RedNear(25, 60));
             img.CurrentPage = 1;
             shown = Shot();
             Assert.False(Dark(shown[75, 62]));
