@@ -233,20 +233,23 @@ namespace Talsatro.Software.ProSCAN
                         DBTransactionDossier = DBConnectionDossier.BeginTransaction();
 
                         DBCommandDossier.Transaction = DBTransactionDossier;
-                        // The insert runs inside its own transaction, which is committed before
-                        // the new ID is read back.
-                        DBCommandDossier.ExecuteReader();
+                        // The insert runs inside its own transaction, and the new ID is read
+                        // within that transaction before it is committed.
+                        DBCommandDossier.ExecuteNonQuery();
+
+                        OleDbCommand DBCommandNewId = new OleDbCommand("Select Max(ID) as NewID From D_ProScan_InvoiceImage", DBConnectionDossier, DBTransactionDossier);
+                        int iInsertedImageID = Convert.ToInt32(DBCommandNewId.ExecuteScalar());
 
                         DBTransactionDossier.Commit();
 
-                        // The new image ID is read back on a second connection as the current
-                        // Max(ID). This relies on the row just committed being the highest ID in
-                        // the table.
+                        // The image row is read back on a second connection by the ID taken
+                        // inside the transaction.
                         OleDbConnection DBConnectionDossier2 = new OleDbConnection(Global_Class.m_sConnectionStringDossier);
-                        string strQuery = string.Format("Select Max(ID) as NewID From D_ProScan_InvoiceImage");
+                        string strQuery = "Select ID as NewID From D_ProScan_InvoiceImage Where ID = ?";
 
                         OleDbCommand DBCommandDossier2 =
                             new OleDbCommand(strQuery, DBConnectionDossier2);
+                        DBCommandDossier2.Parameters.AddWithValue("@ID", iInsertedImageID);
 
                         DBConnectionDossier2.Open();
 
@@ -730,9 +733,10 @@ namespace Talsatro.Software.ProSCAN
                             }
                         }
                     }
-                    // The reader is closed for each entry, but the connection opened for that
-                    // entry is not.
+                    // The reader and the connection opened for that entry are closed for each
+                    // entry.
                     DBReaderDossier.Close();
+                    DBConnectionDossier.Close();
                 }
             }
             catch (ExpectedProSCANException ex)
@@ -1257,15 +1261,16 @@ namespace Talsatro.Software.ProSCAN
                             // BatchIdDalmeren is overwritten with the header row ID, replacing the
                             // batch ID set above.
                             invoiceResultWS.BatchIdDalmeren = Int32.Parse(r["ID"].ToString());
+
+                            /*
+                             * Create Web batch
+                             */
+                            batchWS.InvoicesResult.Add(invoiceResultWS);
                         }
                     }
 
-                    /*
-                     * Create Web batch
-                     */
                     if (invoiceResultWS != null)
                     {
-                        batchWS.InvoicesResult.Add(invoiceResultWS);
                         ListGlobalBatchID.Add(iBatchId);
                     }
                 }
@@ -1391,11 +1396,11 @@ namespace Talsatro.Software.ProSCAN
                                             iFirmId = Convert.ToInt32(r["fk_firm_id"].ToString());
                                         }
 
-                                        // A data set without a firm ends the whole method with 0,
-                                        // and the batches after it are not scanned.
+                                        // A data set without a firm is skipped, and the batches
+                                        // after it are still scanned.
                                         if (iFirmId == 0)
                                         {
-                                            return 0;
+                                            continue;
                                         }
 
                                         /*
@@ -1597,10 +1602,15 @@ namespace Talsatro.Software.ProSCAN
                                         batchWS.BatchProcessed = Convert.ToBoolean(r["batch_processed"].ToString());
                                     }
 
-                                    // Every header row adds the same invoice result object again,
-                                    // each time with a newer file name and image path.
+                                    // Every header row adds its own invoice result object, with
+                                    // its own file name and image path.
                                     foreach (DataRow r in dtInvoiceHeader.Rows)
                                     {
+                                        invoiceResultWS = new InvoicesResultWebService();
+                                        invoiceResultWS.BatchIdDalmeren = iBatchID;
+                                        invoiceResultWS.InvoiceIdDalmeren = iInvoiceID;
+                                        invoiceResultWS.ResultDalmeren = resultDalmeren;
+
                                         invoiceResultWS.FirmIDDalmeren = Convert.ToInt32(r["fk_firm_id"].ToString());
 
                                         invoiceResultWS.FileName = batchWS.DalmerenFolderName + "__" + invoiceResultWS.InvoiceIdDalmeren + "__" + DateTime.Now.Year.ToString("0000") + "_" + DateTime.Now.Month.ToString("00") + "_" + DateTime.Now.Day.ToString("00") + "_" + DateTime.Now.Hour.ToString("00") + "_" + DateTime.Now.Minute.ToString("00") + "_" + DateTime.Now.Second.ToString("00") + "_" + DateTime.Now.Millisecond.ToString("000");
