@@ -544,8 +544,8 @@ namespace Talsatro.Software.ProSCAN
 
                if (iPeriod > 0)
                {
-                   // The earlier reader is closed, but this reader and the one below are not
-                   // closed before the method returns.
+                   // Each reader is closed after use, and the connection before the method
+                   // returns.
                    sSQL = string.Format(" Select * From A_{0}_Period Where PeriodID = {1} and (VATClosed = 1 or Closed =1)", Global_Class.ZeroUp(_AcctingID, 2), iPeriod);
 
                    myCommand = new OleDbCommand(sSQL, myConnection);
@@ -554,6 +554,7 @@ namespace Talsatro.Software.ProSCAN
                    {
                        bVATClosed = true;
                    }
+                   dr.Close();
 
                    if (bVATClosed)
                    {
@@ -571,9 +572,11 @@ namespace Talsatro.Software.ProSCAN
                        {
                            iPeriod = 13; //Set open item period.
                        }
+                       dr.Close();
                    }
                }
 
+               myConnection.Close();
 
                return iPeriod;
            }
@@ -1061,14 +1064,14 @@ namespace Talsatro.Software.ProSCAN
                             xDiscountTotal.sType = "double";
                                 xDiscountTotal.obValue = null;
 
-                            // The returned reader is only tested for rows; it is not read or
-                            // closed here.
+                            // The returned reader is only tested for rows and then closed.
                             OleDbDataReader myDiscount =  Global_Class.GetDiscountType(myInvoiceProposal.sAcctID, myInvoiceProposal.oInvoiceType);
 
                             if (myDiscount.HasRows)
                             {
                                 bFindDiscount = true;
                             }
+                            myDiscount.Close();
 
                             if (bFindDiscount)
                             {
@@ -1125,11 +1128,10 @@ namespace Talsatro.Software.ProSCAN
                         bool bCommentLineFound = false;
                         foreach (DataRow BatchInvoiceLineRow in BatchInvoiceLineTable.Rows)
                         {
-                            // Same ordering rule for lines: the loop stops at the first line whose
-                            // fk_header_id differs from the current header ID, so the lines of
-                            // this header must come first in the table.
+                            // Lines whose fk_header_id differs from the current header ID are
+                            // skipped.
                             if (iId != System.Convert.ToInt32(BatchInvoiceLineRow["fk_header_id"].ToString()))
-                                break;
+                                continue;
 
                             bCommentLineFound = true;
 
