@@ -264,6 +264,7 @@ namespace Talsatro.Software.ProSCAN.Internal_Classes
                 {
                     _TempApplicationPath += @"\";
                 }
+                _ExceptionEnum = Talsatro.Software.ProSCAN.Exceptions.ExceptionEnum.Unknow;
                 // Attention comparaison se fait dans un sens pas dans l'autre
                 if (Exception.GetType().Name == Talsatro.Software.ProSCAN.Exceptions.ExceptionEnum.ExpectedAbbyException.ToString())
                 {
@@ -312,8 +313,9 @@ namespace Talsatro.Software.ProSCAN.Internal_Classes
                
 
                 // Only these two groups change the log flags. The kind is Unknow when no type name
-                // matched on any call so far, and then no case applies and the flags keep whatever
+                // matched on this call, and then no case applies and the flags keep whatever
                 // the properties or an earlier call left in them.
+                _Exception = Exception;
                 switch (_ExceptionEnum)
                 {
                     case Talsatro.Software.ProSCAN.Exceptions.ExceptionEnum.ExpectedScanException:
