@@ -101,8 +101,8 @@ namespace Talsatro.Software.ProSCAN
         {
             try
             {
-                // In server processing, failures during finalization are swallowed. Otherwise they
-                // are rethrown.
+                // Failures during finalization are swallowed in every mode, because an exception
+                // leaving the finalizer thread would end the process.
                 Global_Class.twScanner.StopDevice();
                 if (Global_Class.prgProscanProgressBar != null)
                 {
@@ -110,17 +110,8 @@ namespace Talsatro.Software.ProSCAN
                     Global_Class.prgProscanProgressBar = null;
                 }
             }
-            catch (ExpectedProSCANException)
+            catch (Exception)
             {
-                if (!Global_Class.m_bProSCANServerProcessing) throw;
-            }
-            catch (UnexpectedProSCANException)
-            {
-                if (!Global_Class.m_bProSCANServerProcessing) throw;
-            }
-            catch (Exception ex)
-            {
-                if (!Global_Class.m_bProSCANServerProcessing) throw new UnexpectedProSCANException(ex);
             }
         }
 
@@ -196,6 +187,7 @@ namespace Talsatro.Software.ProSCAN
                     if (Global_Class.prgProscanProgressBar != null)
                     {
                         Global_Class.prgProscanProgressBar.Dispose();
+                        Global_Class.prgProscanProgressBar = null;
                     }
                     this._disposed = true;
                 }
@@ -316,7 +308,11 @@ namespace Talsatro.Software.ProSCAN
                 {
                     // The progress window is disposed before throwing, so that a failed call does
                     // not leave it on screen.
-                    if (Global_Class.prgProscanProgressBar != null && Global_Class.m_bShowUI) Global_Class.prgProscanProgressBar.Dispose();
+                    if (Global_Class.prgProscanProgressBar != null && Global_Class.m_bShowUI)
+                    {
+                        Global_Class.prgProscanProgressBar.Dispose();
+                        Global_Class.prgProscanProgressBar = null;
+                    }
                     throw new ExpectedParamException("Parameters not initialized");
                 }
                 // need new batch
