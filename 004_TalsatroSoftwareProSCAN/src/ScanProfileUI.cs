@@ -1366,7 +1366,15 @@ namespace Talsatro.Software.ProSCAN
             {
                 // On a read error, that subtree is deleted and whatever directory was read so far
                 // is returned, empty if nothing was read.
-                JALLAVIO_cle.DeleteSubKeyTree("Parameters\\ProSCAN");
+                try
+                {
+                    RegistryKey oSettingsKey = Registry.CurrentUser.OpenSubKey(Global_Class.m_sJallavioRegistryLocation + "\\Settings", true);
+                    if (oSettingsKey != null)
+                        oSettingsKey.DeleteSubKeyTree("ProSCAN");
+                }
+                catch (Exception)
+                {
+                }
             }
 
             return sDirectory;
