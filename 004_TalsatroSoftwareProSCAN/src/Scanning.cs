@@ -170,19 +170,31 @@ namespace Talsatro.Software.ProSCAN
             {
                 // The progress bar is disposed on every error path before rethrowing, so no window
                 // is left open.
-                Global_Class.prgProscanProgressBar.Dispose();
+                if (Global_Class.prgProscanProgressBar != null)
+                {
+                    Global_Class.prgProscanProgressBar.Dispose();
+                    Global_Class.prgProscanProgressBar = null;
+                }
                 throw;
             }
             catch (UnexpectedProSCANException)
             {
-                Global_Class.prgProscanProgressBar.Dispose();
+                if (Global_Class.prgProscanProgressBar != null)
+                {
+                    Global_Class.prgProscanProgressBar.Dispose();
+                    Global_Class.prgProscanProgressBar = null;
+                }
                 throw;
             }
             catch (Exception ex)
             {
                 Global_Class.trTrace.SendTraceMessage(enumTraceType.Error, "Error During Scan", ex.Message);
 
-                Global_Class.prgProscanProgressBar.Dispose();
+                if (Global_Class.prgProscanProgressBar != null)
+                {
+                    Global_Class.prgProscanProgressBar.Dispose();
+                    Global_Class.prgProscanProgressBar = null;
+                }
 
                 // Any other exception is traced and then wrapped, so callers only see the two
                 // ProSCAN exception types.
@@ -1113,7 +1125,7 @@ namespace Talsatro.Software.ProSCAN
 
                     cmd.Transaction = oTrans;
 
-                    cmd.ExecuteReader();
+                    cmd.ExecuteReader().Close();
 
                     oTrans.Commit();
 
