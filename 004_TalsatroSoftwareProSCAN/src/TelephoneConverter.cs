@@ -157,7 +157,7 @@ namespace Talsatro.Software.ProSCAN
 
 						for(int c = 0; c < this.m_dtPrefixs.Rows.Count; c++)
 						{
-							sReturn[c] = this.m_dtPrefixs.Rows[c]["Prefix"].ToString() + this.m_sCountryCodeFound + sNumberLocal;
+							sReturn[c] = this.m_dtPrefixs.Rows[c]["Prefix"].ToString() + sNumberLocal;
 						}
 					}
 					else
@@ -334,7 +334,7 @@ namespace Talsatro.Software.ProSCAN
 				}
 				while (drs.Length > 1);
 
-				if (drs.Length == 1)
+				if (drs.Length == 1 && sStrippedNumber.StartsWith(drs[0]["CountryCode"].ToString(), StringComparison.Ordinal))
 				{
 					return drs[0]["CountryID"].ToString();
 				}
