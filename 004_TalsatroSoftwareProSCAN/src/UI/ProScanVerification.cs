@@ -131,6 +131,10 @@ namespace Talsatro.Software.ProSCAN.UI
 		private Color m_clrTemplateColumnOutlineColor = Color.Purple;
 		private Color m_clrTemplateColumnFocusColor = Color.Transparent;
 		private Guid gBatchID = Guid.NewGuid();
+		private readonly object m_oImageFileLock = new object();
+		private readonly object m_oImagePagesLock = new object();
+		private Thread m_oPageLoaderThread;
+		private volatile bool m_bStopLoadingPages;
 
 		[DllImport("user32", EntryPoint = "GetWindowPlacement")]
 		private static extern bool GetWindowPlacement(IntPtr handle, ref WindowPlacement wp);
@@ -860,7 +864,17 @@ namespace Talsatro.Software.ProSCAN.UI
 		{
 			try
 			{
-				Thread thread = new Thread(new ThreadStart(this.PrefetchImages));
+				Thread thread = new Thread(delegate()
+				{
+					try
+					{
+						this.PrefetchImages();
+					}
+					catch (Exception exPrefetch)
+					{
+						Global_Class.trTrace.SendTraceMessage(enumTraceType.Error, "Error during PrefetchImages : " + exPrefetch.Message);
+					}
+				});
 				thread.Start();
 			}
 			catch (ExpectedProSCANException)
@@ -934,9 +948,11 @@ namespace Talsatro.Software.ProSCAN.UI
 		{
 			try
 			{
+				this.StopLoadingOtherImagePages();
 				this.m_lImagePages.Clear();
 				this.m_iCurrentPageShown = -1;
 				this.m_oOCRInvoiceResult = null;
+				this._FirmId = 0;
 				this.m_sCompanyID = sCompanyID;
 				this.m_sSelectedFieldOnControl = "";
 				this.m_ctlPagePictureBox.FieldMgr = null;
@@ -1044,7 +1060,10 @@ namespace Talsatro.Software.ProSCAN.UI
 				if (dialogResult2 == DialogResult.Yes)
 				{
 					// Converts the 1-based page shown to the 0-based list index.
-					this.m_lImagePages.RemoveAt(this.m_iCurrentPageShown - 1);
+					lock (this.m_oImagePagesLock)
+					{
+						this.m_lImagePages.RemoveAt(this.m_iCurrentPageShown - 1);
+					}
 					if (this.m_bInvoiceResultPresent)
 					{
 						foreach (OcrEngineResultField ocrEngineResultField in this.m_oOCRInvoiceResult.EngineOCRResult.Fields)
@@ -1620,7 +1639,19 @@ namespace Talsatro.Software.ProSCAN.UI
 						result = text;
 						return result;
 					}
-					Global_Class.SaveByteArrayToDisk(array, text);
+					string sTempFile = text + "." + Guid.NewGuid().ToString() + ".tmp";
+					Global_Class.SaveByteArrayToDisk(array, sTempFile);
+					lock (this.m_oImageFileLock)
+					{
+						if (File.Exists(text))
+						{
+							File.Delete(sTempFile);
+						}
+						else
+						{
+							File.Move(sTempFile, text);
+						}
+					}
 					array = null;
 					oleDbDataReader.Close();
 					oleDbConnection.Close();
@@ -1652,9 +1683,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				int tiffNumOfPages = Global_Class.GetTiffNumOfPages(this.m_sCurrentInvoiceFileName);
 				int num;
-				for (int i = 1; i < tiffNumOfPages; i = num + 1)
+				for (int i = 1; i < tiffNumOfPages && !this.m_bStopLoadingPages; i = num + 1)
 				{
-					this.m_lImagePages.Add(Global_Class.GetTiffSpecificPageToImage(this.m_sCurrentInvoiceFileName, i));
+					Image oPage = Global_Class.GetTiffSpecificPageToImage(this.m_sCurrentInvoiceFileName, i);
+					lock (this.m_oImagePagesLock)
+					{
+						this.m_lImagePages.Add(oPage);
+					}
 					num = i;
 				}
 			}
@@ -1670,6 +1705,17 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				this.m_iPageCount = 0;
 				throw new UnexpectedProSCANException("Error during LoadImagePagesInMemory : " + ex.Message, ex);
+			}
+		}
+
+		private void StopLoadingOtherImagePages()
+		{
+			if (this.m_oPageLoaderThread != null)
+			{
+				this.m_bStopLoadingPages = true;
+				this.m_oPageLoaderThread.Join();
+				this.m_bStopLoadingPages = false;
+				this.m_oPageLoaderThread = null;
 			}
 		}
 
@@ -1694,7 +1740,18 @@ namespace Talsatro.Software.ProSCAN.UI
 				this.m_lImagePages.Add(Global_Class.GetTiffSpecificPageToImage(this.m_sCurrentInvoiceFileName, 0));
 				if (iPages > 1)
 				{
-					Thread thread = new Thread(new ThreadStart(this.LoadOtherImagePagesInMemory));
+					Thread thread = new Thread(delegate()
+					{
+						try
+						{
+							this.LoadOtherImagePagesInMemory();
+						}
+						catch (Exception exLoad)
+						{
+							Global_Class.trTrace.SendTraceMessage(enumTraceType.Error, "Error during LoadImagePagesInMemory : " + exLoad.Message);
+						}
+					});
+					this.m_oPageLoaderThread = thread;
 					thread.Start();
 				}
 				m_iPageCount = iPages;
@@ -1738,7 +1795,16 @@ namespace Talsatro.Software.ProSCAN.UI
 						this.m_ctlPagePictureBox.Image.Dispose();
 						this.m_ctlPagePictureBox.Image = null;
 					}
-					Image image = (Image)this.m_lImagePages[iPage - 1].Clone();
+					Thread oPageLoaderThread = this.m_oPageLoaderThread;
+					if (iPage > this.m_lImagePages.Count && oPageLoaderThread != null)
+					{
+						oPageLoaderThread.Join();
+					}
+					Image image;
+					lock (this.m_oImagePagesLock)
+					{
+						image = (Image)this.m_lImagePages[iPage - 1].Clone();
+					}
 					this.m_ctlPagePictureBox.Image = image;
 					this.ZoomControl(this.m_ZoomValue);
 					this.m_iCurrentPageShown = iPage;
