@@ -131,7 +131,7 @@ namespace Talsatro.Software.ProSCAN
 									sNumbersOnly = sVatNumber.Substring(2);
 									if (sNumbersOnly.Length == 9 )
 									{
-										if (sNumbersOnly.Substring(0,1) == "A")
+										if (sNumbersOnly.Substring(0,1) == "U")
 										{
 											sCountryID = sVatNumber.Substring(0,2);
 											// The output keeps only the digits, so any letters in
@@ -253,7 +253,7 @@ namespace Talsatro.Software.ProSCAN
 									sNumbersOnly = sVatNumber.Substring(2);
 									if (sNumbersOnly.Length == 9 )
 									{
-										if ((Global_Class.IsLetter(sVatNumber.Substring(0,1)) == true) && (Global_Class.IsLetter(sVatNumber.Substring(8,1)) == true))
+										if ((Global_Class.IsLetter(sNumbersOnly.Substring(0,1)) == true) || (Global_Class.IsLetter(sNumbersOnly.Substring(8,1)) == true))
 										{
 											sCountryID = sVatNumber.Substring(0,2);
 											sVatNumberOut = Global_Class.StripToNumbers(sVatNumber);
@@ -275,7 +275,7 @@ namespace Talsatro.Software.ProSCAN
 								case "GB" :
 								{
 									sNumbersOnly = sVatNumber.Substring(2);
-									if (sNumbersOnly.Length == 11 )
+									if (sNumbersOnly.Length == 11 || (sVatNumber.Substring(0,2) == "GB" && (sNumbersOnly.Length == 9 || sNumbersOnly.Length == 12)))
 									{
 										if ((Global_Class.IsLetter(sVatNumber.Substring(0,1)) == true) && (Global_Class.IsLetter(sVatNumber.Substring(1,1)) == true))
 										{
@@ -300,7 +300,7 @@ namespace Talsatro.Software.ProSCAN
 									sNumbersOnly = sVatNumber.Substring(2);
 									if (sNumbersOnly.Length == 8 )
 									{
-										if ((Global_Class.IsLetter(sVatNumber.Substring(1,1)) == true) && (Global_Class.IsLetter(sVatNumber.Substring(7,1)) == true))
+										if (Global_Class.IsLetter(sNumbersOnly.Substring(7,1)) == true)
 										{
 											sCountryID = sVatNumber.Substring(0,2);
 											sVatNumberOut = Global_Class.StripToNumbers(sVatNumber);

@@ -49,9 +49,14 @@ namespace ProScan.Tests
             {
                 WriteBatch(dir, 1, "41", "BE0477123456", "I", "2024-03-12");   // reference of PAPERCO, VAT number of OFFICEPRO
                 WriteBatch(dir, 2, "99", "BE0477123456", "I", "2024-03-12");   // unknown reference: the VAT number decides
-            }, "UPDATE D_AcctSupplier SET firm_special = '41' WHERE SuppID = 'PAPERCO'");
+                WriteBatch(dir, 3, "99", "ATU12345678", "I", "2024-03-12");    // Austrian: a U before the digits
+                WriteBatch(dir, 4, "99", "GB123456789", "I", "2024-03-12");    // British: nine digits
+            }, "UPDATE D_AcctSupplier SET firm_special = '41' WHERE SuppID = 'PAPERCO'; INSERT INTO D_AcctSupplier (SuppID, Company, InputID, VATCode, VATNum, VATFormat)"
+                + " VALUES ('ALPENCO', 'Alpen Co', '604000', 'A21', '12345678', 'AT'), ('BRITCO', 'Brit Co', '604000', 'A21', '123456789', 'GB')");
             Assert.Contains("invoice 1: firm PAPERCO,", output);
             Assert.Contains("invoice 2: firm OFFICEPRO,", output);
+            Assert.Contains("invoice 3: firm ALPENCO,", output);
+            Assert.Contains("invoice 4: firm BRITCO,", output);
         }
 
         [Fact]
