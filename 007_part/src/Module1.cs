@@ -821,7 +821,7 @@ internal partial class Module1 {
     /// by SetBrowseWindow, so they only work while the dialog is open.
     /// </summary>
     internal static unsafe void EnableOk(CSHBrowseForFolder* f, int bEnable) {
-        SendMessage((HWND__*)*(int*)((nint)f + 24), 1125u, (uint)bEnable, 0);
+        SendMessage((HWND__*)*(int*)((nint)f + 24), 1125u, 0u, bEnable);
     }
 
     /// <summary>
