@@ -197,6 +197,7 @@ namespace Weldetec.Software.eInvoicing.Internal_Classes
             {
                 // Writing leaves Position at the end of the buffer; without the rewind the reader
                 // would start at the end and see no content.
+                _XmlW.Flush();
                 _MemoryStream.Position = 0;
                 _XmlR = System.Xml.XmlReader.Create(_MemoryStream);
 
