@@ -422,7 +422,7 @@ namespace Weldetec.Software.CalleNo
                         value = (valueTemp.Replace(',', '.'));
                         return value.ToString();
                     case "System.Single":
-                        return value.ToString();
+                        return ((Single)value).ToString(System.Globalization.CultureInfo.InvariantCulture);
                     case "System.Int64":
                         return value.ToString();
                     case "System.Int16":
