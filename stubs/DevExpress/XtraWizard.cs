@@ -1,5 +1,6 @@
 // Stand-in for the DevExpress wizard (WizardControl and its pages) on plain WinForms: a page host with a title bar,
-// Back / Next / Finish / Cancel buttons and, on Next, the order NextClick -> PageValidating -> PageCommit -> next page.
+// Back / Next / Finish / Cancel buttons and, on Next, the order NextClick -> PageValidating -> PageCommit -> next page
+// (a page left not Valid stays).
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -8,7 +9,11 @@ using System.Windows.Forms;
 
 namespace DevExpress.XtraWizard
 {
-    public class WizardPageValidatingEventArgs : EventArgs { }
+    public class WizardPageValidatingEventArgs : EventArgs
+    {
+        /// <summary>False keeps the wizard on the page.</summary>
+        public bool Valid { get; set; } = true;
+    }
     public delegate void WizardPageValidatingEventHandler(object sender, WizardPageValidatingEventArgs e);
 
     public class WizardCommandButtonClickEventArgs : EventArgs
@@ -26,7 +31,7 @@ namespace DevExpress.XtraWizard
         public event WizardPageValidatingEventHandler PageValidating;
         /// <summary>The line shown under the page title.</summary>
         public string DescriptionText { get; set; } = "";
-        internal void RaiseValidating() { PageValidating?.Invoke(this, new WizardPageValidatingEventArgs()); }
+        internal bool RaiseValidating() { var e = new WizardPageValidatingEventArgs(); PageValidating?.Invoke(this, e); return e.Valid; }
         internal void RaiseCommit() { PageCommit?.Invoke(this, EventArgs.Empty); }
     }
 
@@ -106,7 +111,7 @@ namespace DevExpress.XtraWizard
             var e = new WizardCommandButtonClickEventArgs(page);
             NextClick?.Invoke(this, e);
             if (e.Handled) return;
-            page.RaiseValidating();
+            if (!page.RaiseValidating()) return;
             page.RaiseCommit();
             ShowPage(_index + 1);
         }

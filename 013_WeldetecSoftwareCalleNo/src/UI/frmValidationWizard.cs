@@ -130,8 +130,8 @@ namespace Weldetec.Software.CalleNo.UI
 
         /// <summary>
         /// Hands the parameters chosen on the parameter page to the engine before the page commits.
-        /// Errors are only shown and e is never cancelled, so the wizard moves on even after a
-        /// failure.
+        /// Errors are shown and the page is marked invalid, so the wizard stays on the parameter
+        /// page after a failure.
         /// </summary>
         private void wizardParamPg_PageValidating(object sender, WizardPageValidatingEventArgs e)
         {
@@ -142,14 +142,17 @@ namespace Weldetec.Software.CalleNo.UI
             catch (ExpectedValidationException ExpectedValidationException)
             {
                 clsException.ShowException(ExpectedValidationException);
+                e.Valid = false;
             }
             catch (UnexpectedException UnexpectedException)
             {
                 clsException.ShowException(UnexpectedException);
+                e.Valid = false;
             }
             catch (Exception ex)
             {
                 clsException.ShowException(ex);
+                e.Valid = false;
             }
         }
 
