@@ -503,6 +503,7 @@ namespace Weldetec.Software.CalleNo
                 // This is computed once, before any parameter row is read, and reused as the
                 // fallback for every default.
                 FirstAccountingYear = GetFirstGeneralAccount();
+                _ValidationEngine.InitConnectionDossier(_ValidationDossierItem);
 
                 string Query = "SELECT * FROM D_DParam";
                 OleDbCommand cmdMake = new OleDbCommand(Query, _ValidationEngine.ConnectionDossier);

@@ -81,8 +81,12 @@ namespace CalleNo.Tests
         public void Default_parameters_come_from_the_dossier_or_fall_back_to_the_first_general_account()
         {
             var item = Validate(Validation.AcctType.DEF);
-            Assert.Equal(new[] { "400000", "400000", "655000", "400000", "400000", "400000", "400000", "400000", "400000",
-                "400000", "400000", "400000", "655000" }, item.ValidationData.DsData.Tables["DefaultParam"].Rows.Cast<DataRow>().Select(r => (string)r["Suggestion"]));
+            var suggested = new[] { "400000", "400000", "655000", "400000", "400000", "400000", "400000", "400000", "400000",
+                "400000", "400000", "400000", "655000" };
+            Assert.Equal(suggested, item.ValidationData.DsData.Tables["DefaultParam"].Rows.Cast<DataRow>().Select(r => (string)r["Suggestion"]));
+            // no Type 0 general account: nothing to fall back on
+            var none = Validate(Validation.AcctType.DEF, enumLanguage.French, "UPDATE D_AcctGeneral SET Type = 1 WHERE Type = 0");
+            Assert.Equal(suggested.Select(a => a == "400000" ? "" : a), none.ValidationData.DsData.Tables["DefaultParam"].Rows.Cast<DataRow>().Select(r => (string)r["Suggestion"]));
         }
 
         /// <summary>The check the wizard's Next runs on a page's table (ValidationData.IsValidDataTable).</summary>
