@@ -464,7 +464,26 @@ namespace FCEngine
         /// </summary>
         public void Dispose()
         {
-            // Only suppresses finalization. Sinks stay advised until each handler is removed.
+            // Unadvises every sink, releases the connection point and suppresses finalization.
+            System.Threading.Monitor.Enter(this);
+            try
+            {
+                if (m_ConnectionPoint != null)
+                {
+                    for (int i = 0; i < m_aEventSinkHelpers.Count; i++)
+                    {
+                        IFCProjectEvents_SinkHelper aHelper = (IFCProjectEvents_SinkHelper)m_aEventSinkHelpers[i];
+                        m_ConnectionPoint.Unadvise(aHelper.m_dwCookie);
+                    }
+                    Marshal.ReleaseComObject(m_ConnectionPoint);
+                    m_ConnectionPoint = null;
+                    m_aEventSinkHelpers = null;
+                }
+            }
+            finally
+            {
+                System.Threading.Monitor.Exit(this);
+            }
             GC.SuppressFinalize(this);
         }
 	}	
@@ -1003,8 +1022,26 @@ namespace FCEngine
         /// </summary>
         public void Dispose()
         {
-            // Only suppresses finalization; it neither unadvises sinks nor releases the connection
-            // point.
+            // Unadvises every sink, releases the connection point and suppresses finalization.
+            System.Threading.Monitor.Enter(this);
+            try
+            {
+                if (m_ConnectionPoint != null)
+                {
+                    for (int i = 0; i < m_aEventSinkHelpers.Count; i++)
+                    {
+                        DIFCProjectEvents_SinkHelper aHelper = (DIFCProjectEvents_SinkHelper)m_aEventSinkHelpers[i];
+                        m_ConnectionPoint.Unadvise(aHelper.m_dwCookie);
+                    }
+                    Marshal.ReleaseComObject(m_ConnectionPoint);
+                    m_ConnectionPoint = null;
+                    m_aEventSinkHelpers = null;
+                }
+            }
+            finally
+            {
+                System.Threading.Monitor.Exit(this);
+            }
             GC.SuppressFinalize(this);
         }
 	}	
