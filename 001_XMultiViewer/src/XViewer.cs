@@ -63,6 +63,7 @@ namespace XMultiViewer
         int _ZoomPic;
 
         bool _ViewFileName;
+        bool _PositionLoaded;
 
         /// <summary>
         /// A language of 0, 1 or 2 selects French, Dutch or English. Any other value keeps whatever
@@ -531,8 +532,13 @@ namespace XMultiViewer
                 else
                 {
                     // The saved placement and zoom type are applied only when a document is
-                    // actually shown. They are read again on every document change.
-                    LoadPositionRegistry();
+                    // actually shown, and only for the first one, so a later document keeps the
+                    // user's window and zoom.
+                    if (!_PositionLoaded)
+                    {
+                        LoadPositionRegistry();
+                        _PositionLoaded = true;
+                    }
                     _ZoomPic = -1;
                     uxZoomDocument.SelectedItem = _ZoomType;
                     DisplayControls();
