@@ -1783,7 +1783,7 @@ namespace Talsatro.Software.ProSCAN
                 OleDbCommand SQLQuery = new OleDbCommand(SQLrequest, myConnection);
                 SQLQuery.Parameters.AddWithValue("@Firm", sFirm ?? "");
                 myConnection.Open();
-                OleDbDataReader reader = SQLQuery.ExecuteReader();
+                OleDbDataReader reader = SQLQuery.ExecuteReader(CommandBehavior.CloseConnection);
                 if (reader.HasRows)
                 {
                     reader.Read();
