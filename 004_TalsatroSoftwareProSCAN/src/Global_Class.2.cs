@@ -1419,7 +1419,7 @@ namespace Talsatro.Software.ProSCAN
                         return value.ToString();
 
                     case "System.Single":
-                        return value.ToString();
+                        return ((Single)value).ToString(System.Globalization.CultureInfo.InvariantCulture);
 
                     case "System.Int64":
                         return value.ToString();
