@@ -524,6 +524,26 @@ namespace FCEngine {
         }
         
         /// <summary>
+        /// Unadvises every sink and releases the connection point; Dispose runs it too.
+        /// </summary>
+        ~IFCBatchEvents_EventProvider() {
+            System.Threading.Monitor.Enter(this);
+            try {
+                if ((this.m_ConnectionPoint != null)) {
+                    foreach (IFCBatchEvents_SinkHelper helper in this.m_aEventSinkHelpers) {
+                        this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                    this.m_aEventSinkHelpers = null;
+                }
+            } catch (System.Exception) {
+            } finally {
+                System.Threading.Monitor.Exit(this);
+            }
+        }
+        
+        /// <summary>
         /// Dispose runs the type's Finalize method through reflection and then suppresses
         /// finalization, so that cleanup does not run a second time on the finalizer thread.
         /// </summary>

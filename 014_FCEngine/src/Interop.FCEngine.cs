@@ -536,6 +536,26 @@ namespace FCEngine {
         }
         
         /// <summary>
+        /// Unadvises every sink and releases the connection point; Dispose runs it too.
+        /// </summary>
+        ~DIFCBatchEvents_EventProvider() {
+            Monitor.Enter(this);
+            try {
+                if ((this.m_ConnectionPoint != null)) {
+                    foreach (DIFCBatchEvents_SinkHelper helper in this.m_aEventSinkHelpers) {
+                        this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
+                    }
+                    Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                    this.m_aEventSinkHelpers = null;
+                }
+            } catch (Exception) {
+            } finally {
+                Monitor.Exit(this);
+            }
+        }
+        
+        /// <summary>
         /// Dispose runs the Finalize method found through reflection, then suppresses finalization
         /// so that the finalizer does not run a second time.
         /// </summary>
