@@ -774,14 +774,14 @@ namespace Talsatro.Software.ProSCAN.UI
 				if (i == 0)
 				{
 					encoderParameters.Param[0] = new EncoderParameter(saveFlag, 18L);
-					encoderParameters.Param[1] = new EncoderParameter(saveFlag, 2L);
+					encoderParameters.Param[1] = new EncoderParameter(Encoder.Compression, (long)EncoderValue.CompressionLZW);
 					bitmap = (Bitmap)this.m_lImagePages[i].Clone();
 					bitmap.Save(text, imageCodecInfo, encoderParameters);
 				}
 				else
 				{
 					encoderParameters.Param[0] = new EncoderParameter(saveFlag, 23L);
-					encoderParameters.Param[1] = new EncoderParameter(saveFlag, 2L);
+					encoderParameters.Param[1] = new EncoderParameter(Encoder.Compression, (long)EncoderValue.CompressionLZW);
 					bitmap.SaveAdd(this.m_lImagePages[i], encoderParameters);
 				}
 				num = i;
