@@ -37,7 +37,7 @@ namespace Host
 
     static partial class Program
     {
-        /// <summary>engtrain IMAGE invoice|document OUT.xml [SECONDS] (J16): 006's template panel (TemplatePanel for invoices,
+        /// <summary>engtrain IMAGE invoice|document OUT.xml [SECONDS]: 006's template panel (TemplatePanel for invoices,
         /// TemplatePanelDoc for documents) beside the training canvas on IMAGE, menus from the engine's trainer fields;
         /// marks a field and a table with a column, saves the template to OUT.xml and adds its group and document to the
         /// catalogue (catalogue.xml beside OUT.xml), then prints what was saved. SECONDS keeps the window open.</summary>

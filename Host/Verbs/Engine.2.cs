@@ -10,7 +10,7 @@ namespace Host
 {
     static partial class Program
     {
-        /// <summary>engbatch [--delivery] [--bank=SCANDOCTYPE] [--pdf] FILE[@FIRMID@TEMPLATE] ... (J2/J5 in batches): the
+        /// <summary>engbatch [--delivery] [--bank=SCANDOCTYPE] [--pdf] FILE[@FIRMID@TEMPLATE] ... (in batches): the
         /// engine processes the files on worker threads, one per processor at a time (StartProcessInvoices; with --bank
         /// StartProcessDocs, bank statements of that scan document type, as engbank: 2 = ING). The host's part: the DocumentInfo event is
         /// answered with the recognised pages of each file (--pdf: the PDFs' own text layers), and each document's result
@@ -42,7 +42,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engsplit --invoice SEPARATOR OUTDIR TEMPDIR FILE... (J12, InvoiceLib.InvoiceScanning.ProcessImages: single-page
+        /// <summary>engsplit --invoice SEPARATOR OUTDIR TEMPDIR FILE... (InvoiceLib.InvoiceScanning.ProcessImages: single-page
         /// files into invoice documents, SEPARATOR None or DalmerenBarcode; each document joined into a TIFF in a dated folder
         /// of OUTDIR) | engsplit --text OUTDIR TEMPDIR FILE... (DocumentScanning.ProcessText: each file its own PDF in OUTDIR).</summary>
         static int EngSplitOption(string[] args)

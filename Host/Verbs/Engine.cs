@@ -24,7 +24,7 @@ namespace Host
             }
         }
 
-        /// <summary>engocr IMAGE (J1): the OCR engine on an image (TIFF/JPG/PNG/PDF). Its licence check refuses, so the
+        /// <summary>engocr IMAGE: the OCR engine on an image (TIFF/JPG/PNG/PDF). Its licence check refuses, so the
         /// recognition behind it runs next: page, line, word and character model printed.
         /// engocr --text FILE.pdf: the pages of the PDF's own text layer (OcrEngine.GetPdfText), no recognition.</summary>
         static int Verb_engocr(string[] args)
@@ -48,7 +48,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engimage OP ARGS (J11): image utilities of PELMEVEL.Image.ImageEngine.
+        /// <summary>engimage OP ARGS: image utilities of PELMEVEL.Image.ImageEngine.
         /// OP: pages FILE | size FILE | rotate FILE ANGLE | gray FILE | blank FILE | split FILE TEMPDIR |
         /// join OUT.tif FILE... | pdf2tif FILE.pdf | half FILE | archivepdf OUT.pdf IMAGE.tif TEMPDIR |
         /// signpdf OUT.pdf IMAGE.tif TEMPDIR CERT.pfx PASSWORD (the archive PDF signed with the certificate)</summary>
@@ -75,7 +75,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engbarcode create TEXT OUT.png | engbarcode read IMAGE (J13). Reading goes through the barcode engine,
+        /// <summary>engbarcode create TEXT OUT.png | engbarcode read IMAGE. Reading goes through the barcode engine,
         /// whose licence check refuses: its answer is printed.</summary>
         static int Verb_engbarcode(string[] args)
         {
@@ -90,7 +90,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engviewer IMAGE [NAME=X,Y,W,H ...] [--zoom=N] [--close-after=SECONDS] (J16): the ScrollPictureBox page
+        /// <summary>engviewer IMAGE [NAME=X,Y,W,H ...] [--zoom=N] [--close-after=SECONDS]: the ScrollPictureBox page
         /// viewer with the image, zoomed, and the given field rectangles drawn over it.</summary>
         static int Verb_engviewer(string[] args)
         {
@@ -123,7 +123,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engtemplate load FILE.xml [OUT.xml] (J3): loads a zonal template, prints its regions, saves it back.
+        /// <summary>engtemplate load FILE.xml [OUT.xml]: loads a zonal template, prints its regions, saves it back.
         /// engtemplate process FILE.xml IMAGE: template processing; the engine's licence check refuses, then the text
         /// of each field region is read from the recognised page as the engine does.</summary>
         static int Verb_engtemplate(string[] args)
@@ -151,7 +151,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engsplit SEPARATOR OUTDIR TEMPDIR FILE... (J12): batch scan splitting into one TIFF per document
+        /// <summary>engsplit SEPARATOR OUTDIR TEMPDIR FILE...: batch scan splitting into one TIFF per document
         /// (options --invoice and --text: Engine.2.cs);
         /// SEPARATOR: BlankPage, BarcodeOnPage, BarcodeOnSinglePage, OneDocFile, DalmerenBarcode, ...
         /// (barcode separators go through the barcode engine, whose licence check refuses).</summary>
@@ -170,7 +170,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engflexi EXPORT.xml SUPPLIER (J10, the XML half): a forms-capture export read into result tables
+        /// <summary>engflexi EXPORT.xml SUPPLIER (the XML half): a forms-capture export read into result tables
         /// for the supplier's layout (the export file is consumed, so a copy is read).</summary>
         static int Verb_engflexi(string[] args)
         {
@@ -185,7 +185,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>enginvoice IMAGE [DOSSIER] [VATRATES] [VATNUMBER=FIRMID,NAME ...] [--delivery] [--template=TEMPLATE.xml] (J2):
+        /// <summary>enginvoice IMAGE [DOSSIER] [VATRATES] [VATNUMBER=FIRMID,NAME ...] [--delivery] [--template=TEMPLATE.xml]:
         /// invoice field extraction on the recognised pages (ProcessText): firm, number, date, totals, VAT and table lines as
         /// result fields and tables. The host's part: the dossier's VAT rates (VATRATES, comma-separated, default 21,9,0)
         /// answer the engine's dossier event, the VATNUMBER=FIRMID,NAME pairs its firm event. --delivery reads a delivery
@@ -218,7 +218,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engpageinfo IMAGE [OWNERVAT] [VATNUMBER=FIRMID,NAME ...] (J8): supplier and invoice information of one
+        /// <summary>engpageinfo IMAGE [OWNERVAT] [VATNUMBER=FIRMID,NAME ...]: supplier and invoice information of one
         /// recognised page (DocComparePages.ProcessDocPages.FindInvoiceInfo). The host's part: the dossier owner's VAT
         /// number answers the dossier event; the firm event is answered from the VATNUMBER=FIRMID,NAME pairs.</summary>
         static int Verb_engpageinfo(string[] args)
@@ -241,7 +241,7 @@ namespace Host
         }
 
         /// <summary>engsharepoint upload URL SITE LIBRARY FILE [ID=N FIELD=VALUE ...] | engsharepoint download URL SITE LIBRARY
-        /// NAME DIR (J15): SharePointEngine against a SharePoint server (stubs/SharePointServer on 127.0.0.1:8741 here;
+        /// NAME DIR: SharePointEngine against a SharePoint server (stubs/SharePointServer on 127.0.0.1:8741 here;
         /// uploads take the site under URL, e.g. http://127.0.0.1:8741/sites, downloads the server root). The metadata
         /// pairs update the uploaded item (the first must be ID).</summary>
         static int Verb_engsharepoint(string[] args)
@@ -261,7 +261,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engbank IMAGE BANKTYPE (J5): a scanned bank statement to XML (OcrEngine.ProcessBankForms); BANKTYPE is
+        /// <summary>engbank IMAGE BANKTYPE: a scanned bank statement to XML (OcrEngine.ProcessBankForms); BANKTYPE is
         /// the scan document type (1 ABN AMRO, 2 ING, 3 Rabo, ... 10 KBC), whose statement layouts are read from
         /// Users/&lt;bank&gt;/*.xml beside the program.</summary>
         static int Verb_engbank(string[] args)
@@ -273,7 +273,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engmatch ORDER.tif INVOICE.tif OUTDIR (J6): order matching. Both pages go through OcrEngine.ProcessMatching
+        /// <summary>engmatch ORDER.tif INVOICE.tif OUTDIR: order matching. Both pages go through OcrEngine.ProcessMatching
         /// (the order first, then the invoice, which asks for the comparison); the lines of each are read under their
         /// column headings, and OUTDIR gets each page's results XML and "ordermatching _INVOICE.xml" with the
         /// differences and the lines both hold.</summary>
@@ -298,7 +298,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engwages IMAGE [INDUSTRY] (J7): an ADP payroll report to wage records (Wages.ConvertADPPages). The report
+        /// <summary>engwages IMAGE [INDUSTRY]: an ADP payroll report to wage records (Wages.ConvertADPPages). The report
         /// layout is read from a keyword file whose name, like the column names, is one of the hidden strings, so the
         /// conversion stops there (no records, error code -1).</summary>
         static int Verb_engwages(string[] args)
@@ -313,7 +313,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engdocument IMAGE TYPE=SELECT[;SELECT...][!NOTSELECT[;NOTSELECT...]] ... TYPE.FIELD=KEYWORD ... (J4): document
+        /// <summary>engdocument IMAGE TYPE=SELECT[;SELECT...][!NOTSELECT[;NOTSELECT...]] ... TYPE.FIELD=KEYWORD ...: document
         /// typing and field search. The host's part: the candidate document types with their select/not-select keywords
         /// answer the DocumentUtil event; the fields of each type and their keywords answer the keyword event. The engine's
         /// licence check refuses the image run (ProcessDocumentPages); on the recognised pages the type is then found as
@@ -358,7 +358,7 @@ namespace Host
             return 0;
         }
 
-        /// <summary>engscan FOLDER (J14): the scan engine lists the scanners and scans into FOLDER. TWAIN can't be had
+        /// <summary>engscan FOLDER: the scan engine lists the scanners and scans into FOLDER. TWAIN can't be had
         /// here: the stand-in scanner takes the pages from the folder named by PELMEVEL_SCAN_SOURCE_DIR.</summary>
         static int Verb_engscan(string[] args)
         {
