@@ -8,7 +8,7 @@ Imports Xunit
 ' Pictures go through libgdiplus in this process, which is not made for several threads: one test at a time.
 <Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
 
-' Bank statement forms to XML (J5): the statement layout of the bank (Users/ING/Statement.xml) read on a scanned page.
+' Bank statement forms to XML: the statement layout of the bank (Users/ING/Statement.xml) read on a scanned page.
 Public Class BankTests
 
     <Fact>

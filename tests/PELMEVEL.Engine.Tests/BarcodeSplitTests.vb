@@ -4,7 +4,7 @@ Imports System.IO
 Imports PELMEVEL.Wrapper
 Imports Xunit
 
-' Barcode creation and reading (J13), rotation (J11) and batch splitting (J12).
+' Barcode creation and reading, rotation and batch splitting.
 Public Class BarcodeSplitTests
 
     Private ReadOnly m_sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))

@@ -6,7 +6,7 @@ Imports PELMEVEL.TrainerLib
 Imports PELMEVEL.Wrapper
 Imports Xunit
 
-' Document typing and field search (J4). As the host does it: the candidate document types (select;keywords!not;select)
+' Document typing and field search. As the host does it: the candidate document types (select;keywords!not;select)
 ' answer DocumentUtil's event, the fields of a type ("type.Field=keyword") and their keywords the engine's keyword event.
 Public Class DocumentTests
 

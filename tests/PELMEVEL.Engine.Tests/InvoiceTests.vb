@@ -5,7 +5,7 @@ Imports PELMEVEL.OcrResults
 Imports PELMEVEL.Wrapper
 Imports Xunit
 
-' Invoice field extraction (J2) and the rules it rests on: totals and VAT checks, OCR character correction.
+' Invoice field extraction and the rules it rests on: totals and VAT checks, OCR character correction.
 Public Class InvoiceTests
 
     Private ReadOnly m_sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))

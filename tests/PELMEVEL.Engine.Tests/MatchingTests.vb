@@ -4,7 +4,7 @@ Imports System.IO
 Imports PELMEVEL.Wrapper
 Imports Xunit
 
-' Order matching (J6): an order page, then an invoice page that asks for the comparison.
+' Order matching: an order page, then an invoice page that asks for the comparison.
 Public Class MatchingTests
 
     Private Shared Function Page(ByVal engine As PELMEVEL.Lib.OcrEngine, ByVal sDir As String, ByVal sName As String, ByVal lines() As String) As PELMEVEL.OcrResults.OcrEngineDocumentPageCollection

@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports Xunit
 
-' SharePoint upload and download (J15) against the SharePoint stand-in on loopback.
+' SharePoint upload and download against the SharePoint stand-in on loopback.
 Public Class SharePointTests
 
     <Fact>
