@@ -152,7 +152,7 @@ namespace Host
         }
 
         /// <summary>engsplit SEPARATOR OUTDIR TEMPDIR FILE...: batch scan splitting into one TIFF per document
-        /// (options --invoice and --text: Engine.2.cs);
+        /// (options --invoice and --text: Engine.Batch.cs);
         /// SEPARATOR: BlankPage, BarcodeOnPage, BarcodeOnSinglePage, OneDocFile, DalmerenBarcode, ...
         /// (barcode separators go through the barcode engine, whose licence check refuses).</summary>
         static int Verb_engsplit(string[] args)
