@@ -39,7 +39,7 @@ namespace XMultiViewer
                 pdfDoc.CurrentY = 0;
                 // Renders at 72 DPI, so the bitmap size follows PageWidth and PageHeight at that
                 // resolution.
-                pdfDoc.RenderDPI = (double)72;
+                pdfDoc.RenderDPI = 72;
 
                 pdfDoc.RenderPage(System.IntPtr.Zero);
 
