@@ -86,7 +86,7 @@ namespace PMultiViewer
                 m_nArraySize = 0;
 
                 // Starts at 100, meaning unscaled. The value is not read back in the code shown.
-                m_fPDFZoom = (float)100;
+                m_fPDFZoom = 100;
 
                 // -1 means no file is selected yet. LoadPictureFromFile clamps it to 0 before use.
                 m_nIndex = -1;
@@ -129,7 +129,7 @@ namespace PMultiViewer
 
                 m_nArraySize = 0;
 
-                m_fPDFZoom = (float)100;
+                m_fPDFZoom = 100;
 
                 m_nIndex = -1;
                 m_nIndexScan = -1;
