@@ -8,8 +8,8 @@ using CrystalDecisions.CrystalReports.Engine;
 namespace PrintEngine
 {
 	/// <summary>
-	/// The members of CCReport that the class calls and 015 calls but the rest of the class did not hold, written
-	/// from their callers and the fields they use.
+	/// The report name, sub-reports, the temporary data and connection, the formulas PreparePrinting sets,
+	/// waiting for the connection, margins and release.
 	/// </summary>
 	public partial class CCReport
 	{
