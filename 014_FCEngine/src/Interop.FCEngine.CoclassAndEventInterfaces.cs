@@ -3,7 +3,6 @@ namespace FCEngine {
     using System.Runtime.InteropServices;
 
     /// <summary>
-    /// Interop declarations the slices of this assembly reference and do not hold, written from their uses.
     /// The coclass interfaces join an engine interface with its event interface, as tlbimp does.
     /// </summary>
     [ComImport, Guid("80002002-0000-48FF-9197-57B7554849BA"), CoClass(typeof(FCBatchClass))]

@@ -5,8 +5,7 @@ using System.Runtime.InteropServices;
 namespace FREngine
 {
     /// <summary>
-    /// Interop declarations this fragment references and does not hold, written from their uses: the coclass
-    /// interfaces (each its I… interface, as tlbimp makes them), the interfaces known only through their *Class,
+    /// The coclass interfaces (each its I… interface, as tlbimp makes them), the interfaces of the *Class coclasses,
     /// the .NET event interfaces of the connection points and the parameter types of the page members.
     /// </summary>
     [ComImport, Guid("9000109D-0000-1056-976E-008048D53AE3"), CoClass(typeof(DocumentFootNoteClass))]
