@@ -29,10 +29,9 @@ internal partial class Module1
         cyl(self);
         if ((flags & 1u) != 0u)
         {
-            cnv((void*)self);
+            cnv(self);
         }
-        void* result = (void*)self;
-        return result;
+        return self;
     }
     internal static unsafe void cyo(CParamCrcyList* self)
     {
@@ -147,7 +146,7 @@ internal partial class Module1
     [System.Runtime.CompilerServices.SpecialName]
     internal static unsafe std._Exception_ptr* czs(std._Exception_ptr* self, std._Exception_ptr* _Rhs)
     {
-        __ExceptionPtrCopy((void*)self, (void*)_Rhs);
+        __ExceptionPtrCopy(self, _Rhs);
         return self;
     }
     /// <summary>
@@ -194,10 +193,9 @@ internal partial class Module1
         dag(self);
         if ((flags & 1u) != 0u)
         {
-            cnv((void*)self);
+            cnv(self);
         }
-        void* result = (void*)self;
-        return result;
+        return self;
     }
     internal static unsafe CRuntimeClass* dac()
     {
@@ -372,7 +370,7 @@ internal partial class Module1
                     limited = 536870911u;
                 }
                 writeChunk = limited;
-                ecg(ar, (void*)writePos, writeChunk * 4u);
+                ecg(ar, writePos, writeChunk * 4u);
                 writeLeft -= writeChunk;
                 // Advances by the bytes just written. For example, 3 elements move the pointer 12
                 // bytes.
@@ -397,7 +395,7 @@ internal partial class Module1
                     limited = 536870911u;
                 }
                 readChunk = limited;
-                coa(ar, (void*)readPos, readChunk * 4u);
+                coa(ar, readPos, readChunk * 4u);
                 readLeft -= readChunk;
                 readPos = (uint*)((nint)readPos + (int)(readChunk * 4u));
             }
@@ -447,7 +445,7 @@ internal partial class Module1
                     limited = 536870911u;
                 }
                 writeChunk = limited;
-                ecg(ar, (void*)writePos, writeChunk * 4u);
+                ecg(ar, writePos, writeChunk * 4u);
                 writeLeft -= writeChunk;
                 writePos = (CXTPImageManagerIcon**)((nint)writePos + (int)(writeChunk * 4u));
             }
@@ -468,7 +466,7 @@ internal partial class Module1
                     limited = 536870911u;
                 }
                 readChunk = limited;
-                coa(ar, (void*)readPos, readChunk * 4u);
+                coa(ar, readPos, readChunk * 4u);
                 readLeft -= readChunk;
                 readPos = (CXTPImageManagerIcon**)((nint)readPos + (int)(readChunk * 4u));
             }
@@ -513,7 +511,7 @@ internal partial class Module1
                     limited = 536870911u;
                 }
                 writeChunk = limited;
-                ecg(ar, (void*)writePos, writeChunk * 4u);
+                ecg(ar, writePos, writeChunk * 4u);
                 writeLeft -= writeChunk;
                 writePos = (int*)((nint)writePos + (int)(writeChunk * 4u));
             }
@@ -534,7 +532,7 @@ internal partial class Module1
                     limited = 536870911u;
                 }
                 readChunk = limited;
-                coa(ar, (void*)readPos, readChunk * 4u);
+                coa(ar, readPos, readChunk * 4u);
                 readLeft -= readChunk;
                 readPos = (int*)((nint)readPos + (int)(readChunk * 4u));
             }
@@ -853,10 +851,9 @@ internal partial class Module1
         dfq(self);
         if ((flags & 1u) != 0u)
         {
-            cnv((void*)self);
+            cnv(self);
         }
-        void* result = (void*)self;
-        return result;
+        return self;
     }
     internal static unsafe CRuntimeClass* dfm()
     {

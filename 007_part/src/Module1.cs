@@ -5,8 +5,7 @@ internal partial class Module1 {
     /// caller owns that memory and must keep it alive.
     /// </summary>
     internal static unsafe void* @new(uint __unnamed000, void* _Where) {
-        void* f = _Where;
-        return f;
+        return _Where;
     }
 
     /// <summary>
@@ -755,8 +754,7 @@ internal partial class Module1 {
     /// Theme stubs always report no theme: a null handle, E_FAIL, or 0 for "not active".
     /// </summary>
     internal static unsafe void* OpenThemeDataStub(HWND__* f, char* h) {
-        void* o = null;
-        return o;
+        return null;
     }
 
     internal static unsafe int CloseThemeDataStub(void* f) {
@@ -797,10 +795,9 @@ internal partial class Module1 {
     internal static unsafe void* DeleteThemeHelper(CThemeHelperST* f, uint h) {
         edv(f);
         if ((h & 1u) != 0u) {
-            delete((void*)f);
+            delete(f);
         }
-        void* o = (void*)f;
-        return o;
+        return f;
     }
 
     internal static unsafe _ITEMIDLIST* GetItemIdList(CSHBrowseForFolder* f) {
@@ -1063,10 +1060,9 @@ internal partial class Module1 {
     internal static unsafe void* DeleteSpinButton(CCustomItemSpinInplaceButton* f, uint h) {
         DestructSpinButton(f);
         if ((h & 1u) != 0u) {
-            FreeObject((void*)f);
+            FreeObject(f);
         }
-        void* o = (void*)f;
-        return o;
+        return f;
     }
 
     internal static unsafe void DestructItemEdit(CCustomItemEdit* f) {
@@ -1076,19 +1072,17 @@ internal partial class Module1 {
     internal static unsafe void* DeleteItemEdit(CCustomItemEdit* f, uint h) {
         DestructItemEdit(f);
         if ((h & 1u) != 0u) {
-            FreeObject((void*)f);
+            FreeObject(f);
         }
-        void* o = (void*)f;
-        return o;
+        return f;
     }
 
     internal static unsafe void* DeleteCheckBox(CInplaceCheckBox* f, uint h) {
         cwl(f);
         if ((h & 1u) != 0u) {
-            FreeObject((void*)f);
+            FreeObject(f);
         }
-        void* o = (void*)f;
-        return o;
+        return f;
     }
 
     internal static unsafe void DestructItemChilds(CCustomItemChilds* f) {
@@ -1106,10 +1100,9 @@ internal partial class Module1 {
     internal static unsafe void* DeleteUpperCaseEdit(CInplaceUpperCase* f, uint h) {
         DestructUpperCaseEdit(f);
         if ((h & 1u) != 0u) {
-            FreeObject((void*)f);
+            FreeObject(f);
         }
-        void* o = (void*)f;
-        return o;
+        return f;
     }
 
     internal static unsafe CXTPPropertyGridInplaceEdit* GetUpperCaseEdit(CCustomItemUpperCase* f) {
@@ -1120,10 +1113,9 @@ internal partial class Module1 {
     internal static unsafe void* DeleteUpperCaseItem(CCustomItemUpperCase* f, uint h) {
         cxb(f);
         if ((h & 1u) != 0u) {
-            FreeObject((void*)f);
+            FreeObject(f);
         }
-        void* o = (void*)f;
-        return o;
+        return f;
     }
 
     internal static unsafe void DestructItemMenu(CCustomItemMenu* f) {
@@ -1133,19 +1125,17 @@ internal partial class Module1 {
     internal static unsafe void* DeleteItemMenu(CCustomItemMenu* f, uint h) {
         DestructItemMenu(f);
         if ((h & 1u) != 0u) {
-            FreeObject((void*)f);
+            FreeObject(f);
         }
-        void* o = (void*)f;
-        return o;
+        return f;
     }
 
     internal static unsafe void* DeleteSlider(CInplaceSlider* f, uint h) {
         cxj(f);
         if ((h & 1u) != 0u) {
-            FreeObject((void*)f);
+            FreeObject(f);
         }
-        void* o = (void*)f;
-        return o;
+        return f;
     }
 
     internal static unsafe void DestructInplaceButton(CInplaceButton* f) {
@@ -1155,10 +1145,9 @@ internal partial class Module1 {
     internal static unsafe void* DeleteInplaceButton(CInplaceButton* f, uint h) {
         DestructInplaceButton(f);
         if ((h & 1u) != 0u) {
-            FreeObject((void*)f);
+            FreeObject(f);
         }
-        void* o = (void*)f;
-        return o;
+        return f;
     }
 
     internal static unsafe sbyte* GetKeyText(CEditKeyDlg* f) {

@@ -380,7 +380,7 @@ internal partial class Module1 {
         // the dialog handles here.
         SendMessageA(dlg->m_toolTip.m_hWnd, 1031U, 0U, (int)pMsg);
 
-        uint message = (uint)pMsg->message;
+        uint message = pMsg->message;
         // Both plain and system key-downs are checked, so Ctrl+C and Ctrl+V are caught even with
         // Alt held. A handled key returns 1 so the dialog does not process it further.
         if (message == 256 || message == 260) {
@@ -785,7 +785,7 @@ internal partial class Module1 {
         if (nIDEvent == 1U) {
             // The timer fires once, and it is stopped before the short-click check. A click that
             // became something else therefore does not start a label edit.
-            KillTimer(((CWnd*)o)->m_hWnd, (uint)o->m_unTimer);
+            KillTimer(((CWnd*)o)->m_hWnd, o->m_unTimer);
 
             if (o->m_bShortClick != 0) {
                 _TREEITEM* pSelection = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 9U, 0);

@@ -39,7 +39,7 @@ internal partial class Module1
         {
             if (!r)
             {
-                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), (void*)e);
+                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), e);
             }
         }
         return (CObject*)p;
@@ -140,7 +140,7 @@ internal partial class Module1
         {
             if (!r)
             {
-                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), (void*)e);
+                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), e);
             }
         }
         return (CObject*)p;
@@ -224,7 +224,7 @@ internal partial class Module1
         {
             if (!r)
             {
-                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), (void*)e);
+                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), e);
             }
         }
         return (CObject*)p;
@@ -390,7 +390,7 @@ internal partial class Module1
         {
             if (!r)
             {
-                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), (void*)e);
+                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), e);
             }
         }
         return (CObject*)p;
@@ -649,7 +649,7 @@ internal partial class Module1
         {
             if (!r)
             {
-                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), (void*)e);
+                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), e);
             }
         }
         return (CObject*)p;
@@ -880,7 +880,7 @@ internal partial class Module1
                     // Each call moves at most 268435455 elements, so the byte count 268435455 * 8
                     // = 2147483640 fits in 32 bits. Larger arrays take several passes.
                     uint num2 = (num >= 268435455u) ? 268435455u : num;
-                    isv(ar, (void*)ptr, num2 * 8u);
+                    isv(ar, ptr, num2 * 8u);
                     num -= num2;
                     ptr = (double*)((int)num2 * 8 + (nint)ptr);
                 }
@@ -899,7 +899,7 @@ internal partial class Module1
                     uint num5 = num4 * 8u;
                     // A short read stops the loop and raises an archive exception. Elements before
                     // the short chunk have already been overwritten by then.
-                    if (isw(ar, (void*)ptr2, num5) != num5)
+                    if (isw(ar, ptr2, num5) != num5)
                     {
                         break;
                     }
@@ -953,7 +953,7 @@ internal partial class Module1
         {
             if (!r)
             {
-                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), (void*)e);
+                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), e);
             }
         }
         return (CObject*)p;
@@ -1003,7 +1003,7 @@ internal partial class Module1
         {
             if (!r)
             {
-                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), (void*)e);
+                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), e);
             }
         }
         return (CObject*)p;
@@ -1063,7 +1063,7 @@ internal partial class Module1
         {
             if (!r)
             {
-                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), (void*)e);
+                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), e);
             }
         }
         return (CObject*)p;

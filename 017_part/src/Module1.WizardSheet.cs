@@ -86,7 +86,7 @@ internal unsafe partial class Module1
             // through the unwind delete, so the half-built page is not leaked.
             if (!constructed)
             {
-                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), (void*)memory);
+                ___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), memory);
             }
         }
         return (CObject*)page;
@@ -424,7 +424,7 @@ internal unsafe partial class Module1
             // before anything is appended.
             if (!constructed)
             {
-                delete((void*)memory);
+                delete(memory);
             }
         }
         lr* lines = (lr*)((nint)header + 48);
@@ -469,7 +469,7 @@ internal unsafe partial class Module1
     /// </summary>
     internal static unsafe nr* iib(nr* root, XmlTextReader t)
     {
-        IntPtr handle = (IntPtr)GCHandle.Alloc((object)t);
+        IntPtr handle = (IntPtr)GCHandle.Alloc(t);
         *(void**)root = handle.ToPointer();
         return root;
     }
@@ -637,7 +637,7 @@ internal unsafe partial class Module1
                 // A chunk is at most 536870911 pointers, so chunk * 4 (at most 2147483644) still
                 // fits in a uint. A count of 10 is sent as a single chunk of 40 bytes.
                 uint chunk = remaining < 536870911u ? remaining : 536870911u;
-                isv(ar, (void*)current, chunk * 4u);
+                isv(ar, current, chunk * 4u);
                 remaining -= chunk;
                 current += chunk;
             }
@@ -650,7 +650,7 @@ internal unsafe partial class Module1
                 uint bytes = chunk * 4u;
                 // A short read means the archive ended early. It throws an archive exception, and
                 // the elements already read are left in place.
-                if (isw(ar, (void*)current, bytes) != bytes)
+                if (isw(ar, current, bytes) != bytes)
                 {
                     AfxThrowArchiveException(3, 0);
                     return;
@@ -674,7 +674,7 @@ internal unsafe partial class Module1
             while (remaining > 0u)
             {
                 uint chunk = remaining < 536870911u ? remaining : 536870911u;
-                isv(ar, (void*)current, chunk * 4u);
+                isv(ar, current, chunk * 4u);
                 remaining -= chunk;
                 current += chunk;
             }
@@ -685,7 +685,7 @@ internal unsafe partial class Module1
             {
                 uint chunk = remaining < 536870911u ? remaining : 536870911u;
                 uint bytes = chunk * 4u;
-                if (isw(ar, (void*)current, bytes) != bytes)
+                if (isw(ar, current, bytes) != bytes)
                 {
                     AfxThrowArchiveException(3, 0);
                     return;
@@ -709,7 +709,7 @@ internal unsafe partial class Module1
             while (remaining > 0u)
             {
                 uint chunk = remaining < 536870911u ? remaining : 536870911u;
-                isv(ar, (void*)current, chunk * 4u);
+                isv(ar, current, chunk * 4u);
                 remaining -= chunk;
                 current += chunk;
             }
@@ -720,7 +720,7 @@ internal unsafe partial class Module1
             {
                 uint chunk = remaining < 536870911u ? remaining : 536870911u;
                 uint bytes = chunk * 4u;
-                if (isw(ar, (void*)current, bytes) != bytes)
+                if (isw(ar, current, bytes) != bytes)
                 {
                     AfxThrowArchiveException(3, 0);
                     return;

@@ -296,7 +296,7 @@ internal partial class Module1
 					// Chunks of at most 536870911 elements keep the byte count nChunk * 4 within
 					// 32 bits, at 2147483644 at most.
 					uint nChunk = ((nRemaining >= 536870911) ? 536870911u : nRemaining);
-					isv((CArchive*)ar, (void*)pData, nChunk * 4);
+					isv(ar, pData, nChunk * 4);
 					nRemaining -= nChunk;
 					pData = (int*)((int)(nChunk * 4) + (nint)pData);
 				}
@@ -314,7 +314,7 @@ internal partial class Module1
 				uint nBytes;
 				// A short read means the archive ended early. It is reported as archive exception
 				// cause 3, and the loop stops.
-				if (isw((CArchive*)ar, (void*)pRead, nBytes = (nChunk * 4)) != nBytes)
+				if (isw(ar, pRead, nBytes = (nChunk * 4)) != nBytes)
 				{
 					AfxThrowArchiveException(3, 0);
 					break;
