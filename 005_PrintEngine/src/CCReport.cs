@@ -510,8 +510,7 @@ namespace PrintEngine
 			{
 				// Language 0 and 1 select localized text; any other value gets the English
 				// message.
-				int nLanguage = m_nLanguage;
-				switch (nLanguage)
+				switch (m_nLanguage)
 				{
 					case 0:
 						m_strErrorMessage = "Erreur sur la formule :" + strFormulaName;
@@ -787,8 +786,7 @@ namespace PrintEngine
 		public bool ExportToFormat(int nDest, string strFileName, bool bToDisk, bool bToMail)
 		{
 			ExportOptions exportOptions = null;
-			ExportOptions exportOptions2 = null;
-			exportOptions = null;
+			ExportOptions mailExportOptions = null;
 			if (!InitPrintPreview())
 			{
 				return false;
@@ -796,43 +794,43 @@ namespace PrintEngine
 
 			if (bToMail)
 			{
-				exportOptions2 = new ExportOptions();
+				mailExportOptions = new ExportOptions();
 				MicrosoftMailDestinationOptions microsoftMailDestinationOptions =
 					ExportOptions.CreateMicrosoftMailDestinationOptions();
 
 				switch (nDest)
 				{
 					case 0:
-						exportOptions2.ExportFormatType = ExportFormatType.PortableDocFormat;
+						mailExportOptions.ExportFormatType = ExportFormatType.PortableDocFormat;
 						break;
 					case 1:
-						exportOptions2.ExportFormatType = ExportFormatType.Excel;
+						mailExportOptions.ExportFormatType = ExportFormatType.Excel;
 						break;
 					case 2:
-						exportOptions2.ExportFormatType = ExportFormatType.Text;
+						mailExportOptions.ExportFormatType = ExportFormatType.Text;
 						break;
 					case 3:
-						exportOptions2.ExportFormatType = ExportFormatType.CrystalReport;
+						mailExportOptions.ExportFormatType = ExportFormatType.CrystalReport;
 						break;
 					case 4:
-						exportOptions2.ExportFormatType = ExportFormatType.EditableRTF;
+						mailExportOptions.ExportFormatType = ExportFormatType.EditableRTF;
 						break;
 					case 5:
-						exportOptions2.ExportFormatType = ExportFormatType.WordForWindows;
+						mailExportOptions.ExportFormatType = ExportFormatType.WordForWindows;
 						break;
 					case 6:
-						exportOptions2.ExportFormatType = ExportFormatType.RichText;
+						mailExportOptions.ExportFormatType = ExportFormatType.RichText;
 						break;
 					case 7:
-						exportOptions2.ExportFormatType = ExportFormatType.ExcelRecord;
+						mailExportOptions.ExportFormatType = ExportFormatType.ExcelRecord;
 						break;
 				}
 
                 microsoftMailDestinationOptions.MailToList = "Dummy@mail.com";
 
                 // Change the format To MailTo no matter its current setting.
-                exportOptions2.ExportDestinationType = ExportDestinationType.MicrosoftMail;
-                exportOptions2.ExportDestinationOptions = microsoftMailDestinationOptions;
+                mailExportOptions.ExportDestinationType = ExportDestinationType.MicrosoftMail;
+                mailExportOptions.ExportDestinationOptions = microsoftMailDestinationOptions;
 			}
 
 			if (bToDisk)
@@ -887,7 +885,7 @@ namespace PrintEngine
 
 				if (bToMail)
 				{
-					m_pReportDocument.Export(exportOptions2);
+					m_pReportDocument.Export(mailExportOptions);
 				}
 			}
 			catch (Exception exception) 
@@ -1240,10 +1238,9 @@ namespace PrintEngine
 				m_strPrinter = strPrinterName;
                 m_pReportDocument.PrintOptions.PrinterName = strPrinterName;
 			}
-			catch (Exception exception)
+			catch (Exception)
 			{
 				m_bError = true;
-				string message = exception.Message;
 				m_pReportDocument.PrintOptions.PrinterName = "";
 			}
 		}
