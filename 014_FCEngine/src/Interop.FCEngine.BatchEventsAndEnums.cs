@@ -135,7 +135,7 @@ namespace FCEngine {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint tempConnectionPoint = null;
             System.Guid tempGuid = new System.Guid(new System.Byte[] { ((System.Byte)(77)), ((System.Byte)(32)), ((System.Byte)(0)), ((System.Byte)(128)), ((System.Byte)(0)), ((System.Byte)(0)), ((System.Byte)(255)), ((System.Byte)(72)), ((System.Byte)(145)), ((System.Byte)(151)), ((System.Byte)(87)), ((System.Byte)(183)), ((System.Byte)(85)), ((System.Byte)(72)), ((System.Byte)(73)), ((System.Byte)(186)) });
             m_ConnectionPointContainer.FindConnectionPoint(ref tempGuid, out tempConnectionPoint);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(tempConnectionPoint));
+            m_ConnectionPoint = tempConnectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
             return;
         }

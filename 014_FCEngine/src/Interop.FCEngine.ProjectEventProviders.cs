@@ -27,7 +27,7 @@ namespace FCEngine
 			m_ConnectionPointContainer.FindConnectionPoint(ref aGUID, out aTmpConnectionPoint);
 			// From here until the last removal, the connection point and the sink list are either
 			// both set or both null.
-			m_ConnectionPoint =  (System.Runtime.InteropServices.ComTypes.IConnectionPoint) aTmpConnectionPoint;
+			m_ConnectionPoint = aTmpConnectionPoint;
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 
@@ -614,7 +614,7 @@ namespace FCEngine
 			// IID of the DIFCProjectEvents source interface.
 			System.Guid aGUID = new System.Guid("8000204C-0000-48FF-9197-57B7554849BA");
 			m_ConnectionPointContainer.FindConnectionPoint(ref aGUID, out aTmpConnectionPoint);
-			m_ConnectionPoint =  (System.Runtime.InteropServices.ComTypes.IConnectionPoint) aTmpConnectionPoint;
+			m_ConnectionPoint = aTmpConnectionPoint;
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 

@@ -152,7 +152,7 @@ namespace FCEngine {
             // FindConnectionPoint below looks up the connection point by this GUID, so the bytes
             // must match the interface that DIFCBatchEvents_SinkHelper implements, or no sink will
             // ever be called.
-            Guid tmp = new Guid(new byte[] {
+            Guid g = new Guid(new byte[] {
                         78, 
                         32, 
                         0, 
@@ -169,11 +169,10 @@ namespace FCEngine {
                         72, 
                         73, 
                         186});
-            Guid g = tmp;
             // A failing HRESULT from the engine surfaces as an exception before pCP is stored.
             // m_ConnectionPoint then stays null, and the next add_ call runs Init again.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref g, out pCP);
-            this.m_ConnectionPoint = ((IConnectionPoint)(pCP));
+            this.m_ConnectionPoint = pCP;
             // A new list is made on every Init. The remove_ methods set the list to null when the
             // last sink leaves, and m_ConnectionPoint becomes null at the same time, so the two
             // always return together through this method.
