@@ -167,24 +167,24 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void dfl(CPEBatchUpgradePage* o, tagNMHDR* __unnamed000, int* pResult)
     {
-        int num = SendMessageA(o->m_ListSocietyItem.m_hWnd, 4108u, uint.MaxValue, 3);
-        if (num >= 0)
+        int nItem = SendMessageA(o->m_ListSocietyItem.m_hWnd, 4108u, uint.MaxValue, 3);
+        if (nItem >= 0)
         {
-            dfn(o, num);
+            dfn(o, nItem);
             *pResult = 0;
         }
     }
 
     internal static unsafe void dfm(CPEBatchUpgradePage* o, tagNMHDR* pNMHDR, int* pResult)
     {
-        int num = SendMessageA(o->m_ListSocietyItem.m_hWnd, 4108u, uint.MaxValue, 3);
-        if (num >= 0)
+        int nItem = SendMessageA(o->m_ListSocietyItem.m_hWnd, 4108u, uint.MaxValue, 3);
+        if (nItem >= 0)
         {
             // Only the space key toggles the selected row. Any other key still marks the
             // notification as handled while a row is selected.
             if (((tagLVKEYDOWN*)pNMHDR)->wVKey == 32)
             {
-                dfn(o, num);
+                dfn(o, nItem);
             }
             *pResult = 0;
         }
@@ -231,9 +231,9 @@ internal partial class Module1
     /// </summary>
     internal static unsafe int dgb(fo* o, CBUSocietyList* newElement)
     {
-        int num = ((CObArray*)o)->m_nSize;
-        eio((CObArray*)o, num, (CObject*)newElement);
-        return num;
+        int nIndex = ((CObArray*)o)->m_nSize;
+        eio((CObArray*)o, nIndex, (CObject*)newElement);
+        return nIndex;
     }
 
     internal static unsafe void dge(CBUSocietyList* o) => eze(&o->m_SocietyListData);
@@ -298,9 +298,9 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void dgx(CPEHistoricPage* o, tagNMHDR* pNMHDR, int* pResult)
     {
-        int num = dgw(o);
-        o->m_nSelectedItem = num;
-        if (num != -1)
+        int nItem = dgw(o);
+        o->m_nSelectedItem = nItem;
+        if (nItem != -1)
         {
             dgt(o);
         }

@@ -116,16 +116,16 @@ internal partial class Module1
 
     internal static unsafe int Database_IsOpen(CDatabase* pThis)
     {
-        int num;
+        int bOpen;
         if (*(int*)((long)(ulong)pThis + 4L) == 0)
         {
-            num = 0;
+            bOpen = 0;
         }
         else
         {
-            num = 1;
+            bOpen = 1;
         }
-        return num;
+        return bOpen;
     }
 
     internal static unsafe int StringArray_GetSize(CStringArray* pThis)
@@ -224,47 +224,47 @@ internal partial class Module1
         // The new node id is one more than the value at offset 192, but only when the count at
         // offset 196 is positive. With no existing entries it stays 0, so ids start at 0 and
         // otherwise continue from the last one, e.g. a last id of 41 gives 42.
-        int num = 0;
+        int nNewId = 0;
         if (*(int*)((long)(ulong)pThis + 196L) > 0)
         {
-            num = *(int*)((long)(ulong)pThis + 192L) + 1;
+            nNewId = *(int*)((long)(ulong)pThis + 192L) + 1;
         }
         // The first level whose data is -1 receives the new id, and the level index 0..6 is
         // written to the field at offset 228. Levels are tested in order, so a gap at a shallower
         // level always wins over deeper ones.
         if (itemData[0] == -1)
         {
-            itemData[0] = num;
+            itemData[0] = nNewId;
             *level = 0;
         }
         else if (itemData[1] == -1)
         {
-            itemData[1] = num;
+            itemData[1] = nNewId;
             *level = 1;
         }
         else if (itemData[1] != -1 && itemData[2] == -1)
         {
-            itemData[2] = num;
+            itemData[2] = nNewId;
             *level = 2;
         }
         else if (itemData[2] != -1 && itemData[3] == -1)
         {
-            itemData[3] = num;
+            itemData[3] = nNewId;
             *level = 3;
         }
         else if (itemData[3] != -1 && itemData[4] == -1)
         {
-            itemData[4] = num;
+            itemData[4] = nNewId;
             *level = 4;
         }
         else if (itemData[4] != -1 && itemData[5] == -1)
         {
-            itemData[5] = num;
+            itemData[5] = nNewId;
             *level = 5;
         }
         else if (itemData[5] != -1 || itemData[6] != -1)
         {
-            itemData[6] = num;
+            itemData[6] = nNewId;
             *level = 6;
         }
     }
@@ -290,16 +290,16 @@ internal partial class Module1
     /// </summary>
     internal static unsafe int UIntArray_Add(CUIntArray* pThis, uint newElement)
     {
-        int num = *(int*)((long)(ulong)pThis + 8L);
-        elf(pThis, num, newElement);
-        return num;
+        int nIndex = *(int*)((long)(ulong)pThis + 8L);
+        elf(pThis, nIndex, newElement);
+        return nIndex;
     }
 
     internal static unsafe int StringArray_Add(CStringArray* pThis, CStringW* newElement)
     {
-        int num = *(int*)((long)(ulong)pThis + 8L);
-        elh(pThis, num, newElement);
-        return num;
+        int nIndex = *(int*)((long)(ulong)pThis + 8L);
+        elh(pThis, nIndex, newElement);
+        return nIndex;
     }
 
     internal static unsafe void UIntArray_RemoveAll(CUIntArray* pThis)
@@ -815,12 +815,12 @@ internal partial class Module1
     /// </summary>
     internal static unsafe __POSITION* MapStringToOb_GetStartPosition(CMapStringToOb* pThis)
     {
-        int num = 0;
+        int nPosition = 0;
         if (*(int*)((long)(ulong)pThis + 12L) != 0)
         {
-            num = ~num;
+            nPosition = ~nPosition;
         }
-        return (__POSITION*)num;
+        return (__POSITION*)nPosition;
     }
 
     /// <summary>
@@ -938,10 +938,10 @@ internal partial class Module1
     /// </summary>
     internal static unsafe void CInitSqlServersDlg_OnDblClkServerList(CInitSqlServersDlg* pThis, tagNMHDR* pNMHDR, int* pResult)
     {
-        int num = SendMessageA(*(HWND__**)((long)(ulong)pThis + 296L), 4108u, uint.MaxValue, 3);
-        if (num >= 0)
+        int nItem = SendMessageA(*(HWND__**)((long)(ulong)pThis + 296L), 4108u, uint.MaxValue, 3);
+        if (nItem >= 0)
         {
-            cqy(pThis, num);
+            cqy(pThis, nItem);
             *pResult = 0;
         }
     }

@@ -521,8 +521,8 @@ internal partial class Module1
             sbyte b = *p;
             if (b == 9)
             {
-                uint b2 = (uint)(*(int*)((nint)e + 148));
-                *(int*)((nint)e + 152) = (int)((uint)(*(int*)((nint)e + 152) + (int)b2) / b2 * b2);
+                uint tabWidth = (uint)(*(int*)((nint)e + 148));
+                *(int*)((nint)e + 152) = (int)((uint)(*(int*)((nint)e + 152) + (int)tabWidth) / tabWidth * tabWidth);
             }
             else if (b == 32 || b == 10)
             {
@@ -538,23 +538,23 @@ internal partial class Module1
         uint result = 0u;
         if (*p != 0)
         {
-            CImportDlg* by = (CImportDlg*)((nint)e + 4320 + 8);
+            int* pSize = (int*)((nint)e + 4320 + 8);
             do
             {
                 // The input buffer is changed in place: each comma is overwritten with a
                 // terminator so the piece before it can be added as its own string. Adjacent
                 // commas give an empty item, and a trailing comma adds nothing. For example,
                 // "a,,b," adds "a", "", "b" and returns 3.
-                sbyte* ptr = (sbyte*)_mbschr((byte*)p, 44u);
-                if (ptr != null)
+                sbyte* pComma = (sbyte*)_mbschr((byte*)p, 44u);
+                if (pComma != null)
                 {
-                    *ptr = 0;
+                    *pComma = 0;
                 }
-                irc((CStringArray*)((nint)e + 4320), *(int*)by, p);
+                irc((CStringArray*)((nint)e + 4320), *pSize, p);
                 result += 1u;
-                if (ptr != null)
+                if (pComma != null)
                 {
-                    p = (sbyte*)_mbsinc((byte*)ptr);
+                    p = (sbyte*)_mbsinc((byte*)pComma);
                 }
                 else
                 {
@@ -579,8 +579,8 @@ internal partial class Module1
             sbyte b = *p;
             if (b == 9)
             {
-                uint num = (uint)(*(int*)((nint)e + 148));
-                *(int*)((nint)e + 152) = *(int*)((nint)e + 152) + (int)num;
+                uint tabWidth = (uint)(*(int*)((nint)e + 148));
+                *(int*)((nint)e + 152) = *(int*)((nint)e + 152) + (int)tabWidth;
             }
             else if (b == 32 || b == 10)
             {
@@ -871,41 +871,41 @@ internal partial class Module1
         }
         if ((*(int*)((nint)ar + 24) & 1) == 0)
         {
-            uint num = (uint)nCount;
-            double* ptr = pElements;
+            uint remaining = (uint)nCount;
+            double* current = pElements;
             if ((uint)nCount > 0u)
             {
                 do
                 {
                     // Each call moves at most 268435455 elements, so the byte count 268435455 * 8
                     // = 2147483640 fits in 32 bits. Larger arrays take several passes.
-                    uint num2 = (num >= 268435455u) ? 268435455u : num;
-                    isv(ar, ptr, num2 * 8u);
-                    num -= num2;
-                    ptr = (double*)((int)num2 * 8 + (nint)ptr);
+                    uint chunk = (remaining >= 268435455u) ? 268435455u : remaining;
+                    isv(ar, current, chunk * 8u);
+                    remaining -= chunk;
+                    current = (double*)((int)chunk * 8 + (nint)current);
                 }
-                while (num > 0u);
+                while (remaining > 0u);
             }
         }
         else
         {
-            uint num3 = (uint)nCount;
-            double* ptr2 = pElements;
+            uint remaining = (uint)nCount;
+            double* current = pElements;
             if ((uint)nCount > 0u)
             {
                 while (true)
                 {
-                    uint num4 = (num3 >= 268435455u) ? 268435455u : num3;
-                    uint num5 = num4 * 8u;
+                    uint chunk = (remaining >= 268435455u) ? 268435455u : remaining;
+                    uint bytes = chunk * 8u;
                     // A short read stops the loop and raises an archive exception. Elements before
                     // the short chunk have already been overwritten by then.
-                    if (isw(ar, ptr2, num5) != num5)
+                    if (isw(ar, current, bytes) != bytes)
                     {
                         break;
                     }
-                    num3 -= num4;
-                    ptr2 = (double*)((int)num4 * 8 + (nint)ptr2);
-                    if (num3 <= 0u)
+                    remaining -= chunk;
+                    current = (double*)((int)chunk * 8 + (nint)current);
+                    if (remaining <= 0u)
                     {
                         return;
                     }
