@@ -98,28 +98,23 @@ internal partial class Module1
     }
     internal static unsafe int czf(CParamAmortAcctPg* self)
     {
-        int result = *(int*)((nint)self + 3152);
-        return result;
+        return *(int*)((nint)self + 3152);
     }
     internal static unsafe int czg(CParamAmortSheet* self)
     {
-        int result = *(int*)((nint)self + 224);
-        return result;
+        return *(int*)((nint)self + 224);
     }
     internal static unsafe int czh(CParamAmortSheet* self)
     {
-        int result = *(int*)((nint)self + 232);
-        return result;
+        return *(int*)((nint)self + 232);
     }
     internal static unsafe int czi(CParamAmortSheet* self)
     {
-        int result = *(int*)((nint)self + 236);
-        return result;
+        return *(int*)((nint)self + 236);
     }
     internal static unsafe CAmortParam* czj(CParamAmortSheet* self)
     {
-        CAmortParam* result = *(CAmortParam**)((nint)self + 216);
-        return result;
+        return *(CAmortParam**)((nint)self + 216);
     }
     internal static unsafe void czn(CStockParamDocTextList* self)
     {
@@ -127,8 +122,7 @@ internal partial class Module1
     }
     internal static unsafe int czo(CStockParamRebateGroupDlg* self)
     {
-        int result = *(int*)((nint)self + 1500);
-        return result;
+        return *(int*)((nint)self + 1500);
     }
     internal static unsafe void czp(CStockParamRebateGroupDlg* self)
     {
@@ -136,8 +130,7 @@ internal partial class Module1
     }
     internal static unsafe int czq(CStockParamRebateOrderDlg* self)
     {
-        int result = *(int*)((nint)self + 1652);
-        return result;
+        return *(int*)((nint)self + 1652);
     }
     internal static unsafe void czr(CStockParamRebateOrderDlg* self)
     {
@@ -199,13 +192,11 @@ internal partial class Module1
     }
     internal static unsafe CRuntimeClass* dac()
     {
-        CRuntimeClass* result = dfn();
-        return result;
+        return dfn();
     }
     internal static unsafe AFX_MSGMAP* dah(CStockJrnlDeliveryPg2* self)
     {
-        AFX_MSGMAP* result = dai();
-        return result;
+        return dai();
     }
     /// <summary>
     /// The base page exchange must run first so its controls are bound before the delivery fields
@@ -250,8 +241,7 @@ internal partial class Module1
         {
             equal = 0;
         }
-        bool result = equal != 0;
-        return result;
+        return equal != 0;
     }
     [System.Runtime.CompilerServices.SpecialName]
     internal static unsafe gn* dav(gn* self, gn* cp)
@@ -733,8 +723,7 @@ internal partial class Module1
     }
     internal static unsafe void* dee(uint nSize)
     {
-        void* result = @new(nSize);
-        return result;
+        return @new(nSize);
     }
     /// <summary>
     /// Reads the application object from the current module state, so the result depends on the
@@ -742,8 +731,7 @@ internal partial class Module1
     /// </summary>
     internal static unsafe CWinApp* AfxGetApp()
     {
-        CWinApp* result = *(CWinApp**)((nint)AfxGetModuleState() + 4);
-        return result;
+        return *(CWinApp**)((nint)AfxGetModuleState() + 4);
     }
     /// <summary>
     /// Sends CB_SETEDITSEL. The start position goes in the low word and the end in the high word,
@@ -751,16 +739,14 @@ internal partial class Module1
     /// </summary>
     internal static unsafe int del(CComboBox* self, int nStartChar, int nEndChar)
     {
-        int result = SendMessage(*(int*)((nint)self + 32), 322u, 0u, (ushort)(nStartChar & 65535) | (ushort)(nEndChar & 65535) << 16);
-        return result;
+        return SendMessage(*(int*)((nint)self + 32), 322u, 0u, (ushort)(nStartChar & 65535) | (ushort)(nEndChar & 65535) << 16);
     }
     /// <summary>
     /// Sends CB_ADDSTRING and returns the new index, or a negative error code.
     /// </summary>
     internal static unsafe int dem(CComboBox* self, sbyte* lpszString)
     {
-        int result = SendMessage(*(int*)((nint)self + 32), 323u, 0u, lpszString);
-        return result;
+        return SendMessage(*(int*)((nint)self + 32), 323u, 0u, lpszString);
     }
     /// <summary>
     /// Sends CB_RESETCONTENT, which empties the list.
@@ -812,8 +798,7 @@ internal partial class Module1
         {
             converted = 0;
         }
-        bool result = converted != 0;
-        return result;
+        return converted != 0;
     }
     /// <summary>
     /// Raises a database exception carrying the return code and the handle held at offset 88.
@@ -824,8 +809,7 @@ internal partial class Module1
     }
     internal static unsafe int dey(CRecordset* self)
     {
-        int result = *(int*)((nint)self + 200);
-        return result;
+        return *(int*)((nint)self + 200);
     }
     /// <summary>
     /// Registered message IDs are process-wide values; they must be stored before any window
@@ -857,8 +841,7 @@ internal partial class Module1
     }
     internal static unsafe CRuntimeClass* dfm()
     {
-        CRuntimeClass* result = egn();
-        return result;
+        return egn();
     }
     /// <summary>
     /// Binds each dialog control ID to its embedded control object. The column groups are spaced
@@ -918,8 +901,7 @@ internal partial class Module1
     }
     internal static unsafe AFX_MSGMAP* dfs(CStockJrnlDocPage* self)
     {
-        AFX_MSGMAP* result = dft();
-        return result;
+        return dft();
     }
     /// <summary>
     /// Shows or hides the first column group and sets its caption. The caption is set before the

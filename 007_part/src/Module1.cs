@@ -15,8 +15,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe int SendMessage(HWND__* hWnd, uint Msg, uint wParam, int lParam) {
-        int f = SendMessageA(hWnd, Msg, wParam, lParam);
-        return f;
+        return SendMessageA(hWnd, Msg, wParam, lParam);
     }
 
     /// <summary>
@@ -37,8 +36,7 @@ internal partial class Module1 {
     /// </summary>
     internal static unsafe int TermCriticalSection(ATL.CComCriticalSection* f) {
         DeleteCriticalSection((_RTL_CRITICAL_SECTION*)f);
-        int h = 0;
-        return h;
+        return 0;
     }
 
     internal static unsafe ATL.bo* AssignDateTime(ATL.bo* f, ATL.bo* lp) {
@@ -64,8 +62,7 @@ internal partial class Module1 {
         if (!IsBstrNull(src) && IsBstrNull(f)) {
             ThrowHResult(-2147024882);
         }
-        ATL.CComBSTR* h = f;
-        return h;
+        return f;
     }
 
     /// <summary>
@@ -92,8 +89,7 @@ internal partial class Module1 {
         } else {
             o = 0;
         }
-        bool h = o != 0;
-        return h;
+        return o != 0;
     }
 
     /// <summary>
@@ -114,8 +110,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe int VariantCopyInternal(ATL.CComVariant* f, tagVARIANT* pSrc) {
-        int h = VariantCopy((tagVARIANT*)f, pSrc);
-        return h;
+        return VariantCopy((tagVARIANT*)f, pSrc);
     }
 
     /// <summary>
@@ -142,8 +137,7 @@ internal partial class Module1 {
     }
 
     internal static int _AfxInitManaged() {
-        int f = 0;
-        return f;
+        return 0;
     }
 
     internal static unsafe CObject* ConstructObject(CObject* f) {
@@ -176,8 +170,7 @@ internal partial class Module1 {
         } else {
             o = 0;
         }
-        int h = o;
-        return h;
+        return o;
     }
 
     internal static unsafe CArchive* CopyArchive(CArchive* f, CArchive* arSrc) {
@@ -263,8 +256,7 @@ internal partial class Module1 {
     /// The data begins 4 bytes after the block header.
     /// </summary>
     internal static unsafe void* PlexData(CPlex* f) {
-        void* h = (void*)((nint)f + 4);
-        return h;
+        return (void*)((nint)f + 4);
     }
 
     internal static unsafe void InvalidateWindow(CWnd* f, int bErase) {
@@ -272,8 +264,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe CWnd* GetParentWindow(CWnd* f) {
-        CWnd* h = ecm(GetParent(*(int*)((nint)f + 32)));
-        return h;
+        return ecm(GetParent(*(int*)((nint)f + 32)));
     }
 
     internal static unsafe void DoDataExchange(CWnd* f, CDataExchange* pDX) {
@@ -288,8 +279,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe int CreateDialog(CDialog* f, uint nIDTemplate, CWnd* pParentWnd) {
-        int h = cpb(f, (ushort)nIDTemplate, pParentWnd);
-        return h;
+        return cpb(f, (ushort)nIDTemplate, pParentWnd);
     }
 
     internal static unsafe ATL.COleDateTimeSpan* ConstructDateTimeSpan(ATL.COleDateTimeSpan* f, int lDays, int nHours, int nMins, int nSecs) {
@@ -298,8 +288,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe double GetTotalDays(ATL.COleDateTimeSpan* f) {
-        double h = *(double*)f;
-        return h;
+        return *(double*)f;
     }
 
     /// <summary>
@@ -325,8 +314,7 @@ internal partial class Module1 {
 
     internal static unsafe ATL.COleDateTime* ConstructFromCurrentTime(ATL.COleDateTime* f) {
         cpj(f, _time64(0));
-        ATL.COleDateTime* h = f;
-        return h;
+        return f;
     }
 
     /// <summary>
@@ -344,13 +332,11 @@ internal partial class Module1 {
     }
 
     internal static unsafe ATL.COleDateTime.DateTimeStatus GetDateTimeStatus(ATL.COleDateTime* f) {
-        ATL.COleDateTime.DateTimeStatus h = (ATL.COleDateTime.DateTimeStatus)(*(int*)((nint)f + 8));
-        return h;
+        return (ATL.COleDateTime.DateTimeStatus)(*(int*)((nint)f + 8));
     }
 
     internal static unsafe int SetFromSystemTime(ATL.COleDateTime* f, _SYSTEMTIME* systimeSrc) {
-        int h = clx(systimeSrc, (double*)f);
-        return h;
+        return clx(systimeSrc, (double*)f);
     }
 
     /// <summary>
@@ -394,8 +380,7 @@ internal partial class Module1 {
     /// both give 0x13.
     /// </summary>
     internal static uint HashKey(uint key) {
-        uint f = key >> 4;
-        return f;
+        return key >> 4;
     }
 
     /// <summary>
@@ -428,8 +413,7 @@ internal partial class Module1 {
     /// </summary>
     internal static unsafe uint AddRefData(_bstr_t.Data_t* f) {
         InterlockedIncrement((int*)((nint)f + 8));
-        uint h = (uint)(*(int*)((nint)f + 8));
-        return h;
+        return (uint)(*(int*)((nint)f + 8));
     }
 
     /// <summary>
@@ -512,8 +496,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe IXMLDOMDocument* GetXmlDocument(CStatisticInfoXmlFile* f) {
-        IXMLDOMDocument* h = ebj(*(int*)((nint)f + 48));
-        return h;
+        return ebj(*(int*)((nint)f + 48));
     }
 
     /// <summary>
@@ -535,8 +518,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe int GetListBoxMode(CXListBox* f) {
-        int h = *(int*)((nint)f + 212);
-        return h;
+        return *(int*)((nint)f + 212);
     }
 
     internal static unsafe void SetLineHeight(CXListBox* f, int NewHeight) {
@@ -544,8 +526,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe int GetLineHeight(CXListBox* f) {
-        int h = *(int*)((nint)f + 180);
-        return h;
+        return *(int*)((nint)f + 180);
     }
 
     /// <summary>
@@ -562,33 +543,27 @@ internal partial class Module1 {
     }
 
     internal static unsafe int AddListLine(CXListBox* f, sbyte* psz) {
-        int h = crj(f, psz, 0u);
-        return h;
+        return crj(f, psz, 0u);
     }
 
     internal static unsafe int InsertListLine(CXListBox* f, int nIndex, sbyte* psz) {
-        int h = crk(f, nIndex, psz, 0u);
-        return h;
+        return crk(f, nIndex, psz, 0u);
     }
 
     internal static unsafe int SetListItem(CXListBox* f, int nIndex, sbyte* psz) {
-        int h = crl(f, nIndex, psz, 0u);
-        return h;
+        return crl(f, nIndex, psz, 0u);
     }
 
     internal static unsafe int UpdateListItem(CXListBox* f, int nIndex, sbyte* psz) {
-        int h = crm(f, nIndex, psz, 0u);
-        return h;
+        return crm(f, nIndex, psz, 0u);
     }
 
     internal static unsafe int FindListString(CXListBox* f, int nSearchAfter, sbyte* psz) {
-        int h = crn(f, nSearchAfter, psz, 0u);
-        return h;
+        return crn(f, nSearchAfter, psz, 0u);
     }
 
     internal static unsafe int FindListStringExact(CXListBox* f, int nSearchAfter, sbyte* psz) {
-        int h = cro(f, nSearchAfter, psz, 0u);
-        return h;
+        return cro(f, nSearchAfter, psz, 0u);
     }
 
     internal static unsafe void ResetListBoxFlag(CXListBox* f) {
@@ -604,16 +579,14 @@ internal partial class Module1 {
     }
 
     internal static unsafe uint GetDefaultId(CXPropertyView* f) {
-        uint h = uint.MaxValue;
-        return h;
+        return uint.MaxValue;
     }
 
     internal static unsafe void OnViewInit(CXPropertyView* f) {
     }
 
     internal static unsafe CWnd* GetViewWindow(CXPropertyView* f) {
-        CWnd* h = null;
-        return h;
+        return null;
     }
 
     internal static unsafe void OnViewUpdate(CXPropertyView* f) {
@@ -634,8 +607,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe int GetPageFlags(CXPropertyPage* f) {
-        int h = *(int*)((nint)f + 168);
-        return h;
+        return *(int*)((nint)f + 168);
     }
 
     internal static unsafe void SetPageIcon(CXPropertyPage* f, uint nIDIcon) {
@@ -643,31 +615,26 @@ internal partial class Module1 {
     }
 
     internal static unsafe int OnPageCommand(CXPropertyPage* f, int h, int o, int p) {
-        int r = 1;
-        return r;
+        return 1;
     }
 
     internal static unsafe void OnPageInit(CXPropertyPage* f) {
     }
 
     internal static unsafe int GetPageState(CXPropertyPage* f) {
-        int h = 0;
-        return h;
+        return 0;
     }
 
     internal static unsafe CXPropertySheet* GetPropertySheet(CXPropertyPage* f) {
-        CXPropertySheet* h = (CXPropertySheet*)GetParentWindow((CWnd*)f);
-        return h;
+        return (CXPropertySheet*)GetParentWindow((CWnd*)f);
     }
 
     internal static unsafe CXPropertyView* GetPropertyView(CXPropertyPage* f) {
-        CXPropertyView* h = eeo(GetPropertySheet(f));
-        return h;
+        return eeo(GetPropertySheet(f));
     }
 
     internal static unsafe uint GetPageId(CXPropertyPage* f) {
-        uint h = (uint)(*(int*)((nint)f + 116));
-        return h;
+        return (uint)(*(int*)((nint)f + 116));
     }
 
     internal static unsafe void ResetPage(CXPropertyPage* f) {
@@ -703,13 +670,11 @@ internal partial class Module1 {
     }
 
     internal static unsafe int GetStyleByte(CODListCtrl* f) {
-        int h = *(byte*)((nint)f + 137);
-        return h;
+        return *(byte*)((nint)f + 137);
     }
 
     internal static unsafe int GetListFlags(CODListCtrl* f) {
-        int h = *(int*)((nint)f + 128);
-        return h;
+        return *(int*)((nint)f + 128);
     }
 
     internal static unsafe void EnableHeaderMenus(CODListCtrl* f, int bEnableMenus) {
@@ -721,13 +686,11 @@ internal partial class Module1 {
     }
 
     internal static unsafe CMapStringToOb* GetFirstMap(CXODListCtrl* f) {
-        CMapStringToOb* h = (CMapStringToOb*)((nint)f + 476);
-        return h;
+        return (CMapStringToOb*)((nint)f + 476);
     }
 
     internal static unsafe CMapStringToOb* GetSecondMap(CXODListCtrl* f) {
-        CMapStringToOb* h = (CMapStringToOb*)((nint)f + 532);
-        return h;
+        return (CMapStringToOb*)((nint)f + 532);
     }
 
     internal static unsafe void SetPopupItemId(CXTreeCtrl* f, int nPopupItemID) {
@@ -746,8 +709,7 @@ internal partial class Module1 {
     /// VT_BOOL.
     /// </summary>
     internal static short GetBoolType() {
-        short f = 11;
-        return f;
+        return 11;
     }
 
     /// <summary>
@@ -758,34 +720,28 @@ internal partial class Module1 {
     }
 
     internal static unsafe int CloseThemeDataStub(void* f) {
-        int h = -2147467259;
-        return h;
+        return -2147467259;
     }
 
     internal static unsafe int DrawThemeBackgroundStub(void* f, HDC__* h, int o, int p, tagRECT* r, tagRECT* s) {
-        int t = -2147467259;
-        return t;
+        return -2147467259;
     }
 
     internal static unsafe int DrawThemeTextStub(void* f, HDC__* h, int o, int p, char* r, int s, uint t, uint ar, tagRECT* @as) {
-        int by = -2147467259;
-        return by;
+        return -2147467259;
     }
 
     internal static int IsThemeActiveStub() {
-        int f = 0;
-        return f;
+        return 0;
     }
 
     internal static int IsAppThemedStub() {
-        int f = 0;
-        return f;
+        return 0;
     }
 
     internal static unsafe CThemeHelperST* CopyThemeHelper(CThemeHelperST* f, CThemeHelperST* h) {
         *(int*)((nint)f + 4) = *(int*)((nint)h + 4);
-        CThemeHelperST* o = f;
-        return o;
+        return f;
     }
 
     /// <summary>
@@ -801,8 +757,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe _ITEMIDLIST* GetItemIdList(CSHBrowseForFolder* f) {
-        _ITEMIDLIST* h = (_ITEMIDLIST*)*(int*)((nint)f + 32);
-        return h;
+        return (_ITEMIDLIST*)*(int*)((nint)f + 32);
     }
 
     internal static unsafe void SetInitialItemIdList(CSHBrowseForFolder* f, _ITEMIDLIST* lpItemIdList) {
@@ -843,28 +798,23 @@ internal partial class Module1 {
     }
 
     internal static unsafe ATL.bl* GetTitleBuffer(CSHBrowseForFolder* f) {
-        ATL.bl* h = (ATL.bl*)((nint)f + 8);
-        return h;
+        return (ATL.bl*)((nint)f + 8);
     }
 
     internal static unsafe ATL.bl* GetNameBuffer(CSHBrowseForFolder* f) {
-        ATL.bl* h = (ATL.bl*)((nint)f + 16);
-        return h;
+        return (ATL.bl*)((nint)f + 16);
     }
 
     internal static unsafe int GetFlags(CSHBrowseForFolder* f) {
-        int h = *(int*)((nint)f + 12);
-        return h;
+        return *(int*)((nint)f + 12);
     }
 
     internal static unsafe _ITEMIDLIST* GetCurrentItemIdList(CSHBrowseForFolder* f) {
-        _ITEMIDLIST* h = (_ITEMIDLIST*)*(int*)((nint)f + 32);
-        return h;
+        return (_ITEMIDLIST*)*(int*)((nint)f + 32);
     }
 
     internal static unsafe _ITEMIDLIST* GetInitialItemIdList(CSHBrowseForFolder* f) {
-        _ITEMIDLIST* h = (_ITEMIDLIST*)*(int*)((nint)f + 28);
-        return h;
+        return (_ITEMIDLIST*)*(int*)((nint)f + 28);
     }
 
     internal static unsafe void SelectInitialPath(CTrsfBrowse* f) {
@@ -877,13 +827,11 @@ internal partial class Module1 {
     internal static unsafe CTrsfBrowse* CopyTrsfBrowse(CTrsfBrowse* f, CTrsfBrowse* h) {
         cub((CSHBrowseForFolder*)f, (CSHBrowseForFolder*)h);
         ecb((ATL.bl*)((nint)f + 72), (ATL.bl*)((nint)h + 72));
-        CTrsfBrowse* o = f;
-        return o;
+        return f;
     }
 
     internal static unsafe int GetMaskState(CMaskEdit* f) {
-        int h = *(int*)((nint)f + 160);
-        return h;
+        return *(int*)((nint)f + 160);
     }
 
     internal static unsafe void InitMaskEdit(CMaskEdit* f) {
@@ -891,8 +839,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe sbyte* GetBankText(CBankEdit* f) {
-        sbyte* h = ebv((ATL.fm*)((nint)f + 168));
-        return h;
+        return ebv((ATL.fm*)((nint)f + 168));
     }
 
     internal static unsafe void InitBankEdit(CBankEdit* f) {
@@ -900,8 +847,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe sbyte* GetIbanText(CIBANEdit* f) {
-        sbyte* h = ebv((ATL.fm*)((nint)f + 168));
-        return h;
+        return ebv((ATL.fm*)((nint)f + 168));
     }
 
     internal static unsafe void InitIbanEdit(CIBANEdit* f) {
@@ -968,8 +914,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe int GetForceReload(CFileDownload* f) {
-        int h = *(int*)((nint)f + 16);
-        return h;
+        return *(int*)((nint)f + 16);
     }
 
     internal static unsafe void SetForceReload(CFileDownload* f, int bForceReload) {
@@ -980,16 +925,14 @@ internal partial class Module1 {
     /// Always reports ready.
     /// </summary>
     internal static unsafe int IsTwainReady(CTwain* f) {
-        int h = 1;
-        return h;
+        return 1;
     }
 
     /// <summary>
     /// Always returns 0 for any image info.
     /// </summary>
     internal static unsafe int ShouldAcceptImage(CTwain* f, TW_IMAGEINFO* h) {
-        int o = 0;
-        return o;
+        return 0;
     }
 
     internal static unsafe void SetQuietScan(CTwain* f, int bQuietScan) {
@@ -997,13 +940,11 @@ internal partial class Module1 {
     }
 
     internal static unsafe short GetTwainState(CTwain* f) {
-        short h = *(short*)((nint)f + 372);
-        return h;
+        return *(short*)((nint)f + 372);
     }
 
     internal static unsafe int GetTwainValueA(CTwain* f) {
-        int h = *(int*)((nint)f + 44);
-        return h;
+        return *(int*)((nint)f + 44);
     }
 
     /// <summary>
@@ -1016,33 +957,27 @@ internal partial class Module1 {
         } else {
             h = 0;
         }
-        int o = h;
-        return o;
+        return h;
     }
 
     internal static unsafe int GetTwainValueB(CTwain* f) {
-        int h = *(int*)((nint)f + 392);
-        return h;
+        return *(int*)((nint)f + 392);
     }
 
     internal static unsafe int GetTwainValueC(CTwain* f) {
-        int h = *(int*)((nint)f + 404);
-        return h;
+        return *(int*)((nint)f + 404);
     }
 
     internal static unsafe int GetQuietScan(CTwain* f) {
-        int h = *(int*)((nint)f + 380);
-        return h;
+        return *(int*)((nint)f + 380);
     }
 
     internal static unsafe int GetTwainValueD(CTwain* f) {
-        int h = *(int*)((nint)f + 384);
-        return h;
+        return *(int*)((nint)f + 384);
     }
 
     internal static unsafe int GetTwainValueE(CTwain* f) {
-        int h = *(int*)((nint)f + 408);
-        return h;
+        return *(int*)((nint)f + 408);
     }
 
     internal static unsafe void ResetTwain(CTwain* f) {
@@ -1106,8 +1041,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe CXTPPropertyGridInplaceEdit* GetUpperCaseEdit(CCustomItemUpperCase* f) {
-        CXTPPropertyGridInplaceEdit* h = (CXTPPropertyGridInplaceEdit*)((nint)f + 224);
-        return h;
+        return (CXTPPropertyGridInplaceEdit*)((nint)f + 224);
     }
 
     internal static unsafe void* DeleteUpperCaseItem(CCustomItemUpperCase* f, uint h) {
@@ -1151,8 +1085,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe sbyte* GetKeyText(CEditKeyDlg* f) {
-        sbyte* h = ebv((ATL.fm*)((nint)f + 272));
-        return h;
+        return ebv((ATL.fm*)((nint)f + 272));
     }
 
     internal static unsafe void OnParamDialogEvent1(CParamDialog* f) {
@@ -1172,8 +1105,7 @@ internal partial class Module1 {
     }
 
     internal static unsafe int ParamSheetDefault(CParamSheet* f) {
-        int h = 1;
-        return h;
+        return 1;
     }
 
     internal static unsafe void OnParamPageEvent1(CParamPage* f) {
