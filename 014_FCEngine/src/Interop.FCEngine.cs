@@ -180,11 +180,10 @@ namespace FCEngine {
         }
         
         public void add_OnPageProgress(DIFCBatchEvents_OnPageProgressEventHandler a) {
-            object obj = this;
             // All add_ and remove_ methods lock the provider itself. Subscriptions to different
             // events are therefore serialized as well, since they share one list and one
             // connection point.
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 // m_ConnectionPoint is null before the first subscription and again after the last
                 // handler is removed. Either state leads back to Init.
@@ -205,13 +204,12 @@ namespace FCEngine {
                 sinkHelper.m_OnPageProgressDelegate = a;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void remove_OnPageProgress(DIFCBatchEvents_OnPageProgressEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 // The list is null before any subscription and after the last removal. Removing a
                 // handler that was never added does nothing in that state, and it also does
@@ -246,13 +244,12 @@ namespace FCEngine {
                     }
                 }
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void add_OnBatchProgress(DIFCBatchEvents_OnBatchProgressEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
                     this.Init();
@@ -264,13 +261,12 @@ namespace FCEngine {
                 sinkHelper.m_OnBatchProgressDelegate = a;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void remove_OnBatchProgress(DIFCBatchEvents_OnBatchProgressEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int count = this.m_aEventSinkHelpers.Count;
@@ -292,13 +288,12 @@ namespace FCEngine {
                     }
                 }
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void add_OnPageRectProcessed(DIFCBatchEvents_OnPageRectProcessedEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
                     this.Init();
@@ -310,13 +305,12 @@ namespace FCEngine {
                 sinkHelper.m_OnPageRectProcessedDelegate = a;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void remove_OnPageRectProcessed(DIFCBatchEvents_OnPageRectProcessedEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int count = this.m_aEventSinkHelpers.Count;
@@ -338,13 +332,12 @@ namespace FCEngine {
                     }
                 }
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void add_OnRecognizerTip(DIFCBatchEvents_OnRecognizerTipEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
                     this.Init();
@@ -356,13 +349,12 @@ namespace FCEngine {
                 sinkHelper.m_OnRecognizerTipDelegate = a;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void remove_OnRecognizerTip(DIFCBatchEvents_OnRecognizerTipEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int count = this.m_aEventSinkHelpers.Count;
@@ -384,13 +376,12 @@ namespace FCEngine {
                     }
                 }
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void add_OnProcessMessages(DIFCBatchEvents_OnProcessMessagesEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
                     this.Init();
@@ -402,13 +393,12 @@ namespace FCEngine {
                 sinkHelper.m_OnProcessMessagesDelegate = a;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void remove_OnProcessMessages(DIFCBatchEvents_OnProcessMessagesEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int count = this.m_aEventSinkHelpers.Count;
@@ -430,13 +420,12 @@ namespace FCEngine {
                     }
                 }
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void add_OnError(DIFCBatchEvents_OnErrorEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
                     this.Init();
@@ -448,13 +437,12 @@ namespace FCEngine {
                 sinkHelper.m_OnErrorDelegate = a;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void remove_OnError(DIFCBatchEvents_OnErrorEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int count = this.m_aEventSinkHelpers.Count;
@@ -476,13 +464,12 @@ namespace FCEngine {
                     }
                 }
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void add_OnWarning(DIFCBatchEvents_OnWarningEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
                     this.Init();
@@ -494,13 +481,12 @@ namespace FCEngine {
                 sinkHelper.m_OnWarningDelegate = a;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
         public void remove_OnWarning(DIFCBatchEvents_OnWarningEventHandler a) {
-            object obj = this;
-            Monitor.Enter(obj);
+            Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int count = this.m_aEventSinkHelpers.Count;
@@ -522,7 +508,7 @@ namespace FCEngine {
                     }
                 }
             } finally {
-                Monitor.Exit(obj);
+                Monitor.Exit(this);
             }
         }
         
