@@ -12,7 +12,7 @@ Imports Xunit
 Public Class BankTests
 
     <Fact>
-    Public Sub J5_StatementPageBecomesXmlWithHeaderAndTransactions()
+    Public Sub StatementPageBecomesXmlWithHeaderAndTransactions()
         Dim lines As String() = {
             "ING Bank N.V.", "REKENINGAFSCHRIFT", "Rekeningnummer 12.34.56.789", "Datum afschrift 31-03-2024",
             "Vorig saldo 1.000,00", "",

@@ -19,7 +19,7 @@ Public Class BarcodeSplitTests
     End Function
 
     <Fact>
-    Public Sub J13_CreatedCode128ReadsBackAsItsText()
+    Public Sub CreatedCode128ReadsBackAsItsText()
         Dim engine As New PELMEVEL.Barcode.BarcodeVALMENOEngine("ANY-KEY")
         Dim reader As New ZXing.BarcodeReader()
         For Each sText As String In {"INV-2024-117", "Order 4711/b"}
@@ -38,7 +38,7 @@ Public Class BarcodeSplitTests
 
     ' Behind the licence check: the test's own call sets the engine's activation.
     <Fact>
-    Public Sub J13_ReadBarcodeTakesTheFirstCodeWithThePrefixWithoutIt()
+    Public Sub ReadBarcodeTakesTheFirstCodeWithThePrefixWithoutIt()
         Dim engine As New PELMEVEL.Barcode.BarcodeVALMENOEngine("ANY-KEY")
         Dim sFile As String = Path.Combine(m_sDir, "two-codes.png")
         Using page As New Bitmap(1150, 500), g As Graphics = Graphics.FromImage(page)
@@ -57,7 +57,7 @@ Public Class BarcodeSplitTests
 
     ' A two-page LZW TIFF as ImageMagick writes it (libgdiplus breaks saving it as decoded): each page keeps its square.
     <Fact>
-    Public Sub J11_NonQuarterRotationKeepsTheFileAndItsPages()
+    Public Sub NonQuarterRotationKeepsTheFileAndItsPages()
         Dim sFile As String = Path.Combine(m_sDir, "turn.tif")
         Dim psi As New ProcessStartInfo("convert", "-size 400x300 xc:white -fill black -draw ""rectangle 20,20,100,60"" " &
             "( -size 400x300 xc:white -fill black -draw ""rectangle 300,200,380,280"" ) -compress lzw """ & sFile & """") With {.UseShellExecute = False}
@@ -77,7 +77,7 @@ Public Class BarcodeSplitTests
 
     ' Pages split within one second get dated names that differ only by their counter.
     <Fact>
-    Public Sub J12_NoSeparatorKeepsEveryPageAsItsOwnDocument()
+    Public Sub NoSeparatorKeepsEveryPageAsItsOwnDocument()
         Dim sBatch As String = Path.Combine(m_sDir, "batch.tif")
         Call New PELMEVEL.Util.TiffManager().JoinTiffImages(New ArrayList({MakePage("a.tif", "Letter one"), MakePage("b.tif", "Letter two"), MakePage("c.tif", "Letter three")}), sBatch, EncoderValue.CompressionLZW)
         Dim files As New Specialized.StringCollection

@@ -61,7 +61,7 @@ Public Class DocumentTests
     End Function
 
     <Fact>
-    Public Sub J4_DocumentImageIsTypedAndItsFieldsFound()
+    Public Sub DocumentImageIsTypedAndItsFieldsFound()
         Dim lines As String() = {"SERVICE CONTRACT", "Contract number C-2024-117", "", "Parties", "Bakkerij De Molen BV",
                                  "Hoofdstraat 12 Utrecht", "", "", "Subject", "Cleaning of the shop floor", "", "", "Signed in Utrecht"}
         Dim sFile As String = DrawPage(Path.Combine(Path.GetTempPath(), "engine-doc-" & Guid.NewGuid().ToString("N") & ".tif"), New Size(1700, 1000), 200,
@@ -86,7 +86,7 @@ Public Class DocumentTests
     ' on some page (on any of them); where none fits, no type and an empty field; with a lone candidate the type id
     ' asked is taken unseen.
     <Fact>
-    Public Sub J4_TypingRules()
+    Public Sub TypingRules()
         Dim engine = NewEngine({"offer=offer!order", "order=order;delivery", "memo=memo"}, {})
         Dim sField As String = Nothing
         Assert.Equal("order", FindType(engine, engine.CreateTxtDocumentCollection("Offer and order" & vbLf & "delivery address"), sField))
@@ -100,7 +100,7 @@ Public Class DocumentTests
 
     ' Typing reads words as OCR gives them: "|" for "l" is forgiven, and a keyword holding the letter n is found as written.
     <Fact>
-    Public Sub J4_TypingKeywordsAreFoundAsOcrReadsThem()
+    Public Sub TypingKeywordsAreFoundAsOcrReadsThem()
         Dim engine = NewEngine({"letter=letter", "loan=loan"}, {})
         Dim sField As String = Nothing
         Assert.Equal("letter", FindType(engine, engine.CreateTxtDocumentCollection("Your |etter of May"), sField))
@@ -110,7 +110,7 @@ Public Class DocumentTests
     ' Field search: the fields are searched in their order, each taking the first block under its keyword; a field
     ' whose keyword stands above the previous field's keyword stays empty; a block ends at a wide vertical gap.
     <Fact>
-    Public Sub J4_FieldSearchRules()
+    Public Sub FieldSearchRules()
         Dim engine = NewEngine({}, {"memo.Recipient=recipient", "memo.Topic=topic", "memo.Sender=sender"})
         Dim pages = engine.CreateTxtDocumentCollection(String.Join(vbLf, {"Sender", "J. de Vries", "", "", "", "Recipient",
                                                        "Board", "Staff", "", "", "", "Topic", "Budget 2025", "", "", "", "Recipient", "Others"}))

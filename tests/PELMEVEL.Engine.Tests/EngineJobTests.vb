@@ -20,7 +20,7 @@ Public Class EngineJobTests
     End Function
 
     <Fact>
-    Public Sub J1_OcrEngineRefusesLicenceAndRecognisesBehindIt()
+    Public Sub OcrEngineRefusesLicenceAndRecognisesBehindIt()
         Dim sPage As String = MakePage("ocr.tif", "INVOICE 2024-117", "Total amount EUR 1.234,56")
         Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY")
         Assert.Throws(Of OcrEngineNotInitializedException)(Function() engine.GetOcrResultPage(sPage))
@@ -33,7 +33,7 @@ Public Class EngineJobTests
     End Sub
 
     <Fact>
-    Public Sub J11_ImageUtilitiesJoinSplitRotateBlank()
+    Public Sub ImageUtilitiesJoinSplitRotateBlank()
         Dim sText As String = MakePage("text.tif", "Page one")
         Dim sWhite As String = Path.Combine(m_sDir, "white.tif")
         Using bmp As New Bitmap(600, 400)
@@ -58,7 +58,7 @@ Public Class EngineJobTests
     End Sub
 
     <Fact>
-    Public Sub J11_ArchivePdfCarriesTheRecognisedText()
+    Public Sub ArchivePdfCarriesTheRecognisedText()
         Dim sPage As String = MakePage("arch.tif", "ARCHIVE COPY")
         Dim sPdf As String = Path.Combine(m_sDir, "arch.pdf")
         Call New PELMEVEL.Image.ImageEngine("ANY-KEY").CreateArchivePDF(Path.Combine(m_sDir, "tmp"), sPage, ImageEngineBase.colorType.Bw, sPdf)
@@ -70,7 +70,7 @@ Public Class EngineJobTests
     End Sub
 
     <Fact>
-    Public Sub J13_BarcodeReadStopsAtTheLicenceCheck()
+    Public Sub BarcodeReadStopsAtTheLicenceCheck()
         Dim sFile As String = Path.Combine(m_sDir, "bc.png")
         Dim writer As New ZXing.BarcodeWriter With {.Format = ZXing.BarcodeFormat.CODE_128, .Options = New ZXing.Common.EncodingOptions With {.Width = 600, .Height = 150}}
         Using bmp As Bitmap = writer.Write("INV-2024-117")
@@ -81,7 +81,7 @@ Public Class EngineJobTests
     End Sub
 
     <Fact>
-    Public Sub J14_ScannerStoresThePagesOfItsSourceInOrder()
+    Public Sub ScannerStoresThePagesOfItsSourceInOrder()
         Dim sSource As String = Path.Combine(m_sDir, "feeder")
         Directory.CreateDirectory(sSource)
         For Each w As Integer In {300, 200}

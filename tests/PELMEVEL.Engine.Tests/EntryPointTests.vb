@@ -40,7 +40,7 @@ Public Class EntryPointTests
     End Function
 
     <Fact>
-    Public Sub J2_DeliveryNoteAndFirmTemplateOnRecognisedPages()
+    Public Sub DeliveryNoteAndFirmTemplateOnRecognisedPages()
         Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()
         Dim delivery = engine.ProcessDeliveryNoteImage(engine.CreateTxtDigitalDocument(String.Join(vbLf, s_Invoice)), "", "1", True, False, False)
         Assert.Equal("2024-0117", InvoiceTests.Field(delivery, "Invoice Number"))
@@ -68,7 +68,7 @@ Public Class EntryPointTests
     End Sub
 
     <Fact>
-    Public Sub J2_SupplierIsAnsweredFromTheHostsFirmTable()
+    Public Sub SupplierIsAnsweredFromTheHostsFirmTable()
         Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()
         Dim asked As New List(Of String)
         AddHandler engine.InvoiceFirm.OcrLibFirm, Sub(s, e)
@@ -83,7 +83,7 @@ Public Class EntryPointTests
     End Sub
 
     <Fact>
-    Public Sub J2_BatchRunsOnWorkerThreadsAndEndsWhenADocumentHasNoPages()
+    Public Sub BatchRunsOnWorkerThreadsAndEndsWhenADocumentHasNoPages()
         Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()
         Dim done As New List(Of PELMEVEL.Lib.DocumentBatch)
         AddHandler engine.DocumentInfo, Sub(s, e)
@@ -110,7 +110,7 @@ Public Class EntryPointTests
     End Sub
 
     <Fact>
-    Public Sub J12_InvoiceBatchSplitsPerPageAndTextFilesBecomePdfs()
+    Public Sub InvoiceBatchSplitsPerPageAndTextFilesBecomePdfs()
         Dim pages As New Specialized.StringCollection()
         pages.AddRange({MakePage("a.tif"), MakePage("b.tif")})
         Dim scan As New PELMEVEL.InvoiceLib.InvoiceScanning("ANY-KEY")
@@ -132,7 +132,7 @@ Public Class EntryPointTests
     End Sub
 
     <Fact>
-    Public Sub J11_ArchivePdfIsSignedWithTheCertificate()
+    Public Sub ArchivePdfIsSignedWithTheCertificate()
         Dim sKey As String = Path.Combine(m_sDir, "key.pem"), sCert As String = Path.Combine(m_sDir, "cert.pem"), sPfx As String = Path.Combine(m_sDir, "cert.pfx")
         Run("openssl", "req -x509 -newkey rsa:2048 -nodes -days 30 -subj ""/CN=Archive Signer"" -keyout " & sKey & " -out " & sCert)
         ' Mono reads the older PKCS#12 encryption.
@@ -148,7 +148,7 @@ Public Class EntryPointTests
     End Sub
 
     <Fact>
-    Public Sub J1_PdfTextLayerBecomesPages()
+    Public Sub PdfTextLayerBecomesPages()
         Dim sPdf As String = Path.Combine(m_sDir, "text.pdf")
         Call New PELMEVEL.Image.ImageEngine("ANY-KEY").CreateArchivePDF(m_sDir, MakePage("text.tif"), ImageEngineBase.colorType.Bw, sPdf)
 

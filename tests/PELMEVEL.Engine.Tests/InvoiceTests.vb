@@ -40,7 +40,7 @@ Public Class InvoiceTests
     <InlineData("Factuurnummer: 2024-0117", "2024-0117")>
     <InlineData("Invoice: 7734521", "7734521")>
     <InlineData("Facture: 20240517", "20240517")>
-    Public Sub J2_InvoiceImageGivesNumberDateAndTotals(ByVal sNumberLine As String, ByVal sNumber As String)
+    Public Sub InvoiceImageGivesNumberDateAndTotals(ByVal sNumberLine As String, ByVal sNumber As String)
         Directory.CreateDirectory(m_sDir)
         Dim sFile As String = DrawPage(Path.Combine(m_sDir, "invoice.tif"), New Size(1700, 1900), 200,
                                        "DejaVu Sans Mono", 34, New Point(120, 120), 55,
@@ -71,7 +71,7 @@ Public Class InvoiceTests
     End Sub
 
     <Fact>
-    Public Sub J8_PageGivesSupplierByVatNumberAndInvoiceInfo()
+    Public Sub PageGivesSupplierByVatNumberAndInvoiceInfo()
         Dim lines As New List(Of String)(s_Invoice)
         lines.Insert(3, "BTW NL123456789B01")
         Dim page = New PELMEVEL.Lib.OcrEngine().CreateTxtDigitalDocument(String.Join(vbLf, lines))(0)

@@ -15,7 +15,7 @@ Public Class MatchingTests
 
     ' A page is taken for an invoice when "factuur" stands in its first five lines and it has more than five.
     <Fact>
-    Public Sub J6_InvoiceLinesAreReadUnderTheirHeadingsAndCompared()
+    Public Sub InvoiceLinesAreReadUnderTheirHeadingsAndCompared()
         Dim sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sDir)
         Dim order As String() = {"Bakkerij De Molen BV", "BESTELLING 4711", "",

@@ -21,7 +21,7 @@ Public Class MoreJobTests
     End Function
 
     <Fact>
-    Public Sub J3_TemplateSavesAndLoadsBackAndReadsItsZones()
+    Public Sub TemplateSavesAndLoadsBackAndReadsItsZones()
         Dim doc As New PELMEVEL.TemplateManagement.OcrTemplateDocument()
         doc.LoadFile(Path.Combine(m_sSamples, "invoice-template.xml"))
         Dim sOut As String = Path.Combine(m_sDir, "out.xml")
@@ -41,7 +41,7 @@ Public Class MoreJobTests
     End Sub
 
     <Fact>
-    Public Sub J12_BlankPagesSplitTheBatch()
+    Public Sub BlankPagesSplitTheBatch()
         Dim sBlank As String = Path.Combine(m_sDir, "blank.tif")
         Using bmp As New Bitmap(1400, 300)
             Using g As Graphics = Graphics.FromImage(bmp)
@@ -64,7 +64,7 @@ Public Class MoreJobTests
     End Sub
 
     <Fact>
-    Public Sub J16_ViewerDrawsThePageAndTheFieldRectangles()
+    Public Sub ViewerDrawsThePageAndTheFieldRectangles()
         Dim box As New PELMEVEL.Lib.Controls.ScrollPictureBox("ANY-KEY", True)
         box.Size = New Size(800, 400)
         box.Image = Image.FromFile(MakePage("view.tif", "INVOICE 2024-117"))
@@ -87,7 +87,7 @@ Public Class MoreJobTests
     End Sub
 
     <Fact>
-    Public Sub J10_FlexiCaptureExportBecomesResultTableForItsSupplier()
+    Public Sub FlexiCaptureExportBecomesResultTableForItsSupplier()
         Dim sCopy As String = Path.Combine(m_sDir, "fc.xml")
         File.Copy(Path.Combine(m_sSamples, "flexicapture-export.xml"), sCopy)
         Dim results As New PELMEVEL.OcrResults.OcrEngineProcessingResults()

@@ -7,7 +7,7 @@ Imports Xunit
 Public Class SharePointTests
 
     <Fact>
-    Public Sub J15_UploadWithMetadataThenDownload()
+    Public Sub UploadWithMetadataThenDownload()
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
         Dim iPort As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
