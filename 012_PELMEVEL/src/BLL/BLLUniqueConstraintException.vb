@@ -10,14 +10,4 @@ Namespace BLL
         End Sub
     End Class
 
-    ''' <summary>
-    ''' Carries only a message, with no inner exception.
-    ''' </summary>
-    Public Class BLLArgumentWarning
-        Inherits BLLException
-        Public Sub New(ByVal message As String)
-            MyBase.New(message)
-        End Sub
-    End Class
-
 End Namespace
