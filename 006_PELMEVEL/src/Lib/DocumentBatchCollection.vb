@@ -37,7 +37,7 @@ Namespace [Lib]
         Return CType(m_Objects(index), DocumentBatch)
       End Get
       Set(ByVal Value As DocumentBatch)
-        m_Objects(index) = CType(Value, DocumentBatch)
+        m_Objects(index) = Value
       End Set
     End Property
 
@@ -52,7 +52,7 @@ Namespace [Lib]
     End Sub
 
     Public Sub Insert(ByVal index As Integer, ByVal value As DocumentBatch)
-      m_Objects.Insert(index, CType(value, DocumentBatch))
+      m_Objects.Insert(index, value)
     End Sub
 
 
@@ -107,7 +107,7 @@ Namespace [Lib]
     ''' gives -1.
     ''' </summary>
     Friend Function IndexOf(ByVal value As DocumentBatch) As Integer
-      Return m_Objects.IndexOf(CType(value, DocumentBatch))
+      Return m_Objects.IndexOf(value)
     End Function
 
     ''' <summary>
@@ -125,7 +125,7 @@ Namespace [Lib]
     ''' </summary>
     Public Function Add(ByVal value As DocumentBatch) As Integer
       If (Not Contains(value)) Then
-        Return m_Objects.Add(CType(value, DocumentBatch))
+        Return m_Objects.Add(value)
       Else
         Return -1
       End If

@@ -107,7 +107,7 @@ Namespace TemplateManagement
         Return CType(m_Objects(index), OcrTemplateField)
       End Get
       Set(ByVal Value As OcrTemplateField)
-        m_Objects(index) = CType(Value, OcrTemplateField)
+        m_Objects(index) = Value
       End Set
     End Property
 
@@ -122,7 +122,7 @@ Namespace TemplateManagement
     End Sub
 
     Public Sub Insert(ByVal index As Integer, ByVal value As OcrTemplateField)
-      m_Objects.Insert(index, CType(value, OcrTemplateField))
+      m_Objects.Insert(index, value)
     End Sub
 
     Private Sub System_Collections_IList_Remove(ByVal value As Object) Implements _
@@ -134,7 +134,7 @@ Namespace TemplateManagement
     ''' Removes only the first occurrence. If the value is absent, nothing happens.
     ''' </summary>
     Public Sub Remove(ByVal value As OcrTemplateField)
-      m_Objects.Remove(CType(value, OcrTemplateField))
+      m_Objects.Remove(value)
     End Sub
 
 
@@ -144,7 +144,7 @@ Namespace TemplateManagement
     End Function
 
     Public Function Contains(ByVal value As OcrTemplateField) As Boolean
-      Return m_Objects.Contains(CType(value, OcrTemplateField))
+      Return m_Objects.Contains(value)
     End Function
 
     Public Sub Clear() Implements _
@@ -158,7 +158,7 @@ Namespace TemplateManagement
     End Function
 
     Public Function IndexOf(ByVal value As OcrTemplateField) As Integer
-      Return m_Objects.IndexOf(CType(value, OcrTemplateField))
+      Return m_Objects.IndexOf(value)
     End Function
 
     Private Function System_Collections_IList_Add(ByVal value As Object) As Integer Implements _
@@ -167,7 +167,7 @@ Namespace TemplateManagement
     End Function
 
     Public Function Add(ByVal value As OcrTemplateField) As Integer
-      Return m_Objects.Add(CType(value, OcrTemplateField))
+      Return m_Objects.Add(value)
     End Function
 
     Public ReadOnly Property IsFixedSize() As Boolean Implements _
@@ -294,7 +294,7 @@ Namespace TemplateManagement
         Return CType(m_Objects(index), OcrTemplateObject)
       End Get
       Set(ByVal Value As OcrTemplateObject)
-        m_Objects(index) = CType(Value, OcrTemplateObject)
+        m_Objects(index) = Value
       End Set
     End Property
 
@@ -309,7 +309,7 @@ Namespace TemplateManagement
     End Sub
 
     Public Sub Insert(ByVal index As Integer, ByVal value As OcrTemplateObject)
-      m_Objects.Insert(index, CType(value, OcrTemplateObject))
+      m_Objects.Insert(index, value)
     End Sub
 
     Private Sub System_Collections_IList_Remove(ByVal value As Object) Implements _
@@ -318,7 +318,7 @@ Namespace TemplateManagement
     End Sub
 
     Public Sub Remove(ByVal value As OcrTemplateObject)
-      m_Objects.Remove(CType(value, OcrTemplateObject))
+      m_Objects.Remove(value)
     End Sub
 
 
@@ -328,7 +328,7 @@ Namespace TemplateManagement
     End Function
 
     Public Function Contains(ByVal value As OcrTemplateObject) As Boolean
-      Return m_Objects.Contains(CType(value, OcrTemplateObject))
+      Return m_Objects.Contains(value)
     End Function
 
     Public Sub Clear() Implements _
@@ -342,7 +342,7 @@ Namespace TemplateManagement
     End Function
 
     Public Function IndexOf(ByVal value As OcrTemplateObject) As Integer
-      Return m_Objects.IndexOf(CType(value, OcrTemplateObject))
+      Return m_Objects.IndexOf(value)
     End Function
 
     Private Function System_Collections_IList_Add(ByVal value As Object) As Integer Implements _
@@ -351,7 +351,7 @@ Namespace TemplateManagement
     End Function
 
     Public Function Add(ByVal value As OcrTemplateObject) As Integer
-      Return m_Objects.Add(CType(value, OcrTemplateObject))
+      Return m_Objects.Add(value)
     End Function
 
     Public ReadOnly Property IsFixedSize() As Boolean Implements _

@@ -36,7 +36,7 @@ Namespace BLL
                 Return CType(List(index), BOBase)
             End Get
             Set(ByVal value As BOBase)
-                List(index) = CType(value, BOBase)
+                List(index) = value
             End Set
         End Property
 

@@ -66,7 +66,7 @@ Namespace TrainerLib
                 Return CType(m_Objects(index), TrainerObject)
             End Get
             Set(ByVal Value As TrainerObject)
-                m_Objects(index) = CType(Value, TrainerObject)
+                m_Objects(index) = Value
             End Set
         End Property
         
@@ -79,7 +79,7 @@ Namespace TrainerLib
         End Sub
         
         Public Sub Insert(ByVal index As Integer, ByVal value As TrainerObject)
-            m_Objects.Insert(index, CType(value, TrainerObject))
+            m_Objects.Insert(index, value)
         End Sub
         
         Private Sub RemoveListItem(ByVal value As Object) Implements System.Collections.IList.Remove
@@ -87,7 +87,7 @@ Namespace TrainerLib
         End Sub
         
         Public Sub Remove(ByVal value As TrainerObject)
-            m_Objects.Remove(CType(value, TrainerObject))
+            m_Objects.Remove(value)
         End Sub
         
         Private Function ContainsListItem(ByVal value As Object) As Boolean Implements System.Collections.IList.Contains
@@ -129,7 +129,7 @@ Namespace TrainerLib
         Public Function Add(ByVal value As TrainerObject) As Integer
             Dim ret As Integer = Me.GetObjectIndex(value.Name)
             If (ret = -1) Then
-                ret = m_Objects.Add(CType(value, TrainerObject))
+                ret = m_Objects.Add(value)
             End If
             Return ret
         End Function

@@ -27,7 +27,7 @@ Public Class OcrEngineResultTableCollection
             Return CType(m_Objects(index), OcrEngineResultTable)
         End Get
         Set(ByVal value As OcrEngineResultTable)
-            m_Objects(index) = CType(value, OcrEngineResultTable)
+            m_Objects(index) = value
         End Set
     End Property
     Public Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
@@ -37,7 +37,7 @@ Public Class OcrEngineResultTableCollection
         m_Objects.Insert(index, value)
     End Sub
     Public Sub Insert(ByVal index As Integer, ByVal value As OcrEngineResultTable)
-        m_Objects.Insert(index, CType(value, OcrEngineResultTable))
+        m_Objects.Insert(index, value)
     End Sub
     Private Sub Remove(ByVal value As Object) Implements System.Collections.IList.Remove
         m_Objects.Remove(value)
@@ -46,13 +46,13 @@ Public Class OcrEngineResultTableCollection
     ''' Removes the first element equal to value by Equals. There is no effect when value is absent.
     ''' </summary>
     Public Sub Remove(ByVal value As OcrEngineResultTable)
-        m_Objects.Remove(CType(value, OcrEngineResultTable))
+        m_Objects.Remove(value)
     End Sub
     Private Function Contains(ByVal value As Object) As Boolean Implements System.Collections.IList.Contains
         Return m_Objects.Contains(value)
     End Function
     Public Function Contains(ByVal value As OcrEngineResultTable) As Boolean
-        Return m_Objects.Contains(CType(value, OcrEngineResultTable))
+        Return m_Objects.Contains(value)
     End Function
     Public Sub Clear() Implements System.Collections.IList.Clear
         m_Objects.Clear()
@@ -61,7 +61,7 @@ Public Class OcrEngineResultTableCollection
         Return m_Objects.IndexOf(value)
     End Function
     Public Function IndexOf(ByVal value As OcrEngineResultTable) As Integer
-        Return m_Objects.IndexOf(CType(value, OcrEngineResultTable))
+        Return m_Objects.IndexOf(value)
     End Function
     Private Function Add(ByVal value As Object) As Integer Implements System.Collections.IList.Add
         Return m_Objects.Add(value)
@@ -70,7 +70,7 @@ Public Class OcrEngineResultTableCollection
     ''' Returns the index of the appended table. There is no check for duplicates or Nothing.
     ''' </summary>
     Public Function Add(ByVal value As OcrEngineResultTable) As Integer
-        Return m_Objects.Add(CType(value, OcrEngineResultTable))
+        Return m_Objects.Add(value)
     End Function
     Public ReadOnly Property IsFixedSize() As Boolean Implements System.Collections.IList.IsFixedSize
         Get

@@ -60,7 +60,7 @@ Public Class OcrEngineResultTableRowCollection
             Return CType(m_Objects(index), OcrEngineResultTableRow)
         End Get
         Set(ByVal value As OcrEngineResultTableRow)
-            m_Objects(index) = CType(value, OcrEngineResultTableRow)
+            m_Objects(index) = value
         End Set
     End Property
     Public Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
@@ -70,19 +70,19 @@ Public Class OcrEngineResultTableRowCollection
         m_Objects.Insert(index, value)
     End Sub
     Public Sub Insert(ByVal index As Integer, ByVal value As OcrEngineResultTableRow)
-        m_Objects.Insert(index, CType(value, OcrEngineResultTableRow))
+        m_Objects.Insert(index, value)
     End Sub
     Private Sub Remove(ByVal value As Object) Implements System.Collections.IList.Remove
         m_Objects.Remove(value)
     End Sub
     Public Sub Remove(ByVal value As OcrEngineResultTableRow)
-        m_Objects.Remove(CType(value, OcrEngineResultTableRow))
+        m_Objects.Remove(value)
     End Sub
     Private Function Contains(ByVal value As Object) As Boolean Implements System.Collections.IList.Contains
         Return m_Objects.Contains(value)
     End Function
     Public Function Contains(ByVal value As OcrEngineResultTableRow) As Boolean
-        Return m_Objects.Contains(CType(value, OcrEngineResultTableRow))
+        Return m_Objects.Contains(value)
     End Function
     Public Sub Clear() Implements System.Collections.IList.Clear
         m_Objects.Clear()
@@ -91,7 +91,7 @@ Public Class OcrEngineResultTableRowCollection
         Return m_Objects.IndexOf(value)
     End Function
     Public Function IndexOf(ByVal value As OcrEngineResultTableRow) As Integer
-        Return m_Objects.IndexOf(CType(value, OcrEngineResultTableRow))
+        Return m_Objects.IndexOf(value)
     End Function
     Private Function Add(ByVal value As Object) As Integer Implements System.Collections.IList.Add
         Return m_Objects.Add(value)
@@ -99,7 +99,7 @@ Public Class OcrEngineResultTableRowCollection
     Public Function Add(ByVal value As OcrEngineResultTableRow) As Integer
         ' Returns the index of the new row. The row's Number is not checked against the existing
         ' rows.
-        Return m_Objects.Add(CType(value, OcrEngineResultTableRow))
+        Return m_Objects.Add(value)
     End Function
     Public ReadOnly Property IsFixedSize() As Boolean Implements System.Collections.IList.IsFixedSize
         Get

@@ -31,7 +31,7 @@ Public Class OcrTemplateObjectCollection
             Return CType(m_Objects(index), OcrTemplateObject)
         End Get
         Set(ByVal value As OcrTemplateObject)
-            m_Objects(index) = CType(value, OcrTemplateObject)
+            m_Objects(index) = value
         End Set
     End Property
     Public Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
@@ -41,7 +41,7 @@ Public Class OcrTemplateObjectCollection
         m_Objects.Insert(index, value)
     End Sub
     Public Sub Insert(ByVal index As Integer, ByVal value As OcrTemplateObject)
-        m_Objects.Insert(index, CType(value, OcrTemplateObject))
+        m_Objects.Insert(index, value)
     End Sub
     Private Sub Remove(ByVal value As Object) Implements System.Collections.IList.Remove
         m_Objects.Remove(value)
@@ -51,13 +51,13 @@ Public Class OcrTemplateObjectCollection
     ''' absent.
     ''' </summary>
     Public Sub Remove(ByVal value As OcrTemplateObject)
-        m_Objects.Remove(CType(value, OcrTemplateObject))
+        m_Objects.Remove(value)
     End Sub
     Private Function Contains(ByVal value As Object) As Boolean Implements System.Collections.IList.Contains
         Return m_Objects.Contains(value)
     End Function
     Public Function Contains(ByVal value As OcrTemplateObject) As Boolean
-        Return m_Objects.Contains(CType(value, OcrTemplateObject))
+        Return m_Objects.Contains(value)
     End Function
     Public Sub Clear() Implements System.Collections.IList.Clear
         m_Objects.Clear()
@@ -66,7 +66,7 @@ Public Class OcrTemplateObjectCollection
         Return m_Objects.IndexOf(value)
     End Function
     Public Function IndexOf(ByVal value As OcrTemplateObject) As Integer
-        Return m_Objects.IndexOf(CType(value, OcrTemplateObject))
+        Return m_Objects.IndexOf(value)
     End Function
     Private Function Add(ByVal value As Object) As Integer Implements System.Collections.IList.Add
         Return m_Objects.Add(value)
@@ -75,7 +75,7 @@ Public Class OcrTemplateObjectCollection
     ''' Returns the zero-based index of the new item. Nothing and duplicates are stored as given.
     ''' </summary>
     Public Function Add(ByVal value As OcrTemplateObject) As Integer
-        Return m_Objects.Add(CType(value, OcrTemplateObject))
+        Return m_Objects.Add(value)
     End Function
     Public ReadOnly Property IsFixedSize() As Boolean Implements System.Collections.IList.IsFixedSize
         Get

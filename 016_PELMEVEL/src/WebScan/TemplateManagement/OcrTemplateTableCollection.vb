@@ -27,7 +27,7 @@ Public Class OcrTemplateTableCollection
             Return CType(m_Objects(index), OcrTemplateTable)
         End Get
         Set(ByVal value As OcrTemplateTable)
-            m_Objects(index) = CType(value, OcrTemplateTable)
+            m_Objects(index) = value
         End Set
     End Property
     Public Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
@@ -41,7 +41,7 @@ Public Class OcrTemplateTableCollection
     ''' ArgumentOutOfRangeException.
     ''' </summary>
     Public Sub Insert(ByVal index As Integer, ByVal value As OcrTemplateTable)
-        m_Objects.Insert(index, CType(value, OcrTemplateTable))
+        m_Objects.Insert(index, value)
     End Sub
     Private Sub Remove(ByVal value As Object) Implements System.Collections.IList.Remove
         m_Objects.Remove(value)
@@ -50,13 +50,13 @@ Public Class OcrTemplateTableCollection
     ''' Removes the first element equal by Equals. Absent values are ignored.
     ''' </summary>
     Public Sub Remove(ByVal value As OcrTemplateTable)
-        m_Objects.Remove(CType(value, OcrTemplateTable))
+        m_Objects.Remove(value)
     End Sub
     Private Function Contains(ByVal value As Object) As Boolean Implements System.Collections.IList.Contains
         Return m_Objects.Contains(value)
     End Function
     Public Function Contains(ByVal value As OcrTemplateTable) As Boolean
-        Return m_Objects.Contains(CType(value, OcrTemplateTable))
+        Return m_Objects.Contains(value)
     End Function
     Public Sub Clear() Implements System.Collections.IList.Clear
         m_Objects.Clear()
@@ -65,7 +65,7 @@ Public Class OcrTemplateTableCollection
         Return m_Objects.IndexOf(value)
     End Function
     Public Function IndexOf(ByVal value As OcrTemplateTable) As Integer
-        Return m_Objects.IndexOf(CType(value, OcrTemplateTable))
+        Return m_Objects.IndexOf(value)
     End Function
     Private Function Add(ByVal value As Object) As Integer Implements System.Collections.IList.Add
         Return m_Objects.Add(value)
@@ -74,7 +74,7 @@ Public Class OcrTemplateTableCollection
     ''' Returns the index of the appended table. Duplicates and Nothing are not rejected.
     ''' </summary>
     Public Function Add(ByVal value As OcrTemplateTable) As Integer
-        Return m_Objects.Add(CType(value, OcrTemplateTable))
+        Return m_Objects.Add(value)
     End Function
     Public ReadOnly Property IsFixedSize() As Boolean Implements System.Collections.IList.IsFixedSize
         Get

@@ -856,7 +856,7 @@ Public MustInherit Class DrawingObject
         ' 10-wide area at X=0 contains x=9 but not x=10. A hit on an object without an id returns
         ' an empty or Nothing string.
         If m_Rectangle.Contains(pt.X, pt.Y) Then
-            Return CStr(m_strObjectId)
+            Return m_strObjectId
         Else
             Return String.Empty
         End If
@@ -864,7 +864,7 @@ Public MustInherit Class DrawingObject
 
     Public Function ContainsPoint(ByVal x As Integer, ByVal y As Integer) As String
         If m_Rectangle.Contains(x, y) Then
-            Return CStr(m_strObjectId)
+            Return m_strObjectId
         Else
             Return String.Empty
         End If

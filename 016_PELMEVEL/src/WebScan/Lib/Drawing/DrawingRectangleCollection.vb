@@ -158,7 +158,7 @@ Namespace WebScan.Lib.Drawing
                 Return m_Objects(index)
             End Get
             Set(ByVal Value As Object)
-                m_Objects(index) = CObj(Value)
+                m_Objects(index) = Value
             End Set
         End Property
 
@@ -176,7 +176,7 @@ Namespace WebScan.Lib.Drawing
         End Sub
 
         Private Sub IList_Insert(ByVal index As Integer, ByVal value As Object) Implements System.Collections.IList.Insert
-            m_Objects.Insert(index, CObj(value))
+            m_Objects.Insert(index, value)
         End Sub
 
         Public Sub Insert(ByVal index As Integer, ByVal value As DrawingObject)
@@ -184,7 +184,7 @@ Namespace WebScan.Lib.Drawing
         End Sub
 
         Private Sub IList_Remove(ByVal value As Object) Implements System.Collections.IList.Remove
-            m_Objects.Remove(CObj(value))
+            m_Objects.Remove(value)
         End Sub
 
         Public Sub Remove(ByVal value As DrawingObject)
@@ -192,7 +192,7 @@ Namespace WebScan.Lib.Drawing
         End Sub
 
         Private Function IList_Contains(ByVal value As Object) As Boolean Implements System.Collections.IList.Contains
-            Return m_Objects.Contains(CObj(value))
+            Return m_Objects.Contains(value)
         End Function
 
         Public Function Contains(ByVal value As DrawingObject) As Boolean
@@ -206,20 +206,20 @@ Namespace WebScan.Lib.Drawing
         End Sub
 
         Private Function IList_IndexOf(ByVal value As Object) As Integer Implements System.Collections.IList.IndexOf
-            Return m_Objects.IndexOf(CObj(value))
+            Return m_Objects.IndexOf(value)
         End Function
 
         Public Function IndexOf(ByVal value As DrawingObject) As Integer
-            Return FindIndex(CStr(value.ObjectId))
+            Return FindIndex(value.ObjectId)
         End Function
 
         Private Function IList_Add(ByVal value As Object) As Integer Implements System.Collections.IList.Add
             ' Bypasses the duplicate-id test done by the typed Add.
-            Return m_Objects.Add(CObj(value))
+            Return m_Objects.Add(value)
         End Function
 
         Public Function Add(ByVal value As DrawingObject) As Integer
-            Dim i As Integer = FindIndex(CStr(value.ObjectId))
+            Dim i As Integer = FindIndex(value.ObjectId)
             ' With AllowDuplicates set, an object whose id is already present is appended again.
             ' Find and FindIndex then only ever return the first one.
             If (-1 = i) OrElse AllowDuplicates Then
