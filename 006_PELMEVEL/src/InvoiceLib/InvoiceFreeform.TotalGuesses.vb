@@ -170,7 +170,7 @@ Partial Friend Class InvoiceFreeform
                                                     ' found at its position. For example, 5.00 on 200.00
                                                     ' is 2.50%. Math.Abs lets a negative difference
                                                     ' count as well.
-                                                    bWasFound = iPerFound > 0 AndAlso iPerFound <= 5
+                                                    bWasFound = iPerFound > 0 AndAlso iPerFound <= MAX_DISCOUNT
                                                     If bWasFound Then bWasFound = obFldMgr.HasKeyword(oGlobals, obPages(iPageNumber), rFoundRectangle, ConstsInvoice.TotalDiscountHasKeyWords)
 
                                                     If bWasFound Then
@@ -186,7 +186,7 @@ Partial Friend Class InvoiceFreeform
                                                         ' against the same 0 to 5 range again before the
                                                         ' field is added.
                                                         Dim iPerc2 As Decimal = Math.Round(iTotalDiscount / iTotalWithoutVAT * 100, 1, MidpointRounding.AwayFromZero)
-                                                        If iPerc2 > 0 AndAlso iPerc2 <= 5 Then
+                                                        If iPerc2 > 0 AndAlso iPerc2 <= MAX_DISCOUNT Then
                                                             obFldMgr.AddResultField(ConstsInvoice.DiscPerc, iPageNumber, OcrResults.OcrEngineResultFieldDataType.Amount, iDiscount.ToString, rFoundRectangle, iConfidence, obResults)
                                                         End If
                                                     Else
@@ -650,7 +650,7 @@ Partial Friend Class InvoiceFreeform
                                         ' The discount must be above 0% and at most 5% of the net.
                                         ' For example, 11.33 on 400.00 is 2.83%. It also needs a
                                         ' discount keyword at the line item's position.
-                                        Dim bFound As Boolean = iPercFound > 0 AndAlso iPercFound <= 5
+                                        Dim bFound As Boolean = iPercFound > 0 AndAlso iPercFound <= MAX_DISCOUNT
                                         If bFound Then bFound = obFldMgr.HasKeyword(oGlobals, obPages(iPageLoop), obFld.Rectangle, ConstsInvoice.TotalDiscountHasKeyWords)
 
                                         Dim iTotal As Decimal = iExclTot + Math.Abs(iLinItem)
