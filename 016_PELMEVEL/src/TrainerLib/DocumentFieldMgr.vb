@@ -10,7 +10,7 @@ Namespace TrainerLib
     Public Class DocumentFieldMgr
 #Region "Document Contractor Header Fields Declarations"
         ''' <summary>
-        ''' Each header array holds 13 entries, aligned by index. objFieldCount must equal that
+        ''' Each header array holds 13 entries, aligned by index. _fieldCount must equal that
         ''' length, or building the fields throws or skips entries.
         ''' </summary>
         Friend Shared DocumentDisplayNames() As String = {"", "", "", "", "", "", "", "", "", "", "", "", ""}
@@ -48,7 +48,7 @@ Namespace TrainerLib
 
 #Region "Document Contractor Table Fields Config"
         ''' <summary>
-        ''' Each table column array holds 5 entries, matching TableColMapIdx.
+        ''' Each table column array holds 5 entries, matching _tableColumnCount.
         ''' </summary>
         Friend Shared DocumentTableColumnDisplayNames() As String = {"", "", "", "", ""}
         Friend Shared DocumentTableColumnNames() As String = {"", "", "", "", ""}
@@ -83,8 +83,8 @@ Namespace TrainerLib
         ''' These counts are not recomputed from the arrays and must be kept equal to their lengths
         ''' by hand.
         ''' </summary>
-        Private objFieldCount As Integer = 13
-        Private TableColMapIdx As Integer = 5
+        Private _fieldCount As Integer = 13
+        Private _tableColumnCount As Integer = 5
 #End Region
 
 #Region "Document Contractor Constructors"
@@ -119,7 +119,7 @@ Namespace TrainerLib
             Dim fld As TrainerField
             ' Each instance builds its own TrainerField objects from the shared arrays, so no
             ' field object is shared between instances.
-            For x As Integer = 0 To objFieldCount - 1
+            For x As Integer = 0 To _fieldCount - 1
                 fld = New TrainerField()
                 fld.ID = DocumentFieldNames(x)
                 fld.DisplayName = DocumentDisplayNames(x)
@@ -137,7 +137,7 @@ Namespace TrainerLib
             Next x
 
             _table = New TrainerTable()
-            For x As Integer = 0 To TableColMapIdx - 1
+            For x As Integer = 0 To _tableColumnCount - 1
                 Dim tableCol As TrainerColumn = New TrainerColumn()
                 tableCol.ID = DocumentTableColumnNames(x)
                 tableCol.DisplayName = DocumentTableColumnDisplayNames(x)
@@ -156,7 +156,7 @@ Namespace TrainerLib
 
         Friend ReadOnly Property DocumentFieldCount() As Integer
             Get
-                Return objFieldCount
+                Return _fieldCount
             End Get
         End Property
 

@@ -64,12 +64,12 @@ Namespace TrainerLib
         ''' Initialize replaces this with the number of loaded field rows. The initial value is seen
         ''' only before that.
         ''' </summary>
-        Private objFieldCount As Integer = 31
+        Private _fieldCount As Integer = 31
         ''' <summary>
         ''' Initialize replaces this with the loaded table column count, which then bounds the
         ''' column loop.
         ''' </summary>
-        Private TableColMapIdx As Integer = 7
+        Private _tableColumnCount As Integer = 7
 #End Region
 
 #Region "Invoice Contractor Constructors"
@@ -92,7 +92,7 @@ Namespace TrainerLib
             _headerTable = TemplateFieldConstants.INVOICE_HEADER_TABLE
             _lineTable = TemplateFieldConstants.INVOICE_LINE_TABLE
             _InvoiceImageFieldDisplayName = TemplateFieldConstants.INVOICE_IMAGE_FIELD_DISPLAY_NAME
-            objFieldCount = vwFields.Count
+            _fieldCount = vwFields.Count
 
             ' With zero rows, ReDim to -1 gives empty arrays and the loops below do nothing.
             ReDim InvoiceDisplayNames(vwFields.Count - 1)
@@ -139,7 +139,7 @@ Namespace TrainerLib
             Next x
 
             Dim vwTableColumns As New DataView(PELMEVEL.WebScan.Lib.OcrFieldMgr.TemplateTableColumnDS, "", Nothing, DataViewRowState.CurrentRows)
-            TableColMapIdx = vwTableColumns.Count
+            _tableColumnCount = vwTableColumns.Count
             ReDim InvoiceTableColumnDisplayNames(vwTableColumns.Count - 1)
             ReDim InvoiceTableColumnNames(vwTableColumns.Count - 1)
             ReDim InvoiceTableDbColumnFieldNames(vwTableColumns.Count - 1)
@@ -193,9 +193,9 @@ Namespace TrainerLib
 
             TrainerFields = New TrainerFieldCollection()
             Dim fld As TrainerField
-            ' objFieldCount now equals the array length, so each loaded field gets one
+            ' _fieldCount now equals the array length, so each loaded field gets one
             ' TrainerField, in the same order.
-            For x As Integer = 0 To objFieldCount - 1
+            For x As Integer = 0 To _fieldCount - 1
                 fld = New TrainerField()
                 fld.ID = InvoiceFieldNames(x)
                 fld.DisplayName = InvoiceDisplayNames(x)
@@ -214,7 +214,7 @@ Namespace TrainerLib
 
             ' One TrainerColumn is added per loaded table column, in the order of the view.
             _table = New TrainerTable()
-            For x As Integer = 0 To TableColMapIdx - 1
+            For x As Integer = 0 To _tableColumnCount - 1
                 Dim tableCol As TrainerColumn = New TrainerColumn()
                 tableCol.ID = InvoiceTableColumnNames(x)
                 tableCol.DisplayName = InvoiceTableColumnDisplayNames(x)
@@ -253,7 +253,7 @@ Namespace TrainerLib
         ''' </summary>
         Friend ReadOnly Property InvoiceFieldCount() As Integer
             Get
-                Return objFieldCount
+                Return _fieldCount
             End Get
         End Property
 
