@@ -347,7 +347,7 @@ Namespace [Lib].Drawing
             ' earlier slots already written.
             For Each vObj As DrawingObject In Me.m_Objects
                 ' Set the value
-                array.SetValue(CType(vObj, Object), nIdx)
+                array.SetValue(vObj, nIdx)
                 nIdx += 1
             Next vObj
         End Sub

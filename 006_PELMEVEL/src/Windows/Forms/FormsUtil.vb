@@ -162,8 +162,8 @@ Public Class FormsUtil
                         ' Yes/No fields become checkboxes only for MySqlCrud, which compares
                         ' against the strings "true" and "false".
                         If (TypeOf manager.MetaObject.Crud Is PELMEVEL.DAL.MySqlCrud) Then
-                            oGridExColumn.CheckBoxFalseValue = CType("false", String)
-                            oGridExColumn.CheckBoxTrueValue = CType("true", String)
+                            oGridExColumn.CheckBoxFalseValue = "false"
+                            oGridExColumn.CheckBoxTrueValue = "true"
                             oGridExColumn.ColumnType = ColumnType.CheckBox
                         End If
                     End If

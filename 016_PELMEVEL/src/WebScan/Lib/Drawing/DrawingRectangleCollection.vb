@@ -223,7 +223,7 @@ Namespace WebScan.Lib.Drawing
             ' With AllowDuplicates set, an object whose id is already present is appended again.
             ' Find and FindIndex then only ever return the first one.
             If (-1 = i) OrElse AllowDuplicates Then
-                Return m_Objects.Add(CObj(value))
+                Return m_Objects.Add(value)
             Else
                 Return i
             End If
