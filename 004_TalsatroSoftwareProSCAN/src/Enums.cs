@@ -1,6 +1,6 @@
-// Enumerations the part uses and does not hold, written from their uses. Values that reach the
-// database or a combo's ValueMember keep the numbers the code writes (JrnlType 1 = sales, 2 = purchases;
-// JrnlSubType 1 = invoice; SeparatorID 1 = blank page, 2 = barcode); zoom values are percentages.
+// The part's enumerations. Values that reach the database or a combo's ValueMember keep the numbers
+// the code writes (JrnlType 1 = sales, 2 = purchases; JrnlSubType 1 = invoice; SeparatorID 1 = blank
+// page, 2 = barcode); zoom values are percentages.
 namespace Talsatro.Software.ProSCAN
 {
     public enum enumDocumentBatchType { Unknown, Sales, Purchases }

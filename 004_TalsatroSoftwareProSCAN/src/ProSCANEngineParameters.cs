@@ -1,5 +1,5 @@
-// The parameter container a host fills and hands to ProSCANEngine (members from SetParameters and the
-// constructor's remarks), the result of a scanning run, and the OCR result holders of the Dalmeren process.
+// The parameter container a host fills and hands to ProSCANEngine, the result of a scanning run, and the
+// OCR result holders of the Dalmeren process.
 using System;
 using System.Collections.Generic;
 using System.Drawing;

@@ -1,4 +1,4 @@
-// The two dialogs the part opens and does not hold. Error is 013's error dialog (the same
+// The two dialogs the part opens. Error is 013's error dialog (the same
 // ClsExceptionManager template fills both); AddInfo shows a firm read from the OCR result for the user to
 // complete before it is handed to the host.
 using System;
