@@ -445,20 +445,20 @@ namespace Talsatro.Software.ProSCAN.UI
 				{
 					return false;
 				}
-				string text;
+				string sInputTotalInvoice;
 				try
 				{
-					text = registryKey2.GetValue("InputTotalInvoice").ToString();
+					sInputTotalInvoice = registryKey2.GetValue("InputTotalInvoice").ToString();
 				}
 				catch (Exception)
 				{
 					return true;
 				}
-				if (text == "0")
+				if (sInputTotalInvoice == "0")
 				{
 					return false;
 				}
-				if (text == "1")
+				if (sInputTotalInvoice == "1")
 				{
 					return true;
 				}
@@ -642,7 +642,7 @@ namespace Talsatro.Software.ProSCAN.UI
 			OleDbDataReader oleDbDataReader = null;
 			try
 			{
-				string text = "";
+				string sDocType = "";
 				oleDbConnection = new OleDbConnection(Global_Class.m_sConnectionStringDossier);
 				oleDbConnection.Open();
 				// DocType codes used by the waiting table: 400 for Sales, 300 for Purchases, 0 for
@@ -650,16 +650,16 @@ namespace Talsatro.Software.ProSCAN.UI
 				switch (this.m_oBatchType)
 				{
 				case enumDocumentBatchType.Unknown:
-					text = "0";
+					sDocType = "0";
 					break;
 				case enumDocumentBatchType.Sales:
-					text = "400";
+					sDocType = "400";
 					break;
 				case enumDocumentBatchType.Purchases:
-					text = "300";
+					sDocType = "300";
 					break;
 				default:
-					text = "0";
+					sDocType = "0";
 					break;
 				}
 				// The table name carries the accounting year padded to two digits, e.g. year 7
@@ -669,7 +669,7 @@ namespace Talsatro.Software.ProSCAN.UI
 					"Select Distinct RecordID From A_",
 					Global_Class.ZeroUp(Global_Class.m_iAccountingYear, 2),
 					"_WaitingHistoric Where DocType = ",
-					text,
+					sDocType,
 					" Order by RecordID"
 				}), oleDbConnection).ExecuteReader();
 				while (oleDbDataReader.Read())
@@ -716,17 +716,17 @@ namespace Talsatro.Software.ProSCAN.UI
 		{
 			try
 			{
-				byte[] array = null;
-				string text = this.GetCurrentImageInTiffFormatString();
-				new FileInfo(text);
-				FileStream fileStream = new FileStream(text, FileMode.Open);
-				array = new byte[fileStream.Length];
+				byte[] byTiff = null;
+				string sTiffFile = this.GetCurrentImageInTiffFormatString();
+				new FileInfo(sTiffFile);
+				FileStream fileStream = new FileStream(sTiffFile, FileMode.Open);
+				byTiff = new byte[fileStream.Length];
 				// A single Read is assumed to fill the whole array; the cast limits the file to
 				// int range.
-				fileStream.Read(array, 0, (int)fileStream.Length);
+				fileStream.Read(byTiff, 0, (int)fileStream.Length);
 				fileStream.Close();
-				File.Delete(text);
-				return array;
+				File.Delete(sTiffFile);
+				return byTiff;
 			}
 			catch (ExpectedProSCANException)
 			{
@@ -749,7 +749,7 @@ namespace Talsatro.Software.ProSCAN.UI
 		/// </summary>
 		public string GetCurrentImageInTiffFormatString()
 		{
-			string text = "";
+			string sTiffFile = "";
 			ImageCodecInfo imageCodecInfo = null;
 			Encoder saveFlag = Encoder.SaveFlag;
 			EncoderParameters encoderParameters = new EncoderParameters(2);
@@ -764,7 +764,7 @@ namespace Talsatro.Software.ProSCAN.UI
 				}
 			}
 			Bitmap bitmap = null;
-			text = this.m_sWorkingDir + Guid.NewGuid().ToString() + ".TIF";
+			sTiffFile = this.m_sWorkingDir + Guid.NewGuid().ToString() + ".TIF";
 			int num;
 			for (int i = 0; i < this.m_lImagePages.Count; i = num + 1)
 			{
@@ -776,7 +776,7 @@ namespace Talsatro.Software.ProSCAN.UI
 					encoderParameters.Param[0] = new EncoderParameter(saveFlag, 18L);
 					encoderParameters.Param[1] = new EncoderParameter(Encoder.Compression, (long)EncoderValue.CompressionLZW);
 					bitmap = (Bitmap)this.m_lImagePages[i].Clone();
-					bitmap.Save(text, imageCodecInfo, encoderParameters);
+					bitmap.Save(sTiffFile, imageCodecInfo, encoderParameters);
 				}
 				else
 				{
@@ -794,7 +794,7 @@ namespace Talsatro.Software.ProSCAN.UI
 			bitmap.Dispose();
 			encoderParameters.Dispose();
 			saveFlag = null;
-			return text;
+			return sTiffFile;
 		}
 
 		/// <summary>
@@ -806,18 +806,18 @@ namespace Talsatro.Software.ProSCAN.UI
 		{
 			try
 			{
-				byte[] array = null;
-				string text = this.GetCurrentImageInTiffFormatString();
-				string text2 = "";
-				text2 = this.m_oProSCANUtil.ExportTiffToPdf(text);
-				new FileInfo(text2);
-				FileStream fileStream = new FileStream(text2, FileMode.Open);
-				array = new byte[fileStream.Length];
-				fileStream.Read(array, 0, (int)fileStream.Length);
+				byte[] byPdf = null;
+				string sTiffFile = this.GetCurrentImageInTiffFormatString();
+				string sPdfFile = "";
+				sPdfFile = this.m_oProSCANUtil.ExportTiffToPdf(sTiffFile);
+				new FileInfo(sPdfFile);
+				FileStream fileStream = new FileStream(sPdfFile, FileMode.Open);
+				byPdf = new byte[fileStream.Length];
+				fileStream.Read(byPdf, 0, (int)fileStream.Length);
 				fileStream.Close();
-				File.Delete(text);
-				File.Delete(text2);
-				return array;
+				File.Delete(sTiffFile);
+				File.Delete(sPdfFile);
+				return byPdf;
 			}
 			catch (ExpectedProSCANException)
 			{
@@ -1274,22 +1274,22 @@ namespace Talsatro.Software.ProSCAN.UI
 			bool result;
 			try
 			{
-				string text = "";
+				string sDocType = "";
 				OleDbConnection oleDbConnection = new OleDbConnection(Global_Class.m_sConnectionStringDossier);
 				oleDbConnection.Open();
 				switch (this.m_oBatchType)
 				{
 				case enumDocumentBatchType.Unknown:
-					text = "0";
+					sDocType = "0";
 					break;
 				case enumDocumentBatchType.Sales:
-					text = "400";
+					sDocType = "400";
 					break;
 				case enumDocumentBatchType.Purchases:
-					text = "300";
+					sDocType = "300";
 					break;
 				default:
-					text = "0";
+					sDocType = "0";
 					break;
 				}
 				OleDbDataReader oleDbDataReader = new OleDbCommand(string.Concat(new string[]
@@ -1297,7 +1297,7 @@ namespace Talsatro.Software.ProSCAN.UI
 					"Select Distinct RecordID From A_",
 					Global_Class.ZeroUp(Global_Class.m_iAccountingYear, 2),
 					"_WaitingHistoric Where DocType = ",
-					text,
+					sDocType,
 					" Order by RecordID"
 				}), oleDbConnection).ExecuteReader();
 				oleDbDataReader.Read();
@@ -1481,15 +1481,15 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				if (this.m_iPageCount > 1 && this.m_iCurrentPageShown > 1)
 				{
-					string text = this.m_sWorkingDir + Guid.NewGuid().ToString() + ".TIF";
-					this.m_lImagePages[this.m_iCurrentPageShown - 1].Save(text, ImageFormat.Tiff);
+					string sTempFile = this.m_sWorkingDir + Guid.NewGuid().ToString() + ".TIF";
+					this.m_lImagePages[this.m_iCurrentPageShown - 1].Save(sTempFile, ImageFormat.Tiff);
 					// The clone is taken before the dispose and delete, so the list entry does not
 					// depend on the temp file.
-					Image image = Image.FromFile(text);
+					Image image = Image.FromFile(sTempFile);
 					image.RotateFlip(Angle);
 					this.m_lImagePages[this.m_iCurrentPageShown - 1] = (Image)image.Clone();
 					image.Dispose();
-					File.Delete(text);
+					File.Delete(sTempFile);
 				}
 				else
 				{
@@ -1552,20 +1552,20 @@ namespace Talsatro.Software.ProSCAN.UI
 				}
 				// GetBytes with a null buffer returns the total field length, which sizes the
 				// array before the real read.
-				byte[] array = new byte[oleDbDataReader.GetBytes(0, 0L, null, 0, 2147483647)];
-				if (array.Length == 0)
+				byte[] byOCRResult = new byte[oleDbDataReader.GetBytes(0, 0L, null, 0, 2147483647)];
+				if (byOCRResult.Length == 0)
 				{
 					Global_Class.trTrace.SendTraceMessage(enumTraceType.Warning, "RecordID  " + iRecordID + " has zero-length OCR-Result");
 					this.m_bInvoiceResultPresent = false;
 				}
 				else
 				{
-					oleDbDataReader.GetBytes(0, 0L, array, 0, array.Length);
+					oleDbDataReader.GetBytes(0, 0L, byOCRResult, 0, byOCRResult.Length);
 					try
 					{
 						checked
 						{
-							this.m_oOCRInvoiceResult = (InvoicesResultWebService)new XmlSerializer(typeof(InvoicesResultWebService)).Deserialize(new MemoryStream(array));
+							this.m_oOCRInvoiceResult = (InvoicesResultWebService)new XmlSerializer(typeof(InvoicesResultWebService)).Deserialize(new MemoryStream(byOCRResult));
 							this._FirmId = this.m_oOCRInvoiceResult.FirmIDDalmeren;
 						}
 					}
@@ -1577,7 +1577,7 @@ namespace Talsatro.Software.ProSCAN.UI
 						MessageBox.Show(ex.Message);
 					}
 					this.m_bInvoiceResultPresent = true;
-					array = null;
+					byOCRResult = null;
 					oleDbDataReader.Close();
 					oleDbConnection.Close();
 				}
@@ -1607,15 +1607,15 @@ namespace Talsatro.Software.ProSCAN.UI
 			string result;
 			try
 			{
-				string text = "";
-				text = this.m_sWorkingDir + iRecordID.ToString() + ".TIF";
-				if (File.Exists(text))
+				string sImageFile = "";
+				sImageFile = this.m_sWorkingDir + iRecordID.ToString() + ".TIF";
+				if (File.Exists(sImageFile))
 				{
-					result = text;
+					result = sImageFile;
 				}
 				else
 				{
-					Global_Class.trTrace.SendTraceMessage(enumTraceType.Informational, "Fetch image for RecordID  " + iRecordID + " to " + text);
+					Global_Class.trTrace.SendTraceMessage(enumTraceType.Informational, "Fetch image for RecordID  " + iRecordID + " to " + sImageFile);
 					OleDbConnection oleDbConnection = new OleDbConnection(Global_Class.m_sConnectionStringDossier);
 					oleDbConnection.Open();
 					OleDbDataReader oleDbDataReader = new OleDbCommand("Select PDFFile From A_" + Global_Class.ZeroUp(Global_Class.m_iAccountingYear, 2) + "_WaitingHistoric Where RecordID = " + iRecordID, oleDbConnection).ExecuteReader();
@@ -1627,35 +1627,35 @@ namespace Talsatro.Software.ProSCAN.UI
 					}
 					// Same length-then-read pattern as GetResultObjectForInvoice. An empty image
 					// is an error here, not a warning.
-					byte[] array = new byte[oleDbDataReader.GetBytes(0, 0L, null, 0, 2147483647)];
-					if (array.Length == 0)
+					byte[] byImage = new byte[oleDbDataReader.GetBytes(0, 0L, null, 0, 2147483647)];
+					if (byImage.Length == 0)
 					{
 						Global_Class.trTrace.SendTraceMessage(enumTraceType.Error, "RecordID  " + iRecordID + " has zero-length tif");
 						throw new ExpectedProscanVerifException("GetImageForInvoice : RecordID  " + iRecordID + " has zero-length tif");
 					}
-					oleDbDataReader.GetBytes(0, 0L, array, 0, array.Length);
-					if (File.Exists(text))
+					oleDbDataReader.GetBytes(0, 0L, byImage, 0, byImage.Length);
+					if (File.Exists(sImageFile))
 					{
-						result = text;
+						result = sImageFile;
 						return result;
 					}
-					string sTempFile = text + "." + Guid.NewGuid().ToString() + ".tmp";
-					Global_Class.SaveByteArrayToDisk(array, sTempFile);
+					string sTempFile = sImageFile + "." + Guid.NewGuid().ToString() + ".tmp";
+					Global_Class.SaveByteArrayToDisk(byImage, sTempFile);
 					lock (this.m_oImageFileLock)
 					{
-						if (File.Exists(text))
+						if (File.Exists(sImageFile))
 						{
 							File.Delete(sTempFile);
 						}
 						else
 						{
-							File.Move(sTempFile, text);
+							File.Move(sTempFile, sImageFile);
 						}
 					}
-					array = null;
+					byImage = null;
 					oleDbDataReader.Close();
 					oleDbConnection.Close();
-					result = text;
+					result = sImageFile;
 				}
 			}
 			catch (ExpectedProSCANException)
@@ -2622,14 +2622,14 @@ namespace Talsatro.Software.ProSCAN.UI
 		/// </summary>
 		private void cboZoom_SelectedIndexChanged(object sender, EventArgs e)
 		{
-			int num = 0;
+			int iZoom = 0;
 			if (((ComboBox)this.cboZoom.Control).SelectedValue == null)
 			{
 				return;
 			}
-			if (int.TryParse(((ComboBox)this.cboZoom.Control).SelectedValue.ToString(), out num))
+			if (int.TryParse(((ComboBox)this.cboZoom.Control).SelectedValue.ToString(), out iZoom))
 			{
-				this.ZoomControl((enumZoomType)num);
+				this.ZoomControl((enumZoomType)iZoom);
 			}
 		}
 
@@ -2655,17 +2655,17 @@ namespace Talsatro.Software.ProSCAN.UI
 				// an axis, and the anchor is reset per axis so each scroll step is relative.
 				if (e.Button == MouseButtons.Right && this.m_pOldLocation.X != -1)
 				{
-					int num = this.m_pOldLocation.X - e.X;
-					int num2 = this.m_pOldLocation.Y - e.Y;
-					if (Math.Abs(num) > 10)
+					int iDeltaX = this.m_pOldLocation.X - e.X;
+					int iDeltaY = this.m_pOldLocation.Y - e.Y;
+					if (Math.Abs(iDeltaX) > 10)
 					{
 						this.m_pOldLocation.X = e.X;
-						this.m_ctlPagePictureBox.Scroll(num, 0);
+						this.m_ctlPagePictureBox.Scroll(iDeltaX, 0);
 					}
-					if (Math.Abs(num2) > 10)
+					if (Math.Abs(iDeltaY) > 10)
 					{
 						this.m_pOldLocation.Y = e.Y;
-						this.m_ctlPagePictureBox.Scroll(0, num2);
+						this.m_ctlPagePictureBox.Scroll(0, iDeltaY);
 					}
 				}
 			}
@@ -2937,11 +2937,11 @@ namespace Talsatro.Software.ProSCAN.UI
 					firmWebService.Update = true;
 					firmWebService.FirmName = row["firm_name"].ToString();
 					firmWebService.FirmAdress = row["firm_address"].ToString();
-					string text = row["firm_vatnumber"].ToString();
+					string sVATNumber = row["firm_vatnumber"].ToString();
 					VATNumberReturn vatnumberReturn = new VATNumberReturn();
 					// The VAT number is normalised by VATNumberConverter from the upper-cased
 					// text.
-					VATNumberConverter vatnumberConverter = new VATNumberConverter(text.ToUpper());
+					VATNumberConverter vatnumberConverter = new VATNumberConverter(sVATNumber.ToUpper());
 					vatnumberReturn = vatnumberConverter.GetVATNumber();
 					firmWebService.FirmVat = vatnumberReturn.VATNumber;
 					firmWebService.FirmSpecial = row["id"].ToString();
