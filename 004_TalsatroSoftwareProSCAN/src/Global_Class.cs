@@ -2061,7 +2061,7 @@ namespace Talsatro.Software.ProSCAN
                 }
                 EncoderParameters myEncoderParameters = new EncoderParameters(2);
                 myEncoderParameters.Param[0] = new EncoderParameter(myEncoder, (long)EncoderValue.MultiFrame);
-                myEncoderParameters.Param[1] = new EncoderParameter(myEncoder, 3L);
+                myEncoderParameters.Param[1] = new EncoderParameter(myEncoder, (long)EncoderValue.CompressionCCITT3);
                 #endregion
 
                 #region Merge
@@ -2089,7 +2089,7 @@ namespace Talsatro.Software.ProSCAN
                     else
                     {
                         myEncoderParameters.Param[0] = new EncoderParameter(myEncoder, (long)EncoderValue.FrameDimensionPage);
-                        myEncoderParameters.Param[1] = new EncoderParameter(myEncoder, 3L);
+                        myEncoderParameters.Param[1] = new EncoderParameter(myEncoder, (long)EncoderValue.CompressionCCITT3);
                         currentimg = GetTiffSpecificPage(sNewFile, i);
                         img.SaveAdd(System.Drawing.Image.FromStream(currentimg), myEncoderParameters);
                         currentimg.Close();
@@ -2104,7 +2104,7 @@ namespace Talsatro.Software.ProSCAN
                     for (int i = 0; i < iCount; i++)
                     {
                         myEncoderParameters.Param[0] = new EncoderParameter(myEncoder, (long)EncoderValue.FrameDimensionPage);
-                        myEncoderParameters.Param[1] = new EncoderParameter(myEncoder, 4L);
+                        myEncoderParameters.Param[1] = new EncoderParameter(myEncoder, (long)EncoderValue.CompressionCCITT4);
                         currentimg = GetTiffSpecificPage(sFileName, i);
                         img.SaveAdd(System.Drawing.Image.FromStream(currentimg), myEncoderParameters);
                         currentimg.Close();

@@ -773,14 +773,14 @@ namespace Talsatro.Software.ProSCAN.UI
 				// final call.
 				if (i == 0)
 				{
-					encoderParameters.Param[0] = new EncoderParameter(saveFlag, 18L);
+					encoderParameters.Param[0] = new EncoderParameter(saveFlag, (long)EncoderValue.MultiFrame);
 					encoderParameters.Param[1] = new EncoderParameter(Encoder.Compression, (long)EncoderValue.CompressionLZW);
 					bitmap = (Bitmap)this.m_lImagePages[i].Clone();
 					bitmap.Save(sTiffFile, imageCodecInfo, encoderParameters);
 				}
 				else
 				{
-					encoderParameters.Param[0] = new EncoderParameter(saveFlag, 23L);
+					encoderParameters.Param[0] = new EncoderParameter(saveFlag, (long)EncoderValue.FrameDimensionPage);
 					encoderParameters.Param[1] = new EncoderParameter(Encoder.Compression, (long)EncoderValue.CompressionLZW);
 					bitmap.SaveAdd(this.m_lImagePages[i], encoderParameters);
 				}
@@ -789,7 +789,7 @@ namespace Talsatro.Software.ProSCAN.UI
 			// This last SaveAdd, carrying only the save flag, closes the multi-frame file. Without
 			// it the TIFF is left incomplete on disk.
 			encoderParameters = new EncoderParameters(1);
-			encoderParameters.Param[0] = new EncoderParameter(saveFlag, 20L);
+			encoderParameters.Param[0] = new EncoderParameter(saveFlag, (long)EncoderValue.Flush);
 			bitmap.SaveAdd(encoderParameters);
 			bitmap.Dispose();
 			encoderParameters.Dispose();
@@ -1552,7 +1552,7 @@ namespace Talsatro.Software.ProSCAN.UI
 				}
 				// GetBytes with a null buffer returns the total field length, which sizes the
 				// array before the real read.
-				byte[] byOCRResult = new byte[oleDbDataReader.GetBytes(0, 0L, null, 0, 2147483647)];
+				byte[] byOCRResult = new byte[oleDbDataReader.GetBytes(0, 0L, null, 0, int.MaxValue)];
 				if (byOCRResult.Length == 0)
 				{
 					Global_Class.trTrace.SendTraceMessage(enumTraceType.Warning, "RecordID  " + iRecordID + " has zero-length OCR-Result");
@@ -1627,7 +1627,7 @@ namespace Talsatro.Software.ProSCAN.UI
 					}
 					// Same length-then-read pattern as GetResultObjectForInvoice. An empty image
 					// is an error here, not a warning.
-					byte[] byImage = new byte[oleDbDataReader.GetBytes(0, 0L, null, 0, 2147483647)];
+					byte[] byImage = new byte[oleDbDataReader.GetBytes(0, 0L, null, 0, int.MaxValue)];
 					if (byImage.Length == 0)
 					{
 						Global_Class.trTrace.SendTraceMessage(enumTraceType.Error, "RecordID  " + iRecordID + " has zero-length tif");
