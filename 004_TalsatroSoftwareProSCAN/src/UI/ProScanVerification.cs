@@ -716,11 +716,10 @@ namespace Talsatro.Software.ProSCAN.UI
 		{
 			try
 			{
-				byte[] byTiff = null;
 				string sTiffFile = this.GetCurrentImageInTiffFormatString();
 				new FileInfo(sTiffFile);
 				FileStream fileStream = new FileStream(sTiffFile, FileMode.Open);
-				byTiff = new byte[fileStream.Length];
+				byte[] byTiff = new byte[fileStream.Length];
 				// A single Read is assumed to fill the whole array; the cast limits the file to
 				// int range.
 				fileStream.Read(byTiff, 0, (int)fileStream.Length);
@@ -749,7 +748,6 @@ namespace Talsatro.Software.ProSCAN.UI
 		/// </summary>
 		public string GetCurrentImageInTiffFormatString()
 		{
-			string sTiffFile = "";
 			ImageCodecInfo imageCodecInfo = null;
 			Encoder saveFlag = Encoder.SaveFlag;
 			EncoderParameters encoderParameters = new EncoderParameters(2);
@@ -764,9 +762,8 @@ namespace Talsatro.Software.ProSCAN.UI
 				}
 			}
 			Bitmap bitmap = null;
-			sTiffFile = this.m_sWorkingDir + Guid.NewGuid().ToString() + ".TIF";
-			int num;
-			for (int i = 0; i < this.m_lImagePages.Count; i = num + 1)
+			string sTiffFile = this.m_sWorkingDir + Guid.NewGuid().ToString() + ".TIF";
+			for (int i = 0; i < this.m_lImagePages.Count; i++)
 			{
 				// The first page creates the file through Save on a clone. Every later page is
 				// appended to that same bitmap with SaveAdd, so bitmap must stay alive until the
@@ -784,7 +781,6 @@ namespace Talsatro.Software.ProSCAN.UI
 					encoderParameters.Param[1] = new EncoderParameter(Encoder.Compression, (long)EncoderValue.CompressionLZW);
 					bitmap.SaveAdd(this.m_lImagePages[i], encoderParameters);
 				}
-				num = i;
 			}
 			// This last SaveAdd, carrying only the save flag, closes the multi-frame file. Without
 			// it the TIFF is left incomplete on disk.
@@ -806,13 +802,11 @@ namespace Talsatro.Software.ProSCAN.UI
 		{
 			try
 			{
-				byte[] byPdf = null;
 				string sTiffFile = this.GetCurrentImageInTiffFormatString();
-				string sPdfFile = "";
-				sPdfFile = this.m_oProSCANUtil.ExportTiffToPdf(sTiffFile);
+				string sPdfFile = this.m_oProSCANUtil.ExportTiffToPdf(sTiffFile);
 				new FileInfo(sPdfFile);
 				FileStream fileStream = new FileStream(sPdfFile, FileMode.Open);
-				byPdf = new byte[fileStream.Length];
+				byte[] byPdf = new byte[fileStream.Length];
 				fileStream.Read(byPdf, 0, (int)fileStream.Length);
 				fileStream.Close();
 				File.Delete(sTiffFile);
@@ -838,9 +832,7 @@ namespace Talsatro.Software.ProSCAN.UI
 			try
 			{
 				string file = this.GetCurrentImageInTiffFormatString();
-				string result = "";
-				result = this.m_oProSCANUtil.ExportTiffToPdf(file);
-				return result;
+				return this.m_oProSCANUtil.ExportTiffToPdf(file);
 			}
 			catch (ExpectedProSCANException)
 			{
@@ -1607,8 +1599,7 @@ namespace Talsatro.Software.ProSCAN.UI
 			string result;
 			try
 			{
-				string sImageFile = "";
-				sImageFile = this.m_sWorkingDir + iRecordID.ToString() + ".TIF";
+				string sImageFile = this.m_sWorkingDir + iRecordID.ToString() + ".TIF";
 				if (File.Exists(sImageFile))
 				{
 					result = sImageFile;
@@ -1682,15 +1673,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			try
 			{
 				int tiffNumOfPages = Global_Class.GetTiffNumOfPages(this.m_sCurrentInvoiceFileName);
-				int num;
-				for (int i = 1; i < tiffNumOfPages && !this.m_bStopLoadingPages; i = num + 1)
+				for (int i = 1; i < tiffNumOfPages && !this.m_bStopLoadingPages; i++)
 				{
 					Image oPage = Global_Class.GetTiffSpecificPageToImage(this.m_sCurrentInvoiceFileName, i);
 					lock (this.m_oImagePagesLock)
 					{
 						this.m_lImagePages.Add(oPage);
 					}
-					num = i;
 				}
 			}
 			catch (ExpectedProSCANException)
