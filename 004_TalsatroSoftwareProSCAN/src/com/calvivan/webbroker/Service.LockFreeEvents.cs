@@ -14,7 +14,7 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
             add {
                 // Take a snapshot of the current list. It may be null when nobody is subscribed,
                 // and Delegate.Combine accepts a null first argument.
-                GetIndustryTypeListCompletedEventHandler h = this.z;
+                GetIndustryTypeListCompletedEventHandler h = this.getIndustryTypeListCompleted;
                 GetIndustryTypeListCompletedEventHandler h2;
                 do {
                     // h2 keeps the exact snapshot this attempt is based on, so the swap can check
@@ -29,7 +29,7 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
                     // returns what the field held, so a different result means another thread won
                     // the race, and the loop retries against that newer list. Losing the race
                     // never drops another thread's subscription.
-                    h = System.Threading.Interlocked.CompareExchange(ref this.z, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getIndustryTypeListCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Unsubscribing uses the same retry loop, so a racing add and remove cannot overwrite
@@ -37,7 +37,7 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
             remove {
                 // A null snapshot is allowed; Delegate.Remove on null returns null, so removing
                 // from an empty event does nothing.
-                GetIndustryTypeListCompletedEventHandler h = this.z;
+                GetIndustryTypeListCompletedEventHandler h = this.getIndustryTypeListCompleted;
                 GetIndustryTypeListCompletedEventHandler h2;
                 do {
                     h2 = h;
@@ -48,7 +48,7 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
                     // The swap succeeds only if no other thread changed the list since the
                     // snapshot was taken. Otherwise the loop repeats with the list CompareExchange
                     // returned.
-                    h = System.Threading.Interlocked.CompareExchange(ref this.z, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getIndustryTypeListCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -59,22 +59,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetIndustryTypeCompletedEventHandler GetIndustryTypeCompleted {
             add {
-                GetIndustryTypeCompletedEventHandler h = this.aa;
+                GetIndustryTypeCompletedEventHandler h = this.getIndustryTypeCompleted;
                 GetIndustryTypeCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetIndustryTypeCompletedEventHandler h3 = ((GetIndustryTypeCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.aa, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getIndustryTypeCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Remove mirrors add. A handler that is not subscribed is ignored without an error.
             remove {
-                GetIndustryTypeCompletedEventHandler h = this.aa;
+                GetIndustryTypeCompletedEventHandler h = this.getIndustryTypeCompleted;
                 GetIndustryTypeCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetIndustryTypeCompletedEventHandler h3 = ((GetIndustryTypeCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.aa, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getIndustryTypeCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -85,23 +85,23 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetIndustryTypeIdCompletedEventHandler GetIndustryTypeIdCompleted {
             add {
-                GetIndustryTypeIdCompletedEventHandler h = this.ab;
+                GetIndustryTypeIdCompletedEventHandler h = this.getIndustryTypeIdCompleted;
                 GetIndustryTypeIdCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetIndustryTypeIdCompletedEventHandler h3 = ((GetIndustryTypeIdCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ab, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getIndustryTypeIdCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Retries until the swap lands. Removing the same handler twice is harmless, because
             // the second pass changes nothing.
             remove {
-                GetIndustryTypeIdCompletedEventHandler h = this.ab;
+                GetIndustryTypeIdCompletedEventHandler h = this.getIndustryTypeIdCompleted;
                 GetIndustryTypeIdCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetIndustryTypeIdCompletedEventHandler h3 = ((GetIndustryTypeIdCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ab, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getIndustryTypeIdCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -111,22 +111,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event UpdateDossierFirmIndustryCompletedEventHandler UpdateDossierFirmIndustryCompleted {
             add {
-                UpdateDossierFirmIndustryCompletedEventHandler h = this.ac;
+                UpdateDossierFirmIndustryCompletedEventHandler h = this.updateDossierFirmIndustryCompleted;
                 UpdateDossierFirmIndustryCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateDossierFirmIndustryCompletedEventHandler h3 = ((UpdateDossierFirmIndustryCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ac, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateDossierFirmIndustryCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                UpdateDossierFirmIndustryCompletedEventHandler h = this.ac;
+                UpdateDossierFirmIndustryCompletedEventHandler h = this.updateDossierFirmIndustryCompleted;
                 UpdateDossierFirmIndustryCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateDossierFirmIndustryCompletedEventHandler h3 = ((UpdateDossierFirmIndustryCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ac, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateDossierFirmIndustryCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -137,22 +137,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event UpdateFirmIndustryCompletedEventHandler UpdateFirmIndustryCompleted {
             add {
-                UpdateFirmIndustryCompletedEventHandler h = this.ad;
+                UpdateFirmIndustryCompletedEventHandler h = this.updateFirmIndustryCompleted;
                 UpdateFirmIndustryCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateFirmIndustryCompletedEventHandler h3 = ((UpdateFirmIndustryCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ad, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateFirmIndustryCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                UpdateFirmIndustryCompletedEventHandler h = this.ad;
+                UpdateFirmIndustryCompletedEventHandler h = this.updateFirmIndustryCompleted;
                 UpdateFirmIndustryCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateFirmIndustryCompletedEventHandler h3 = ((UpdateFirmIndustryCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ad, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateFirmIndustryCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -163,23 +163,23 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetInvoiceImageCompletedEventHandler GetInvoiceImageCompleted {
             add {
-                GetInvoiceImageCompletedEventHandler h = this.ae;
+                GetInvoiceImageCompletedEventHandler h = this.getInvoiceImageCompleted;
                 GetInvoiceImageCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetInvoiceImageCompletedEventHandler h3 = ((GetInvoiceImageCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ae, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getInvoiceImageCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add. Pass the same delegate instance, or an equal one, or nothing is
             // removed.
             remove {
-                GetInvoiceImageCompletedEventHandler h = this.ae;
+                GetInvoiceImageCompletedEventHandler h = this.getInvoiceImageCompleted;
                 GetInvoiceImageCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetInvoiceImageCompletedEventHandler h3 = ((GetInvoiceImageCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ae, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getInvoiceImageCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -189,22 +189,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetDossierScansMonitorCompletedEventHandler GetDossierScansMonitorCompleted {
             add {
-                GetDossierScansMonitorCompletedEventHandler h = this.af;
+                GetDossierScansMonitorCompletedEventHandler h = this.getDossierScansMonitorCompleted;
                 GetDossierScansMonitorCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierScansMonitorCompletedEventHandler h3 = ((GetDossierScansMonitorCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.af, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierScansMonitorCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetDossierScansMonitorCompletedEventHandler h = this.af;
+                GetDossierScansMonitorCompletedEventHandler h = this.getDossierScansMonitorCompleted;
                 GetDossierScansMonitorCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierScansMonitorCompletedEventHandler h3 = ((GetDossierScansMonitorCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.af, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierScansMonitorCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -214,22 +214,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetScansMonitorCompletedEventHandler GetScansMonitorCompleted {
             add {
-                GetScansMonitorCompletedEventHandler h = this.ag;
+                GetScansMonitorCompletedEventHandler h = this.getScansMonitorCompleted;
                 GetScansMonitorCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetScansMonitorCompletedEventHandler h3 = ((GetScansMonitorCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ag, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getScansMonitorCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetScansMonitorCompletedEventHandler h = this.ag;
+                GetScansMonitorCompletedEventHandler h = this.getScansMonitorCompleted;
                 GetScansMonitorCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetScansMonitorCompletedEventHandler h3 = ((GetScansMonitorCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ag, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getScansMonitorCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -239,22 +239,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetBatchInfoProcessedDocsCompletedEventHandler GetBatchInfoProcessedDocsCompleted {
             add {
-                GetBatchInfoProcessedDocsCompletedEventHandler h = this.ah;
+                GetBatchInfoProcessedDocsCompletedEventHandler h = this.getBatchInfoProcessedDocsCompleted;
                 GetBatchInfoProcessedDocsCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetBatchInfoProcessedDocsCompletedEventHandler h3 = ((GetBatchInfoProcessedDocsCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ah, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getBatchInfoProcessedDocsCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetBatchInfoProcessedDocsCompletedEventHandler h = this.ah;
+                GetBatchInfoProcessedDocsCompletedEventHandler h = this.getBatchInfoProcessedDocsCompleted;
                 GetBatchInfoProcessedDocsCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetBatchInfoProcessedDocsCompletedEventHandler h3 = ((GetBatchInfoProcessedDocsCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ah, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getBatchInfoProcessedDocsCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -264,22 +264,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetFirmFromGraydonCompletedEventHandler GetFirmFromGraydonCompleted {
             add {
-                GetFirmFromGraydonCompletedEventHandler h = this.ai;
+                GetFirmFromGraydonCompletedEventHandler h = this.getFirmFromGraydonCompleted;
                 GetFirmFromGraydonCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetFirmFromGraydonCompletedEventHandler h3 = ((GetFirmFromGraydonCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ai, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getFirmFromGraydonCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetFirmFromGraydonCompletedEventHandler h = this.ai;
+                GetFirmFromGraydonCompletedEventHandler h = this.getFirmFromGraydonCompleted;
                 GetFirmFromGraydonCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetFirmFromGraydonCompletedEventHandler h3 = ((GetFirmFromGraydonCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ai, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getFirmFromGraydonCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -289,22 +289,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event ReceiveBatchesPerBatchNumberCompletedEventHandler ReceiveBatchesPerBatchNumberCompleted {
             add {
-                ReceiveBatchesPerBatchNumberCompletedEventHandler h = this.aj;
+                ReceiveBatchesPerBatchNumberCompletedEventHandler h = this.receiveBatchesPerBatchNumberCompleted;
                 ReceiveBatchesPerBatchNumberCompletedEventHandler h2;
                 do {
                     h2 = h;
                     ReceiveBatchesPerBatchNumberCompletedEventHandler h3 = ((ReceiveBatchesPerBatchNumberCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.aj, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.receiveBatchesPerBatchNumberCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                ReceiveBatchesPerBatchNumberCompletedEventHandler h = this.aj;
+                ReceiveBatchesPerBatchNumberCompletedEventHandler h = this.receiveBatchesPerBatchNumberCompleted;
                 ReceiveBatchesPerBatchNumberCompletedEventHandler h2;
                 do {
                     h2 = h;
                     ReceiveBatchesPerBatchNumberCompletedEventHandler h3 = ((ReceiveBatchesPerBatchNumberCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.aj, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.receiveBatchesPerBatchNumberCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -314,22 +314,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event ReceiveBatchesPerHeaderCompletedEventHandler ReceiveBatchesPerHeaderCompleted {
             add {
-                ReceiveBatchesPerHeaderCompletedEventHandler h = this.ak;
+                ReceiveBatchesPerHeaderCompletedEventHandler h = this.receiveBatchesPerHeaderCompleted;
                 ReceiveBatchesPerHeaderCompletedEventHandler h2;
                 do {
                     h2 = h;
                     ReceiveBatchesPerHeaderCompletedEventHandler h3 = ((ReceiveBatchesPerHeaderCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ak, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.receiveBatchesPerHeaderCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                ReceiveBatchesPerHeaderCompletedEventHandler h = this.ak;
+                ReceiveBatchesPerHeaderCompletedEventHandler h = this.receiveBatchesPerHeaderCompleted;
                 ReceiveBatchesPerHeaderCompletedEventHandler h2;
                 do {
                     h2 = h;
                     ReceiveBatchesPerHeaderCompletedEventHandler h3 = ((ReceiveBatchesPerHeaderCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ak, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.receiveBatchesPerHeaderCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -339,22 +339,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event UpdateBatchHeaderLinecountCompletedEventHandler UpdateBatchHeaderLinecountCompleted {
             add {
-                UpdateBatchHeaderLinecountCompletedEventHandler h = this.al;
+                UpdateBatchHeaderLinecountCompletedEventHandler h = this.updateBatchHeaderLinecountCompleted;
                 UpdateBatchHeaderLinecountCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateBatchHeaderLinecountCompletedEventHandler h3 = ((UpdateBatchHeaderLinecountCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.al, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateBatchHeaderLinecountCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                UpdateBatchHeaderLinecountCompletedEventHandler h = this.al;
+                UpdateBatchHeaderLinecountCompletedEventHandler h = this.updateBatchHeaderLinecountCompleted;
                 UpdateBatchHeaderLinecountCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateBatchHeaderLinecountCompletedEventHandler h3 = ((UpdateBatchHeaderLinecountCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.al, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateBatchHeaderLinecountCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -364,22 +364,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event UpdateBatchHeadersCompletedEventHandler UpdateBatchHeadersCompleted {
             add {
-                UpdateBatchHeadersCompletedEventHandler h = this.am;
+                UpdateBatchHeadersCompletedEventHandler h = this.updateBatchHeadersCompleted;
                 UpdateBatchHeadersCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateBatchHeadersCompletedEventHandler h3 = ((UpdateBatchHeadersCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.am, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateBatchHeadersCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                UpdateBatchHeadersCompletedEventHandler h = this.am;
+                UpdateBatchHeadersCompletedEventHandler h = this.updateBatchHeadersCompleted;
                 UpdateBatchHeadersCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateBatchHeadersCompletedEventHandler h3 = ((UpdateBatchHeadersCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.am, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateBatchHeadersCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -391,22 +391,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event DeleteDossierCompletedEventHandler DeleteDossierCompleted {
             add {
-                DeleteDossierCompletedEventHandler h = this.an;
+                DeleteDossierCompletedEventHandler h = this.deleteDossierCompleted;
                 DeleteDossierCompletedEventHandler h2;
                 do {
                     h2 = h;
                     DeleteDossierCompletedEventHandler h3 = ((DeleteDossierCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.an, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.deleteDossierCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add. Each removal takes away one occurrence.
             remove {
-                DeleteDossierCompletedEventHandler h = this.an;
+                DeleteDossierCompletedEventHandler h = this.deleteDossierCompleted;
                 DeleteDossierCompletedEventHandler h2;
                 do {
                     h2 = h;
                     DeleteDossierCompletedEventHandler h3 = ((DeleteDossierCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.an, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.deleteDossierCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -416,22 +416,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event SaveDossierCompletedEventHandler SaveDossierCompleted {
             add {
-                SaveDossierCompletedEventHandler h = this.ao;
+                SaveDossierCompletedEventHandler h = this.saveDossierCompleted;
                 SaveDossierCompletedEventHandler h2;
                 do {
                     h2 = h;
                     SaveDossierCompletedEventHandler h3 = ((SaveDossierCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ao, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.saveDossierCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                SaveDossierCompletedEventHandler h = this.ao;
+                SaveDossierCompletedEventHandler h = this.saveDossierCompleted;
                 SaveDossierCompletedEventHandler h2;
                 do {
                     h2 = h;
                     SaveDossierCompletedEventHandler h3 = ((SaveDossierCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ao, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.saveDossierCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -441,22 +441,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetAllFirmsCompletedEventHandler GetAllFirmsCompleted {
             add {
-                GetAllFirmsCompletedEventHandler h = this.ap;
+                GetAllFirmsCompletedEventHandler h = this.getAllFirmsCompleted;
                 GetAllFirmsCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetAllFirmsCompletedEventHandler h3 = ((GetAllFirmsCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ap, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getAllFirmsCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetAllFirmsCompletedEventHandler h = this.ap;
+                GetAllFirmsCompletedEventHandler h = this.getAllFirmsCompleted;
                 GetAllFirmsCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetAllFirmsCompletedEventHandler h3 = ((GetAllFirmsCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ap, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getAllFirmsCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -466,22 +466,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetDossierFirmNameCompletedEventHandler GetDossierFirmNameCompleted {
             add {
-                GetDossierFirmNameCompletedEventHandler h = this.aq;
+                GetDossierFirmNameCompletedEventHandler h = this.getDossierFirmNameCompleted;
                 GetDossierFirmNameCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierFirmNameCompletedEventHandler h3 = ((GetDossierFirmNameCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.aq, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierFirmNameCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetDossierFirmNameCompletedEventHandler h = this.aq;
+                GetDossierFirmNameCompletedEventHandler h = this.getDossierFirmNameCompleted;
                 GetDossierFirmNameCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierFirmNameCompletedEventHandler h3 = ((GetDossierFirmNameCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.aq, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierFirmNameCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -491,22 +491,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetDossierFirmsCompletedEventHandler GetDossierFirmsCompleted {
             add {
-                GetDossierFirmsCompletedEventHandler h = this.ar;
+                GetDossierFirmsCompletedEventHandler h = this.getDossierFirmsCompleted;
                 GetDossierFirmsCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierFirmsCompletedEventHandler h3 = ((GetDossierFirmsCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ar, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierFirmsCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetDossierFirmsCompletedEventHandler h = this.ar;
+                GetDossierFirmsCompletedEventHandler h = this.getDossierFirmsCompleted;
                 GetDossierFirmsCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierFirmsCompletedEventHandler h3 = ((GetDossierFirmsCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ar, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierFirmsCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -516,22 +516,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event AddDossierFirmCompletedEventHandler AddDossierFirmCompleted {
             add {
-                AddDossierFirmCompletedEventHandler h = this.at;
+                AddDossierFirmCompletedEventHandler h = this.addDossierFirmCompleted;
                 AddDossierFirmCompletedEventHandler h2;
                 do {
                     h2 = h;
                     AddDossierFirmCompletedEventHandler h3 = ((AddDossierFirmCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.at, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.addDossierFirmCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                AddDossierFirmCompletedEventHandler h = this.at;
+                AddDossierFirmCompletedEventHandler h = this.addDossierFirmCompleted;
                 AddDossierFirmCompletedEventHandler h2;
                 do {
                     h2 = h;
                     AddDossierFirmCompletedEventHandler h3 = ((AddDossierFirmCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.at, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.addDossierFirmCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -541,22 +541,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event UpdateDossierFirmCompletedEventHandler UpdateDossierFirmCompleted {
             add {
-                UpdateDossierFirmCompletedEventHandler h = this.au;
+                UpdateDossierFirmCompletedEventHandler h = this.updateDossierFirmCompleted;
                 UpdateDossierFirmCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateDossierFirmCompletedEventHandler h3 = ((UpdateDossierFirmCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.au, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateDossierFirmCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                UpdateDossierFirmCompletedEventHandler h = this.au;
+                UpdateDossierFirmCompletedEventHandler h = this.updateDossierFirmCompleted;
                 UpdateDossierFirmCompletedEventHandler h2;
                 do {
                     h2 = h;
                     UpdateDossierFirmCompletedEventHandler h3 = ((UpdateDossierFirmCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.au, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.updateDossierFirmCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -566,22 +566,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event DeleteDossierFirmCompletedEventHandler DeleteDossierFirmCompleted {
             add {
-                DeleteDossierFirmCompletedEventHandler h = this.av;
+                DeleteDossierFirmCompletedEventHandler h = this.deleteDossierFirmCompleted;
                 DeleteDossierFirmCompletedEventHandler h2;
                 do {
                     h2 = h;
                     DeleteDossierFirmCompletedEventHandler h3 = ((DeleteDossierFirmCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.av, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.deleteDossierFirmCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                DeleteDossierFirmCompletedEventHandler h = this.av;
+                DeleteDossierFirmCompletedEventHandler h = this.deleteDossierFirmCompleted;
                 DeleteDossierFirmCompletedEventHandler h2;
                 do {
                     h2 = h;
                     DeleteDossierFirmCompletedEventHandler h3 = ((DeleteDossierFirmCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.av, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.deleteDossierFirmCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -591,22 +591,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetDossierFirmLedgersCompletedEventHandler GetDossierFirmLedgersCompleted {
             add {
-                GetDossierFirmLedgersCompletedEventHandler h = this.aw;
+                GetDossierFirmLedgersCompletedEventHandler h = this.getDossierFirmLedgersCompleted;
                 GetDossierFirmLedgersCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierFirmLedgersCompletedEventHandler h3 = ((GetDossierFirmLedgersCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.aw, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierFirmLedgersCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetDossierFirmLedgersCompletedEventHandler h = this.aw;
+                GetDossierFirmLedgersCompletedEventHandler h = this.getDossierFirmLedgersCompleted;
                 GetDossierFirmLedgersCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierFirmLedgersCompletedEventHandler h3 = ((GetDossierFirmLedgersCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.aw, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierFirmLedgersCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -616,22 +616,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetDossierCodeCompletedEventHandler GetDossierCodeCompleted {
             add {
-                GetDossierCodeCompletedEventHandler h = this.ax;
+                GetDossierCodeCompletedEventHandler h = this.getDossierCodeCompleted;
                 GetDossierCodeCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierCodeCompletedEventHandler h3 = ((GetDossierCodeCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ax, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierCodeCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetDossierCodeCompletedEventHandler h = this.ax;
+                GetDossierCodeCompletedEventHandler h = this.getDossierCodeCompleted;
                 GetDossierCodeCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetDossierCodeCompletedEventHandler h3 = ((GetDossierCodeCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ax, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getDossierCodeCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -641,22 +641,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event GetLedgerDescriptionCompletedEventHandler GetLedgerDescriptionCompleted {
             add {
-                GetLedgerDescriptionCompletedEventHandler h = this.ay;
+                GetLedgerDescriptionCompletedEventHandler h = this.getLedgerDescriptionCompleted;
                 GetLedgerDescriptionCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetLedgerDescriptionCompletedEventHandler h3 = ((GetLedgerDescriptionCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ay, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getLedgerDescriptionCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                GetLedgerDescriptionCompletedEventHandler h = this.ay;
+                GetLedgerDescriptionCompletedEventHandler h = this.getLedgerDescriptionCompleted;
                 GetLedgerDescriptionCompletedEventHandler h2;
                 do {
                     h2 = h;
                     GetLedgerDescriptionCompletedEventHandler h3 = ((GetLedgerDescriptionCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ay, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.getLedgerDescriptionCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -666,22 +666,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event SaveDossierFirmLedgerCompletedEventHandler SaveDossierFirmLedgerCompleted {
             add {
-                SaveDossierFirmLedgerCompletedEventHandler h = this.az;
+                SaveDossierFirmLedgerCompletedEventHandler h = this.saveDossierFirmLedgerCompleted;
                 SaveDossierFirmLedgerCompletedEventHandler h2;
                 do {
                     h2 = h;
                     SaveDossierFirmLedgerCompletedEventHandler h3 = ((SaveDossierFirmLedgerCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.az, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.saveDossierFirmLedgerCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add for this event.
             remove {
-                SaveDossierFirmLedgerCompletedEventHandler h = this.az;
+                SaveDossierFirmLedgerCompletedEventHandler h = this.saveDossierFirmLedgerCompleted;
                 SaveDossierFirmLedgerCompletedEventHandler h2;
                 do {
                     h2 = h;
                     SaveDossierFirmLedgerCompletedEventHandler h3 = ((SaveDossierFirmLedgerCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.az, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.saveDossierFirmLedgerCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
@@ -693,22 +693,22 @@ namespace Talsatro.Software.ProSCAN.com.calvivan.webbroker {
         /// </summary>
         public event DeleteDossierFirmLedgerCompletedEventHandler DeleteDossierFirmLedgerCompleted {
             add {
-                DeleteDossierFirmLedgerCompletedEventHandler h = this.ba;
+                DeleteDossierFirmLedgerCompletedEventHandler h = this.deleteDossierFirmLedgerCompleted;
                 DeleteDossierFirmLedgerCompletedEventHandler h2;
                 do {
                     h2 = h;
                     DeleteDossierFirmLedgerCompletedEventHandler h3 = ((DeleteDossierFirmLedgerCompletedEventHandler)(System.Delegate.Combine(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ba, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.deleteDossierFirmLedgerCompleted, h3, h2);
                 } while ((h != h2));
             }
             // Mirror of add. The field name must match the one used in add just above.
             remove {
-                DeleteDossierFirmLedgerCompletedEventHandler h = this.ba;
+                DeleteDossierFirmLedgerCompletedEventHandler h = this.deleteDossierFirmLedgerCompleted;
                 DeleteDossierFirmLedgerCompletedEventHandler h2;
                 do {
                     h2 = h;
                     DeleteDossierFirmLedgerCompletedEventHandler h3 = ((DeleteDossierFirmLedgerCompletedEventHandler)(System.Delegate.Remove(h2, value)));
-                    h = System.Threading.Interlocked.CompareExchange(ref this.ba, h3, h2);
+                    h = System.Threading.Interlocked.CompareExchange(ref this.deleteDossierFirmLedgerCompleted, h3, h2);
                 } while ((h != h2));
             }
         }
