@@ -1182,7 +1182,7 @@ namespace Talsatro.Software.ProSCAN.UI
 				onOCROnTheFlyEventArgs.OCRField = oOCRField;
 				onOCROnTheFlyEventArgs.OCRStringValue = sOCRValue;
 				DateTime dateTime;
-				double num;
+				double dAmount;
 				switch (oOCRField)
 				{
 				case enumOCRField.Unknown:
@@ -1227,9 +1227,9 @@ namespace Talsatro.Software.ProSCAN.UI
 					// The decimal separator follows the current culture, e.g. "1 234,56" parses as
 					// 1234.56 under a comma-decimal culture.
 					sOCRValue = sOCRValue.Replace(" ", "").ToString();
-					if (double.TryParse(sOCRValue, out num))
+					if (double.TryParse(sOCRValue, out dAmount))
 					{
-						onOCROnTheFlyEventArgs.OCRValue = num;
+						onOCROnTheFlyEventArgs.OCRValue = dAmount;
 						onOCROnTheFlyEventArgs.ValueType = "System.Double";
 					}
 					else
