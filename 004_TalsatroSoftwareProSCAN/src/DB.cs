@@ -238,37 +238,13 @@ namespace Talsatro.Software.ProSCAN
                         DBCommandDossier.ExecuteNonQuery();
 
                         OleDbCommand DBCommandNewId = new OleDbCommand("Select Max(ID) as NewID From D_ProScan_InvoiceImage", DBConnectionDossier, DBTransactionDossier);
-                        int iInsertedImageID = Convert.ToInt32(DBCommandNewId.ExecuteScalar());
+                        int iNewImageID = Convert.ToInt32(DBCommandNewId.ExecuteScalar());
 
                         DBTransactionDossier.Commit();
 
-                        // The image row is read back on a second connection by the ID taken
-                        // inside the transaction.
-                        OleDbConnection DBConnectionDossier2 = new OleDbConnection(Global_Class.m_sConnectionStringDossier);
-                        string strQuery = "Select ID as NewID From D_ProScan_InvoiceImage Where ID = ?";
-
-                        OleDbCommand DBCommandDossier2 =
-                            new OleDbCommand(strQuery, DBConnectionDossier2);
-                        DBCommandDossier2.Parameters.AddWithValue("@ID", iInsertedImageID);
-
-                        DBConnectionDossier2.Open();
-
-                        OleDbDataReader DBReaderDossier2 = DBCommandDossier2.ExecuteReader();
-                        int iNewImageID = 0;
-
-                        // If no row comes back, iNewImageID stays 0, no synchronisation entry is
-                        // added, and the later updates target ID 0.
-                        if (DBReaderDossier2.HasRows)
-                        {
-                            DBReaderDossier2.Read();
-                            iNewImageID = (int)DBReaderDossier2["NewID"];
-                            // Registers the new image row with the synchronisation log, passing
-                            // the new ID.
-                            Global_Class.AddSynchronize('R', 'I', "D_ProScan_InvoiceImage", "", iNewImageID);
-                        }
-
-                        DBReaderDossier2.Close();
-                        DBConnectionDossier2.Close();
+                        // Registers the new image row with the synchronisation log, passing the new
+                        // ID.
+                        Global_Class.AddSynchronize('R', 'I', "D_ProScan_InvoiceImage", "", iNewImageID);
 
                         // InvoiceId is set before serialisation so that the stored ResultSet holds
                         // its own image row ID.
@@ -285,7 +261,7 @@ namespace Talsatro.Software.ProSCAN
                         byte[] byInvoiceResult = memoryStreamInvoiceResult.ToArray();
 
                         // Saving the result also marks the row as processed without error.
-                        strQuery = string.Format("Update D_ProScan_InvoiceImage Set ResultSet = ?,Processed = 1,ErrorMessage = '',failed_to_process = 0 Where ID = {0}", iNewImageID);
+                        string strQuery = string.Format("Update D_ProScan_InvoiceImage Set ResultSet = ?,Processed = 1,ErrorMessage = '',failed_to_process = 0 Where ID = {0}", iNewImageID);
 
                         DBCommandDossier = new OleDbCommand(strQuery, DBConnectionDossier);
                         parameter =
