@@ -352,7 +352,7 @@ Friend Class Bankforms
         Try
             ' IgnoredLine is passed on only when it is not part of the field's own keyword, so the
             ' ignore rule cannot hide the line that holds the field.
-            ignoredResult = If(bankingKeyword.AccountNumber.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
+            ignoredResult = If(bankingKeyword.IgnoredLine IsNot Nothing AndAlso bankingKeyword.AccountNumber.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
             result = documentUtil.GetFieldValue(bankingKeyword.AccountNumber, bankingKeyword.AccountNumberLocation, bankingKeyword.AccountNumberInSameLine, bankingKeyword.AccountNumberLineNumber, bankingKeyword.AccountNumberWordLocation, 0, lastXCoordinate, ignoredResult, procResults, False, bankingKeyword.AccountNumberCharLocation, bankingKeyword.AccountNumberLength)
             result = documentUtil.GetNumericValue(result)
             result = dbUtil.CorrectNumericValue(ocrCharacterConversion, result)
@@ -360,7 +360,7 @@ Friend Class Bankforms
         Catch
         End Try
         Try
-            ignoredResult = If(bankingKeyword.BicCodeKeyword.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
+            ignoredResult = If(bankingKeyword.IgnoredLine IsNot Nothing AndAlso bankingKeyword.BicCodeKeyword.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
             ' A fixed BicCodeData overrides whatever is on the page.
             If bankingKeyword.BicCodeData Is Nothing Then
                 bankStatement.BICCode = documentUtil.GetFieldValue(bankingKeyword.BicCodeKeyword, bankingKeyword.BicCodeLocation, False, 0, -1, -1, lastXCoordinate, ignoredResult, procResults, False, -1, -1)
@@ -370,7 +370,7 @@ Friend Class Bankforms
         Catch
         End Try
         Try
-            ignoredResult = If(bankingKeyword.DateOfStatement.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
+            ignoredResult = If(bankingKeyword.IgnoredLine IsNot Nothing AndAlso bankingKeyword.DateOfStatement.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
             result = documentUtil.GetFieldValue(bankingKeyword.DateOfStatement, bankingKeyword.DateOfStatementLocation, bankingKeyword.DateOfStatementInSameLine, bankingKeyword.DateOfStatementLineNumber, -1, bankingKeyword.DateOfStatementColumnLocation, lastXCoordinate, ignoredResult, procResults, False, -1, -1)
             result = dbUtil.CorrectNumericValue(ocrCharacterConversion, result)
             ' After this step the value has the dd-dd-dddd or dd-dd-dd form, so
@@ -383,7 +383,7 @@ Friend Class Bankforms
         Catch
         End Try
         Try
-            ignoredResult = If(bankingKeyword.PreviousBalance.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
+            ignoredResult = If(bankingKeyword.IgnoredLine IsNot Nothing AndAlso bankingKeyword.PreviousBalance.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
             result = documentUtil.GetFieldValue(bankingKeyword.PreviousBalance, bankingKeyword.PreviousBalanceLocation, bankingKeyword.PreviousBalanceInSameLine, -1, -1, bankingKeyword.PreviousBalanceColumnLocation, lastXCoordinate, ignoredResult, procResults, True, -1, -1)
             ' Balances are not passed through the OCR character conversion, unlike the account
             ' number and the statement date.
@@ -392,7 +392,7 @@ Friend Class Bankforms
         Catch
         End Try
         Try
-            ignoredResult = If(bankingKeyword.NewBalance.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
+            ignoredResult = If(bankingKeyword.IgnoredLine IsNot Nothing AndAlso bankingKeyword.NewBalance.IndexOf(bankingKeyword.IgnoredLine) = -1, bankingKeyword.IgnoredLine, "")
             result = documentUtil.GetFieldValue(bankingKeyword.NewBalance, bankingKeyword.NewBalanceLocation, bankingKeyword.NewBalanceInSameLine, -1, -1, bankingKeyword.NewBalanceColumnLocation, lastXCoordinate, ignoredResult, procResults, True, -1, -1)
             result = documentUtil.RemoveLastCharIfNotNumber(result)
             bankStatement.NewBalance = documentUtil.ConvertToDecimalNumber(result)
@@ -565,7 +565,7 @@ Friend Class Bankforms
                                 recognizedText = objField.CleanupField(recognizedText, OcrEngineResultFieldDataType.Currency)
                                 If objField.IsCurrency(recognizedText, 100) Then
                                     Dim assembleRectangle As New Rectangle(leftMostPosition, resultRectangle.Y, leftMostPosition + rightMostPosition, 0)
-                                    Dim amountRegion As Rectangle = GetNextAmountRegion(oGlobals, obPage, bankingKeyword, rightMostPosition, startLine, lastLine, columnXPosition, resultRectangle, ocrCharacterConversion)
+                                    Dim amountRegion As Rectangle = GetNextAmountRegion(oGlobals, obPage, bankingKeyword, rightMostPosition, i + 1, lastLine, columnXPosition, resultRectangle, ocrCharacterConversion)
                                     assembleRectangle.Height = amountRegion.Y - assembleRectangle.Y - CType(obPage.Lines(i).Words(cnt).Characters(0), OcrEngineRecognizedObject).RecognizedRectangle.Height
                                     If rowRectangles.Count >= 1 Then
                                         Dim previousItem As Rectangle = CType(rowRectangles(rowRectangles.Count - 1), Rectangle)
@@ -608,7 +608,7 @@ Friend Class Bankforms
     End Function
     Private Function ConvertToXML(ByVal oGlobals As OcrLibGlobals, ByVal procResults As OcrEngineDocProcessingResults, ByVal iScanDocType As Integer) As String
         Dim bankingKeyword As BankingKeyword = Nothing
-        Dim bankStatement As BankStatement = Nothing
+        Dim bankStatement As New BankStatement
         Dim page As OcrEngineDocumentPage = Nothing
         Dim currentLine As New BankStatementLine
         Dim documentUtil As New DocumentUtil
@@ -639,6 +639,7 @@ Friend Class Bankforms
             ' The header fields are read from page 0 only, bounded by that page's right-most X.
             bankStatement = GetBankStatementHeader(rightMostPosition, procResults, bankingKeyword, iScanDocType, ocrCharacterConversions)
             For iPage As Integer = 0 To countPages - 1
+                Try
                 page = procResults.DocumentPages(iPage)
                 If (startLine = -1) Then
                     startLine = documentUtil.GetLineNumberOfKeyword(bankingKeyword.FirstColumn, iPage, procResults.DocumentPages)
@@ -717,9 +718,13 @@ Friend Class Bankforms
                         End If
                     End If
                 Next
+                Catch ex As Exception
+                    Trace.WriteLine(ex.Message, "ConvertToXML")
+                End Try
                 ' Setting -1 makes the next page find its own first-column line, last line and X
                 ' bounds.
                 startLine = -1
+                previousRow = -1
                 currentRowCoordinate += currentRowCoordinate + rowRegions.Count
             Next
         Catch ex As Exception
