@@ -132,6 +132,7 @@ Namespace Global.Conductor.Web.UI.WebControls
         End Property
 
         Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
+            MyBase.OnPreRender(e)
             ' The script is registered only for browsers reported as script-capable. The fixed key
             ' means several grids on one page share one copy.
             If Page.Request.Browser.JavaScript Then
@@ -140,7 +141,7 @@ Namespace Global.Conductor.Web.UI.WebControls
                 javascriptBuilder.Append("var dataSourceNode = document.getElementById('dsn_' + gridId);var tableNodes = dataSourceNode.getElementsByTagName('table');")
                 ' Example: with pageSize 10, page 3 gives startRecord 20, so rows for records 20
                 ' to 29 are shown and all others hidden.
-                javascriptBuilder.Append("var tableNodesLength = tableNodes.length-1;var startRecord = (page-1) * pageSize;")
+                javascriptBuilder.Append("var tableNodesLength = tableNodes.length;var startRecord = (page-1) * pageSize;")
                 javascriptBuilder.Append("for (var i = 0; i < tableNodesLength; i++){var rowNode = gridNode.rows[i+1];")
                 javascriptBuilder.Append("if (i >= startRecord && i < startRecord + pageSize){rowNode.style.display = '';")
                 javascriptBuilder.Append("var xmlNode = tableNodes[i];var childNodes = xmlNode.childNodes;var len = childNodes.length;")
