@@ -56,7 +56,7 @@ Namespace Global.Dictionary.SearchFirm
 					t.firm_accountnumber = dbutil.GetValueString(dr.Item("firm_accountnumber"))
 					t.firm_telephone = dbutil.GetValueString(dr.Item("firm_telephone"))
 					t.firm_vatnumber = dbutil.GetValueString(dr.Item("firm_vatnumber"))
-					t.firm_kvknumber = dbutil.GetValueString(dr.Item("frm_kvknumber"))
+					t.firm_kvknumber = dbutil.GetValueString(dr.Item("firm_kvknumber"))
 					t.firm_Internet = dbutil.GetValueString(dr.Item("firm_Internet"))
 					t.firm_special = dbutil.GetValueString(dr.Item("firm_special"))
 					t.firm_name = dbutil.GetValueString(dr.Item("firm_name"))
