@@ -94,7 +94,7 @@ Friend Class Type_Collection
         Dim formats As Format_Collection = Nothing
         If Not Me.TryGetValue(accountnumber, formats) Then
             formats = New Format_Collection
-            Call MyBase.Add(sKey, formats)
+            Call MyBase.Add(accountnumber, formats)
         End If
 
         Call formats.Add(New SFormat(sKey, accountnumber, telephone, vatnumber, kvknumber, internet, special, firmname, template, vatpercentage, format_Reference, format_Reference2, format_Analytical_Number, format_InvoiceNumber, format_InvoicePONumber, format_InvoiceOrderNumber, format_InvoiceCustomerNumber, format_PaymentReference, _
