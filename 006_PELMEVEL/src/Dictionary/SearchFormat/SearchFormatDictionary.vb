@@ -251,6 +251,7 @@ Namespace Global.Dictionary.SearchFormat
                         result.AddRange(tmp)
                     End If
                 End If
+                If maxLength = 0UI Then Exit While
                 maxLength -= 1UI
             End While
             Return result.ToArray()
@@ -269,7 +270,7 @@ Namespace Global.Dictionary.SearchFormat
             While (iLength < fieldLength.Count)
                 Dim tmpCollection As Type_Collection
                 If Me.TryGetValue(DirectCast(fieldLength(iLength), UInt32), tmpCollection) Then
-                    Dim tmp() As SFormat = tmpCollection.FindFormat(type, DirectCast(fieldLength(iLength), UInt32), fieldname)
+                    Dim tmp() As SFormat = tmpCollection.FindFormat(type, fieldname)
                     If tmp IsNot Nothing Then
                         result.AddRange(tmp)
                     End If
@@ -295,6 +296,7 @@ Namespace Global.Dictionary.SearchFormat
                         result.AddRange(tmp)
                     End If
                 End If
+                If maxLength = 0UI Then Exit While
                 maxLength -= 1UI
             End While
             Return result.ToArray()
