@@ -156,7 +156,7 @@ Namespace Global.Dictionary.SearchFormat
 
 			Dim row As System.Data.DataRow
 			For Each row In source
-				target.Add(New Object() {row.ItemArray.Clone()})
+				target.Add(CType(row.ItemArray.Clone(), Object()))
 			Next row
 
 		End Sub
