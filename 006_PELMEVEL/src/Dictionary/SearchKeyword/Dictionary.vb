@@ -142,6 +142,7 @@ Namespace Global.Dictionary.SearchKeyword
 						formatList.AddRange(fmts)
 					End If
 				End If
+				If maxLength = 0UI Then Exit While
 				maxLength -= 1UI
 			End While
 
@@ -165,7 +166,7 @@ Namespace Global.Dictionary.SearchKeyword
 
 			For index As Integer = 0 To fieldLength.Count - 1
 				If Me.TryGetValue(DirectCast(fieldLength(index), UInt32), typeCollection) Then
-					fmts = typeCollection.FindFormat(type, DirectCast(fieldLength(index), UInt32), fieldname)
+					fmts = typeCollection.FindFormat(type, fieldname)
 					If fmts IsNot Nothing Then
 						formatList.AddRange(fmts)
 					End If
@@ -196,6 +197,7 @@ Namespace Global.Dictionary.SearchKeyword
 						formatList.AddRange(fmts)
 					End If
 				End If
+				If maxLength = 0UI Then Exit While
 				maxLength -= 1UI
 			End While
 
