@@ -53,13 +53,14 @@ Namespace Global.Dictionary.SearchKeyword
       Dim result As SKeyword()
       Dim _col As Fieldname_Collection
       ' The range is inclusive. If minWord is greater than maxWords, an empty array is returned,
-      ' not Nothing. With maxWords equal to UInt32.MaxValue, the increment overflows under default
-      ' overflow checking.
+      ' not Nothing. The loop exits after handling maxWords, so UInt32.MaxValue does not overflow
+      ' the increment.
       While minWord <= maxWords
         If (MyBase.TryGetValue(minWord, _col)) Then
           result = _col.FindFormat(fieldname)
           If result IsNot Nothing Then list.AddRange(result)
         End If
+        If minWord = maxWords Then Exit While
         minWord += 1
       End While
       Return (list.ToArray)
