@@ -907,6 +907,7 @@ Evaluate:
                     Dim obResults As InvoiceFirmKeyFieldCollection = Nothing
                     Dim bCompare As Boolean = True
                     Dim strFieldName As String = ""
+                    bIsInvoiceDate = False
 
                     Select Case idx
                         Case InvoiceFirmKeyField.OcrKeyFieldType.PhoneFax
@@ -979,6 +980,8 @@ Evaluate:
                                             m_obPhoneFaxList = CloneFirmKeyfields(obResults)
                                         Case InvoiceFirmKeyField.OcrKeyFieldType.VATNumber
                                             m_obVATNbrList = CloneFirmKeyfields(obResults)
+                                        Case InvoiceFirmKeyField.OcrKeyFieldType.AccountNumber
+                                            m_obAccountNbrList = CloneFirmKeyfields(obResults)
                                         Case InvoiceFirmKeyField.OcrKeyFieldType.InvoiceDate
                                             m_obInvoiceDates = CloneFirmKeyfields(obResults)
                                         Case InvoiceFirmKeyField.OcrKeyFieldType.InternetAddress
@@ -1050,6 +1053,7 @@ Evaluate:
             obFirmKeyField.SearchKeyword = obField.SearchKeyword
             obFirmKeyField.SearchKeywordCount = obField.SearchKeywordCount
             obFirmKeyField.strDateType = obField.strDateType
+            obFirmKeyField.SuspectPercentage = obField.SuspectPercentage
             obResults.Add(obFirmKeyField)
         Next
 
