@@ -118,11 +118,11 @@ Public Class BankStatement
             ' BankStatementLine, or the cast fails. An empty list gives 0.
             For Each objBankStatementLine As BankStatementLine In marrBankStatementLine
                 ' Debit amounts read negative and are added. Credit amounts read positive and are
-                ' subtracted.
+                ' added.
                 If objBankStatementLine.IsDebit = True Then
                     decTotalValue += objBankStatementLine.Amount
                 Else
-                    decTotalValue -= objBankStatementLine.Amount
+                    decTotalValue += objBankStatementLine.Amount
                 End If
             Next
             Return decTotalValue
