@@ -47,8 +47,10 @@ Namespace Engine.Import.eBank
         ByVal inputFile As String, _
         ByVal outputFile As String, _
         ByRef lines86 As Line86Collection)
-            ' If the input file does not exist, every field stays Nothing, including the output
-            ' path, the patterns and mLines86.
+            ' If the input file does not exist, a FileNotFoundException is thrown.
+            If Not IO.File.Exists(inputFile) Then
+                Throw New IO.FileNotFoundException("Input file not found.", inputFile)
+            End If
             If IO.File.Exists(inputFile) Then
                 mInputFile = inputFile
                 mOutputFile = outputFile
