@@ -527,15 +527,15 @@ Namespace Engine
 
         ''' <summary>
         ''' The startup path is resolved first, because every Load method builds its file paths from
-        ''' it. Then files older than a week are deleted from the user's temp folder, whichever
-        ''' program wrote them.
+        ''' it. Then files older than a week are deleted from this library's own subfolder of the
+        ''' user's temp folder.
         ''' </summary>
         Public Sub New(ByVal bUsedInWeb As Boolean)
             ' In web mode HttpContext.Current must exist, so the object has to be built while a
             ' request is running. Without one this line throws before any path is set.
             m_sStartupPath = If(bUsedInWeb, System.Web.HttpContext.Current.Server.MapPath("~") & "/Bin", System.Windows.Forms.Application.StartupPath)
-            ' delete all files older than a week from the temp folder
-            CleanupFiles(IO.Path.GetTempPath)
+            ' delete all files older than a week from this library's subfolder of the temp folder
+            CleanupFiles(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, "PELMEVEL")).FullName)
         End Sub
 
 #End Region
