@@ -106,9 +106,9 @@ Namespace Engine.SharePoint
 
 				'Added subfolder to the destination URLs
 				If sSPSubFolder <> "" Then
-					destinationURLs.SetValue(sSPUrl + folderNode.Attributes("RootFolder").Value + "/" + sSPSubFolder + "/" + sFileName, 0)
+					destinationURLs.SetValue(sTrimmedUrl + folderNode.Attributes("RootFolder").Value + "/" + sSPSubFolder + "/" + sFileName, 0)
 
-					CreateFolder(obCredentials, sSPUrl + folderNode.Attributes("RootFolder").Value + "/" + sSPSubFolder)
+					CreateFolder(obCredentials, sTrimmedUrl + folderNode.Attributes("RootFolder").Value + "/" + sSPSubFolder)
 				End If
 
 
@@ -258,6 +258,7 @@ Namespace Engine.SharePoint
 					' Get file name
 					sFileName = myNode.Attributes("ows_LinkFilename").Value
 					iPos = sFileName.LastIndexOf(".")
+					If iPos = -1 Then Continue For
 
 					sExtension = sFileName.Substring(iPos, sFileName.Length - iPos)
 
@@ -301,18 +302,21 @@ Namespace Engine.SharePoint
                                     Dim fileBytes As Byte()
                                     sourceDoc.GetItem(sSPUrl & "/" & sFileRef, fieldInfoArray, fileBytes)
 
-                                    If sFileRef.LastIndexOf(sTitle & "/" & sSPSubFolder & "/OneDocFile") <> -1 Then
-                                        sFilePath = strTempPath
+                                    Dim sOutPath As String = sFilePath
+                                    Dim sOneDocRef As String = sTitle & "/OneDocFile"
+                                    If sSPSubFolder <> "" Then sOneDocRef = sTitle & "/" & sSPSubFolder & "/OneDocFile"
+                                    If sFileRef.LastIndexOf(sOneDocRef) <> -1 Then
+                                        sOutPath = strTempPath
                                     End If
 
                                     'write to stream
-                                    Dim fileStream As New FileStream(System.IO.Path.Combine(sFilePath, sZipFileName), FileMode.OpenOrCreate)
+                                    Dim fileStream As New FileStream(System.IO.Path.Combine(sOutPath, sZipFileName), FileMode.Create)
                                     fileStream.Write(fileBytes, 0, fileBytes.Length)
 
                                     'close the stream
                                     fileStream.Close()
-                                    Wrapper.SharpZip.UnZipFile(sFilePath & "/" & sZipFileName, sFilePath) 'UnZip Jobticket and boc Files
-                                    System.IO.File.Delete(sFilePath & "/" & sZipFileName)
+                                    Wrapper.SharpZip.UnZipFile(sOutPath & "/" & sZipFileName, sOutPath) 'UnZip Jobticket and boc Files
+                                    System.IO.File.Delete(sOutPath & "/" & sZipFileName)
                                 End If
                             End If
 						End If
@@ -321,8 +325,10 @@ Namespace Engine.SharePoint
 			Catch objException As SoapException
 
 				bReturn = False
+				Dim sDetail As String = ""
+				If objException.Detail IsNot Nothing Then sDetail = objException.Detail.InnerText
 				Trace.WriteLine("Message:" & vbLf & objException.Message & _
-					vbLf & "Detail:" & vbLf & objException.Detail.InnerText & _
+					vbLf & "Detail:" & vbLf & sDetail & _
 					vbLf & "StackTrace:" & vbLf & objException.StackTrace, "Error")
 
 			Catch ex As Exception
@@ -397,7 +403,7 @@ Namespace Engine.SharePoint
                         sourceDoc.GetItem(sSPUrl & "/" & sFileRef, fieldInfoArray, fileBytes)
 
                         'write to stream
-                        Dim fileStream As New FileStream(System.IO.Path.Combine(sFilePath, sFileName), FileMode.OpenOrCreate)
+                        Dim fileStream As New FileStream(System.IO.Path.Combine(sFilePath, sFileName), FileMode.Create)
                         fileStream.Write(fileBytes, 0, fileBytes.Length)
 
                         'close the stream
@@ -407,8 +413,10 @@ Namespace Engine.SharePoint
 			Catch objException As SoapException
 
 				bReturn = False
+				Dim sDetail As String = ""
+				If objException.Detail IsNot Nothing Then sDetail = objException.Detail.InnerText
 				Trace.WriteLine("Message:" & vbLf & objException.Message & _
-					vbLf & "Detail:" & vbLf & objException.Detail.InnerText & _
+					vbLf & "Detail:" & vbLf & sDetail & _
 					vbLf & "StackTrace:" & vbLf & objException.StackTrace, "Error")
 
 			Catch ex As Exception
