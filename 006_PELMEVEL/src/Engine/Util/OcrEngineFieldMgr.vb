@@ -180,10 +180,10 @@ Public MustInherit Class OcrEngineFieldMgr
                         _field = _field.Replace("€", "")
                         _field = _field.Replace(":", "")
 
-                        _field = _field.Replace("l", "1")
+                        _field = _field.Replace("L", "1")
                         _field = _field.Replace("|", "1")
                         _field = _field.Replace("]", "1")
-                        _field = _field.Replace("i", "1")
+                        _field = _field.Replace("I", "1")
 
                         _field = _field.Replace("O", "0")
                         _field = _field.Replace("G", "0")
@@ -379,10 +379,10 @@ Public MustInherit Class OcrEngineFieldMgr
 
                                 ' When characters 4 and 5 read "20", the value is taken as day and
                                 ' month followed by the year, so "ddmm20yy" becomes "dd-mm-20yy".
-                                ' Otherwise two-digit groups are taken from positions 0, 3 and 6,
-                                ' and the characters at 2 and 5 are skipped.
+                                ' Otherwise the first four digits are taken as the year, followed
+                                ' by two-digit groups at positions 4 and 6.
                                 If _replValue.Substring(4, 2) <> "20" Then    'dd mm yyyy OR yyyy dd mm
-                                    _field = _replValue.Substring(0, 2) & "-" & _replValue.Substring(3, 2) & "-" & _replValue.Substring(6, 2)
+                                    _field = _replValue.Substring(0, 4) & "-" & _replValue.Substring(4, 2) & "-" & _replValue.Substring(6, 2)
                                 Else                                     'dd mm yyyy OR dd mm  yyyy
                                     _field = _replValue.Substring(0, 2) & "-" & _replValue.Substring(2, 2) & "-" & _tempValue
                                 End If
@@ -1551,7 +1551,7 @@ Public MustInherit Class OcrEngineFieldMgr
             If obLanguage = Defines.DocumentLanguage.dlUnitedStates Then
                 ReverseDate = _date.Substring(3, 2) & "-" & _date.Substring(6, 2) & "-" & _date.Substring(0, 2)
             Else
-                If Not IsNumeric(_date.Chars(3).ToString(), 100) Then
+                If Not IsNumeric(_date.Chars(2).ToString(), 100) Then
                     ReverseDate = _date.Substring(6, 2) & "-" & _date.Substring(3, 2) & "-" & _date.Substring(0, 2)
                 End If
             End If
@@ -1856,15 +1856,15 @@ Public MustInherit Class OcrEngineFieldMgr
                 '-Remove unwanted characters from date only if the sVal contains 2 or more "-"
 
                 If sVal.IndexOf("-") = sVal.LastIndexOf("-") Then
-                    sVal.Replace(" ", "")
+                    sVal = sVal.Replace(" ", "")
                     'Recognized date 18 - 02 3 2006
                     'changed check from >= 3 to >= 2
                     If sVal.IndexOf("-") >= 2 AndAlso sVal.Length >= sVal.IndexOf("-") + 2 Then
                         sVal = sVal.Substring(sVal.IndexOf("-") - 2, 5).ToString
                     End If
                 Else
-                    sVal.Replace(" ", "")
-                    sVal = sVal.Substring(sVal.IndexOf("-") - 2, sVal.LastIndexOf("-") + 4).ToString
+                    sVal = sVal.Replace(" ", "")
+                    sVal = sVal.Substring(sVal.IndexOf("-") - 2, sVal.LastIndexOf("-") - sVal.IndexOf("-") + 7).ToString
                 End If
             End If
             Return sVal
