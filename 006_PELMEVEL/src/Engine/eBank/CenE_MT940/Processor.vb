@@ -72,6 +72,7 @@ Namespace Engine.eBank.CenE_MT940
             Dim myFileStream As New IO.FileStream(mInputFile, IO.FileMode.Open, IO.FileAccess.Read)
             Dim sr As New IO.StreamReader(myFileStream, System.Text.Encoding.Default)
             Dim content As String = sr.ReadToEnd
+            sr.Close()
             Dim lines() As String
             Dim isFirstGroupLine As Boolean = True
 
@@ -95,10 +96,10 @@ Namespace Engine.eBank.CenE_MT940
                         ElseIf lines(i).Substring(0, 4) = Texts.payperReference Then
                             content &= Texts.newPartPayperReference & Manager.TrimSpaces(lines(i).TrimEnd(New Char() {" "c}))
                             Continue For
-                        ElseIf System.Text.RegularExpressions.Regex.Match(lines(i).Substring(0, 5), Texts.patternNumberReference).Success Then
-                            content &= Texts.newPartRemittance & Manager.TrimSpaces(lines(i).TrimEnd(New Char() {" "c}).Replace(System.Text.RegularExpressions.Regex.Match(lines(i).Substring(0, 5), Texts.matcherPattern).Value, Texts.forReplaceBy))
+                        ElseIf System.Text.RegularExpressions.Regex.Match(lines(i).Substring(0, Math.Min(5, lines(i).Length)), Texts.patternNumberReference).Success Then
+                            content &= Texts.newPartRemittance & Manager.TrimSpaces(lines(i).TrimEnd(New Char() {" "c}).Replace(System.Text.RegularExpressions.Regex.Match(lines(i).Substring(0, Math.Min(5, lines(i).Length)), Texts.matcherPattern).Value, Texts.forReplaceBy))
                             Continue For
-                        ElseIf System.Text.RegularExpressions.Regex.Match(lines(i).Substring(0, 5), Texts.patternRemittance).Success Then
+                        ElseIf System.Text.RegularExpressions.Regex.Match(lines(i).Substring(0, Math.Min(5, lines(i).Length)), Texts.patternRemittance).Success Then
                             content &= Texts.newPartRemittance & Manager.TrimSpaces(lines(i).TrimEnd(New Char() {" "c}))
                             Continue For
                         Else
@@ -106,7 +107,7 @@ Namespace Engine.eBank.CenE_MT940
                         End If
                     End If
 
-                    If System.Text.RegularExpressions.Regex.Match(lines(i).Substring(0, 5), Texts.patternPerBetaling).Success Then
+                    If System.Text.RegularExpressions.Regex.Match(lines(i).Substring(0, Math.Min(5, lines(i).Length)), Texts.patternPerBetaling).Success Then
                         content &= Texts.remittanceInfo & Manager.TrimSpaces(lines(i).TrimEnd(New Char() {" "c}))
                         ' Together with the loop step this moves six lines on, skipping the five
                         ' after this one, and starts the next group in header mode.
