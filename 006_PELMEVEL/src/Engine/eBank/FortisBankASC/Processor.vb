@@ -121,16 +121,16 @@ Public Class Processor
                 ' next block in the same pass.
                 If isConverting = True Then
 
-                    If arrayOfLines(i).Substring(0, 4) = c60Key Then
+                    If arrayOfLines(i).Substring(0, 3) = c60Key Then
                         ' A :60 line starts a new record, with a line feed before it unless it is
                         ' the first output. Only the quoted tag is written; the rest of the :60
                         ' line is not copied.
                         newLine &= If(newLine <> "", vbLf, "") & ControlChars.Quote & c60Key & ControlChars.Quote
-                    ElseIf arrayOfLines(i).Substring(0, 4) = c86Key Then
+                    ElseIf arrayOfLines(i).Substring(0, 3) = c86Key Then
                         newLine &= ControlChars.Quote & c86Key & ControlChars.Quote & ":" & Manager.TrimSpaces(arrayOfLines(i).TrimEnd(CChar(" ")).Replace(c803Key, ""))
-                    ElseIf arrayOfLines(i).Substring(0, 4) = c62Key Then
+                    ElseIf arrayOfLines(i).Substring(0, 3) = c62Key Then
                         newLine &= ControlChars.Quote & c62Key & ControlChars.Quote & ":" & Manager.TrimSpaces(arrayOfLines(i).TrimEnd(CChar(" ")))
-                    ElseIf Text.RegularExpressions.Regex.Match(arrayOfLines(i).Substring(0, 5), "(:\d{2}(?:\w)?:)").Success = True Then
+                    ElseIf Text.RegularExpressions.Regex.Match(arrayOfLines(i).Substring(0, Math.Min(5, arrayOfLines(i).Length)), "(:\d{2}(?:\w)?:)").Success = True Then
                         newLine &= ControlChars.Quote & ":" & ":" & ControlChars.Quote & ":" & Manager.TrimSpaces(arrayOfLines(i).TrimEnd(CChar(" ")))
                     Else
                         isConverting = False
@@ -138,15 +138,15 @@ Public Class Processor
                 End If
                 If isConverting = False Then
                     ' A tag line ends continuation mode and switches conversion back on.
-                    If Text.RegularExpressions.Regex.Match(arrayOfLines(i).Substring(0, 5), "(:\d{2}(?:\w)?:)").Success = True Then
+                    If Text.RegularExpressions.Regex.Match(arrayOfLines(i).Substring(0, Math.Min(5, arrayOfLines(i).Length)), "(:\d{2}(?:\w)?:)").Success = True Then
                         newLine &= ControlChars.Quote & ":" & ":" & ControlChars.Quote & ":" & Manager.TrimSpaces(arrayOfLines(i).TrimEnd(CChar(" ")))
                         isConverting = True
                     Else
                         Dim line As String = ""
                         ' Once a line matches here, isGeneratedLine stays True, so later unmatched
                         ' continuation lines are dropped.
-                        If arrayOfLines(i).Substring(0, 4) = c650Keyword OrElse arrayOfLines(i).Substring(0, 1) = cKBCString OrElse _
-                        arrayOfLines(i).Substring(0, 4) = cFortisString Then
+                        If arrayOfLines(i).StartsWith(c650Keyword, StringComparison.Ordinal) OrElse arrayOfLines(i).Substring(0, 1) = cKBCString OrElse _
+                        arrayOfLines(i).StartsWith(cFortisString, StringComparison.Ordinal) Then
                             isGeneratedLine = True
                             ' Each <BR> is replaced by BETypePerLine followed by a space.
                             line = arrayOfLines(i).Replace(cSTOP, BETypePerLine & " ")
@@ -210,7 +210,7 @@ Public Class Processor
                                 ' The joined text gets a separating space unless the output
                                 ' currently ends with c634Key. For example, output ending in
                                 ' "...ABNANL2A" has the text attached directly.
-                                If newLine.Length >= 4 AndAlso newLine.Substring(newLine.Length - 4, 4) <> c634Key Then
+                                If newLine.Length >= 4 AndAlso Not newLine.EndsWith(c634Key, StringComparison.Ordinal) Then
                                     newLine &= " " & Manager.TrimSpaces(line)
                                 Else
                                     newLine &= Manager.TrimSpaces(line)
