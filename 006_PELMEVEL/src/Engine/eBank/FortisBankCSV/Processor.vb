@@ -365,9 +365,8 @@ Public Class Processor
             End If
         Next
         strStream = strStream & My.Settings.newLine & strValueDate
-        ' The True argument appends, so existing content in mOutputFile is kept and each run adds
-        ' its data again.
-        sw = New IO.StreamWriter(mOutputFile, True)
+        ' The False argument overwrites, so mTemporaryFile holds only the data from this run.
+        sw = New IO.StreamWriter(mTemporaryFile, False)
         sw.Write(strStream)
         sw.Close()
     End Sub
