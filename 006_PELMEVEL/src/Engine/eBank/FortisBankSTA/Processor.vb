@@ -92,6 +92,7 @@ Public Class Processor
         Dim mOutputText As String
 
         mOutputText = stream.ReadToEnd
+        stream.Close()
 
         Dim allLines As String()
         ' Empty entries are dropped, so blank lines never reach the loop. A file with bare LF
@@ -123,7 +124,7 @@ Public Class Processor
                     ElseIf allLines(i).Substring(0, 4) = INVOICE_ADMIN_TYPE_FIZ1 Then
                         mOutputText = mOutputText & " " & Manager.TrimSpaces(allLines(i).Replace("/CNTP/", ""))
                         Continue For
-                    ElseIf allLines(i).Substring(0, 5) = INVOICE_ADMIN_TYPE_DEB Then
+                    ElseIf allLines(i).Length > 4 AndAlso allLines(i).Substring(0, 5) = INVOICE_ADMIN_TYPE_DEB Then
                         mOutputText = mOutputText & " " & Manager.TrimSpaces(allLines(i).TrimEnd(" "c).Replace(INVOICE_ADMIN_TYPE_PVAN, INVOICE_ADMIN_TYPE_VOOR))
                         Continue For
                     ElseIf allLines(i).Substring(0, 4) = INVOICE_ADMIN_TYPE_REF1 OrElse allLines(i).Substring(0, 4) = INVOICE_ADMIN_TYPE_RF Then
