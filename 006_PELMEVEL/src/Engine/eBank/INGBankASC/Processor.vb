@@ -355,6 +355,7 @@ Namespace Engine.eBank.INGBankASC
             Dim reader As New System.IO.FileStream(mInputFile, IO.FileMode.Open, IO.FileAccess.Read)
             Dim sr As New System.IO.StreamReader(reader, System.Text.Encoding.Default)
             Dim str As String = sr.ReadToEnd
+            sr.Close()
 
             ' Blank lines vanish here, so the index skip below and the BIC skip both count only
             ' non-empty lines.
@@ -381,7 +382,7 @@ Namespace Engine.eBank.INGBankASC
                             'Goto next part
                             output &= (":" & Manager.TrimSpaces(strLineArray(i).TrimEnd(" "c).Replace("Adres   :", "")))
                             Continue For
-                        ElseIf strLineArray(i).Substring(0, 5) = "Postc" Then
+                        ElseIf strLineArray(i).StartsWith("Postc", StringComparison.Ordinal) Then
                             'Goto next part
                             output &= ("/" & Manager.TrimSpaces(strLineArray(i).Replace("Postcode:", "/").TrimEnd(" "c)))
                             Continue For
