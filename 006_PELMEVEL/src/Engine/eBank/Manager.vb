@@ -222,9 +222,9 @@ Public Class Manager
     ''' Converts only (the processors skip matching when told to convert) and skips the CheckObject test that ProcessFile makes.
     ''' </summary>
     Public Function CreateFile(ByVal sBank As String, ByVal sFormat As String, ByVal bankFile As String, ByVal outputFormat As String, ByVal outputFile As String) As Boolean
-        ' A path that does not exist leaves mBankFile as it was, so the processor gets the
-        ' previous call's file, or Nothing on a first call.
-        If System.IO.File.Exists(bankFile) Then mBankFile = bankFile
+        ' A path that does not exist returns False without starting a processor.
+        If Not System.IO.File.Exists(bankFile) Then Return False
+        mBankFile = bankFile
         mOutputFormat = outputFormat
         mOutputFile = outputFile
 
@@ -242,7 +242,8 @@ Public Class Manager
     Public Function ProcessFile(ByVal sBank As String, ByVal sFormat As String, ByVal bankFile As String, ByVal outputFormat As String, ByVal outputFile As String) As Boolean
         ' Returns False without raising any event when a collection is Nothing.
         If CheckObject() Then
-            If System.IO.File.Exists(bankFile) Then mBankFile = bankFile
+            If Not System.IO.File.Exists(bankFile) Then Return False
+            mBankFile = bankFile
             mOutputFormat = outputFormat
             mOutputFile = outputFile
 
