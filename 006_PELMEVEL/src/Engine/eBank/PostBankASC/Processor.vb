@@ -135,7 +135,7 @@ Public Class Processor
             ' the loop always exits by then, and 13 - i keeps the rest of the string. Example:
             ' "0000001234,56" stops at i = 6 and leaves "1234,56".
             For i = 0 To 11
-                If nvp.NameValueTypes(2).Value.ToString.Substring(i, 1) <> "0" Then
+                If nvp.NameValueTypes(2).Value.ToString.Substring(i, 1) <> "0" OrElse i = 9 Then
                     nvp.NameValueTypes(2).Value = nvp.NameValueTypes(2).Value.ToString.Substring(i, 13 - i)
                     Exit For
                 End If
