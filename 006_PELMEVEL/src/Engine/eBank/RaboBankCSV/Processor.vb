@@ -80,7 +80,7 @@ Public Class Processor
 
 
       ''' <summary>
-      ''' Columns 1 to 6 of the CSV map to these fields. GetAccountNumber reads the first two fields
+      ''' Columns 1 to 6 of the CSV map to these fields. GetAccountNumber reads the first and fourth fields
       ''' by index, so reordering them here changes what it rewrites.
       ''' </summary>
       Private Sub ReadRaboFile()
@@ -144,8 +144,8 @@ Public Class Processor
           Dim nvp As NameValuePair
           For Each nvp In mMainNVP.NameValueTypes
             nvp.NameValueTypes(0).Value = nvp.NameValueTypes(0).Value.ToString().Substring(2, 6)
-            ' Periods become commas in the second value, so "12.50" becomes "12,50".
-            nvp.NameValueTypes(1).Value = nvp.NameValueTypes(1).Value.ToString().Replace(".", ",")
+            ' Periods become commas in the fourth value, so "12.50" becomes "12,50".
+            nvp.NameValueTypes(3).Value = nvp.NameValueTypes(3).Value.ToString().Replace(".", ",")
         Next
     End Sub
 
