@@ -103,6 +103,7 @@ Namespace Engine.eBank.SNS_MT940
             ' rather than UTF-8.
             sr = New System.IO.StreamReader(fs, System.Text.Encoding.Default)
             strData = sr.ReadToEnd()
+            sr.Close()
 
             ' Only CRLF breaks lines here, and blank lines are dropped, so indexes count non-empty
             ' lines only.
@@ -135,8 +136,8 @@ Namespace Engine.eBank.SNS_MT940
 
                                 Do While scurrent < strDatas.Length
 
-                                    If System.Text.RegularExpressions.Regex.Match(strDatas(i).Substring(0, 5), _
-                                        "\:61:\d{6}").Success Then
+                                    If System.Text.RegularExpressions.Regex.Match(strDatas(scurrent), _
+                                        "^\:61:\d{6}").Success Then
 
                                         i = scurrent
                                         Exit Do
@@ -155,19 +156,19 @@ Namespace Engine.eBank.SNS_MT940
                                 i += 2
                                 Continue For
                             End If
-                        ElseIf strDatas(i).Substring(0, 4) = ":28" Then
+                        ElseIf strDatas(i).Substring(0, 3) = ":28" Then
                             ' The :28 line is written again with its spaces trimmed.
                             strCompleted &= vbCrLf & ":28:" & Manager.TrimSpaces(strDatas(i).TrimEnd(" "c))
                             Continue For
-                        ElseIf System.Text.RegularExpressions.Regex.Match(strDatas(i).Substring(0, 5), _
-                                        "\:86:\d{6}").Success Then
+                        ElseIf System.Text.RegularExpressions.Regex.Match(strDatas(i), _
+                                        "^\:86:\d{6}").Success Then
                             ' The :86: tag is rewritten as ":86:/MTRF-".
                             strCompleted &= vbCrLf & ":86:" & Manager.TrimSpaces(strDatas(i).TrimEnd(" "c). _
                                 Replace(System.Text.RegularExpressions.Regex.Match(strDatas(i).Substring(0, 5), _
                                         "\:86:").Value, ":86:/MTRF-"))
                             Continue For
-                        ElseIf System.Text.RegularExpressions.Regex.Match(strDatas(i).Substring(0, 5), _
-                                        "\:60F:C\d{6}").Success Then
+                        ElseIf System.Text.RegularExpressions.Regex.Match(strDatas(i), _
+                                        "^\:60F:C\d{6}").Success Then
                             strCompleted &= vbCrLf & Manager.TrimSpaces(strDatas(i).TrimEnd(" "c))
                             Continue For
                         Else
@@ -175,7 +176,7 @@ Namespace Engine.eBank.SNS_MT940
                         End If
                     End If
 
-                    If System.Text.RegularExpressions.Regex.Match(strDatas(i).Substring(0, 5), _
+                    If System.Text.RegularExpressions.Regex.Match(strDatas(i).Substring(0, Math.Min(5, strDatas(i).Length)), _
                                         "\:61:\d{6}").Success Then
                         strCompleted &= vbCrLf & Manager.TrimSpaces(strDatas(i).TrimEnd(" "c))
                         ' The two lines after a :61: line are skipped, and header handling starts
@@ -191,9 +192,9 @@ Namespace Engine.eBank.SNS_MT940
                         ' Mottaker" or "KID".
                         strDate = strDatas(i).Substring(4, 10)
 
-                        If strDate = "BERI" & " " & "Mottaker" Then
+                        If strDatas(i).Substring(4).StartsWith("BERI" & " " & "Mottaker") Then
                             strTextLine = strAmountLine.TrimStart(" "c)
-                        ElseIf strDate.Substring(0, 2).ToUpper = "KID" Then
+                        ElseIf strDate.Substring(0, 3).ToUpper = "KID" Then
                             strKIDCurrentLine = "KID" & " +" & strDate.Substring(1, 9)
 
                             strDate = ""
