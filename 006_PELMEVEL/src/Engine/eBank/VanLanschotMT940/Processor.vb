@@ -86,6 +86,7 @@ Namespace Engine.eBank.VanLanschotMT940
             ' machine's regional setting.
             Dim oRs As New StreamReader(oFs, System.Text.Encoding.Default)
             Dim strFile As String = oRs.ReadToEnd
+            oRs.Close()
             ' RemoveEmptyEntries drops blank lines, so row offsets such as intRow += 2 count only
             ' non-empty rows.
             Dim marrRows() As String = strFile.Split(New String() {VanLanschot_NewLine}, StringSplitOptions.RemoveEmptyEntries)
@@ -112,7 +113,7 @@ Namespace Engine.eBank.VanLanschotMT940
                             ' Together with the loop step this skips the two rows after the value
                             ' date row, so the next row read is intRow + 3.
                             intRow += 2
-                        ElseIf Regex.Match(marrRows(intRow).Substring(0, 5), VanLanschot_RecordClosing_StartPattern).Success Then
+                        ElseIf marrRows(intRow).Length >= 5 AndAlso Regex.Match(marrRows(intRow).Substring(0, 5), VanLanschot_RecordClosing_StartPattern).Success Then
                             strNewFile += VanLanschot_RecordClosing_MT940Tag & marrRows(intRow).TrimEnd(CChar(" ")).TrimSpaces
                         Else
                             'Found unwanted data between lines. We have to ignore those lines.
@@ -129,7 +130,7 @@ Namespace Engine.eBank.VanLanschotMT940
                             ' Step back one row so the loop's increment revisits this row with
                             ' blnAddLine True and runs it through the start checks.
                             intRow -= 1
-                        ElseIf Regex.Match(marrRows(intRow).Substring(0, 5), VanLanschot_RecordClosing_EndPattern).Success Then
+                        ElseIf marrRows(intRow).Length >= 5 AndAlso Regex.Match(marrRows(intRow).Substring(0, 5), VanLanschot_RecordClosing_EndPattern).Success Then
                             strNewFile += VanLanschot_RecordClosing_End & marrRows(intRow).TrimEnd(CChar(" ")).TrimSpaces
                             blnAddLine = True
                         Else
