@@ -117,7 +117,7 @@ Namespace InvoiceLib
             'Initializing the Result Object with field paramnames
             obFieldMgr.AddResultField("OwnerID", _
                                       OcrEngineResultFieldDataType.TypeString, _
-                                      "", Nothing, Nothing, obResults)
+                                      obDossierInfo.FirmID, Nothing, Nothing, obResults)
             obFieldMgr.AddResultField("DossierName", _
                                       OcrEngineResultFieldDataType.TypeString, _
                                       sDossierId, Nothing, Nothing, obResults)
@@ -203,7 +203,7 @@ Namespace InvoiceLib
             ' is NEVER detected as the supplier.)
             m_sOwnerVatNumber = obFieldMgr.StripVatNumber(oGlobals, obDossierInfo.VATNumber)
             m_sOwnerPhoneNumber = obFieldMgr.StripPhoneNumbers(oGlobals, obDossierInfo.PhoneNumber)
-            m_sOwnerAccountNumber = obFieldMgr.StripAccountNumbers(oGlobals, obDossierInfo.CustomerNumber)
+            m_sOwnerAccountNumber = obFieldMgr.StripAccountNumbers(oGlobals, obDossierInfo.AccountNumber)
             m_sOwnerSpecial = obFieldMgr.StripSpecialFields(oGlobals, obDossierInfo.Special)
             m_sOwnerKvkNumbers = obFieldMgr.StripNumbers(oGlobals, obDossierInfo.KvkNumber)
             m_sOwnerInternetAddress = obFieldMgr.StripSpecialFields(oGlobals, obDossierInfo.InternetAddress)
@@ -1084,7 +1084,7 @@ end_process:
                         ' Search for Zipcode in current line.
                         If (IsInvoiceZipcode(oGlobals, oLanguage, obFieldLines, i, oFirm, False)) Then
 
-                            If (oFirm.m_rcKeyword.X > ColX OrElse oFirm.m_rcKeyword.X < ColY) Then
+                            If (oFirm.m_rcKeyword.X > ColX AndAlso oFirm.m_rcKeyword.X < ColY) Then
 
                                 Dim obCompanyInfo As New AddressField
                                 obCompanyInfo.Rectangle = oFirm.m_rcKeyword
@@ -1473,9 +1473,9 @@ end_process:
                 Case DocumentLanguage.English
                     Return New System.Globalization.CultureInfo("en-US", bUserOverride)
                 Case DocumentLanguage.EnglishGB
-                    Return New System.Globalization.CultureInfo("en-US", bUserOverride)
-                Case DocumentLanguage.EnglishUS
                     Return New System.Globalization.CultureInfo("en-GB", bUserOverride)
+                Case DocumentLanguage.EnglishUS
+                    Return New System.Globalization.CultureInfo("en-US", bUserOverride)
 
                 Case DocumentLanguage.Dutch
                     Return New System.Globalization.CultureInfo("nl-NL", bUserOverride)
@@ -1815,6 +1815,7 @@ end_process:
                         ' date is not important if it is on the left side of the invoice (done by comparing the X value of the keyword)
                         Dim bValidateKey As Boolean = True
                         Dim sFldName As String = ""
+                        bSearchDates = False
                         Select Case j
 
                             Case InvoiceFirmKeyField.OcrKeyFieldType.PhoneFax
@@ -1901,6 +1902,7 @@ end_process:
                                         ' PageNumber is fixed at 1.
                                         obFirmKeyField.PageNumber = 1
                                         obFirmKeyField.LineNumber = i
+                                        obFirmKeyField.Rectangle = obFirm.m_rcKeyword
 
                                         obFirmKeyField.SearchKeyword = obFieldMgr.CleanupLine(oGlobals, sFldName, obFirm.m_sKeyword)
                                         obFirmKeyField.SuspectPercentage = obFirm.m_iSuspectPercentage
@@ -2478,7 +2480,7 @@ search_table_values:
                                                         , m_obFirmTemplate.m_rcKeyword, m_obFirmTemplate.m_iSuspectPercentage, obResults)
                         End If
                         If bGetReference2 AndAlso m_obFirmTemplate.m_strReference2 = "" _
-                            AndAlso IsReference(oGlobals, obLanguage, obPage.Lines, i, m_obFirmTemplate, True) Then
+                            AndAlso IsReference2(oGlobals, obLanguage, obPage.Lines, i, m_obFirmTemplate, True) Then
                             m_obFirmTemplate.m_strReference2 = m_obFirmTemplate.m_sKeyword
                             obFieldMgr.UpdateResultField(OcrFieldNames.KV_REFERENCE2, iCounter, m_obFirmTemplate.m_sKeyword _
                                                         , m_obFirmTemplate.m_rcKeyword, m_obFirmTemplate.m_iSuspectPercentage, obResults)
