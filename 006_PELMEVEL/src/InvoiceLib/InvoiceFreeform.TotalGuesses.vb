@@ -7,8 +7,9 @@ Namespace InvoiceLib
 Partial Friend Class InvoiceFreeform
 
     ''' <summary>
-    ''' Walks the recognised amounts from last to first, trying each as the net total. It resets all
-    ''' four totals to 0 on entry and returns True only if a non-zero net is left. The first
+    ''' Walks the recognised amounts from last to first, trying each as the net total. It resets the
+    ''' net, discount and VAT totals to 0 on entry, and the gross too unless bSkipCalc is set, and
+    ''' returns True only if a non-zero net is left. The first
     ''' candidate that completes a match ends the search.
     ''' </summary>
     Private Function GuessTotalWithoutVAT(ByVal oGlobals As Engine.OcrLibGlobals, ByVal obPages As OcrResults.OcrEngineDocumentPageCollection, ByVal obLanguage As Wrapper.Defines.DocumentLanguage, ByRef obResults As ResultMgr, ByRef iTotalWithoutVAT As Decimal, ByRef iTotalDiscount As Decimal, ByRef iTotalVAT As Decimal, ByRef iTotalWithVAT As Decimal, ByVal bSkipCalc As Boolean) As Boolean
@@ -22,7 +23,7 @@ Partial Friend Class InvoiceFreeform
         iTotalWithoutVAT = 0
         iTotalDiscount = 0
         iTotalVAT = 0
-        iTotalWithVAT = 0
+        If bSkipCalc = False Then iTotalWithVAT = 0
 
         'Get first percentage found as discount
         iFirstPerc = getFirstDiscountPerc()
@@ -373,6 +374,7 @@ Partial Friend Class InvoiceFreeform
                     End If
 
                 Catch
+                    If bSkipCalc = False Then iTotalWithoutVAT = 0
                 End Try
             End If
         Next i
@@ -515,7 +517,7 @@ Partial Friend Class InvoiceFreeform
 
         Dim bNeedsToBeSubstracted As Boolean = iDiff < 0
         If bNeedsToBeSubstracted Then
-            iMissingAmount = Math.Round(iDiff / iTotalWithoutVAT * 100, 1, MidpointRounding.AwayFromZero)
+            iMissingAmount = Math.Round(Math.Abs(iDiff) / iTotalWithoutVAT * 100, 1, MidpointRounding.AwayFromZero)
             bNeedsToBeSubstracted = (iMissingAmount > 0 AndAlso iMissingAmount <= 5)
         End If
 
