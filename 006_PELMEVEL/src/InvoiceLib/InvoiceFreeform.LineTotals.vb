@@ -233,8 +233,8 @@ Namespace InvoiceLib
                   iPageNr = ofld.GetAmountFieldPageNumber(obResults, lineNbr.ToString + ᙵ.ᥙᙒ)
                   oSuspectPerc = ofld.GetAmountFieldOCRSuspectPercentage(obResults, lineNbr.ToString + ᙵ.ᥞᙒ)
 
-                  ofld.UpdateResultField(lineNbr.ToString + ᙵ.ᥠᙒ, iPageNr, iVAT.ToString, oAmtFld.Rectangle, oSuspectPerc, obResults)
-                  ofld.UpdateResultField(lineNbr.ToString + ᙵ.ᥢᙒ, oAmtFld.PageNumber, iWOVAT.ToString, oRectTemp, oAmtFld.OCRSuspectPercentage, obResults)
+                  ofld.UpdateResultField(lineNbr.ToString + ᙵ.ᥠᙒ, iPageNr, iVAT.ToString, oRectTemp, oSuspectPerc, obResults)
+                  ofld.UpdateResultField(lineNbr.ToString + ᙵ.ᥢᙒ, oAmtFld.PageNumber, iWOVAT.ToString, oAmtFld.Rectangle, oAmtFld.OCRSuspectPercentage, obResults)
                 ElseIf Math.Abs(iWOVAT) < Math.Abs(Value1) Then
 
                   oRectTemp = oAmtFld.Rectangle
