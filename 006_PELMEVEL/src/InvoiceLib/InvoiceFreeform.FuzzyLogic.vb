@@ -416,7 +416,7 @@ Partial Friend Class InvoiceFreeform
                     DeleteAllCurrency(6)
                     ' A tolerance of 0.02 absorbs rounding to cents before the discount or
                     ' zero-rated line search.
-                    If System.Math.Abs(dTotalAmount - (obOcrUtil.GetAmountField(obResults, "Total Amount (VAT excl.)") * obOcrUtil.GetAmountField(obResults, "VAT Percentage")) - dDeposit) <= 0.02D Then
+                    If System.Math.Abs(dTotalAmount - (obOcrUtil.GetAmountField(obResults, "Total Amount (VAT excl.)") * (100 + obOcrUtil.GetAmountField(obResults, "VAT Percentage")) / 100) - dDeposit) <= 0.02D Then
                         bKnownFound = GuessTotalDiscountOrZeroLine(oGlobals, obPages, obLanguage, obResults)
                         If Not bKnownFound Then
                             FillAmountList(oGlobals, True)
@@ -612,7 +612,7 @@ Partial Friend Class InvoiceFreeform
                     End If
 
                     decTotalAmount = decSecMaxTotal
-                    If Me.AmountExists(obLanguage, decVATAmount, iPage, decConf, rFoundRect) > 0 Then
+                    If Me.AmountExists(obLanguage, decTotalAmount, iPage, decConf, rFoundRect) > 0 Then
                         obOcrUtil.UpdateResultField("Total Amount", iPage, decTotalAmount.ToString(), rFoundRect, decConf, obResults)
                     End If
 
