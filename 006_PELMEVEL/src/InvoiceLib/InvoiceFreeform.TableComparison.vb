@@ -22,8 +22,9 @@ Namespace InvoiceLib
         Private Function CalcAmountsForAllPerc(ByVal obLanguage As DocumentLanguage, ByVal sPerc As ArrayList, ByVal iTotalWithoutVAT As Decimal, ByVal iTotalWithVAT As Decimal, ByVal iTotalDiscount As Decimal, ByRef b2ToBeChecked As Boolean, ByRef obResults As OcrEngineProcessingResults) As Boolean
             Dim f As New PELMEVEL.Lib.OcrFieldMgr
             Dim iVat As Decimal
-            ' Entries are tried in order. A non-zero percentage returns only on success, but a
-            ' zero entry always returns, so entries after the first zero are never tried.
+            Dim iTotalWithoutVATIn As Decimal = iTotalWithoutVAT
+            ' Entries are tried in order. A non-zero percentage returns only on success, and a
+            ' zero entry returns only when the amount is found; otherwise the next entry is tried.
             For j As Integer = 0 To sPerc.Count - 1
                 iVat = f.GetDecimalValue(sPerc(j).ToString)
                 ' is it p1, p2, p3, p4 ?
@@ -77,9 +78,10 @@ Namespace InvoiceLib
                     Else
                         iTotalWithoutVAT = iTotalWithVAT
                         ' Not found: the incl amount is still written, but into the guess field,
-                        ' and the result is False.
+                        ' and the next entry is tried with the original excl amount.
                         f.UpdateResultField(mlDefines.FLD_TOTAL_AMOUNT_EXCL_GUESS, iRowNbr, iTotalWithoutVAT.ToString, oRect, iConf, obResults)
-                        Return False
+                        iTotalWithoutVAT = iTotalWithoutVATIn
+                        Continue For
                     End If
                 End If
             Next
@@ -543,10 +545,11 @@ Namespace InvoiceLib
                 AddFieldTable(obTotalPerVAT, obResults)
             End If
             Dim sPerc As String
-            ' Runs only when the table has more VAT codes than the freeform and nothing remains.
+            ' Runs only when the table has more VAT codes than the freeform and nothing remains
+            ' or the table lines exceed the total.
             ' The added field gets the highest percentage returned by getMaxPerc and the amount
             ' passed in.
-            If bAddTotalLine AndAlso iNbrOfTableVATCodes > iNbrOfVATCodes AndAlso iCalcTotal = 0 Then
+            If bAddTotalLine AndAlso iNbrOfTableVATCodes > iNbrOfVATCodes AndAlso iCalcTotal <= 0 Then
                 sPerc = getMaxPerc(oGlobals, obResults.VATPercentages).ToString
                 AddTotalField(iAmount, sPerc, False)
             End If
