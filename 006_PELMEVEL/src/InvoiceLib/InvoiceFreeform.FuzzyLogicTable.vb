@@ -18,7 +18,7 @@ Partial Friend Class InvoiceFreeform
         'se mergesc vectorii
         Dim obFieldsTotalsSort As InvoiceTableTotalPerVATCollection = SortFields(m_obTableFields, m_obTableTotals, 3)
         ' A second list is built from the same inputs. This one is rebuilt after every match,
-        ' while obFieldsTotalsSort receives the residual amounts.
+        ' and the matched total in it receives the residual amount.
         Dim newobFieldsTotalsSort As InvoiceTableTotalPerVATCollection = SortFields(m_obTableFields, m_obTableTotals, 3)
         'sort type 1 and 2 sort the fields by total per table/field
         Dim obFieldsPerc As InvoiceTableTotalPerVATCollection = SortFields(m_obTableFields, m_obTableTotals, 1)
@@ -66,7 +66,7 @@ Partial Friend Class InvoiceFreeform
                     If iWMinimal <> -1 Then
                         ' The matched field's amount is subtracted from the total, leaving the
                         ' residual that later fields, or a filled-in row, must cover.
-                        obFieldsTotalsSort(iLinieMinimal).Total = newobFieldsTotalsSort(iLinieMinimal).Total - obFieldsPerc(iWMinimal).Total
+                        newobFieldsTotalsSort(iLinieMinimal).Total = newobFieldsTotalsSort(iLinieMinimal).Total - obFieldsPerc(iWMinimal).Total
                         obFieldsPerc(iWMinimal).VATPercentage = newobFieldsTotalsSort(iLinieMinimal).VATPercentage
                         obFieldsPerc(iWMinimal).IsTemporary = False
                         obFieldsPerc(iWMinimal).IsReadyToVerify = True
@@ -162,7 +162,7 @@ Partial Friend Class InvoiceFreeform
                     Next ' pentru fiecare vector de totaluri
 
                     If iWTot <> -1 Then
-                        obFieldsTotalsSort(iLinieMinimal).Total = newobFieldsTotalsSort(iLinieMinimal).Total - obFields(iWTot).Total
+                        newobFieldsTotalsSort(iLinieMinimal).Total = newobFieldsTotalsSort(iLinieMinimal).Total - obFields(iWTot).Total
                         obFields(iWTot).VATPercentage = newobFieldsTotalsSort(iLinieMinimal).VATPercentage
                         obFields(iWTot).IsTemporary = False
                         obFields(iWTot).IsReadyToVerify = True
@@ -262,8 +262,8 @@ Partial Friend Class InvoiceFreeform
                 If Not newobFieldsTotalsSort.Item(i).IsReadyToVerify Then
                     Dim obFld As New InvoiceTableTotalPerVAT
                     obFld.RowNbr = getMaxRowNbr(obResults) + 1
-                    obFld.VATPercentage = obFieldsTotalsSort.Item(i).VATPercentage
-                    obFld.Total = obFieldsTotalsSort.Item(i).Total
+                    obFld.VATPercentage = newobFieldsTotalsSort.Item(i).VATPercentage
+                    obFld.Total = newobFieldsTotalsSort.Item(i).Total
 
                     AddFieldTable(obFld, obResults)
                 End If
@@ -472,7 +472,7 @@ Partial Friend Class InvoiceFreeform
                     obTableField = obTableRow.Fields.Find(FieldConstants.m_sTotalExclName)
                     If Not obTableField Is Nothing Then
                         ' The TotalExcl field takes iTotal as given. The Total field takes iTotal
-                        ' divided by the VAT factor.
+                        ' multiplied by the VAT factor.
                         obTableField.Value = iTotal.ToString
                         Dim iTotalExcl As Decimal = iTotal
 
@@ -480,7 +480,7 @@ Partial Friend Class InvoiceFreeform
                         If Not obTableField Is Nothing Then
                             Dim iVATFactor As Decimal = obOcrFieldMgr.GetDecimalValue(obTableField.Value)
 
-                            ' A factor of 0 would divide by zero, so it is treated as 1 and
+                            ' A factor of 0 is treated as 1 and
                             ' written back as "1".
                             If iVATFactor = 0 Then  'for VAT 0 the factor is set to 1
                                 iVATFactor = 1
@@ -488,7 +488,7 @@ Partial Friend Class InvoiceFreeform
                             End If
 
                             'aproximarea se face la 3 zecimale pt. ca pana la 0.02 diferenta
-                            iTotalExcl = Math.Round(iTotal / iVATFactor, 3, MidpointRounding.AwayFromZero)
+                            iTotalExcl = Math.Round(iTotal * iVATFactor, 3, MidpointRounding.AwayFromZero)
                         End If
 
                         obTableField = obTableRow.Fields.Find(FieldConstants.m_sTotalName)
