@@ -141,7 +141,7 @@ Namespace InvoiceLib
 
     ''' <summary>
     ''' Works from the last amount back; the first one whose 20-fold value (MAX_DISCOUNT * 4) is
-    ''' below the total gives the percentage. Amount 4 with total 100 gives 80.0. Returns 0 for a
+    ''' below the total gives the percentage. Amount 4 with total 100 gives 4.0. Returns 0 for a
     ''' total of zero or less, or when nothing qualifies.
     ''' </summary>
     Private Function GuessDiscountPerc(ByVal iTotalExcl As Decimal) As Decimal
@@ -152,7 +152,7 @@ Namespace InvoiceLib
           Try
             Dim dTmp As Decimal = oManager.GetDecimalValue(obField.Value) * System.Convert.ToDecimal(MAX_DISCOUNT * 4)
             If dTmp < iTotalExcl Then
-              Return Decimal.Round(dTmp / iTotalExcl * 100, 1, MidpointRounding.AwayFromZero)
+              Return Decimal.Round(oManager.GetDecimalValue(obField.Value) / iTotalExcl * 100, 1, MidpointRounding.AwayFromZero)
             End If
           Catch
           End Try
