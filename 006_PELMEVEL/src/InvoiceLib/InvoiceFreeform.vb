@@ -225,7 +225,7 @@ Partial Friend Class InvoiceFreeform
     End Function
 
     Private Function AmountExists(ByVal obLanguage As DocumentLanguage, ByRef iAmount As Decimal, ByRef iPageNumber As Integer, ByRef iSuspectPercentage As Decimal, ByRef rcAmount As Rectangle, ByVal bTakePrev As Boolean, ByVal bErrorAllowed As Boolean, ByVal bSkipTransferForm As Boolean) As Integer
-        Return Me.AmountExists(obLanguage, iAmount, iPageNumber, iSuspectPercentage, rcAmount, bTakePrev, bErrorAllowed, 0, True)
+        Return Me.AmountExists(obLanguage, iAmount, iPageNumber, iSuspectPercentage, rcAmount, bTakePrev, bErrorAllowed, 0, bSkipTransferForm)
     End Function
 
 
@@ -283,7 +283,7 @@ Partial Friend Class InvoiceFreeform
                         ' describe the last match in list order. The state before that match is
                         ' kept in the iPrev variables only for bTakePrev.
                         If iRet > 0 Then
-                            bPevNegative = (amount.FieldSign = CalcNumberField.FldSign.Negative)
+                            bPevNegative = bNegative
                             iPrevAmount = iAmount
                             rcPrevAmount = rcAmount
                             iPrevPage = iPageNumber
@@ -656,7 +656,7 @@ Partial Friend Class InvoiceFreeform
 
                         If (bSkipCalc = True) Then
                             'New function, now just set and wait for ocr linear pass.
-                            ioFieldMgr.UpdateResultField(FieldDef.TOTAL_WO_VAT, amount.PageNumber, iTotalWithVAT.ToString, amount.Rectangle, amount.OCRSuspectPercentage, obResults)
+                            ioFieldMgr.UpdateResultField(FieldDef.TOTAL_VAT, amount.PageNumber, iTotalWithVAT.ToString, amount.Rectangle, amount.OCRSuspectPercentage, obResults)
                             Continue For
                         End If
 
@@ -678,7 +678,7 @@ Partial Friend Class InvoiceFreeform
 
                                     'Add missing fields.
                                     ioFieldMgr.UpdateResultField(FieldDef.TOTAL_VAT, amount.PageNumber, iTotalWithVAT.ToString, amount.Rectangle, amount.OCRSuspectPercentage, obResults)
-                                    ioFieldMgr.UpdateResultField(FieldDef.VAT, iPageNumber, iTotalVATCopy.ToString, rcAmount, amount.OCRSuspectPercentage, obResults)
+                                    ioFieldMgr.UpdateResultField(FieldDef.VAT, iPageNumber, iTotalVATCopy.ToString, rcAmount, dSuspectPercentage, obResults)
                                     ioFieldMgr.UpdateResultField(FieldDef.AMOUNT_CALC, iPageNumber, iTotalWithoutVAT.ToString, New Rectangle, amount.OCRSuspectPercentage, obResults)
                                     ioFieldMgr.UpdateResultField(FieldDef.OVRIG_PROC, 0, iVATPercentage.ToString, New Rectangle, 100, obResults)
 
