@@ -374,6 +374,13 @@ Namespace InvoiceLib
                 obNewColumn.DataType = GetDataType(ResultField.TotalAmount)
                 obNewColumn.IsSuspect = False
                 obResults.TotalTable.Columns.Add(obNewColumn)
+                obNewColumn = New OcrResults.OcrEngineResultTableColumn
+                obNewColumn.Name = ResultField.TotalDiscount
+                obNewColumn.ResultRectangle = Nothing
+                obNewColumn.PageNumber = iPageNumber
+                obNewColumn.DataType = GetDataType(ResultField.TotalDiscount)
+                obNewColumn.IsSuspect = False
+                obResults.TotalTable.Columns.Add(obNewColumn)
             Else
                 obNewColumn.Name = ResultField._TotalDescription
                 obNewColumn.ResultRectangle = Nothing
@@ -433,7 +440,7 @@ Namespace InvoiceLib
                 obPage = obPages(iPageIndex)
                 'identify table positions on page
                 If obPage.RecognizedTableRectangle.Equals(Rectangle.Empty) = True Then
-                    Exit Sub
+                    Continue For
                 End If
                 Dim obTable As New OcrResults.OcrEngineResultTableDump
                 obTable.Name = "Table Dump"
@@ -441,9 +448,9 @@ Namespace InvoiceLib
                 obTable.ResultRectangle = obPage.RecognizedTableRectangle
                 obTable.IsSuspect = False
                 Dim bTableAdded As Boolean = False
+                Dim iRow As Integer = 0
                 For Z = 0 To obPage.Lines.Count - 1
                     Dim obLine As OcrEngineRecognizedLine = obPage.Lines(Z)
-                    Dim iRow As Integer = 0
                     ' Only lines whose top lies in [Top, Bottom) belong to the table, and they are
                     ' taken in collection order.
                     If obLine.RecognizedRectangle.Y < obPage.RecognizedTableRectangle.Top Then Continue For
