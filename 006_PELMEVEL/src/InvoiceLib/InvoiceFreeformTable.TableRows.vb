@@ -141,6 +141,7 @@ Namespace InvoiceLib
 
                     'populate the rows
                     Dim nRowIndex As Integer = 1
+                    Dim nFirstNewRow As Integer = oResultTable.Rows.Count
                     Dim oCurrentRow As OcrEngineRecognizedLine
                     For Each oCurrentRow In oTableValues
                         Dim rectCurrent As New Rectangle
@@ -173,8 +174,8 @@ Namespace InvoiceLib
                             oCurrentRowAux = oTableValues.Item(nInvoiceTable)
                             ' This test must keep accepting the same lines as the row test above,
                             ' because nCurrentRowIndex counts accepted lines to pick the row.
-                            If (oCurrentRowAux.RecognizedRectangle.Y >= oInvoiceTableColumnAux.ResultRectangle.Top) AndAlso (oCurrentRowAux.RecognizedRectangle.Y <= oInvoiceTableColumnAux.ResultRectangle.Bottom) Then
-                                Dim oLineAux1 As OcrEngineResultTableRow = oResultTable.Rows.Item(nCurrentRowIndex)
+                            If (oCurrentRowAux.RecognizedRectangle.Y >= oCurrentPage.RecognizedTableRectangle.Top) AndAlso (oCurrentRowAux.RecognizedRectangle.Y <= oCurrentPage.RecognizedTableRectangle.Bottom) Then
+                                Dim oLineAux1 As OcrEngineResultTableRow = oResultTable.Rows.Item(nFirstNewRow + nCurrentRowIndex)
                                 Dim oResultField As New OcrEngineResultField
                                 oResultField.Name = oInvoiceTableColumnAux.Name
                                 oResultField.DataType = GetDataType(oInvoiceTableColumnAux.Name)
@@ -255,7 +256,7 @@ Namespace InvoiceLib
                                         If oResultField.Value = "" Then
                                             oResultField.Value = obWord.RecognizedText.Trim()
                                         End If
-                                        If bDebugMode Then aDebugRectangles(nCurrentRowIndex, nColumnIndex) = obWord.RecognizedRectangle
+                                        If bDebugMode Then aDebugRectangles(nFirstNewRow + nCurrentRowIndex, nColumnIndex) = obWord.RecognizedRectangle
                                         Exit For
                                     End If
                                 Next
@@ -277,7 +278,7 @@ Namespace InvoiceLib
                         Dim sResultFile As String
                         sResultFile = OCRResultFile
                         If IO.File.Exists(sResultFile) Then
-                            Dim writer As System.IO.StreamWriter = System.IO.File.AppendText(sResultFile)
+                            Using writer As System.IO.StreamWriter = System.IO.File.AppendText(sResultFile)
                             Dim nColumn As Integer = 0
                             If oResultTable.Columns.Count > 0 Then
                                 writer.WriteLine("[ColumnsPage" + nCurrentPage.ToString() + "]")
@@ -303,7 +304,7 @@ Namespace InvoiceLib
                                     nCurrentRow = nCurrentRow + 1
                                 Next
                             End If
-                            writer.Close()
+                            End Using
                         End If
                     End If
                 End If
