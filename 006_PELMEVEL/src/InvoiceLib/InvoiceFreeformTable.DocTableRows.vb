@@ -137,6 +137,7 @@ Namespace InvoiceLib
 
                 ' Row numbers restart at 1 for every page, even when rows go into a reused table.
                 Dim nCounter As Integer = 1
+                Dim nFirstRow As Integer = obTable.Rows.Count
 
                 For Each obLine As PELMEVEL.OcrResults.OcrEngineRecognizedLine In obLines
 
@@ -169,7 +170,7 @@ Namespace InvoiceLib
 
                 For Each dbCol As PELMEVEL.OcrResults.OcrEngineResultTableColumn In obTable.Columns
 
-                    Dim rowIdx As Integer = 0
+                    Dim rowIdx As Integer = nFirstRow
                     For lineIdx As Integer = 0 To obLines.Count - 1
 
                         Dim obLine As PELMEVEL.OcrResults.OcrEngineRecognizedLine = obLines(lineIdx)
@@ -280,7 +281,7 @@ Namespace InvoiceLib
 
                     ' Debug output is only appended to an existing file and never creates one.
                     If IO.File.Exists(strOCRResultFilePath) Then
-                        Dim fileWriter As IO.StreamWriter = IO.File.AppendText(strOCRResultFilePath)
+                        Using fileWriter As IO.StreamWriter = IO.File.AppendText(strOCRResultFilePath)
                         Dim iTxtFileLine As Integer = 0
                         If obTable.Columns.Count > 0 Then
                             fileWriter.WriteLine("[ColumnsPage" + i.ToString + "]")
@@ -310,7 +311,7 @@ Namespace InvoiceLib
                             Next
 
                         End If
-                        fileWriter.Close()
+                        End Using
 
                     End If
 
