@@ -125,7 +125,7 @@ Partial Friend Class InvoiceFreeformTable
                 iStartColumn = 0
 
                 'For Debug case create the column object
-                ReDim obColumnsWordRectangle(obResultTemplate.Rows.Count - 1, 7)
+                ReDim obColumnsWordRectangle(obResultTemplate.Rows.Count - 1, obResultTemplate.Columns.Count - 1)
 
 
                 For Each obColumn As OcrEngineResultTableColumn In obResultTemplate.Columns
@@ -403,7 +403,7 @@ Partial Friend Class InvoiceFreeformTable
                     Next 'loop all templaterows (lines)
 
                     ' The column index of the debug array advances only in debug mode. The array
-                    ' holds eight columns, 0 to 7, per row.
+                    ' holds one entry per template column in each row.
                     If bDebugMode Then iStartColumn = iStartColumn + 1
 
                 Next 'next column
@@ -423,6 +423,7 @@ Partial Friend Class InvoiceFreeformTable
                     ' creates it.
                     If File.Exists(strOCRResultFile) Then
                         sw = File.AppendText(strOCRResultFile)
+                        Try
 
 
                         'insert now row and column (for debug purposes)
@@ -456,7 +457,9 @@ Partial Friend Class InvoiceFreeformTable
                             Next
                         End If
 
-                        sw.Close()
+                        Finally
+                            sw.Close()
+                        End Try
                     End If
                 End If
             End If
