@@ -61,9 +61,9 @@ Partial Friend Class InvoiceFreeformTable
                     Next
 
                     Dim iColumn As Integer = 0
-                    ' Word rectangles are kept only in debug mode, for at most eight columns
-                    ' (index 0 to 7) per row. They are indexed by row and by column position.
-                    Dim obRectangles(obEngineTable.Rows.Count - 1, 7) As Rectangle
+                    ' Word rectangles are kept only in debug mode, one per column for each row.
+                    ' They are indexed by row and by column position.
+                    Dim obRectangles(obEngineTable.Rows.Count - 1, obEngineTable.Columns.Count - 1) As Rectangle
                     For Each obColumn As OcrEngineResultTableColumn In obEngineTable.Columns
                         Dim iLine As Integer = 0
                         For iLineCount As Integer = 0 To obLines.Count - 1
@@ -175,6 +175,7 @@ Partial Friend Class InvoiceFreeformTable
                         ' key=value lines, tab-separated rectangle values.
                         If IO.File.Exists(sResultFile) Then
                             Dim objWriter As StreamWriter = System.IO.File.AppendText(sResultFile)
+                            Try
                             Dim iColumnCounter As Integer = 0
                             If obEngineTable.Columns.Count > 0 Then
                                 objWriter.WriteLine("[ColumnsPage" & iCurrentPage.ToString & "]")
@@ -201,7 +202,9 @@ Partial Friend Class InvoiceFreeformTable
                                     iRowCounter += 1
                                 Next
                             End If
-                            objWriter.Close()
+                            Finally
+                                objWriter.Close()
+                            End Try
                         End If
                     End If
 
@@ -449,7 +452,7 @@ Partial Friend Class InvoiceFreeformTable
                 End If
             End If
             ' now we know that something else is wrong, it seems that th discount value is wrong
-            iDiscount = Math.Round((iTotal * 100) / (iPrice * iQuantity), 2, MidpointRounding.AwayFromZero)
+            iDiscount = Math.Round(iPrice - iTotal / iQuantity, 2, MidpointRounding.AwayFromZero)
             iCalcTotal = Math.Round(iQuantity * (iPrice - (iDiscount)), 2, MidpointRounding.AwayFromZero)
             If Math.Abs(iCalcTotal) = Math.Abs(iTotal) Then
                 ' calculation is good, return
@@ -513,7 +516,7 @@ Partial Friend Class InvoiceFreeformTable
                 End If
             End If
         End If
-        ' The flag is only ever set to False in this function.
+        ' The flag is set to True only when no consistent set can be found.
         bSuspected = False
         If iQuantity <> Decimal.Zero AndAlso iPrice <> Decimal.Zero AndAlso iTotal = Decimal.Zero Then
             ' When IsCurrency does not accept the discount text, the discount is treated as a
@@ -562,11 +565,11 @@ Partial Friend Class InvoiceFreeformTable
                 iQuantity = Math.Round((iTotal * 100) / (iPrice * (100 - iDiscount)), 2, MidpointRounding.AwayFromZero)
                 If iQuantity <> Decimal.Zero Then
                     ' When the derived quantity is at most this constant and the price has no
-                    ' separator, the price is treated as scaled. iTmp is price divided by the
+                    ' separator, the price is treated as scaled. iTmp is price multiplied by the
                     ' derived quantity, and the quantity is recomputed from it.
                     If iQuantity <= Convert.ToDecimal(ltConstantsCalcNumber.rcDayMonthYearOne) AndAlso iPrice.ToString.IndexOf("."c) = -1 AndAlso iPrice.ToString.IndexOf(","c) = -1 Then
                         Dim iTmp As Decimal
-                        iTmp = (1 / iQuantity) * iPrice
+                        iTmp = iQuantity * iPrice
                         iQuantity = Math.Round((iTotal * 100) / (iTmp * (100 - iDiscount)), 2, MidpointRounding.AwayFromZero)
                         iPrice = iTmp
                         iDiscount = Math.Round(iTmp * (iDiscount / 100), 2, MidpointRounding.AwayFromZero)
@@ -598,6 +601,7 @@ Partial Friend Class InvoiceFreeformTable
             ' Reached when all three are zero, when a derivation gave zero, or when every check
             ' above failed.
             bReturn = False
+            bSuspected = True
 
         End If
 
