@@ -46,7 +46,7 @@ Partial Friend Class InvoiceFreeformTable
       If oCurCol.HasFieldNames = "" Then Continue For
       ' These flags are recomputed for every column from the whole table, keyed by the current
       ' column's Number. The same flag can therefore differ between positions.
-      bQty = obTable.Columns.Find(oCurCol.Number, InvoiceTableField.Tax) IsNot Nothing
+      bQty = obTable.Columns.Find(oCurCol.Number, InvoiceTableField.Qty) IsNot Nothing
       bSKU = obTable.Columns.Find(oCurCol.Number, InvoiceTableField.SKU) IsNot Nothing
       bUnitPrice = obTable.Columns.Find(oCurCol.Number, InvoiceTableField.UnitPrice) IsNot Nothing
       bAmount = obTable.Columns.Find(oCurCol.Number, InvoiceTableField.Amount) IsNot Nothing
@@ -532,7 +532,7 @@ Partial Friend Class InvoiceFreeformTable
           End If
           If bTax = True Then
             If bOrderID = True Then
-              If bGrossAmount = True And bGrossAmount = False And bGrossAmount = False Then
+              If bGrossAmount = True And bLineNum = False And bQtyOrdered = False Then
                 oCurCol.Name = InvoiceTableField.AmountNA
                 oCurCol.HasFieldNames = ""
                 oPrevColumn = obTable.Columns.FindColumn(oCurCol.Number, InvoiceTableField.Qty)
@@ -1478,7 +1478,7 @@ Partial Friend Class InvoiceFreeformTable
       If bTaxStatus = False And bTaxAmount = False Then
         oNewColumn = New InvoiceTableColumn
         oNewColumn.Name = InvoiceTableField.FullPrice
-        oNewColumn.Number = obTable.Columns.Count + 1
+        oNewColumn.Number = obTable.Columns.Count
         obTable.Columns.Add(oNewColumn)
       ElseIf bTaxStatus = True And bTaxAmount = False Then
         oNewColumn = New InvoiceTableColumn
