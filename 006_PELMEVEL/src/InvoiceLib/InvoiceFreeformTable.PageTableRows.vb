@@ -217,7 +217,9 @@ Partial Friend Class InvoiceFreeformTable
                         For index As Integer = obVertLines.Count - 1 To 1 Step -1
                             If obTable.Columns(iCol).LocateRegion.X >= CType(obVertLines(index), System.Drawing.Rectangle).X Then
                                 iStartPos = CType(obVertLines(index), System.Drawing.Rectangle).X
-                                iEndPos = CType(obVertLines(index + 1), System.Drawing.Rectangle).X
+                                If index + 1 < obVertLines.Count Then
+                                    iEndPos = CType(obVertLines(index + 1), System.Drawing.Rectangle).X
+                                End If
                                 Exit For
                             End If
                         Next
@@ -374,12 +376,11 @@ Partial Friend Class InvoiceFreeformTable
                             If Not oFieldMgr.IsKnownPercentage(oFieldMgr.GetDecimalValue(sVatName.Replace("%", "")), sPerc) Then 'not vat
                                 sVatName = ""
                             Else
-                                iNumOfWord -= 2
+                                iNumOfWord -= 1
                                 obVatRect = obLine.Words(iNumOfWord).RecognizedRectangle
-                                ' The rectangle spans from the first word's X to the second word's
-                                ' right edge. For example, X 500 and a second word at 520 with
-                                ' width 15 give width 35.
-                                obVatRect.Width = obLine.Words(iNumOfWord + 1).RecognizedRectangle.X + obLine.Words(iNumOfWord + 1).RecognizedRectangle.Width - obLine.Words(iNumOfWord).RecognizedRectangle.X
+                                ' Both tokens come from the one last OCR word, so the rectangle is
+                                ' that word's rectangle.
+                                obVatRect.Width = obLine.Words(iNumOfWord).RecognizedRectangle.Width
                             End If
                         End If
                     End If
