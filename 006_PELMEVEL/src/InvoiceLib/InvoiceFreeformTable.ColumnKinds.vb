@@ -357,7 +357,7 @@ Partial Friend Class InvoiceFreeformTable
 				Try
 					Select Case sColumnName
 						Case ValidationColumn.Quantity
-							bAddFound = sDate.Length >= 4 AndAlso sDate.Length <= 14 AndAlso Not oFldMgr.IsCurrencySpecial(sDate, 100, 1) AndAlso Not oFldMgr.IsCurrencySpecial(sDate, 100, 2) AndAlso Not oFldMgr.IsCurrencySpecial(sDate, 100, 3) AndAlso Not oFldMgr.IsCurrencySpecial(sDate, 100, 4)
+							bAddFound = sDate.Length <= 14 AndAlso oFldMgr.IsNumeric(sDate, 100) AndAlso Not oFldMgr.IsCurrencySpecial(sDate, 100, 1) AndAlso Not oFldMgr.IsCurrencySpecial(sDate, 100, 2) AndAlso Not oFldMgr.IsCurrencySpecial(sDate, 100, 3) AndAlso Not oFldMgr.IsCurrencySpecial(sDate, 100, 4)
 							
 						Case ValidationColumn.Article
 							If sDate.Length <= 15 Then
@@ -425,6 +425,7 @@ Partial Friend Class InvoiceFreeformTable
 									If iLastDate + New Decimal(1) = System.Convert.ToDecimal(sDate) OrElse iLastDate + New Decimal(10) = System.Convert.ToDecimal(sDate) OrElse iLastDate + New Decimal(100) = System.Convert.ToDecimal(sDate) Then
 										bAddFound = True
 										If iIsValue >= 2 Then
+											iLastDate = oFldMgr.GetDecimalValue(sDate)
 											Exit Try
 										End If
 									End If
