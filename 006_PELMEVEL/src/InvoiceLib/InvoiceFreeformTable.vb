@@ -312,7 +312,7 @@ Partial Friend Class InvoiceFreeformTable
                         Return iTopLine
                     End If
 
-                    If (iLine > 1) Then
+                    If (iLine > 0) Then
                         If Math.Abs(obPage.Lines(iLine - 1).RecognizedRectangle.Y - iTopLine) < 100 AndAlso obPage.Lines(iLine - 1).Words.Count > 2 Then
                             Return obPage.Lines(iLine - 1).RecognizedRectangle.Y
                         End If
@@ -737,13 +737,13 @@ Partial Friend Class InvoiceFreeformTable
 
                         '' Now we try to find which horizontal line is bottom border of the group
                         ''
-                        Dim iLimitY As Integer = FindBottomTable(obHorzLines, iMAX_PAGE_TABLE, iTopY, obLine.RecognizedRectangle.Y)
+                        Dim iLimitY As Integer = FindBottomTable(obHorzLines, iMAX_PAGE_TABLE, -1, obLine.RecognizedRectangle.Y)
                         If (iLimitY > 0) Then
                             '' find the keyword like Netto
                             For K As Integer = iStartLine + 1 To obPage.Lines.Count - 1
                                 If (obPage.Lines(K).RecognizedRectangle.Y > iLimitY) Then
 
-                                    If (obDB.KeywordExist(oGlobals, PELMEVELDomain.PELMEVELKeySearch.Net, obLine.RecognizedText)) Then
+                                    If (obDB.KeywordExist(oGlobals, PELMEVELDomain.PELMEVELKeySearch.Net, obPage.Lines(K).RecognizedText)) Then
                                         Return iLimitY
                                     End If
                                 End If
