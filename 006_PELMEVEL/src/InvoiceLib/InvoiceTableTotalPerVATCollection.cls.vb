@@ -149,6 +149,8 @@ Friend Class InvoiceTableTotalPerVATCollection
     Dim n As Integer
 
     For Each iLine In Me.m_Objects
+      nQuantity = 0
+      nPrice = 0
       For n = 0 To obResults.Tables.Count - 1
         Dim obTable As OcrEngineResultTable = obResults.Tables(n)
         ' Tables before TableNbr are skipped. Later tables are searched until the row is found.
