@@ -893,7 +893,7 @@ Namespace InvoiceLib
 						If m_bTotalDiscount AndAlso Not m_iTotalDiscount = 0 Then
 							m_bSuspect = Not (decValue = m_iTotalDiscount)
 							obFieldMgr.SetAmountField(obResults, FieldNames.TotalDiscount, m_iTotalDiscount.ToString, _
-								False, resFld.OCRSuspectPercentage)
+								m_bSuspect, resFld.OCRSuspectPercentage)
 						End If
 					End If
 				Next
@@ -933,14 +933,16 @@ Namespace InvoiceLib
 				If Not _IsSupectTotalWithVAT AndAlso Not _TotalWithVAT = 0 Then
 
 					' ROUND THE VALUES OF THE FUZZY LOGIC
-					_TotalWithVAT = Math.Round(_TotalWithVAT + _TotalDeposit, 2, MidpointRounding.AwayFromZero)
+					_TotalWithVAT = Math.Round(_TotalWithVAT, 2, MidpointRounding.AwayFromZero)
 
-					' The deposit was added to the gross just above, so it is split into net and
-					' VAT with the rest. With no deposit or discount, a gross of 121 at 21 gives
+					' The deposit is added to the gross only after net and VAT are derived, so it
+					' stays out of them. With no deposit or discount, a gross of 121 at 21 gives
 					' net 121 x 100 / 121 = 100.00 and VAT 21.00.
 					_TotalWithoutVAT = Math.Round(((_TotalWithVAT - _TotalDiscount) * 100 / (100 + _VATPercentage)) + _TotalDiscount, 2, MidpointRounding.AwayFromZero)
 
 					_TotalVAT = Math.Round(_TotalWithVAT - _TotalWithoutVAT, 2, MidpointRounding.AwayFromZero)
+
+					_TotalWithVAT = Math.Round(_TotalWithVAT + _TotalDeposit, 2, MidpointRounding.AwayFromZero)
 
 					' IF NO OCR OR OTHER SUSPECT - THEN CHECK IT
 					_IsPercSuspect = Not _IsSupectTotalWithVAT
@@ -1009,7 +1011,7 @@ Namespace InvoiceLib
 				Dim iAmountCalc3 As Decimal = Math.Round(_TotalWithoutVAT + _TotalVAT, 2, MidpointRounding.AwayFromZero) * 100
 
 				Dim iTotalCalc1 As Decimal = Math.Round(_TotalWithVAT + _TotalDeposit, 2, MidpointRounding.AwayFromZero) * 100
-				Dim iTotalCalc2 As Decimal = Math.Round(_TotalWithVAT * 100 / (100 + _VATPercentage) + _TotalDiscount, 2, MidpointRounding.AwayFromZero) * 100
+				Dim iTotalCalc2 As Decimal = Math.Round((_TotalWithVAT - _TotalDiscount) * 100 / (100 + _VATPercentage) + _TotalDiscount, 2, MidpointRounding.AwayFromZero) * 100
 				Dim iTotalCalc3 As Decimal = Math.Round(_TotalWithVAT - _TotalWithoutVAT, 2, MidpointRounding.AwayFromZero) * 100
 
 				' CHECK THE VALUES
@@ -1261,10 +1263,9 @@ Namespace InvoiceLib
 
 					If m_bTotalVAT AndAlso Not m_iTotalVAT = 0 Then
 						m_bSuspect = Not (doubleValue = m_iTotalVAT)
-						' The VAT comparison sets the flag on the VAT Percentage field, which is
-						' written with whatever rate m_iVATPercentage still holds from the last
-						' check.
-						obFieldMgr.SetAmountField(obResults, "VAT Percentage", m_iVATPercentage.ToString, m_bSuspect, _
+						' The VAT comparison sets the flag on the Total VAT field, which is
+						' written with the summed line VAT.
+						obFieldMgr.SetAmountField(obResults, "Total VAT", m_iTotalVAT.ToString, m_bSuspect, _
 							resFld.OCRSuspectPercentage)
 					End If
 				End If
