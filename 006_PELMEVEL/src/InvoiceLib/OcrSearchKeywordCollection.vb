@@ -96,7 +96,7 @@ Namespace InvoiceLib
 			Return m_Objects.IndexOf(value)
 		End Function
 
-		Friend Function IndexOf(ByVal value As OcrFirmInfo) As Integer
+		Friend Function IndexOf(ByVal value As OcrSearchKeyword) As Integer
 			Return m_Objects.IndexOf(value)
 		End Function
 
