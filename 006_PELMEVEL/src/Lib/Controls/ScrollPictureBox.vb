@@ -118,6 +118,7 @@ Namespace [Lib].Controls
             m_ScrollTimer = New Timers.Timer
             m_ScrollTimer.Enabled = False
             m_ScrollTimer.Interval = 300
+            m_ScrollTimer.SynchronizingObject = Me
             AddHandler m_ScrollTimer.Elapsed, AddressOf OnScrollTimedEvent
             ' Opaque with UserPaint and AllPaintingInWmPaint means the background is never erased
             ' by the framework, so OnPaint must fill every pixel of the clip area itself.
@@ -991,11 +992,15 @@ Namespace [Lib].Controls
                 obProcState.ProcResults = obProcState.Engine.ProcessRectangle(m_sCurImageFilePath, obProcState.PageNumber, m_obSelRectangle)
                 ' The analysis overlay is cleared only when recognition completes without an
                 ' exception.
-                AnalysisPipeLine.Clear()
+                Me.Invoke(New MethodInvoker(AddressOf m_AnalysisPipeLine.Clear))
             Catch Exception As System.Threading.ThreadAbortException
                 ' May happen when user presses Stop button.
             Catch Exception As System.Threading.ThreadInterruptedException
                 ' May someday happen if we'll use Thread.Interrupt().
+            Catch ex As Exception
+                ' Any other failure leaves no result, so the caller returns empty text.
+                obProcState.ProcResults = Nothing
+                Trace.WriteLine(ex.Message, "Error")
             Finally
                 ' End is always called, including after an abort, so the progress dialog shown by
                 ' DoImageRecognition can finish.
@@ -1478,8 +1483,11 @@ Namespace [Lib].Controls
                 Exit Sub
             End If
 
-            ' Any exception is discarded. Fields that were already updated before the failure keep
-            ' their new values.
+            ' Any exception is not passed on to the caller.
+            ' On any exception the zoom, zoom count and pipelines are put back to their values from
+            ' before the call, and the view is rebuilt at that zoom.
+            Dim iSavedZoomValue As Integer = m_iCurrentZoomValue
+            Dim iSavedZoomCount As Integer = m_iZoomCount
             Try
 
                 If factor = 0 Then
@@ -1595,7 +1603,12 @@ Namespace [Lib].Controls
                 End If
 
             Catch
-
+                m_iCurrentZoomValue = iSavedZoomValue
+                m_iZoomCount = iSavedZoomCount
+                m_PipeLine.ZoomFactor = m_iCurrentZoomValue
+                m_TempPipeLine.ZoomFactor = m_iCurrentZoomValue
+                m_AnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
+                Redraw()
             End Try
 
 
@@ -1834,9 +1847,10 @@ Namespace [Lib].Controls
                 End If
 
                 m_obScratchImage = New Bitmap(iWidth, iHeight)
-                Dim gr As Graphics = Graphics.FromImage(m_obScratchImage)
-                gr.InterpolationMode = Drawing2D.InterpolationMode.Low
-                gr.DrawImage(m_obImage, 0, 0, iWidth, iHeight)
+                Using gr As Graphics = Graphics.FromImage(m_obScratchImage)
+                    gr.InterpolationMode = Drawing2D.InterpolationMode.Low
+                    gr.DrawImage(m_obImage, 0, 0, iWidth, iHeight)
+                End Using
             End If
         End Sub
 
@@ -1944,8 +1958,11 @@ Namespace [Lib].Controls
 
         Public Sub OnZoomOut(ByVal sender As Object, ByVal e As EventArgs)
 
-            ' For example, 100% zooms out to 25%.
+            ' For example, 100% zooms out to 25%. A step that would reach 0% or below is not taken.
             Dim iFactor As Integer = CalculateZoomFactor(m_iCurrentZoomValue)
+            If m_iCurrentZoomValue - iFactor <= 0 Then
+                Exit Sub
+            End If
             ZoomOut(iFactor)
 
         End Sub
