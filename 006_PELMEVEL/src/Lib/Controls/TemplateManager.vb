@@ -102,8 +102,9 @@ Public MustInherit Class TemplateManager
         'initialize template tables
         InitializeTemplates()
 
-        ' Results are appended to collections that are never cleared here, so a second call lists
-        ' each group and document again.
+        ' Results from any earlier call are dropped before the check runs again.
+        m_collGroupsWithNoDocuments.Clear()
+        m_obMissingTemplates.Clear()
         CheckForMissingTemplates()
 
         ' This is set only after every step succeeds; an exception leaves IsInitialized unchanged.
