@@ -422,9 +422,9 @@ Public Class TemplatePanel
     End Function
     ' Method to delete a particular table.
     Public Function DeleteTable(ByVal tblRegion As OcrTemplateTableRegion) As TreeNode
-        ' Lookup uses TemplateRegionProperties.Name, compared without case against the node text
-        ' set in AddTable.
-        Dim objCurTreeNode As TreeNode = FindTable(tblRegion.TemplateRegionProperties.Name)
+        ' Lookup uses the same name as AddTable: TableField.Name, or TemplateRegionProperties.Name
+        ' when that is empty. It is compared without case against the node text set in AddTable.
+        Dim objCurTreeNode As TreeNode = FindTable(If(String.IsNullOrEmpty(tblRegion.TableField.Name), tblRegion.TemplateRegionProperties.Name, tblRegion.TableField.Name))
         If (objCurTreeNode Is Nothing) Then
             Return Nothing
         End If
@@ -492,7 +492,19 @@ Public Class TemplatePanel
     End Sub
     ' Method to update a Document name(after e.g. renaming).
     Public Sub UpdateDocument(ByVal obGroup As OcrGroup, ByVal obDocument As OcrDocument)
-        Dim objRenamedTreeNode As TreeNode = FindDocument(obGroup.Name, obDocument.Name, False)
+        Dim objRenamedTreeNode As TreeNode = Nothing
+        Dim objGroupNode As TreeNode = FindGroup(obGroup.Name)
+        If Not objGroupNode Is Nothing Then
+            For Each objSubTreeNode As TreeNode In objGroupNode.Nodes
+                If objSubTreeNode.Tag Is obDocument Then
+                    objRenamedTreeNode = objSubTreeNode
+                    Exit For
+                End If
+            Next
+        End If
+        If objRenamedTreeNode Is Nothing Then
+            objRenamedTreeNode = FindDocument(obGroup.Name, obDocument.Name, False)
+        End If
         If Not (objRenamedTreeNode Is Nothing) Then
             objRenamedTreeNode.Text = obDocument.Name
             objRenamedTreeNode.Tag = obDocument
