@@ -542,7 +542,11 @@ Partial Public Class TemplatePanelDoc
         ' Inputs      : tblRegion:      The table region to delete.
         ' Outputs     : The removed node or nothing
         '*********************************************************************
-        Dim obTableNode As TreeNode = FindTable(tblRegion.TemplateRegionProperties.Name)
+        Dim sTableName As String = tblRegion.TableField.Name
+        If sTableName Is Nothing = True OrElse sTableName = String.Empty Then
+            sTableName = tblRegion.TemplateRegionProperties.Name
+        End If
+        Dim obTableNode As TreeNode = FindTable(sTableName)
         If obTableNode Is Nothing Then
             Return Nothing
         End If
@@ -557,10 +561,19 @@ Partial Public Class TemplatePanelDoc
         ' Inputs      : colRegion:      The column region to delete.
         ' Outputs     : The removed node or nothing
         '*********************************************************************
-        Dim obColumnNode As TreeNode = FindColumn(colRegion.TemplateRegionProperties.Name)
+        Dim obColumnNode As TreeNode = Nothing
+        For Each obTable As TreeNode In m_obTablesTopNode.Nodes
+            For Each obNode As TreeNode In obTable.Nodes
+                If obColumnNode Is Nothing AndAlso obNode.Tag Is colRegion Then
+                    obColumnNode = obNode
+                End If
+            Next
+        Next
+        If obColumnNode Is Nothing Then
+            obColumnNode = FindColumn(colRegion.TemplateRegionProperties.Name)
+        End If
         If obColumnNode IsNot Nothing Then
-            ' The column node is removed from whichever table holds the first match found by
-            ' FindColumn.
+            ' The column node is removed from whichever table holds the node found above.
             obColumnNode.Parent.Nodes.Remove(obColumnNode)
         End If
         Return obColumnNode
