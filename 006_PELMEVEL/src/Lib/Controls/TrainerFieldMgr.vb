@@ -190,7 +190,7 @@ Namespace [Lib].Controls
                     Return CType(de.Key, TemplateManagement.OcrFieldDataType)
                 End If
             End While
-            Throw New ArgumentException("Name", "Invalid name specified")
+            Throw New ArgumentException("Invalid name specified", "Name")
         End Function
 
         ''' <summary>
