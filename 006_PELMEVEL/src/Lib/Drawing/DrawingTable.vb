@@ -73,8 +73,12 @@ Namespace [Lib].Drawing
         Public Function Clone() As Object Implements ICloneable.Clone
             Dim newTable As New DrawingTable()
             For Each column As DrawingColumn In Columns
+                ' The copy is added while it still points at this table, so Add checks it against
+                ' this table's area and not the new table's empty one.
                 column.ParentTable = Me
-                newTable.Columns.Add(CType(column.Clone(), DrawingColumn))
+                Dim newColumn As DrawingColumn = CType(column.Clone(), DrawingColumn)
+                newTable.Columns.Add(newColumn)
+                newColumn.ParentTable = newTable
             Next
             Return newTable
         End Function
