@@ -49,21 +49,21 @@ Namespace [Lib].Drawing
                 maxPosX = obCol.ParentTable.Area.X + obCol.ParentTable.Area.Width
                 widthColumn = tempColumn.X + tempColumn.Width
 
-                ' When the right edge passes the table's, the width becomes the table width minus
-                ' one. For example, a table width of 100 gives 99.
+                ' When the right edge passes the table's, the width shrinks so the right edge ends
+                ' one pixel inside the table. For example, table right edge 110 and column X=50 gives 59.
                 If maxPosX < widthColumn Then
-                    tempColumn.Width = obCol.ParentTable.Area.Width - 1
+                    tempColumn.Width = maxPosX - tempColumn.X - 1
                 End If
 
                 'Bound the new rectangle in the existing parent rectangle. Only "inner" rectangles are permited
                 If obCol.ParentTable.Area.Y > tempColumn.Y Then tempColumn.Y = obCol.ParentTable.Area.Y + 1
                 ' The vertical bounds follow the same rule: the top moves one pixel inside, and
-                ' the height becomes the table height minus one when the bottom overflows.
+                ' the height shrinks so the bottom ends one pixel inside when it overflows.
                 maxPosY = obCol.ParentTable.Area.Y + obCol.ParentTable.Area.Height
                 'see if our drawing object fits in the parent "rectangle"
                 Dim heightColumn As Int32 = tempColumn.Y + tempColumn.Height
                 If maxPosY < heightColumn Then
-                    tempColumn.Height = obCol.ParentTable.Area.Height - 1
+                    tempColumn.Height = maxPosY - tempColumn.Y - 1
                 End If
 
                 ' The passed column's Area is replaced, so the caller's object is changed.
