@@ -249,6 +249,9 @@ Namespace [Lib]
                     ' path is lowercased, e.g. "C:\Scan\P1.TIF" becomes "c:\scan\p1_ses.tif", and
                     ' every ".tif" in the path is replaced, not only the extension.
                     sImageFile = sOcrImg.ToLower.Replace(".tif", "_ses.tif")
+                    If String.Equals(sImageFile, sOcrImg, StringComparison.OrdinalIgnoreCase) Then
+                        sImageFile = Path.ChangeExtension(sImageFile, Nothing) & "_ses.tif"
+                    End If
                 End If
             Else
                 rImgSize = oImageEngine.GetImageSize(sImageFile)
@@ -349,8 +352,11 @@ Namespace [Lib]
 
                 ' A separate extractor is created and disposed for each PDF.
                 Dim oPdfWvnEngine As New PdfWvnEngine(OcrLibGlobals.g_sDevLicKey)
-                oPdfWvnEngine.ExtractText2File(oPdfList(i).FileName, sTxtFile)
-                oPdfWvnEngine.Dispose()
+                Try
+                    oPdfWvnEngine.ExtractText2File(oPdfList(i).FileName, sTxtFile)
+                Finally
+                    oPdfWvnEngine.Dispose()
+                End Try
 
                 Dim oDocFInfo As New DocFileInfo
 
