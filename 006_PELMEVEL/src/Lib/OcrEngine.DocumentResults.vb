@@ -407,7 +407,7 @@ Namespace [Lib]
 
                     ' A field read from a manual selection is always marked suspect.
                     objField.IsSuspect = True
-                    objField.PageNumber = 0
+                    objField.PageNumber = iPageNumber
                     objField.Name = "SelectedField"
                     objField.DataType = OcrEngineResultFieldDataType.RectangleType
                     objField.ResultRectangle = obRect
