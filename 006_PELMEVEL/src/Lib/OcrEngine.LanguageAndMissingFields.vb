@@ -629,9 +629,11 @@ Partial Public NotInheritable Class OcrEngine
 							ElseIf j <> 0 Then
 								' The keyword is below the field, so the region is placed to end
 								' at the bottom of the line before the keyword.
-								obFieldRegion.RegionLocation.Y = oPage.Lines(j - 1).RecognizedRectangle.Bottom - Convert.ToInt32(Math.Round(Convert.ToDecimal(obFieldRegion.RegionLocation.Height * yDiff), 0, MidpointRounding.AwayFromZero))
-								If obFieldRegion.RegionLocation.Y <= 0 Then
+								Dim iBelowY As Integer = oPage.Lines(j - 1).RecognizedRectangle.Bottom - Convert.ToInt32(Math.Round(Convert.ToDecimal(obFieldRegion.RegionLocation.Height * yDiff), 0, MidpointRounding.AwayFromZero))
+								If iBelowY <= 0 Then
 									obFieldRegion.RegionLocation.Y = Convert.ToInt32(Math.Round(Convert.ToDecimal(obFieldRegion.RegionLocation.Y * yDiff), 0, MidpointRounding.AwayFromZero))
+								Else
+									obFieldRegion.RegionLocation.Y = iBelowY
 								End If
 							Else
 								obFieldRegion.RegionLocation.Y = Convert.ToInt32(Math.Round(Convert.ToDecimal(obFieldRegion.RegionLocation.Y * yDiff), 0, MidpointRounding.AwayFromZero))
