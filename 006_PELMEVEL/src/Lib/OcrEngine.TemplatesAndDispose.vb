@@ -142,9 +142,11 @@ Partial Public NotInheritable Class OcrEngine
         m_oLibGlobals.NumericList = New InvoiceLib.CalcNumberFieldCollection
         For iCurrencyIdx = 0 To oLine.Words.Count - 1
             Try
+                Dim iPrevCurrCount As Integer = m_oLibGlobals.CurrencyList.Count
                 oOCRFieldMgr.AddCurrencyInWord(m_oLibGlobals, oLine.Words(iCurrencyIdx), 1, 1, False, False)
                 Dim oCurr As InvoiceLib.CalcNumberField
-                For Each oCurr In m_oLibGlobals.CurrencyList
+                For iNewCurrIdx As Integer = iPrevCurrCount To m_oLibGlobals.CurrencyList.Count - 1
+                    oCurr = CType(m_oLibGlobals.CurrencyList(iNewCurrIdx), InvoiceLib.CalcNumberField)
                     ' Sign rules for an amount with no sign: a following "D" word makes it a
                     ' debit. On the last word, an X between the 70% and 90% cutoffs, or a "-" in
                     ' the word, makes it a debit.
