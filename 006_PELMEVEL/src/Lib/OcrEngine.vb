@@ -72,9 +72,9 @@ Namespace [Lib]
 		''' <param name="iOrdernumbertype">0 = invoice year IJJJ; 1= standard YYYY-J-XXXXXX</param>
         Public Sub New(ByVal sLicKey As String, ByVal iOrdernumbertype As Integer)
             InitEngine(sLicKey, False, "", OcrEngineType.FREngine, False)
-            ' An order number type of 0 sets IsStandardOrderNumber to 1, and any other value sets
+            ' An order number type of 1 sets IsStandardOrderNumber to 1, and any other value sets
             ' it to 0.
-            m_oLibGlobals.IsStandardOrderNumber = If(iOrdernumbertype = 0, 1, 0)
+            m_oLibGlobals.IsStandardOrderNumber = If(iOrdernumbertype = 1, 1, 0)
         End Sub
 
 		Public Sub New(ByVal sLicKey As String, ByVal emType As OcrEngineType)
@@ -422,10 +422,14 @@ Namespace [Lib]
 			obImage.GetImageSize(sImageFile)
 			' Recognition always uses DocumentLanguage.Dutch and block text, whatever m_obLanguage
 			' is set to.
-			Dim resultsPage As OcrEngineDocumentPageCollection = CreateFRDigitalDocument(OcrTextType.Block, DocumentLanguage.Dutch, sImageFile)
-			' The engine is disposed with the image path once the pages are read, before they are
-			' returned.
-			_dispose(sImageFile)
+			Dim resultsPage As OcrEngineDocumentPageCollection = Nothing
+			' The engine is disposed with the image path once recognition ends, also when it
+			' throws, before the pages are returned.
+			Try
+				resultsPage = CreateFRDigitalDocument(OcrTextType.Block, DocumentLanguage.Dutch, sImageFile)
+			Finally
+				_dispose(sImageFile)
+			End Try
 			Return resultsPage
 		End Function
 
