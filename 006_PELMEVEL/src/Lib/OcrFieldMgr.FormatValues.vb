@@ -87,7 +87,7 @@ Namespace [Lib]
                     End If
                 ElseIf sNewText.Length = 8 Then
                     If Not Char.IsDigit(sNewText.Chars(1)) AndAlso Not Char.IsDigit(sNewText.Chars(3)) Then
-                        sNewText = sZERO & sNewText.Chars(0) & sSlash & sNewText.Chars(2) & s_Dash & sNewText.Substring(4)
+                        sNewText = sZERO & sNewText.Chars(0) & sSlash & sZERO & sNewText.Chars(2) & s_Dash & sNewText.Substring(4)
                     End If
                 End If
                 ' If the rebuilt text ends up neither 8 nor 6 characters long, this padded form is
@@ -165,15 +165,15 @@ Namespace [Lib]
                     If sNewText.Length = 8 Then
                         ' Datum bestaat uit 4 posities jaartal
                         sYear = sNewText.Substring(4, 4).Replace(sL, sI)
-                        sYear = sNewText.Substring(4, 4).Replace(sT, sF)
+                        sYear = sYear.Replace(sT, sF)
                         If sNewText.Substring(4, 2) <> s0 Then
-                            sText = sNewText.Substring(0, 2) & s_Dash & sNewText.Substring(3, 2) & s_Dash & sNewText.Substring(6, 2)
+                            sText = sNewText.Substring(0, 2) & s_Dash & sNewText.Substring(2, 2) & s_Dash & sNewText.Substring(6, 2)
                         Else
                             sText = sNewText.Substring(0, 2) & s_Dash & sNewText.Substring(2, 2) & s_Dash & sYear
                         End If
-                        ' If the two characters at positions 4 and 5 are neither s9 nor s2, the
+                        ' If the character at position 4 is neither s9 nor s2, the
                         ' result is cleared.
-                        If sNewText.Substring(4, 2) <> s9 AndAlso sNewText.Substring(4, 2) <> s2 Then
+                        If sNewText.Substring(4, 1) <> s9 AndAlso sNewText.Substring(4, 1) <> s2 Then
                             sText = s_Empty
                         End If
                         ' The result is cleared when either of the first two pairs is above 31.
