@@ -849,7 +849,7 @@ Partial Public NotInheritable Class OcrFieldMgr
                             sText = sText.Replace(My.Resources._234, "")
                         End If
                         If sText.IndexOf(Constants.SupplierNumber) <> -1 Then
-                            sText = sText.Substring(0, sText.ToLower.IndexOf(Constants.InvoiceNumber))
+                            If sText.ToLower.IndexOf(Constants.InvoiceNumber) <> -1 Then sText = sText.Substring(0, sText.ToLower.IndexOf(Constants.InvoiceNumber))
                             sText = sText.Replace(My.Resources._235, "")
 
                         End If
