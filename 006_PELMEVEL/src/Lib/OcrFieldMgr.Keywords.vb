@@ -115,6 +115,7 @@ Partial Public NotInheritable Class OcrFieldMgr
                     If sFldName.ToLower = "invoice date" Then
                         obFirm.m_sKeyword = CleanupDate(obLanguage, obFirm.m_sKeyword)
                         obFirm.m_iSuspectPercentage = obLines(iCurLine).Words(iWd).SuspectPercentage
+                        obFirm.m_strKeyword_InvoiceDate = sDateKeyOption
                         Return obFirm.m_sKeyword <> ""
                     Else
                         Return True
