@@ -97,7 +97,7 @@ Namespace [Lib]
                 'Result field doesn't exist yet.
                 'Create new result field object...
                 objResultField = New OcrEngineResultField
-                objResultField.IsSuspect = False
+                objResultField.IsSuspect = bIsSuspect
                 objResultField.PageNumber = iPageNumber
                 objResultField.Name = sFldName
                 objResultField.Value = sValue
@@ -140,7 +140,7 @@ Namespace [Lib]
                 'Result field doesn't exist yet.
                 'Create new result field object...
                 objResultField = New OcrEngineResultField
-                objResultField.IsSuspect = False
+                objResultField.IsSuspect = bIsSuspect
                 objResultField.PageNumber = iPageNumber
                 objResultField.Name = sFldName
                 objResultField.Value = sValue
