@@ -25,14 +25,14 @@ Namespace [Lib]
             Dim bDetail As Boolean = False
             Dim bBLTitle As Boolean = False
             Try
-                ' bBLTitle keeps only the last checked line's result, so a title line that
-                ' NotKeywordExist rejects counts only if no later line is checked.
+                ' bBLTitle is true only when a title line also passes NotKeywordExist.
                 If docPages.Count > 1 Then
                     For i As Integer = 0 To docPages.Item(0).Lines.Count - 1
                         bBLTitle = oMgr.HasKeyword(oGlobals, docPages.Item(0).Lines.Item(i), "Invoice Transfer Form") <> ""
                         If bBLTitle AndAlso Not proc.NotKeywordExist(oGlobals, "Invoice Transfer Form", CType(docPages.Item(0).Lines.Item(i), OcrEngineRecognizedObject).RecognizedText, False, True) Then
                             Exit For
                         End If
+                        bBLTitle = False
                     Next
                 End If
                 For page As Integer = 1 To docPages.Count - 1
