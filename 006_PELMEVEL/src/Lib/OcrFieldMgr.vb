@@ -38,7 +38,7 @@ Partial Public NotInheritable Class OcrFieldMgr
         sCleanLine = sLine.ToLower
         ' This token is removed for every field type, ahead of all other cleanup.
         sCleanLine = sCleanLine.Replace("5270 ", "")
-        If sFldName.ToLower <> "reference" OrElse sFldName.ToLower <> "reference2" Then
+        If sFldName.ToLower <> "reference" AndAlso sFldName.ToLower <> "reference2" Then
             ' --------------------------------------------------------------------------------------
             ' Standard bereiniging
             ' --------------------------------------------------------------------------------------
@@ -435,7 +435,7 @@ Partial Public NotInheritable Class OcrFieldMgr
                 sCleanLine = sCleanLine.Replace("sept.", "september ")
 
                 sCleanLine = sCleanLine.Replace("donderdag", "")
-                sCleanLine = sCleanLine.Replace("apNI", "april")
+                sCleanLine = sCleanLine.Replace("apni", "april")
                 sCleanLine = sCleanLine.Replace("januah", "januari")
 
                 ' Chr(127) becomes "*" only after the conditional "*" → "-" above, so it is later
@@ -473,7 +473,7 @@ Partial Public NotInheritable Class OcrFieldMgr
                 sCleanLine = sCleanLine.Replace("%", "7-")
                 sCleanLine = sCleanLine.Replace(",'", "/")
                 sCleanLine = sCleanLine.Replace("-ju1-", "-jul-")
-                sCleanLine = sCleanLine.Replace("-juh-", "-juh-")
+                sCleanLine = sCleanLine.Replace("-juh-", "-jun-")
                 sCleanLine = sCleanLine.Replace("iuni", "juni")
                 sCleanLine = sCleanLine.Replace("apri1", "april")
                 sCleanLine = sCleanLine.Replace("oktober", "october")
@@ -547,7 +547,7 @@ Partial Public NotInheritable Class OcrFieldMgr
                 ' "2dd9" has to be handled before "2d" → "20". In the reverse order it would end
                 ' as "20d9".
                 sCleanLine = sCleanLine.Replace("2dd9", "2009").Replace("2d", "20")
-                sCleanLine = sCleanLine.Replace("Ol", "01")
+                sCleanLine = sCleanLine.Replace("ol", "01")
                 sCleanLine = sCleanLine.Replace("mr}", "mrt")
                 sCleanLine = sCleanLine.Replace("200$", "2008")
                 sCleanLine = sCleanLine.Replace("200s", "2008")
@@ -849,8 +849,8 @@ sCleanLine.IndexOf(",") = -1 AndAlso sCleanLine.IndexOf(".") = -1 Then
                 sCleanLine = sCleanLine.Replace(Chr(34), ".")
                 sCleanLine = sCleanLine.Replace("\", "")
                 sCleanLine = sCleanLine.Replace("0-", "0 ")
-                sCleanLine = sCleanLine.Replace(Chr(127) & "00", "€ ")
                 sCleanLine = sCleanLine.Replace(Chr(127) & "000", "€ ")
+                sCleanLine = sCleanLine.Replace(Chr(127) & "00", "€ ")
                 sCleanLine = sCleanLine.Replace("o0", "00")
                 sCleanLine = sCleanLine.Replace("0o", "00")
                 ' A double dot is removed entirely, not reduced to one. For example, "12..50"
@@ -910,8 +910,8 @@ sCleanLine.IndexOf(",") = -1 AndAlso sCleanLine.IndexOf(".") = -1 Then
                 sCleanLine = sCleanLine.Replace("se6", "6%")
 
                 sCleanLine = sCleanLine.Replace(",00z", ",00%")
-                sCleanLine = sCleanLine.Replace(",0C", ",00").Replace(".0c", ".00")
-                sCleanLine = sCleanLine.Replace(",5C", ",50").Replace(".5c", ".50")
+                sCleanLine = sCleanLine.Replace(",0c", ",00").Replace(".0c", ".00")
+                sCleanLine = sCleanLine.Replace(",5c", ",50").Replace(".5c", ".50")
                 sCleanLine = sCleanLine.Replace("?", "1")
                 sCleanLine = sCleanLine.Replace("?", "2")
                 sCleanLine = sCleanLine.Replace("?", "3")
@@ -1018,7 +1018,7 @@ sCleanLine.IndexOf(",") = -1 AndAlso sCleanLine.IndexOf(".") = -1 Then
                 sCleanLine = sCleanLine.Replace(",-", ",00")
                 sCleanLine = sCleanLine.Replace(".-", ".00")
                 sCleanLine = sCleanLine.Replace("?", "€")
-                sCleanLine = sCleanLine.Replace("E", "€")
+                sCleanLine = sCleanLine.Replace("e", "€")
                 sCleanLine = sCleanLine.Replace("tva", "")
 
                 sCleanLine = sCleanLine.Trim
@@ -1026,11 +1026,11 @@ sCleanLine.IndexOf(",") = -1 AndAlso sCleanLine.IndexOf(".") = -1 Then
             Case "table total"
 
                 sCleanLine = sCleanLine.Replace("be" & Chr(127) & "estbear", "belastbaar")
-                sCleanLine = sCleanLine.Replace("Nettobed" & Chr(127) & "ag", "Nettobedrag")
+                sCleanLine = sCleanLine.Replace("nettobed" & Chr(127) & "ag", "nettobedrag")
 
                 sCleanLine = sCleanLine.Replace("tetaal", "totaal")
-                sCleanLine = sCleanLine.Replace("Totael", "totaal")
-                sCleanLine = sCleanLine.Replace("ToEaal", "totaal")
+                sCleanLine = sCleanLine.Replace("totael", "totaal")
+                sCleanLine = sCleanLine.Replace("toeaal", "totaal")
                 sCleanLine = sCleanLine.Replace("lotaal", "totaal")
                 sCleanLine = sCleanLine.Replace("lotaal", "totaal")
                 sCleanLine = sCleanLine.Replace("lotaal", "totaal")
