@@ -112,10 +112,14 @@ Public Class OcrFlexiCapture
     Public Function ProcessFirmFlexiLayouts(ByVal sImageFile As String, ByVal sTempPath As String) As String
         Dim imgMgr As New PELMEVEL.Util.TiffManager(sImageFile)
 
-        Dim ImageFiles As ArrayList = imgMgr.SplitTiffImage(sTempPath)
-        ' The source image is released as soon as it has been split into single pages in
-        ' sTempPath.
-        imgMgr.Dispose()
+        Dim ImageFiles As ArrayList = Nothing
+        Try
+            ImageFiles = imgMgr.SplitTiffImage(sTempPath)
+        Finally
+            ' The source image is released as soon as it has been split into single pages in
+            ' sTempPath, or when splitting fails.
+            imgMgr.Dispose()
+        End Try
         ' A relative project path, always the SEA layout here.
         Dim sProjectPath As String = "Layouts/SEA.fcproj"
         Return ExportImagesToXML(sProjectPath, ImageFiles, sTempPath)
@@ -144,7 +148,7 @@ Public Class OcrFlexiCapture
                     oResTable.ResultRectangle = New System.Drawing.Rectangle
                     oResTable.IsSuspect = False
                     obResults.Tables.Add(oResTable)
-                    AddColumns(iTableRow, 1, obResults)
+                    AddColumns(obResults.Tables.Count - 1, 1, obResults)
                     sMgr.AddResultField("Document Type", PELMEVEL.OcrResults.OcrEngineResultFieldDataType.TEXT, ocr_templateRow._Document_Type, 0, obResults)
                     sMgr.AddResultField("Invoice Order Number", PELMEVEL.OcrResults.OcrEngineResultFieldDataType.TEXT, ocr_templateRow._Order_Number, 0, obResults)
 
@@ -257,7 +261,7 @@ Public Class OcrFlexiCapture
                         If dPricePerUnit = 0 AndAlso dPriceTotal <> 0 Then
                             dPricePerUnit = dPriceTotal
                         End If
-                        AddTotalField(iSeqNbr, sPartNum, sPartDescr, dQuantity, dPricePerUnit, 0, 0, 0, dPriceTotal, obResults)
+                        AddTotalField(iSeqNbr, sPartNum, sPartDescr, sUnit, dQuantity, dPricePerUnit, 0, 0, 0, dPriceTotal, obResults)
 
                         iSeqNbr += 1
                     Next
@@ -521,7 +525,7 @@ Public Class OcrFlexiCapture
     End Sub
 
     ''' <summary>
-    ''' row is ByRef: storing a "_tbl1_main_" value advances the caller's row counter as well.
+    ''' row is ByRef; the caller advances it once for each "_tbl1_main_" element.
     ''' </summary>
     Private Sub ProcessSESFields(ByVal elementName As String, ByVal value As String, ByRef row As Integer, ByRef obResults As PELMEVEL.OcrResults.OcrEngineDocProcessingResults)
         If elementName.IndexOf("_tbl1_main_") = 0 Then
@@ -530,7 +534,6 @@ Public Class OcrFlexiCapture
             elementName = elementName.Replace("_tbl1_main_", "")
             AddColumnInSESResultTable(obResults, elementName)
             AddRowInSESResultTable(obResults, elementName, value, row)
-            row += 1
         End If
 
         ' The checks run one after another on the possibly stripped name. "_tbl1_fld_" does not
@@ -626,7 +629,7 @@ Public Class OcrFlexiCapture
 
     End Sub
 
-    Private Sub AddTotalField(ByVal iSeqNbr As Integer, ByVal sArticle As String, ByVal sDescr As String, _
+    Private Sub AddTotalField(ByVal iSeqNbr As Integer, ByVal sArticle As String, ByVal sDescr As String, ByVal sUnit As String, _
                     ByVal iQuantity As Decimal, ByVal iPrice As Decimal, ByVal iDiscount As Decimal, ByVal iVAT As Decimal, _
                     ByVal iVATPerc As Decimal, ByVal iTotal As Decimal, ByRef obResults As PELMEVEL.OcrResults.OcrEngineProcessingResults)
         Dim row As New PELMEVEL.OcrResults.OcrEngineResultTableRow
@@ -655,6 +658,15 @@ Public Class OcrFlexiCapture
         field.ResultRectangle = New Rectangle
         field.PageNumber = 1
         field.Value = sDescr
+        field.IsSuspect = False
+        row.Fields.Add(field)
+
+        field = New PELMEVEL.OcrResults.OcrEngineResultField
+        field.Name = "Unit Of Quantity"
+        field.DataType = GetDataType("Unit Of Quantity")
+        field.ResultRectangle = New Rectangle
+        field.PageNumber = 1
+        field.Value = sUnit
         field.IsSuspect = False
         row.Fields.Add(field)
 
