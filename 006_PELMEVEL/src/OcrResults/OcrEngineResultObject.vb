@@ -110,7 +110,8 @@ Namespace OcrResults
     End Operator
 
     Public Overloads Overrides Function GetHashCode() As Integer
-        Return MyBase.GetHashCode()
+        If m_strName Is Nothing Then Return 0
+        Return System.StringComparer.CurrentCultureIgnoreCase.GetHashCode(m_strName)
     End Function
 
     Public Overloads Overrides Function Equals(ByVal obj As Object) As Boolean
