@@ -326,7 +326,7 @@ Namespace OrderMatching
                             If obFieldMgr.IsDate(sRdate, New Globalization.CultureInfo(ಕ(1208))) = False Then
                                 Exit For
                             Else
-                                obFirm.m_sKeyword = sVal
+                                obFirm.m_sKeyword = sRdate
                                 obFirm.m_rcKeyword = rc
                                 Return True
                             End If
