@@ -401,7 +401,7 @@ Public Class CartesianAxis
 #Region " Constructors "
     Friend Sub New()
         MyBase.New()
-        ' The four Arial fonts made here are owned by the axis and released in Dispose.
+        ' The five Arial fonts made here are owned by the axis and released in Dispose.
         m_TickerFont = New Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Pixel)
         m_AxisColor = Color.Black
 
@@ -762,6 +762,7 @@ Public Class CartesianAxis
                 m_YAxisLegendFont.Dispose()
                 m_TickerLabelFont.Dispose()
                 m_TickerFont.Dispose()
+                m_obLabel.Font.Dispose()
                 m_bDisposed = True
             End If
         End If
