@@ -57,13 +57,9 @@ Public Class AxisLabel
 
         ' The brush is released when drawing ends.
         Using Br As SolidBrush = New SolidBrush(Color)
-            Dim Format As StringFormat = New StringFormat()
-            Format.Alignment = StringAlignment.Center
-
-
             'Draw label text
             If Not (m_StringFormat Is Nothing) Then
-                g_obGraphics.DrawString(Text, Font, Br, m_Rectangle, Format)
+                g_obGraphics.DrawString(Text, Font, Br, m_Rectangle, m_StringFormat)
             Else
                 g_obGraphics.DrawString(Text, Font, Br, m_Rectangle.Location)
             End If
@@ -81,7 +77,7 @@ Public Class AxisLabel
         MyBase.SetLocation(pt)
         ' With empty text only the base location is updated, and the rectangle keeps its previous
         ' size.
-        If Text.Length = 0 Then
+        If Text Is Nothing OrElse Text.Length = 0 Then
             Return
         End If
         Dim szMeasure As SizeF = g_obGraphics.MeasureString(Text, Font)
