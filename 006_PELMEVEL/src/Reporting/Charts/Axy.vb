@@ -190,11 +190,10 @@ Public Class ValueAxis
         Dim dRange As Double = Me.MaxValue - Me.MinValue
 
         If Not Me.AutoCalculateTickSpacing Then
-            ' Range and spacing are both truncated to integers before the division, so TickSpacing
-            ' must be at least 1 here.
-            iTickCount = CInt(Math.Truncate(dRange)) \ CInt(Math.Truncate(Me.AxisTicker.TickSpacing))
+            ' The range is divided by the spacing and the result is truncated to an integer.
+            iTickCount = CInt(Math.Truncate(dRange / Me.AxisTicker.TickSpacing))
 
-            If iTickCount > Me.m_iMaxTickCount Then
+            If Me.m_iMaxTickCount > 0 AndAlso iTickCount > Me.m_iMaxTickCount Then
                 iTickCount = Me.m_iMaxTickCount
                 Me.AxisTicker.TickSpacing = CSng(dRange) / iTickCount
             End If
