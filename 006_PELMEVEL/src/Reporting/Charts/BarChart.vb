@@ -238,8 +238,12 @@ Namespace Reporting.Charts
         End Sub
 
         Friend Overrides Sub DrawLegends()
-            ' Horizontal legends are always drawn here, whatever the legend alignment.
-            Me.DrawHorizontalLegends()
+            ' Vertical legends are drawn for a vertical alignment, otherwise horizontal legends.
+            If Me.m_LegendAlignment = LegendAlignmentType.Vertical Then
+                Me.DrawVerticalLegends()
+            Else
+                Me.DrawHorizontalLegends()
+            End If
         End Sub
 
         Friend Overrides Sub RenderSeriesLegends()
@@ -300,11 +304,13 @@ Namespace Reporting.Charts
             pt.X -= fTextWidth / 2
             If pt.X < 0 Then pt.X = 0
 
-            If stringFormat Is Nothing Then
-                obGraphics.DrawString(strText, font, New SolidBrush(color), pt)
-            Else
-                obGraphics.DrawString(strText, font, New SolidBrush(color), pt, stringFormat)
-            End If
+            Using sb As New SolidBrush(color)
+                If stringFormat Is Nothing Then
+                    obGraphics.DrawString(strText, font, sb, pt)
+                Else
+                    obGraphics.DrawString(strText, font, sb, pt, stringFormat)
+                End If
+            End Using
 
         End Sub
 
@@ -325,13 +331,15 @@ Namespace Reporting.Charts
 
                 obGraphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
 
-                If stringFormat Is Nothing Then
-                    ' After the 45 degree turn the text runs down and to the right from pt. The X
-                    ' of -3 nudges it back along the rotated baseline.
-                    obGraphics.DrawString(strText, font, New SolidBrush(color), New Point(-3, 0))
-                Else
-                    obGraphics.DrawString(strText, font, New SolidBrush(color), New Point(-3, 0), stringFormat)
-                End If
+                Using sb As New SolidBrush(color)
+                    If stringFormat Is Nothing Then
+                        ' After the 45 degree turn the text runs down and to the right from pt. The X
+                        ' of -3 nudges it back along the rotated baseline.
+                        obGraphics.DrawString(strText, font, sb, New Point(-3, 0))
+                    Else
+                        obGraphics.DrawString(strText, font, sb, New Point(-3, 0), stringFormat)
+                    End If
+                End Using
 
             Finally
 
@@ -359,11 +367,13 @@ Namespace Reporting.Charts
 
                 obGraphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
 
-                If stringFormat Is Nothing Then
-                    obGraphics.DrawString(strText, font, New SolidBrush(color), New Point(0, 0))
-                Else
-                    obGraphics.DrawString(strText, font, New SolidBrush(color), New Point(0, 0), stringFormat)
-                End If
+                Using sb As New SolidBrush(color)
+                    If stringFormat Is Nothing Then
+                        obGraphics.DrawString(strText, font, sb, New Point(0, 0))
+                    Else
+                        obGraphics.DrawString(strText, font, sb, New Point(0, 0), stringFormat)
+                    End If
+                End Using
 
             Finally
 
@@ -427,9 +437,10 @@ Namespace Reporting.Charts
                         rect.Y = ptText.Y
                         rect.Height = CType(Me.SeriesLegends.MarkerSize, Single)
                         rect.Width = Me.SeriesLegends.LegendRectangle.Right - rect.X - fOffsetX
-                        Dim sf As New StringFormat
-                        sf.Trimming = StringTrimming.EllipsisCharacter
-                        ChartElement.g_obGraphics.DrawString(Me.SeriesLegends.m_collLegends.Item(i), Me.SeriesLegends.Font, sbText, rect, sf)
+                        Using sf As New StringFormat
+                            sf.Trimming = StringTrimming.EllipsisCharacter
+                            ChartElement.g_obGraphics.DrawString(Me.SeriesLegends.m_collLegends.Item(i), Me.SeriesLegends.Font, sbText, rect, sf)
+                        End Using
                     Else
                         ChartElement.g_obGraphics.DrawString(Me.SeriesLegends.m_collLegends.Item(i), Me.SeriesLegends.Font, sbText, ptText)
                     End If
@@ -555,9 +566,10 @@ Namespace Reporting.Charts
                         rect.Y = ptText.Y
                         rect.Height = CType(Me.DataLegends.MarkerSize, Single)
                         rect.Width = Me.DataLegends.LegendRectangle.Right - rect.X - fOffsetX
-                        Dim sf As New StringFormat
-                        sf.Trimming = StringTrimming.EllipsisCharacter
-                        ChartElement.g_obGraphics.DrawString(Me.DataLegends.m_collLegends.Item(i), Me.DataLegends.Font, sbText, rect, sf)
+                        Using sf As New StringFormat
+                            sf.Trimming = StringTrimming.EllipsisCharacter
+                            ChartElement.g_obGraphics.DrawString(Me.DataLegends.m_collLegends.Item(i), Me.DataLegends.Font, sbText, rect, sf)
+                        End Using
                     Else
                         ChartElement.g_obGraphics.DrawString(Me.DataLegends.m_collLegends.Item(i), Me.DataLegends.Font, sbText, ptText)
                     End If
@@ -650,7 +662,7 @@ Namespace Reporting.Charts
 
                 ' Prepare brushes
                 sbBackground = New SolidBrush(Me.ChartBackground.BackgroundAttributes.BackgroundColor)
-                pnBorder = New Pen(New SolidBrush(Color.Black))
+                pnBorder = New Pen(Color.Black)
                 sbText = New SolidBrush(Me.m_LegendColor)
 
                 ' Draw the legend box
@@ -707,7 +719,7 @@ Namespace Reporting.Charts
 
                 ' Prepare brushes
                 sbBackground = New SolidBrush(Me.ChartBackground.BackgroundAttributes.BackgroundColor)
-                pnBorder = New Pen(New SolidBrush(Color.Black))
+                pnBorder = New Pen(Color.Black)
                 sbText = New SolidBrush(Me.m_LegendColor)
 
                 ' Draw the legend box
@@ -1270,7 +1282,7 @@ Namespace Reporting.Charts
                     ptYAxis2.X = Me.m_Origin.X
                     ptYAxis1.X = Me.m_Origin.X
                     ptXAxis2.X = Me.m_Origin.X
-                    ptYAxis2.Y = ptYAxis1.Y + Me.ChartDimensions.m_ChartRectangle.Width
+                    ptYAxis2.Y = ptYAxis1.Y + Me.ChartDimensions.m_ChartRectangle.Height
                 Case QuadrantType.Quad4
                     Me.m_Origin.X = Me.ChartDimensions.m_ChartRectangle.X
                     Me.m_Origin.Y = Me.ChartDimensions.m_ChartRectangle.Y
