@@ -199,7 +199,7 @@ Namespace Reporting.Charts
 
             ' The category axis line uses the value axis color. It runs between the category axis
             ' end points Y2 and Y1.
-            Using ctrachsePen As New Pen(New SolidBrush(Me.ValueAxis.Color))
+            Using ctrachsePen As New Pen(Me.ValueAxis.Color)
                 g_obGraphics.DrawLine(ctrachsePen, m_Axis.Y2, m_Axis.Y1)
             End Using
 
@@ -308,7 +308,7 @@ Namespace Reporting.Charts
                                 ' Loop through and draw the amout of subgridlines that was indicated
                                 ' by Subgridlines property. This is typically one line, which means
                                 ' the resulting grid is broken down into 4 quartiles..
-                                bottomDivLineStartCoords.X = coords.X - (Me.ValueAxis.AxisTicker.TickSpacing * fYScale)
+                                bottomDivLineStartCoords.X = m_Axis.Origin.X + (nCount - 1) * Me.ValueAxis.AxisTicker.TickSpacing * fYScale
                                 bottomDivLineStartCoords.Y = m_Axis.Y2.Y
                                 SGridStartCoords.Y = coords.Y
                                 SGridEndCoords.Y = divLineEndCoords.Y
@@ -390,7 +390,7 @@ Namespace Reporting.Charts
                         While bContinue
                             fYValue = fAxisZeroValue
                             If nCount > 0 Then
-                                fYValue += fY - (nCount - 1) * Me.ValueAxis.AxisTicker.TickSpacing
+                                fYValue = fY - (nCount - 1) * Me.ValueAxis.AxisTicker.TickSpacing
                             End If
 
                             If fYValue < Me.ValueAxis.MinValue Then
@@ -401,16 +401,20 @@ Namespace Reporting.Charts
                                 bContinue = False
                             End If
 
-                            coords.X = m_Origin.X
+                            coords.X = m_Axis.Origin.X
 
                             If nCount > 0 Then
-                                coords.X += fYValue * fYScale
+                                coords.X += (fYValue - fAxisZeroValue) * fYScale
                             End If
 
 
                             divLineEndCoords.X = coords.X
                             coords.Y = m_Axis.Y2.Y
                             divLineEndCoords.Y = coords.Y - Me.ChartDimensions.m_ChartRectangle.Height
+
+                            If (Me.ChartGrid.DrawGrid And bDrawGrid) Then
+                                g_obGraphics.DrawLine(gridpen, coords, divLineEndCoords)
+                            End If
 
                             divLineEndCoords.Y = coords.Y + Me.ValueAxis.AxisTicker.TickerSize
                             g_obGraphics.DrawLine(gridpen, coords, divLineEndCoords)
@@ -463,7 +467,7 @@ Namespace Reporting.Charts
             End If
 
             'Draw value axis line here
-            Using vaxisPen As New Pen(New SolidBrush(Me.ValueAxis.Color))
+            Using vaxisPen As New Pen(Me.ValueAxis.Color)
                 ' Drawn after the grid, so the axis line sits on top of the grid lines.
                 g_obGraphics.DrawLine(vaxisPen, m_Axis.X1, m_Axis.X2)
             End Using
@@ -508,7 +512,7 @@ Namespace Reporting.Charts
 
             ' Recomputed after the bounds may have changed, so the tick parameters follow the new
             ' range.
-            Me.ValueAxis.CalculateTickParameters(Me.ChartDimensions.Height)
+            Me.ValueAxis.CalculateTickParameters(Me.ChartDimensions.Width)
 
             ' The qualifier is set only for a positive exponent; otherwise the earlier qualifier
             ' settings are left unchanged. A non-empty qualifier is wrapped in parentheses.
