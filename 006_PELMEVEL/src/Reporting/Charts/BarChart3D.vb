@@ -234,14 +234,15 @@ Public Class BarChart3D
 
         ' Cylinder gradients follow ChartColors.UseGradientColors and GradientFactor, not the
         ' BarAttributes settings used by box bars.
-        If Me.ChartColors.UseGradientColors Then
+        If Me.ChartColors.UseGradientColors AndAlso fWidth <> 0 Then
             Dim topColor As Color = ColorUtil.GetDarkColor(faceColor, -Me.ChartColors.GradientFactor)
             ' Angle 90 runs the gradient top to bottom across the bar's thickness.
             ' SetSigmaBellShape(0.7F) puts faceColor 70% of the way down and fades back to
             ' topColor at both edges, giving a rounded shine.
-            Dim br As LinearGradientBrush = New LinearGradientBrush(New RectangleF(startPt, New SizeF(fWidth, fHeight)), topColor, faceColor, 90)
-            br.SetSigmaBellShape(0.7F)
-            ChartElement.g_obGraphics.FillPath(br, path)
+            Using br As LinearGradientBrush = New LinearGradientBrush(New RectangleF(Math.Min(startPt.X, startPt.X + fWidth), startPt.Y, Math.Abs(fWidth), fHeight), topColor, faceColor, 90)
+                br.SetSigmaBellShape(0.7F)
+                ChartElement.g_obGraphics.FillPath(br, path)
+            End Using
         Else
             Using br As SolidBrush = New SolidBrush(faceColor)
                 ChartElement.g_obGraphics.FillPath(br, path)
@@ -271,6 +272,7 @@ Public Class BarChart3D
         If (Not lineattr Is Nothing) Then
             lineattr.Dispose()
         End If
+        path.Dispose()
     End Sub
 
     Friend Overrides Sub DrawAxisLines(ByVal bDrawGrid As Boolean)
@@ -421,7 +423,7 @@ Public Class BarChart3D
         pts(2) = New PointF(pts(1).X, pts(1).Y - Me.ChartDimensions.m_ChartRectangle.Height)
         pts(3) = New PointF(pts(0).X, pts(0).Y - Me.ChartDimensions.m_ChartRectangle.Height)
 
-        Dim p As System.Drawing.Pen = New System.Drawing.Pen(New SolidBrush(Me.CategoryAxis.Color))
+        Dim p As System.Drawing.Pen = New System.Drawing.Pen(Me.CategoryAxis.Color)
         Try
             ' With bDrawGrid the whole wall outline is drawn; otherwise only its front vertical
             ' edge.
@@ -442,7 +444,7 @@ Public Class BarChart3D
         pts(2).X = pts(2).X + Me.ChartDimensions.m_ChartRectangle.Width
         pts(3).X = pts(3).X + Me.ChartDimensions.m_ChartRectangle.Width
 
-        Dim p1 As System.Drawing.Pen = New System.Drawing.Pen(New SolidBrush(Me.CategoryAxis.Color))
+        Dim p1 As System.Drawing.Pen = New System.Drawing.Pen(Me.CategoryAxis.Color)
         Try
             ChartElement.g_obGraphics.DrawPolygon(p1, pts)
         Finally
@@ -721,7 +723,7 @@ Public Class BarChart3D
         pts(2) = New PointF(pts(1).X + m_fBarThickness, pts(1).Y - m_fBarThickness)
         pts(3) = New PointF(pts(0).X + m_fBarThickness, pts(0).Y - m_fBarThickness)
 
-        p = New System.Drawing.Pen(New SolidBrush(Me.ValueAxis.Color))
+        p = New System.Drawing.Pen(Me.ValueAxis.Color)
         Using p
             ChartElement.g_obGraphics.DrawPolygon(p, pts)
         End Using
@@ -732,7 +734,7 @@ Public Class BarChart3D
         pts(2).Y = pts(2).Y - Me.ChartDimensions.m_ChartRectangle.Height
         pts(3).Y = pts(3).Y - Me.ChartDimensions.m_ChartRectangle.Height
 
-        p = New System.Drawing.Pen(New SolidBrush(Me.ValueAxis.Color))
+        p = New System.Drawing.Pen(Me.ValueAxis.Color)
         Using p
             ChartElement.g_obGraphics.DrawPolygon(p, pts)
         End Using
@@ -785,7 +787,6 @@ Public Class BarChart3D
                 Dim startPt3dout As PointF = New PointF
                 Dim endPt3dout As PointF = New PointF
 
-                pMainGridLine = New Pen(Me.ChartGrid.GridColor)
                 ' Lines run for i = 0 to nLines, so there are nLines+1 of them. A range of 0..100
                 ' with spacing 30 gives nLines 3 and lines at 0, 30, 60 and 90, with none at 100.
                 Dim nLines As Integer = CInt(Fix((Me.ValueAxis.MaxValue - Me.ValueAxis.MinValue) / (Me.ValueAxis.AxisTicker.TickSpacing)))
@@ -855,7 +856,9 @@ Public Class BarChart3D
                     ' on the line.
                     startPt3d.X = startPt3d.X - Me.Axis.TickerSize - (sz.Width + 2)
                     startPt3d.Y = startPt3d.Y - (sz.Height / 2)
-                    ChartElement.g_obGraphics.DrawString(strTicker, Me.Axis.TickerFont, New SolidBrush(Me.Axis.TickerColor), startPt3d)
+                    Using tb As SolidBrush = New SolidBrush(Me.Axis.TickerColor)
+                        ChartElement.g_obGraphics.DrawString(strTicker, Me.Axis.TickerFont, tb, startPt3d)
+                    End Using
                 Next
             End If
 
