@@ -620,10 +620,10 @@ Namespace Reporting.Charts
         g_obBitmap.SetResolution(600, 600)
         g_obGraphics = Graphics.FromImage(g_obBitmap)
         g_obGraphics.SmoothingMode = SmoothingMode.HighQuality
-        ' SourceCopy writes source pixels, alpha included, instead of blending them over what is
-        ' already there. Nothing in this class sets the mode back, so it holds for the whole
+        ' SourceOver blends source pixels, alpha included, over what is already there. Nothing in
+        ' this class sets the mode back, so it holds for the whole
         ' render into this bitmap.
-        g_obGraphics.CompositingMode = CompositingMode.SourceCopy
+        g_obGraphics.CompositingMode = CompositingMode.SourceOver
 
         ' A new Bitmap starts fully transparent. The white fill gives the saved image an opaque
         ' base wherever later steps paint nothing.
@@ -658,7 +658,7 @@ Namespace Reporting.Charts
         m_QuadrantToShow = QuadrantType.Quad1
       ElseIf MaxX <= 0 AndAlso MinY >= 0 Then
         m_QuadrantToShow = QuadrantType.Quad2
-      ElseIf MaxX <= 0 AndAlso MinY <= 0 Then
+      ElseIf MaxX <= 0 AndAlso MaxY <= 0 Then
         m_QuadrantToShow = QuadrantType.Quad3
       ElseIf MinX >= 0 AndAlso MaxY <= 0 Then
         m_QuadrantToShow = QuadrantType.Quad4
@@ -1163,7 +1163,7 @@ Namespace Reporting.Charts
       CustomLegends.MarkerSize = CShort(Fix(CustomLegends.m_fMaxLegendTextHeight))
       ' Each entry gets its own row of text height plus padding, with peripheral padding at top
       ' and bottom. 3 entries of 14 pixels with padding 4 and peripheral padding 6 add 66.
-      CustomLegends.m_fLegendRectHeight += CustomLegends.m_CustomData.Count * CustomLegends.m_fMaxLegendTextHeight
+      CustomLegends.m_fLegendRectHeight = CustomLegends.m_CustomData.Count * CustomLegends.m_fMaxLegendTextHeight
       CustomLegends.m_fLegendRectHeight += CustomLegends.m_CustomData.Count * CustomLegends.LegendPadding
       CustomLegends.m_fLegendRectHeight += (2 * CustomLegends.PeripheralPadding)
       ' Width is the widest qualifier-plus-description, the gap between the columns and peripheral
@@ -1340,7 +1340,7 @@ Namespace Reporting.Charts
 
       ' Height counts one marker and one padding per series, plus peripheral padding at top and
       ' bottom.
-      SeriesLegends.m_fLegendRectHeight += Me.SeriesCount * SeriesLegends.MarkerSize
+      SeriesLegends.m_fLegendRectHeight = Me.SeriesCount * SeriesLegends.MarkerSize
       SeriesLegends.m_fLegendRectHeight += Me.SeriesCount * SeriesLegends.LegendPadding
       SeriesLegends.m_fLegendRectHeight += (2 * SeriesLegends.PeripheralPadding)
 
@@ -1495,6 +1495,7 @@ Namespace Reporting.Charts
     '''  Saves chart as a graphic image at specified location. Format can be any one of the ImageFormat type.
     ''' </summary>
     Public Overridable Sub RenderChart(ByVal imgFormat As ImageFormat, ByVal strImageFilePath As String)
+      Try
       ' Create the bitmap, graphic and other objects used for creating the  graph
       CreateGraphics()
 
@@ -1503,7 +1504,6 @@ Namespace Reporting.Charts
       RenderChart()    ' Insert the graph in the Graphic object
 
       ' Save the image at the specified path in the specified format
-      Try
 
         ' Drawing the rendered bitmap on the screen. This might not
         ' be required but the current system works in that fashion, thats
@@ -1526,13 +1526,13 @@ Namespace Reporting.Charts
     ''' Saves chart as a graphic image to the given stream. Format can be any one of the ImageFormat type.
     ''' </summary>
     Public Overridable Sub RenderChart(ByVal imgFormat As ImageFormat, ByRef obOutputStream As Stream)
+      Try
       ' Create the bitmap, graphic and other objects used for creating the  graph
       CreateGraphics()
 
       RenderChart()    ' Insert the graph in the Graphic object
 
       ' Save the image to the stream in the specified format
-      Try
 
         ' Drawing the rendered bitmap on the screen. This might not
         ' be required but the current system works in that fashion, thats
@@ -2089,9 +2089,10 @@ Namespace Reporting.Charts
         Try
           obPen = New Pen(Me.BorderAttributes.Color, Me.BorderAttributes.Width)
           obPen.DashStyle = Me.BorderAttributes.Style
-          ' The rectangle runs along the outer edges of the surface, so part of the pen falls
-          ' outside the image. A 1 pixel pen shows only on the top and left edges.
-          g_obGraphics.DrawRectangle(obPen, 0.0F, 0.0F, Me.ChartDimensions.Width, Me.ChartDimensions.Height)
+          ' The rectangle is inset by half the pen width, so the pen lies inside the image on
+          ' all four edges.
+          Dim fHalf As Single = obPen.Width / 2.0F
+          g_obGraphics.DrawRectangle(obPen, fHalf, fHalf, Me.ChartDimensions.Width - obPen.Width, Me.ChartDimensions.Height - obPen.Width)
         Catch oom As OutOfMemoryException
           Trace.WriteLine(oom.Message)
           ' GDI+ also reports invalid pen or drawing parameters as OutOfMemoryException. It is
@@ -2467,7 +2468,7 @@ Namespace Reporting.Charts
 
       Try
         bgBrush = New SolidBrush(Me.ChartBackground.BackgroundAttributes.BackgroundColor)
-        bdrPen = New Pen(New SolidBrush(Color.Black))
+        bdrPen = New Pen(Color.Black)
 
         posBrush = New SolidBrush(m_LegendColor)
 
@@ -2530,7 +2531,7 @@ Namespace Reporting.Charts
       Try
         bgBrush = New SolidBrush(Me.ChartBackground.BackgroundAttributes.BackgroundColor)
 
-        bdrPen = New Pen(New SolidBrush(Color.Black))
+        bdrPen = New Pen(Color.Black)
 
         posBrush = New SolidBrush(m_LegendColor)
         'Draw legend background
