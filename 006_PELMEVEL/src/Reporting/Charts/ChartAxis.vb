@@ -4,8 +4,8 @@ Imports System.Drawing.Drawing2D
 Imports System.Web.UI
 Namespace Reporting.Charts
 ''' <summary>
-''' Shared base of the category and value axes. Each axis owns its label, ticker and series legend
-''' font, and Dispose releases only that font.
+''' Shared base of the category and value axes. Each axis owns its label, ticker and the series legend
+''' font it creates, and Dispose releases only that font.
 ''' </summary>
 Public MustInherit Class ChartAxis
     Implements IDisposable
@@ -36,6 +36,7 @@ Public MustInherit Class ChartAxis
     ''' Every axis creates its own 12-pixel font here, and it is disposed together with the axis.
     ''' </summary>
     Dim m_SeriesLegendFont As New Font("Vardana", 12, GraphicsUnit.Pixel)
+    Dim m_bOwnsSeriesLegendFont As Boolean = True
     Dim m_sSeriesLegendBuffer As Short = 2
     Dim m_fLabelBuffer As Single = 2
 
@@ -185,6 +186,10 @@ Public MustInherit Class ChartAxis
             Return Me.m_SeriesLegendFont
         End Get
         Set(ByVal Value As Font)
+            If Not Value Is Me.m_SeriesLegendFont Then
+                If Me.m_bOwnsSeriesLegendFont Then Me.m_SeriesLegendFont.Dispose()
+                Me.m_bOwnsSeriesLegendFont = False
+            End If
             Me.m_SeriesLegendFont = Value
         End Set
     End Property
@@ -264,7 +269,7 @@ Public MustInherit Class ChartAxis
         If Not m_bDisposed Then
             If bDisposing Then
                 'Get rid of managed resources
-                Me.m_SeriesLegendFont.Dispose()
+                If Me.m_bOwnsSeriesLegendFont Then Me.m_SeriesLegendFont.Dispose()
                 m_bDisposed = True
             End If
         End If
