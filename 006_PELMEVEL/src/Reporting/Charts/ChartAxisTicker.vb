@@ -191,7 +191,9 @@ Public Class ChartAxisTicker
             ' The setter stores a clone, so the caller keeps its own font and may dispose it.
             ' Passing Nothing throws. The getter hands out the owned instance, which Dispose
             ' releases.
+            Dim oldFont As Font = m_Font
             m_Font = CType(Value.Clone(), Font)
+            If oldFont IsNot Nothing Then oldFont.Dispose()
         End Set
     End Property
 
