@@ -484,6 +484,7 @@ Namespace Reporting.Charts
             nIndex = 0
 
             'now add each row of the reader as data
+            Try
             While (dr.Read())
                 ' This is checked after Read, so when the limit is reached one more row has
                 ' already been consumed from the reader.
@@ -511,9 +512,10 @@ Namespace Reporting.Charts
                 nIndex = nIndex + 1
             End While
 
-            ' The reader is closed only when the loop finishes. An exception inside the loop
-            ' leaves it open.
-            dr.Close()
+            ' The reader is closed when the loop finishes or when an exception leaves it.
+            Finally
+                dr.Close()
+            End Try
             ' An empty reader, or a limit of 0, returns Nothing. The table paths instead return a
             ' document with an empty island.
             If nIndex <= 0 Then
