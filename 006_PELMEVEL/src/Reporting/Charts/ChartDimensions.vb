@@ -107,7 +107,7 @@ Namespace Reporting.Charts
         ''' </summary>
         ''' <remarks> Default is 30.0 </remarks>
         <Description("Left side margin"), _
-          DefaultValue(20.0F)> _
+          DefaultValue(30.0F)> _
         Public Property LeftMargin() As Single
             Get
                 Return m_fLeftMargin
@@ -123,7 +123,7 @@ Namespace Reporting.Charts
         ''' 		Right side margin
         ''' </summary>
         ''' <remarks> Default is 30.0 </remarks>
-        <Description("Margin on right side"), DefaultValue(20.0F)> _
+        <Description("Margin on right side"), DefaultValue(30.0F)> _
         Public Property RightMargin() As Single
             Get
                 Return m_fRightMargin
@@ -138,7 +138,7 @@ Namespace Reporting.Charts
         ''' </summary>
         ''' <remarks>Default is 30</remarks>
         <Description("Margin on top side"), _
-         DefaultValue(20.0F)> _
+         DefaultValue(30.0F)> _
         Public Property TopMargin() As Single
             Get
                 Return m_fTopMargin
@@ -152,7 +152,7 @@ Namespace Reporting.Charts
         '''		Bottom side margin
         ''' </summary>
         ''' <remarks>Default is 30.0</remarks>
-        <Description("Margin on bottom side"), DefaultValue(20.0F)> _
+        <Description("Margin on bottom side"), DefaultValue(30.0F)> _
         Public Property BottomMargin() As Single
 			Get
 				Return m_fBottomMargin
