@@ -102,7 +102,7 @@ Namespace Reporting.Charts
         ''' Number of sub grid lines to draw
         ''' </summary>
         <Description("Number of sub grid lines to draw"), _
-            DefaultValue(1)> _
+            DefaultValue(CShort(1))> _
         Public Property SubGridLines() As Short
             Get
                 Return m_sSubGridLines
