@@ -427,9 +427,9 @@ Namespace Reporting.Charts
                     m_Rectangle.Y = anchorRect.Y + anchorRect.Height - m_fLegendRectHeight - PeripheralPadding
                 Case PositionType.Bottom
                     m_Rectangle.X = anchorRect.X + ((anchorRect.Width - m_fLegendRectWidth) / 2)
-                    ' The box lies entirely above anchorRect, with its bottom edge
-                    ' PeripheralPadding above anchorRect.Y.
-                    m_Rectangle.Y = anchorRect.Y - (PeripheralPadding + m_fLegendRectHeight)
+                    ' The box lies inside anchorRect, with its bottom edge
+                    ' PeripheralPadding above the anchor's bottom edge.
+                    m_Rectangle.Y = anchorRect.Y + anchorRect.Height - (m_fLegendRectHeight + PeripheralPadding)
                 Case PositionType.Top
                     m_Rectangle.X = anchorRect.X + ((anchorRect.Width - m_fLegendRectWidth) / 2)
                     ' For Top, only a PlotArea location puts the box at the anchor's top. Any
