@@ -86,6 +86,7 @@ Public Class ChartMarker2D
                 ChartElement.g_obGraphics.DrawPath(outlinePen, path)
             End Using
         End If
+        path.Dispose()
     End Sub
 
     ''' <summary>
@@ -122,6 +123,7 @@ Public Class ChartMarker2D
                 ChartElement.g_obGraphics.DrawPath(outlinePen, path)
             End Using
         End If
+        path.Dispose()
     End Sub
 
     ''' <summary>
@@ -163,6 +165,7 @@ Public Class ChartMarker2D
                 ChartElement.g_obGraphics.DrawPath(outlinePen, path)
             End Using
         End If
+        path.Dispose()
     End Sub
 
     ''' <summary>
@@ -222,6 +225,7 @@ Public Class ChartMarker2D
                 ChartElement.g_obGraphics.DrawPath(outlinePen, path)
             End Using
         End If
+        path.Dispose()
     End Sub
 
     ''' <summary>
@@ -282,6 +286,7 @@ Public Class ChartMarker2D
                 ChartElement.g_obGraphics.DrawPath(outlinePen, path)
             End Using
         End If
+        path.Dispose()
     End Sub
 
     ''' <summary>
@@ -341,6 +346,7 @@ Public Class ChartMarker2D
                 ChartElement.g_obGraphics.DrawPath(outlinePen, path)
             End Using
         End If
+        path.Dispose()
     End Sub
 
 End Class
