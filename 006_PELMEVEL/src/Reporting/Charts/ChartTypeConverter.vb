@@ -44,7 +44,7 @@ Public Class ChartTypeConverter
             End If
 
             ' It doesn't matter if the chart type is specified with different cases
-            loResult = loResult.ToUpper(culture)
+            loResult = loResult.ToUpperInvariant()
 
             ' The Case labels must stay upper case, because the input has been upper-cased before
             ' matching.
@@ -76,13 +76,17 @@ Public Class ChartTypeConverter
 
     ''' <summary>
     ''' A Nothing value becomes an empty string. A value that is not a ChartType, or any target
-    ''' other than String, throws ArgumentException.
+    ''' other than String or InstanceDescriptor, throws ArgumentException.
     ''' </summary>
     Public Overloads Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As Object, ByVal destinationType As Type) As Object
         If value IsNot Nothing Then
             If Not TypeOf value Is ChartType Then
                 Throw New ArgumentException("Invalid ChartType", "value")
             End If
+        End If
+
+        If destinationType Is GetType(InstanceDescriptor) AndAlso value IsNot Nothing Then
+            Return New InstanceDescriptor(GetType(ChartType).GetField([Enum].GetName(GetType(ChartType), value)), Nothing)
         End If
 
         If destinationType IsNot GetType(String) Then
