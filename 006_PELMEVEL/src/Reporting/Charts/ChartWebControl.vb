@@ -40,7 +40,7 @@ Public Class ChartWebControl
     ''' property out of markup when it equals its DefaultValue.
     ''' </summary>
     Private m_ImageFormat As ChartImageFormat = ChartImageFormat.Png
-    Private m_strImageUrl As String = String.Empty
+    Private m_strImageUrl As String = "kireanchart.png"
 
     ' Chart property variables
     Private m_obMainTitle As New ChartMainTitle
