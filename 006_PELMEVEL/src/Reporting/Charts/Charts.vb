@@ -268,9 +268,9 @@ Public MustInherit Class ChartElement
         End Try
         ' Disposes the image even when drawing throws, which also releases the file.
         Using img
-            ' Stretch and Tile have their own drawing calls. Every other position uses the titled
+            ' Center and Stretch have their own drawing calls. Every other position uses the titled
             ' layout.
-            If obElement.BackgroundAttributes.BackgroundImage.ImagePosition = ImagePosition.Tile Then
+            If obElement.BackgroundAttributes.BackgroundImage.ImagePosition = ImagePosition.Center Then
                 DrawingUtil.DrawImageInCenter(g_obGraphics, img, obElement.ElementRectangle)
             ElseIf obElement.BackgroundAttributes.BackgroundImage.ImagePosition = ImagePosition.Stretch Then
                 DrawingUtil.DrawImageStretchedInContainer(g_obGraphics, img, obElement.ElementRectangle)
@@ -483,7 +483,7 @@ Public MustInherit Class ChartElement
     Private Overloads Sub Dispose(ByVal bDisposing As Boolean)
         ' Later calls do nothing once m_bDisposed is set.
         If Not Me.m_bDisposed Then
-            If Not bDisposing Then
+            If bDisposing Then
                 ' Place any unmanaged resource code here & release
 
                 Me.m_Font.Dispose()
