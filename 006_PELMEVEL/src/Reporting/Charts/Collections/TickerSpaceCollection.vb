@@ -33,7 +33,7 @@ Namespace Reporting.Charts.Collections
             Dim obTickerSpace As New TickerSpace(dVal)
             idx = BinarySearch(obTickerSpace)
             If idx >= 0 Then
-                idx += 1
+                idx = System.Math.Min(idx + 1, Count - 1)
                 Return Me(idx)
             End If
             idx = -idx
