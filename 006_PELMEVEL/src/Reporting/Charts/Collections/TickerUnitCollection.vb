@@ -54,7 +54,7 @@ Namespace Reporting.Charts.Collections
 			idx = Me.BinarySearch(tu)
 
 			If idx >= 0 Then
-				idx = idx + 1
+				idx = Math.Min(idx + 1, Me.Count - 1)
 				Return DirectCast(Me(idx), TickerUnit)
 			Else
 				' -idx - 1 equals the insertion point. With units 1, 10, 100 and dVal 5, the
