@@ -265,6 +265,7 @@ Namespace Reporting.Charts
             Dim nCount As Integer = 0
             ' Only series with at least one data node are stored, so the first stored series has a
             ' nonzero count. The point count for every series is taken from this first one.
+            If m_obSeriesList.Count = 0 Then Exit Sub
             objSeries = DirectCast(m_obSeriesList(0), ArrayList)
             nCount = objSeries.Count
             ' This must run first, because m_fSeriesDrawWidth is read on the next line.
@@ -418,6 +419,7 @@ Namespace Reporting.Charts
                 fVertical -= Me.CategoryAxis.SeriesLegendBuffer
                 Me.CategoryAxis.m_SeriesLegendRectangle.Y = Me.ChartDimensions.Height - fVertical
                 Me.CategoryAxis.m_SeriesLegendRectangle.Height = SeriesLegends.m_fMaxLegendTextHeight
+                fVertical -= SeriesLegends.m_fMaxLegendTextHeight
             End If
 
             If Me.CategoryAxis.DrawLabel Then
@@ -512,7 +514,7 @@ Namespace Reporting.Charts
                         fXLoc = fLeft
                         'send each pictograph
                         fXLoc = SeriesLegends.LegendRectangle.X + SeriesLegends.LegendPadding
-                        If nLegend < DataPointCount Then
+                        If nLegend < SeriesCount Then
                             ' Every slot after the first in a row advances by the widest text plus
                             ' padding plus one marker, so columns line up across rows. With marker
                             ' 10, padding 4 and widest text 60, slots start at 0, 78 and 156 from
