@@ -17,7 +17,7 @@ Namespace Reporting.Charts
 #Region " *** Rendering Functions *** "
 		''' <summary>
 		''' Scale and colours must be set before DrawData, which reads them. The colour count comes
-		''' from the first series only.
+		''' from the longest series.
 		''' </summary>
 		Friend Overrides Sub RenderData()
 			CalculateColumnWidth()
@@ -32,6 +32,10 @@ Namespace Reporting.Charts
 				Throw New ArgumentException("There is no data for display")
 			End If
 			Dim iTotalValues As Integer = obSingleSeries.Count
+			For iSeries As Integer = 1 To m_obDataSeriesNodes.Count - 1
+				Dim obSeries As ArrayList = m_obSeriesList(iSeries)
+				iTotalValues = Math.Max(iTotalValues, obSeries.Count)
+			Next
 
 			CalculateBarHeightScale()
 			SetBarColors(iTotalValues)
@@ -494,11 +498,12 @@ Namespace Reporting.Charts
 			rect.Y = pt.Y - sz.Height
 
 			' Center Align, Word Wrap
-			Dim sf As New StringFormat()
-			sf.Alignment = StringAlignment.Center
+			Using sf As New StringFormat()
+				sf.Alignment = StringAlignment.Center
 
-			Using objLegend As New SolidBrush(CategoryAxis.AxisTicker.TickerLabelColor)
-				g_obGraphics.DrawString(strText, CategoryAxis.AxisTicker.TickerLabelFont, objLegend, rect, sf)
+				Using objLegend As New SolidBrush(CategoryAxis.AxisTicker.TickerLabelColor)
+					g_obGraphics.DrawString(strText, CategoryAxis.AxisTicker.TickerLabelFont, objLegend, rect, sf)
+				End Using
 			End Using
 		End Sub
 
@@ -545,11 +550,12 @@ Namespace Reporting.Charts
 			rect.X = pt.X + (fWidth - sz.Width) / 2
 
 			' Center Align, Word Wrap
-			Dim sf As New StringFormat()
-			sf.Alignment = StringAlignment.Center
+			Using sf As New StringFormat()
+				sf.Alignment = StringAlignment.Center
 
-			Using objLegend As New SolidBrush(CategoryAxis.AxisTicker.TickerLabelColor)
-				g_obGraphics.DrawString(strText, CategoryAxis.AxisTicker.TickerLabelFont, objLegend, rect, sf)
+				Using objLegend As New SolidBrush(CategoryAxis.AxisTicker.TickerLabelColor)
+					g_obGraphics.DrawString(strText, CategoryAxis.AxisTicker.TickerLabelFont, objLegend, rect, sf)
+				End Using
 			End Using
 		End Sub
 
