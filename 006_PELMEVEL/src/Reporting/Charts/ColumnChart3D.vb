@@ -293,7 +293,7 @@ Namespace Reporting.Charts
         ''' <param name="faceColor">Face color of the column.</param>
         Private Sub RenderCylindericalColumn(ByVal pt As PointF, ByVal sz As SizeF, ByVal fThickness As Single, ByVal faceColor As Color)
             Dim ptNewLocation As PointF = New PointF(pt.X, pt.Y - sz.Height)
-            Dim path As GraphicsPath = New GraphicsPath()
+            Using path As GraphicsPath = New GraphicsPath()
             ' The ellipse boxes use the column width as their horizontal diameter and fThickness
             ' as their vertical diameter. The bottom box ends exactly at pt.Y, so the cylinder's
             ' base touches the axis line.
@@ -301,6 +301,7 @@ Namespace Reporting.Charts
             Dim bottomRect As RectangleF = New RectangleF(pt.X, pt.Y - fThickness, sz.Width, fThickness)
 
             Dim penLine As Pen = Nothing
+            Try
             ' The pen exists only when outlines are enabled, and every DrawPath below checks the
             ' same flag before using it.
             If ColumnAttributes.OutlineAttributes.Draw Then
@@ -325,12 +326,13 @@ Namespace Reporting.Charts
                 ' SetSigmaBellShape(0.7) puts the peak of faceColor at 70% of the column height. A
                 ' zero-sized rectangle, such as a zero-height column, is rejected by the
                 ' LinearGradientBrush constructor with an exception.
-                Dim brush1 As LinearGradientBrush = _
+                Using brush1 As LinearGradientBrush = _
                     New LinearGradientBrush(New RectangleF(ptNewLocation, sz), startColor, faceColor, 90)
 
 
                 brush1.SetSigmaBellShape(0.7F)
                 g_obGraphics.FillPath(brush1, path)
+                End Using
             Else
                 Using obSolidBrush As New SolidBrush(faceColor)
                     g_obGraphics.FillPath(obSolidBrush, path)
@@ -363,9 +365,12 @@ Namespace Reporting.Charts
                 g_obGraphics.DrawPath(penLine, path)
             End If
 
-            If penLine IsNot Nothing Then
-                penLine.Dispose()
-            End If
+            Finally
+                If penLine IsNot Nothing Then
+                    penLine.Dispose()
+                End If
+            End Try
+            End Using
         End Sub
 
         ''' <summary>
@@ -537,7 +542,7 @@ Namespace Reporting.Charts
                 ' walls.
                 ptEndPoint = New PointF(ptStartPoint.X + Me.ChartDimensions.m_ChartRectangle.Width + _
                                     m_fColumnThickness, ptStartPoint.Y)
-                Using obPen As New Pen(New SolidBrush(Me.CategoryAxis.Color))
+                Using obPen As New Pen(Me.CategoryAxis.Color)
                     g_obGraphics.DrawLine(obPen, ptStartPoint, ptEndPoint)
                 End Using
             Else
@@ -559,7 +564,7 @@ Namespace Reporting.Charts
                 obAxisWall = New ChartAxisWall(ptPoints)
                 Me.m_AxisWalls.m_Walls.Add(obAxisWall)
 
-                Using obPen As New Pen(New SolidBrush(Me.CategoryAxis.Color))
+                Using obPen As New Pen(Me.CategoryAxis.Color)
                     ' With the grid on, the whole floor is outlined. Otherwise only its front edge
                     ' is drawn as the axis line.
                     If bDrawGrid = True Then
@@ -578,7 +583,7 @@ Namespace Reporting.Charts
                 obAxisWall = New ChartAxisWall(ptPoints)
                 Me.m_AxisWalls.m_Walls.Add(obAxisWall)
 
-                Using obPen As New Pen(New SolidBrush(Me.CategoryAxis.Color))
+                Using obPen As New Pen(Me.CategoryAxis.Color)
                     g_obGraphics.DrawPolygon(obPen, ptPoints)
                 End Using
             End If
@@ -833,14 +838,14 @@ Namespace Reporting.Charts
                             End If
 
                             'FIND THE START POINT ON THE AXIS
-                            ptMajorGridPoint.X = m_Origin.X
+                            ptMajorGridPoint.X = m_Axis.Origin.X
+                            ptMajorGridPoint.Y = m_Axis.Origin.Y
                             If iTickIndex > 0 Then
-                                ptMajorGridPoint.X += fPointValue * fPixelValueScale
+                                ptMajorGridPoint.Y += (fValueAtOrigin - fPointValue) * fPixelValueScale
                             End If
 
                             'NOW FIND THE END POINT OF THE GRID
                             ptMajorSubGridPoint.X = ptMajorGridPoint.X
-                            ptMajorGridPoint.Y = m_Axis.Y2.Y
                             ptMajorSubGridPoint.Y = ptMajorGridPoint.Y - Me.ChartDimensions.m_ChartRectangle.Height
                             ptMajorSubGridPoint.Y = ptMajorGridPoint.Y + Me.ValueAxis.AxisTicker.TickerSize
 
@@ -851,11 +856,11 @@ Namespace Reporting.Charts
                                 ptCurrent(1).X = ptMajorGridPoint.X + m_fColumnThickness
                                 ptCurrent(1).Y = ptMajorGridPoint.Y - m_fColumnThickness
 
-                                ptCurrent(2).X = ptCurrent(1).X
-                                ptCurrent(2).Y = ptCurrent(1).Y - Me.ChartDimensions.m_ChartRectangle.Height
+                                ptCurrent(2).X = ptCurrent(1).X + Me.ChartDimensions.m_ChartRectangle.Width
+                                ptCurrent(2).Y = ptCurrent(1).Y
 
-                                ptCurrent(3).X = ptCurrent(0).X
-                                ptCurrent(3).Y = ptCurrent(0).Y - Me.ChartDimensions.m_ChartRectangle.Height
+                                ptCurrent(3).X = ptCurrent(0).X + Me.ChartDimensions.m_ChartRectangle.Width
+                                ptCurrent(3).Y = ptCurrent(0).Y
                                 If Me.ValueAxis.Draw2D Then
                                     Dim ptEndPoint As PointF
                                     ptEndPoint = New PointF(ptMajorGridPoint.X + Me.ChartDimensions.m_ChartRectangle.Width + _
@@ -877,8 +882,11 @@ Namespace Reporting.Charts
                             Me.ValueAxis.m_TickerLabelRectangle.Height = Math.Max(sz.Height, Me.ValueAxis.m_TickerLabelRectangle.Height)
                             Me.ValueAxis.m_TickerLabelRectangle.Width = Math.Max(sz.Width, Me.ValueAxis.m_TickerLabelRectangle.Width)
 
-                            ptMajorGridPoint.X = ptMajorGridPoint.X - sz.Width / 2
-                            ptMajorGridPoint.Y = ptMajorGridPoint.Y + Me.ValueAxis.LabelBuffer
+                            ptMajorGridPoint.X = ptMajorGridPoint.X - (sz.Width + Me.ValueAxis.AxisTicker.TickerLabelBuffer)
+                            If Me.ValueAxis.AxisTicker.Draw Then
+                                ptMajorGridPoint.X -= Me.ValueAxis.AxisTicker.TickerSize
+                            End If
+                            ptMajorGridPoint.Y = ptMajorGridPoint.Y - sz.Height / 2
 
                             sTickerLabel = GetAxisValueString(sTickerLabel)
 
@@ -927,14 +935,14 @@ Namespace Reporting.Charts
                 Dim ptEndPoint As PointF
                 ptEndPoint = New PointF(ptCurrent(0).X, ptCurrent(0).Y - Me.ChartDimensions.m_ChartRectangle.Height)
 
-                penAxis = New Pen(New SolidBrush(Me.ValueAxis.Color))
+                penAxis = New Pen(Me.ValueAxis.Color)
                 ' penAxis is replaced before each Using block, and each block disposes only the
                 ' pen it was given.
                 Using penAxis
                     g_obGraphics.DrawLine(penAxis, ptCurrent(0), ptEndPoint)
                 End Using
             Else
-                penAxis = New Pen(New SolidBrush(Me.ValueAxis.Color))
+                penAxis = New Pen(Me.ValueAxis.Color)
                 Using penAxis
                     g_obGraphics.DrawPolygon(penAxis, ptCurrent)
                 End Using
@@ -950,7 +958,7 @@ Namespace Reporting.Charts
             Me.m_AxisWalls.m_Walls.Add(obAxisWall)
 
             If Not Me.ValueAxis.Draw2D Then
-                penAxis = New Pen(New SolidBrush(Me.ValueAxis.Color))
+                penAxis = New Pen(Me.ValueAxis.Color)
                 Using penAxis
                     g_obGraphics.DrawPolygon(penAxis, ptCurrent)
                 End Using
