@@ -40,7 +40,7 @@ Namespace Reporting.Charts
     End Function
 
     Public Overrides Function GetHashCode() As Integer
-        Return MyBase.GetHashCode()
+        Return m_Color.GetHashCode()
     End Function
 End Class
 
