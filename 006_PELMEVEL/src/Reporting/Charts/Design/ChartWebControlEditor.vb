@@ -65,10 +65,11 @@ Namespace Reporting.Charts.Design
 
 				Try
 
-					Dim ctlChartEditorForm As New ChartWebControlEditorForm(ctlGoogleMap)
-					If DialogResult.OK = ctlChartEditorForm.ShowDialog(owner) Then
-						changed = True
-					End If
+					Using ctlChartEditorForm As New ChartWebControlEditorForm(ctlGoogleMap)
+						If DialogResult.OK = ctlChartEditorForm.ShowDialog(owner) Then
+							changed = True
+						End If
+					End Using
 
 				Finally
 					' The changed notice is sent only when the form returned OK.
