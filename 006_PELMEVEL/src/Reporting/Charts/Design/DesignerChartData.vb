@@ -17,6 +17,7 @@ Namespace Reporting.Charts.Design
 		Friend Shared Function GetBarChartData() As DataTable
 			Dim dt As New DataTable()
 			dt.TableName = "2003"
+			dt.Locale = System.Globalization.CultureInfo.InvariantCulture
 			dt.Columns.Add("Category", Type.GetType("System.String"))
 			dt.Columns.Add("Value", Type.GetType("System.Decimal"))
 
