@@ -219,9 +219,13 @@ Namespace Reporting.Charts
 			' This is the pixel gap between consecutive points, not a value per pixel.
 			' PaddingForPointsFromAxis percent is kept free on each side. Width 500 with padding
 			' 10 gives 500*80/100 = 400, and 5 points give 400/4 = 100 pixels apart. With one
-			' point the divisor is zero and the Single division gives infinity.
+			' point the usable width itself is used.
 			Dim fIdealDistance As Single = (Me.ChartDimensions.m_ChartRectangle.Width * (100 - m_fPointBufferFromAxis * 2)) / 100
-			m_fXScale = fIdealDistance / (Me.DataPointCount - 1)
+			If (Me.DataPointCount > 1) Then
+				m_fXScale = fIdealDistance / (Me.DataPointCount - 1)
+			Else
+				m_fXScale = fIdealDistance
+			End If
 		End Sub
 
 		Friend Sub CalculateYScale()
@@ -235,12 +239,10 @@ Namespace Reporting.Charts
 		''' </summary>
 		Friend Sub CalculateDistanceBetweenPoints()
 			Dim fIdealDistance As Single = (Me.ChartDimensions.m_ChartRectangle.Width * (100 - m_fPointBufferFromAxis * 2)) / 100
-			' A zero distance with auto-calculation on means "compute it". Either way the
-			' width-based value replaces whatever was set.
+			' With auto-calculation on, a zero distance means "compute it"; one point takes the
+			' usable width, as in CalculateXScale. A distance set by the caller is kept as it is.
 			If (Me.DistanceBetweenPoints = 0 AndAlso Me.AutoCalculateDistanceBetweenPoints) Then
-				Me.DistanceBetweenPoints = fIdealDistance / (Me.DataPointCount - 1)
-			Else
-				Me.DistanceBetweenPoints = fIdealDistance / (Me.DataPointCount - 1)
+				Me.DistanceBetweenPoints = fIdealDistance / Math.Max(Me.DataPointCount - 1, 1)
 			End If
 		End Sub
 
@@ -377,7 +379,7 @@ Namespace Reporting.Charts
 			Try
 
 				obFillBrush = New SolidBrush(Me.ChartBackground.BackgroundAttributes.BackgroundColor)
-				obLegendPen = New Pen(New SolidBrush(Color.Black))
+				obLegendPen = New Pen(Color.Black)
 				obLegendBrush = New SolidBrush(m_LegendColor)
 
 				g_obGraphics.FillRectangle(obFillBrush, m_LegendRectangle)
@@ -438,7 +440,7 @@ Namespace Reporting.Charts
 			Try
 
 				obFillBrush = New SolidBrush(Me.ChartBackground.BackgroundAttributes.BackgroundColor)
-				obLegendPen = New Pen(New SolidBrush(Color.Black))
+				obLegendPen = New Pen(Color.Black)
 				obLegendBrush = New SolidBrush(m_LegendColor)
 
 				g_obGraphics.FillRectangle(obFillBrush, m_LegendRectangle)
@@ -548,16 +550,15 @@ Namespace Reporting.Charts
 
 						For i As Integer = 0 To Me.SeriesLegends.m_iMaxLegendsInRow - 1
 
-							Dim obColor As Color = Me.LineAttributes.m_arrMarkerColors(nCount).Color
-							Dim obColorBrush As SolidBrush = New SolidBrush(obColor)
-							obColorPen = New Pen(obColorBrush)
-
 							'Use the marker attributes for the series 
 							'Place the next line in a different element
 							obLocation.X = Me.SeriesLegends.LegendRectangle.X + Me.SeriesLegends.LegendPadding
 
 							'Here take the width of the last series in that row
-							If (nCount < Me.DataPointCount) Then
+							If (nCount < Me.SeriesCount) Then
+								Dim obColor As Color = Me.LineAttributes.m_arrMarkerColors(nCount).Color
+								Dim obColorBrush As SolidBrush = New SolidBrush(obColor)
+								obColorPen = New Pen(obColorBrush)
 
 								If (nCount > 0 AndAlso i > 0) Then fX += CType(Me.SeriesLegends.m_fMaxLegendTextWidth, Single) + Me.SeriesLegends.TextPadding
 
@@ -575,9 +576,9 @@ Namespace Reporting.Charts
 								g_obGraphics.DrawString(Me.SeriesLegends.m_collLegends(nCount), Me.SeriesLegends.Font, obTextBrush, obLocation)
 
 								nCount += 1
+								obColorPen.Dispose()
+								obColorBrush.Dispose()
 							End If
-							obColorPen.Dispose()
-							obColorBrush.Dispose()
 						Next
 					Next
 				End With
@@ -647,6 +648,7 @@ Namespace Reporting.Charts
 							Dim obStringFormat As New StringFormat
 							obStringFormat.Trimming = StringTrimming.EllipsisCharacter
 							g_obGraphics.DrawString(Me.SeriesLegends.m_collLegends(sIndex), Me.SeriesLegends.Font, obTextBrush, obTextRectangle, obStringFormat)
+							obStringFormat.Dispose()
 						Else
 							g_obGraphics.DrawString(Me.SeriesLegends.m_collLegends(sIndex), Me.SeriesLegends.Font, obTextBrush, obLocation)
 						End If
@@ -992,7 +994,6 @@ Namespace Reporting.Charts
 						Me.CategoryAxis.AxisTicker._TickerTextDirection = TextDirectionType.Diagonal
 						fInitialY -= DataLegends.m_fMaxLegendTextWidth
 						Me.CategoryAxis.m_TickerLabelRectangle.Height = DataLegends.m_fMaxLegendTextWidth
-						fInitialY -= DataLegends.m_fMaxLegendTextWidth
 						GoTo Skip_Label
 
 				End Select
@@ -1040,6 +1041,7 @@ Skip_Label:
 				fInitialY -= Me.CategoryAxis.SeriesLegendBuffer
 				Me.CategoryAxis.m_SeriesLegendRectangle.Y = Me.ChartDimensions.Height - fInitialY
 				Me.CategoryAxis.m_SeriesLegendRectangle.Height = SeriesLegends.m_fMaxLegendTextHeight
+				fInitialY -= SeriesLegends.m_fMaxLegendTextHeight
 
 				' At the top, the series legend band sits above the ticker labels when they are
 				' drawn, otherwise just above the chart rectangle.
