@@ -72,7 +72,7 @@ Namespace Reporting.Charts
             For idx As Integer = 0 To m_obDataSeriesNodes.Count - 1
                 clr = Me.LineAttributes.m_arrLineColors(idx).Color
                 clrOrig = clr
-                Pen = New Pen(New SolidBrush(clr))
+                Pen = New Pen(clr)
                 Pen.Width = Me.LineAttributes.Thickness
                 Pen.DashStyle = Me.LineAttributes.LineStyle
 
@@ -235,10 +235,11 @@ Namespace Reporting.Charts
                     End If
                 End If
 
-                Dim drawFormat As StringFormat = New StringFormat()
-                drawFormat.Alignment = StringAlignment.Center
-                Using SBr As SolidBrush = New SolidBrush(Me.CategoryAxis.AxisTicker.TickerLabelColor)
-                    ChartElement.g_obGraphics.DrawString(strText, Me.CategoryAxis.AxisTicker.TickerLabelFont, SBr, rectLabel, drawFormat)
+                Using drawFormat As StringFormat = New StringFormat()
+                    drawFormat.Alignment = StringAlignment.Center
+                    Using SBr As SolidBrush = New SolidBrush(Me.CategoryAxis.AxisTicker.TickerLabelColor)
+                        ChartElement.g_obGraphics.DrawString(strText, Me.CategoryAxis.AxisTicker.TickerLabelFont, SBr, rectLabel, drawFormat)
+                    End Using
                 End Using
             End If
         End Sub
@@ -433,6 +434,9 @@ Namespace Reporting.Charts
                             ' right of it.
                             pt1.X = pt1.X - (sz.Width + Me.ValueAxis.AxisTicker.TickerLabelBuffer)
                         Else
+                            If Not Me.ValueAxis.AxisTicker.Draw Then
+                                pt1.X += Me.ChartDimensions.m_ChartRectangle.Width
+                            End If
                             pt1.X = pt1.X + Me.ValueAxis.AxisTicker.TickerLabelBuffer
                         End If
                         If Me.ValueAxis.AxisTicker.Draw Then
