@@ -103,6 +103,7 @@ Friend Class NumericAutoScale
         Dim MaxVal As Double
         Dim AggregateValue As Object
         Dim MinValSortString As String = ""
+        Dim bFirst As Boolean = True
 
         For Each SourceCol As String In Me.SourceColumns
             MinValSortString = "MAX(" & SourceCol & ")"
@@ -115,8 +116,9 @@ Friend Class NumericAutoScale
             AggregateValue = Me.DataSource.Compute(MinValSortString, "")
             MinVal = Convert.ToDouble(AggregateValue)
 
-            Me.MinValue = MinVal
-            Me.MaxValue = MaxVal
+            If bFirst OrElse MinVal < Me.MinValue Then Me.MinValue = MinVal
+            If bFirst OrElse MaxVal > Me.MaxValue Then Me.MaxValue = MaxVal
+            bFirst = False
             Me.Process()
 
         Next SourceCol
@@ -227,6 +229,8 @@ Friend Class NumericAutoScale
             Else
                 If iIndex > 0 Then
                     iIndex -= 1
+                Else
+                    Exit Do
                 End If
 
                 currentUnit = Me.m_StdTickerUnits.Item(iIndex)
@@ -274,8 +278,10 @@ Friend Class NumericAutoScale
             If IsWithinAllowedOvershoot(currentUnit.Value, dVal, Me.MaxMargin) Then
                 Exit Do
             Else
-                If iIndex < Me.m_StdTickerUnits.Count Then
+                If iIndex < Me.m_StdTickerUnits.Count - 1 Then
                     iIndex += 1
+                Else
+                    Exit Do
                 End If
 
                 currentUnit = Me.m_StdTickerUnits.Item(iIndex)
