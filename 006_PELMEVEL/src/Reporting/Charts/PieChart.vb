@@ -151,6 +151,7 @@ Namespace Reporting.Charts
                             Try
                                 ' A missing legend attribute is traced rather than thrown, so the
                                 ' series still loads.
+                                strLegend = ""
                                 strLegend = obSeriesNode.Attributes("legend").Value
                             Catch ex As Exception
                                 System.Diagnostics.Trace.Write(ex.Message)
@@ -278,7 +279,7 @@ Namespace Reporting.Charts
                 Throw New ArgumentException("There is no data for display")
             End If
 
-            nCount = obDataList.Count
+            nCount = Math.Max(obDataList.Count, DataPointCount)
 
             ' Measurements run first so that margins and BoundingSquareSize are set before
             ' DrawData.
@@ -630,7 +631,7 @@ Namespace Reporting.Charts
             ' Outside value text pushes the legend out by its padding and widest value. Radius 80,
             ' value padding 4, widest value 30 and legend padding 4 put the legend 118 from the
             ' centre.
-            If (Me.DataLegends.Draw And Not m_bDrawDataValueInsideSlice) Then
+            If (Me.DataValueText.Draw AndAlso Not m_bDrawDataValueInsideSlice) Then
                 fDistanceFromCenter += Me.DataValueText.TextPadding
 
                 fDistanceFromCenter += IIf(bDrawManually, Me.DataValueText.m_fMaxValueHeight, Me.DataValueText.m_fMaxValueWidth)
@@ -881,6 +882,7 @@ Namespace Reporting.Charts
                             StrFormat.Trimming = StringTrimming.EllipsisCharacter
 
                             g_obGraphics.DrawString(DataLegends.m_collLegends.Item(nLoop), DataLegends.Font, obTextBrush, rec, StrFormat)
+                            StrFormat.Dispose()
                         Else
                             g_obGraphics.DrawString(DataLegends.m_collLegends.Item(nLoop), DataLegends.Font, obTextBrush, ptCurrent)
                         End If
