@@ -102,7 +102,11 @@ Public Class PieChart2D
         End If
 
         'Fill Pie
-        g_obGraphics.FillPie(br, rect.X, rect.Y, rect.Width, rect.Height, fStartAngle, fAngleToTrace)
+        Try
+            g_obGraphics.FillPie(br, rect.X, rect.Y, rect.Width, rect.Height, fStartAngle, fAngleToTrace)
+        Finally
+            br.Dispose()
+        End Try
 
         If PieSliceAttributes.OutlineAttributes.Draw Then
             Using pn As Pen = New Pen(PieSliceAttributes.OutlineAttributes.Color, PieSliceAttributes.OutlineAttributes.Thickness)
