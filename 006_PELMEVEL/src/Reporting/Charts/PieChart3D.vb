@@ -58,8 +58,8 @@ Namespace Reporting.Charts
 				rectTop.Y = ypos
 				rectDepth.X = xpos + m_fSliceThickness
 				rectDepth.Y = ypos + m_fSliceThickness
-				centerTemp.X = xpos + fHBS
-				centerTemp.Y = ypos + fHBS
+				centerTemp.X = xpos + fHW
+				centerTemp.Y = ypos + fHW
 				m_SeriesLocations.Add(centerTemp)
 
 				' All side faces of a pie are drawn before any top face, so the top faces paint
@@ -117,6 +117,7 @@ Namespace Reporting.Charts
 			End If
 
 			g_obGraphics.FillPie(b, rect.X, rect.Y, rect.Width, rect.Height, fStartAngle, fAngleToTrace)
+			b.Dispose()
 
 			If Me.PieSliceAttributes.OutlineAttributes.Draw Then
 				Using p As New Pen(Me.PieSliceAttributes.OutlineAttributes.Color, Me.PieSliceAttributes.OutlineAttributes.Thickness)
