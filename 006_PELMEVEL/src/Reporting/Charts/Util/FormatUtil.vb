@@ -25,7 +25,7 @@ Namespace Reporting.Charts.Util
 		''' en-US, 1234D gives "1,234" and 1234.5D gives "1,234.50".
 		''' </summary>
 		Friend Shared Function FormatNumber(ByVal dVal As Decimal, ByVal culture As Globalization.CultureInfo) As String
-			Dim sb As String = dVal.ToString
+			Dim sb As String = dVal.ToString(culture.NumberFormat)
 
 			If sb.IndexOf(culture.NumberFormat.NumberDecimalSeparator) = -1 Then
 				sb = dVal.ToString("N0", culture.NumberFormat)
@@ -37,7 +37,7 @@ Namespace Reporting.Charts.Util
 		End Function
 
 		Friend Shared Function FormatNumber(ByVal dVal As Double, ByVal culture As Globalization.CultureInfo) As String
-			Dim sb As String = dVal.ToString
+			Dim sb As String = dVal.ToString(culture.NumberFormat)
 
 			If sb.IndexOf(culture.NumberFormat.NumberDecimalSeparator) = -1 Then
 				sb = dVal.ToString("N0", culture.NumberFormat)
