@@ -203,7 +203,7 @@ Namespace Reporting.Charts
 					' hand side of the chart.
 					'----------------------------------------------------------------------
 					If AxisOriginAtZero Then
-						m_Origin.X = ChartDimensions.m_ChartRectangle.X + ChartDimensions.m_ChartRectangle.Width * Math.Abs(YAxis.MinValue) / (Math.Abs(YAxis.MaxValue) + Math.Abs(YAxis.MinValue))
+						m_Origin.X = ChartDimensions.m_ChartRectangle.X + ChartDimensions.m_ChartRectangle.Width * Math.Abs(XAxis.MinValue) / (Math.Abs(XAxis.MaxValue) + Math.Abs(XAxis.MinValue))
 					Else
 						m_Origin.X = ChartDimensions.m_ChartRectangle.X
 					End If
@@ -304,7 +304,7 @@ Namespace Reporting.Charts
                 ' object must be set before this runs.
                 Dim szLabelText As SizeF = ChartElement.g_obGraphics.MeasureString(XAxis.Label.Text, XAxis.Label.Font)
 
-                Dim xLbl As Single = (ChartDimensions.m_ChartRectangle.Width / 2) - szLabelText.Width + ChartDimensions.LeftMargin
+                Dim xLbl As Single = (ChartDimensions.m_ChartRectangle.Width / 2) - (szLabelText.Width / 2) + ChartDimensions.LeftMargin
                 XAxis.m_LabelLocation.X = xLbl
                 ' Places the label so its bottom sits LabelBuffer above the bottom edge of the
                 ' whole chart, not the plot rectangle.
@@ -333,12 +333,15 @@ Namespace Reporting.Charts
         '=================================================================================
         Protected Overrides Sub RenderAxisLabels()
             ' Draw the labels for both the x and y axis
-            g_obGraphics.DrawString(XAxis.Label.Text, XAxis.Label.Font, New SolidBrush(XAxis.Label.Color), XAxis.m_LabelLocation)
-            Dim sFormat As New StringFormat
-            ' Vertical, right-to-left text matches the swapped width and height used in
-            ' CalculateAxisLabelLocations.
-            sFormat.FormatFlags = StringFormatFlags.DirectionVertical Or StringFormatFlags.DirectionRightToLeft
-            g_obGraphics.DrawString(YAxis.Label.Text, YAxis.Label.Font, New SolidBrush(YAxis.Label.Color), YAxis.m_LabelLocation, sFormat)
+            Using xBrush As New SolidBrush(XAxis.Label.Color)
+                g_obGraphics.DrawString(XAxis.Label.Text, XAxis.Label.Font, xBrush, XAxis.m_LabelLocation)
+            End Using
+            Using sFormat As New StringFormat, yBrush As New SolidBrush(YAxis.Label.Color)
+                ' Vertical, right-to-left text matches the swapped width and height used in
+                ' CalculateAxisLabelLocations.
+                sFormat.FormatFlags = StringFormatFlags.DirectionVertical Or StringFormatFlags.DirectionRightToLeft
+                g_obGraphics.DrawString(YAxis.Label.Text, YAxis.Label.Font, yBrush, YAxis.m_LabelLocation, sFormat)
+            End Using
         End Sub
 
     End Class
