@@ -308,11 +308,12 @@ Namespace Reporting.Charts
 							rect.Height = SeriesLegends.MarkerSize
 							rect.Width = SeriesLegends.LegendRectangle.Right - rect.X - fLegendWidth
 
-							Dim sf As New StringFormat
-							sf.Trimming = StringTrimming.EllipsisCharacter
-							g_obGraphics.DrawString(SeriesLegends.m_collLegends(CInt(sSeriesIndex)).ToString, _
-									SeriesLegends.Font, _
-									sb, rect, sf)
+							Using sf As New StringFormat
+								sf.Trimming = StringTrimming.EllipsisCharacter
+								g_obGraphics.DrawString(SeriesLegends.m_collLegends(CInt(sSeriesIndex)).ToString, _
+										SeriesLegends.Font, _
+										sb, rect, sf)
+							End Using
 						Else
 							' No max rectangle width, suck it up and draw the string as it appears
 							'---------------------------------------------------------------------
