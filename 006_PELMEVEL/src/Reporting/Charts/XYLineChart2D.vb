@@ -75,7 +75,7 @@ Public Class XYLineChart2D
 
             'create line pen using appropriate properties
             Dim penLine As Pen
-            penLine = New Pen(New SolidBrush(colorSeries), Me.LineAttributes.Thickness)
+            penLine = New Pen(colorSeries, Me.LineAttributes.Thickness)
             penLine.DashStyle = Me.LineAttributes.LineStyle
 
             Dim lstSeries As ArrayList
@@ -355,7 +355,7 @@ Public Class XYLineChart2D
 
         Try
             If Me.YAxis.DrawTickers = True Then
-                drawTickerPen = New Pen(Me.XAxis.TickerColor)
+                drawTickerPen = New Pen(Me.YAxis.TickerColor)
             End If
 
             'If we want to draw gridlines then lets set up the grid pen attributes
