@@ -186,6 +186,7 @@ Namespace Reporting.Charts
         DrawSurface(ptsCurve1, ptsCurve2, clrLineSeries)
 
       Next
+      markerPath.Dispose()
 
     End Sub
 
@@ -263,6 +264,8 @@ Namespace Reporting.Charts
               iMultiple = CInt(Math.Truncate(fTickerStart / Me.XAxis.TickSpacing))
               fTickerStart = iMultiple * Me.XAxis.TickSpacing - fValue
             End If
+          Else
+            fTickerStart = Me.XAxis.TickSpacing
           End If
 
           ' Pixels per X unit: a width of 400 over a range of 0 to 80 gives 5.
@@ -469,7 +472,7 @@ Namespace Reporting.Charts
           ptsGridLine(0).Y - Me.m_fLineThickness)
 
       'Draw the axis
-      obPen = New Pen(New SolidBrush(Me.XAxis.AxisColor))
+      obPen = New Pen(Me.XAxis.AxisColor)
       Using obPen
         g_obGraphics.DrawPolygon(obPen, ptsGridLine)
       End Using
@@ -542,6 +545,8 @@ Namespace Reporting.Charts
               iMultiple = CInt(Math.Truncate(fTickerStart / Me.YAxis.TickSpacing))
               fTickerStart = iMultiple * Me.YAxis.TickSpacing - fValue
             End If
+          Else
+            fTickerStart = Me.YAxis.TickSpacing
           End If
 
           Dim fHeight As Single
@@ -552,7 +557,7 @@ Namespace Reporting.Charts
           While bDrawValue
             fTickPosition = fValue
             If iTickerCtr > 0 Then
-              fTickPosition = (iTickerCtr - 1) * Me.YAxis.TickSpacing + fTickerStart
+              fTickPosition += (iTickerCtr - 1) * Me.YAxis.TickSpacing + fTickerStart
             End If
             'Are we above the max value
             If (fTickPosition > Me.YAxis.MaxValue) Then
@@ -677,13 +682,13 @@ Namespace Reporting.Charts
               End If
 
               'Draw the line from here
-              ptLineStart.X = Me.m_Origin.X
+              ptLineStart.X = m_Axis.Origin.X
+              ptLineStart.Y = m_Axis.Origin.Y
               If (iTickerCtr > 0) Then
-                ptLineStart.X += fTickPosition * fHeight
+                ptLineStart.Y -= (fTickPosition - Me.YAxis.MinValue) * fHeight
               End If
 
               ptLineEnd.X = ptLineStart.X
-              ptLineStart.Y = m_Axis.Y2.Y
               ptLineEnd.Y = ptLineStart.Y - Me.ChartDimensions.m_ChartRectangle.Height
 
               'Draw the tick
@@ -694,10 +699,10 @@ Namespace Reporting.Charts
                 ptsGridLine(0).Y = ptLineStart.Y
                 ptsGridLine(1).X = ptLineStart.X + Me.m_fLineThickness
                 ptsGridLine(1).Y = ptLineStart.Y - Me.m_fLineThickness
-                ptsGridLine(2).X = ptsGridLine(1).X
-                ptsGridLine(2).Y = ptsGridLine(1).Y - Me.ChartDimensions.m_ChartRectangle.Height
-                ptsGridLine(3).X = ptsGridLine(0).X
-                ptsGridLine(3).Y = ptsGridLine(0).Y - Me.ChartDimensions.m_ChartRectangle.Height
+                ptsGridLine(2).X = ptsGridLine(1).X + Me.ChartDimensions.m_ChartRectangle.Width
+                ptsGridLine(2).Y = ptsGridLine(1).Y
+                ptsGridLine(3).X = ptsGridLine(0).X + Me.ChartDimensions.m_ChartRectangle.Width
+                ptsGridLine(3).Y = ptsGridLine(0).Y
                 g_obGraphics.DrawPolygon(obGridPen, ptsGridLine)
               End If
 
@@ -705,8 +710,11 @@ Namespace Reporting.Charts
               strValue = fTickPosition.ToString()
               sizeString = g_obGraphics.MeasureString(strValue, Me.YAxis.TickerLabelFont)
 
-              ptLineStart.X = ptLineStart.X - sizeString.Width / 2
-              ptLineStart.Y = ptLineStart.Y + Me.YAxis.LabelBuffer
+              ptLineStart.X = ptLineStart.X - (sizeString.Width + Me.YAxis.TickerLabelBuffer)
+              If Me.YAxis.DrawTickers Then
+                ptLineStart.X -= Me.YAxis.TickerSize
+              End If
+              ptLineStart.Y = ptLineStart.Y - sizeString.Height / 2
 
               strValue = Me.GetAxisValueString(strValue)
 
@@ -747,7 +755,7 @@ Namespace Reporting.Charts
       ptsGridLine(3) = New PointF(ptsGridLine(0).X, ptsGridLine(0).Y - Me.ChartDimensions.m_ChartRectangle.Height)
 
       'Draw the axis
-      obPen = New Pen(New SolidBrush(Me.YAxis.AxisColor))
+      obPen = New Pen(Me.YAxis.AxisColor)
       Using obPen
         g_obGraphics.DrawPolygon(obPen, ptsGridLine)
       End Using
@@ -801,6 +809,7 @@ Namespace Reporting.Charts
           g_obGraphics.DrawPath(polyPen, surfacePath)
         End Using
       End If
+      surfacePath.Dispose()
 
     End Sub
 
