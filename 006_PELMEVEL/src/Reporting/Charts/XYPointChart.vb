@@ -124,6 +124,7 @@ Namespace Reporting.Charts
         Case ColorType.CustomColors
           ColorUtil.GenerateColorValues(Me.ChartColors.ColorNames, Me.PointAttributes.m_arrColors)
         Case ColorType.SingleColor
+          Me.PointAttributes.m_arrColors = New ColorCollection()
           For nIndex = 0 To nCount - 1
             Me.PointAttributes.m_arrColors.Add(New DalmerenColor(Me.PointAttributes.SingleColor))
           Next
@@ -177,8 +178,8 @@ Namespace Reporting.Charts
     End Sub
 
     ''' <summary>
-    ''' Centres the text on ptX and puts its top above the marker. With ptY 100, Size 6 and
-    ''' TextPadding 2, the top is at 92. The Finally block disposes the brush even if measuring or
+    ''' Centres the text on ptX and puts it above the marker. With ptY 100, Size 6 and
+    ''' TextPadding 2, the bottom is at 92. The Finally block disposes the brush even if measuring or
     ''' drawing throws.
     ''' </summary>
     Protected Sub RenderDataValue(ByVal ptX As Single, ByVal ptY As Single, ByVal strVal As String, ByVal color As Color)
@@ -191,7 +192,7 @@ Namespace Reporting.Charts
         sz = ChartElement.g_obGraphics.MeasureString(strVal, Me.YAxis.TickerFont)
 
         pt.X = ptX - (sz.Width / 2)
-        pt.Y = ptY - Me.PointAttributes.Size
+        pt.Y = ptY - Me.PointAttributes.Size - sz.Height
         pt.Y -= Me.DataValueText.TextPadding
         ChartElement.g_obGraphics.DrawString(strVal, Me.YAxis.TickerFont, brush, pt)
       Finally
@@ -220,7 +221,7 @@ Namespace Reporting.Charts
       If Me.XAxis.DrawLabel Then
         sizeXAxis = ChartElement.g_obGraphics.MeasureString(Me.XAxis.Label.Text, Me.XAxis.Label.Font)
 
-        x = (Me.ChartDimensions.m_ChartRectangle.Width / 2) - sizeXAxis.Width + Me.ChartDimensions.LeftMargin
+        x = (Me.ChartDimensions.m_ChartRectangle.Width / 2) - (sizeXAxis.Width / 2) + Me.ChartDimensions.LeftMargin
 
         Me.XAxis.m_LabelLocation.X = x
         Me.XAxis.m_LabelLocation.Y = Me.ChartDimensions.Height - (Me.XAxis.LabelBuffer + sizeXAxis.Height)
