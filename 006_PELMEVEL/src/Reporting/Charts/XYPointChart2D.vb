@@ -140,6 +140,7 @@ Namespace Reporting.Charts
 					End If
 				End Try
 			End If
+			gpath.Dispose()
 		End Sub
 
 		''' <summary>
@@ -185,6 +186,7 @@ Namespace Reporting.Charts
 					End If
 				End Try
 			End If
+			gpath.Dispose()
 		End Sub
 
 		''' <summary>
@@ -234,6 +236,7 @@ Namespace Reporting.Charts
 					g_obGraphics.DrawPath(obPen, gpath)
 				End Using
 			End If
+			gpath.Dispose()
 		End Sub
 
 		''' <summary>
@@ -314,6 +317,7 @@ Namespace Reporting.Charts
 					g_obGraphics.DrawPath(obPen, gpath)
 				End Using
 			End If
+			gpath.Dispose()
 		End Sub
 
 		''' <summary>
@@ -388,6 +392,7 @@ Namespace Reporting.Charts
 					g_obGraphics.DrawPath(obPen, gpath)
 				End Using
 			End If
+			gpath.Dispose()
 		End Sub
 
 		''' <summary>
@@ -463,6 +468,7 @@ Namespace Reporting.Charts
 					g_obGraphics.DrawPath(obPen, gpath)
 				End Using
 			End If
+			gpath.Dispose()
 		End Sub
 
 		''' <summary>
@@ -609,7 +615,7 @@ Namespace Reporting.Charts
 			GridPt As New PointF, GridPen As Pen = Nothing, SubGridPen As Pen = Nothing, TickPen As Pen = Nothing
 			Try
 				If YAxis.DrawTickers = True Then
-					TickPen = New Pen(XAxis.TickerColor)
+					TickPen = New Pen(YAxis.TickerColor)
 				End If
 
 				' A TickSpacing of zero or less skips ticks, grid lines and labels, but the axis
@@ -643,7 +649,7 @@ Namespace Reporting.Charts
 							If bDrawGrid Then
 								GridPt.Y = LineEnd.Y
 								' The tick extends to the left of the axis.
-								GridPt.X = LineEnd.X - XAxis.TickerSize
+								GridPt.X = LineEnd.X - YAxis.TickerSize
 								g_obGraphics.DrawLine(TickPen, GridPt, LineEnd)
 							End If
 						End If
@@ -728,12 +734,17 @@ Namespace Reporting.Charts
 
 		' Rendering X and Y Axis Labels
 		Protected Overrides Sub RenderAxisLabels()
-			g_obGraphics.DrawString(XAxis.Label.Text, Me.Axis.Label.Font, New SolidBrush(XAxis.Label.Color), XAxis.m_LabelLocation)
+			Using sbX As New SolidBrush(XAxis.Label.Color)
+				g_obGraphics.DrawString(XAxis.Label.Text, Me.Axis.Label.Font, sbX, XAxis.m_LabelLocation)
+			End Using
 
 			Dim fmtVertical As New StringFormat()
 			' These flags make the Y axis title run vertically instead of horizontally.
 			fmtVertical.FormatFlags = StringFormatFlags.DirectionRightToLeft Or StringFormatFlags.DirectionVertical
-			g_obGraphics.DrawString(YAxis.Label.Text, YAxis.Label.Font, New SolidBrush(YAxis.Label.Color), YAxis.m_LabelLocation, fmtVertical)
+			Using sbY As New SolidBrush(YAxis.Label.Color)
+				g_obGraphics.DrawString(YAxis.Label.Text, YAxis.Label.Font, sbY, YAxis.m_LabelLocation, fmtVertical)
+			End Using
+			fmtVertical.Dispose()
 		End Sub
 	End Class
 End Namespace
