@@ -61,7 +61,7 @@ Public Class XYSplineChart2D
 
             'create line pen using appropriate properties
             Dim penLine As Pen
-            penLine = New Pen(New SolidBrush(colorSeries), Me.LineAttributes.Thickness)
+            penLine = New Pen(colorSeries, Me.LineAttributes.Thickness)
             penLine.DashStyle = Me.LineAttributes.LineStyle
             Dim lstSeries As ArrayList
             lstSeries = Me.m_obSeriesList(nInstance)
@@ -74,6 +74,7 @@ Public Class XYSplineChart2D
 
             Dim nRecord As Integer
             Dim x, y As Single
+            Dim nValid As Integer = 0
 
             'draw the data for this series
             For nRecord = 0 To nDataPointsCount - 1
@@ -104,10 +105,15 @@ Public Class XYSplineChart2D
                     If Me.DataValueText.Draw Then
                         Me.RenderDataValue(arrPoints(nRecord).X, arrPoints(nRecord).Y, dataObj.Y.ToString, Me.DataValueText.Color)
                     End If
+                    arrPoints(nValid) = arrPoints(nRecord)
+                    nValid += 1
                 End If
             Next
+            ReDim Preserve arrPoints(nValid - 1)
             'draw the series curve
-            ChartElement.g_obGraphics.DrawCurve(penLine, arrPoints)
+            If nValid > 1 Then
+                ChartElement.g_obGraphics.DrawCurve(penLine, arrPoints)
+            End If
             penLine.Dispose()
         Next
     End Sub
