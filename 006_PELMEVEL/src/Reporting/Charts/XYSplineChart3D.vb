@@ -52,6 +52,8 @@ Namespace Reporting.Charts
         End Using
       End If
 
+      surfacePath.Dispose()
+
     End Sub
 
 
