@@ -171,7 +171,9 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
         ' Example: a bartopmargin of 12 with height 60 gives a 48-pixel bar starting 12 pixels
         ' lower.
         If black Then
-            g.FillRectangle(New SolidBrush(barColor), currentX, topMargin + bartopmargin, w, barHeightValue + extraHeight - bartopmargin)
+            Using barBrush As New SolidBrush(barColor)
+                g.FillRectangle(barBrush, currentX, topMargin + bartopmargin, w, barHeightValue + extraHeight - bartopmargin)
+            End Using
         End If
         currentX = currentX + w
     End Sub
@@ -391,6 +393,7 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
         'add UPCA checksum
         If code.Length = 11 AndAlso checkCharacter = True Then
             code = code & UPCEANCheck(code)
+            codeText = code
         End If
 
 
@@ -876,7 +879,7 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
         ' The compression rules are tested in order, and a later match overwrites an earlier one.
         ' The test on digit 5 runs last.
         If code.Substring(3, 3).CompareTo("") = 0 OrElse code.Substring(3, 3).CompareTo("") = 0 OrElse code.Substring(3, 3).CompareTo("") = 0 Then
-            upceCode = code.Substring(1, 2) & code.Substring(8, 11) & code.Chars(3)
+            upceCode = code.Substring(1, 2) & code.Substring(8, 3) & code.Chars(3)
         End If
         If code.Substring(3, 3).CompareTo("") = 0 OrElse code.Substring(3, 3).CompareTo("") = 0 OrElse code.Substring(3, 3).CompareTo("") = 0 OrElse code.Substring(3, 3).CompareTo("") = 0 OrElse code.Substring(3, 3).CompareTo("") = 0 OrElse code.Substring(3, 3).CompareTo("") = 0 OrElse code.Substring(3, 3).CompareTo("") = 0 Then
             upceCode = code.Substring(1, 3) & code.Substring(9, 2) & "3"
@@ -1496,9 +1499,9 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
                 length += 1
             End If
             If Code128Set = "C"c Then
-                L = (11 * length + 35) * X
-            Else
                 L = CInt(Fix(5.5 * length + 35)) * X
+            Else
+                L = (11 * length + 35) * X
             End If
         End If
         If barTypeValue = UPCE Then
@@ -1872,6 +1875,8 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
         ' Painting leaves currentX and currentY at the drawn extent. If that exceeds the control,
         ' the code is painted again into a bitmap of that size.
         If Size.Width < paintedWidth OrElse Size.Height < paintedHeight Then
+            gr.Dispose()
+            bmp.Dispose()
             bmp = New Bitmap(paintedWidth, paintedHeight)
             gr = Graphics.FromImage(bmp)
             paint(gr)
@@ -1887,6 +1892,8 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
         If fformat = "PNG" Then
             bmp.Save(filename, ImageFormat.Png)
         End If
+        gr.Dispose()
+        bmp.Dispose()
         Return True
     End Function
 #End Region
