@@ -93,6 +93,7 @@ Namespace Global.Dictionary.SearchFormat
                         result.AddRange(tmp)
                     End If
                 End If
+                If minWord = maxWords Then Exit While
                 minWord += 1UI
             End While
             Return result.ToArray()
