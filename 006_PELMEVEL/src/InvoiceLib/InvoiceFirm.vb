@@ -2021,6 +2021,7 @@ end_process:
                 obFirmKeyField.SearchKeyword = obKeyField.SearchKeyword
                 obFirmKeyField.SearchKeywordCount = obKeyField.SearchKeywordCount
                 obFirmKeyField.strDateType = obKeyField.strDateType
+                obFirmKeyField.SuspectPercentage = obKeyField.SuspectPercentage
                 obCloned.Add(obFirmKeyField)
             Next
 
