@@ -99,6 +99,23 @@ Public Class InvoiceTests
     End Sub
 
     <Fact>
+    Public Sub OwnersVatNumberBelowTheFirstLineIsNoSupplierKey()
+        Dim lines As New List(Of String)(s_Invoice)
+        lines.Insert(3, "BTW NL123456789B01")
+        lines.Insert(4, "Uw BTW NL999999999B01")
+        Dim page = New PELMEVEL.Lib.OcrEngine().CreateTxtDigitalDocument(String.Join(vbLf, lines))(0)
+        Dim formats As New PELMEVEL.Engine.InvEngine.DB.TSearchFormat() With {.DataSetName = "tSearchDS"}
+        formats.ReadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DB", "TSearchFormat.xml"))
+        Dim info As New PELMEVEL.DocComparePages.ProcessDocPages()
+        AddHandler info.OcrLibSearch, Sub(s, e) e.SearchFormatDS = formats._TSearchFormat
+        AddHandler info.OcrLibDossier, Sub(s, e) e.VATNumber = "NL999999999B01"
+        Dim results As New OcrEngineProcessingResults()
+        info.FindInvoiceInfo(Defines.DocumentLanguage.Dutch, page, "1", results)
+
+        Assert.Equal("nl123456789b01", Field(results, "VatNumberList"))
+    End Sub
+
+    <Fact>
     Public Sub OcrCharacterCorrectionUsesTheShippedMapping()
         Dim oGlobals As New PELMEVEL.Engine.OcrLibGlobals(False) With {.StartupPath = AppDomain.CurrentDomain.BaseDirectory}
         Dim util As New PELMEVEL.Util.DbUtil()
