@@ -28,4 +28,11 @@ Public Class RuleTests
         Assert.False(mgr.IsCurrency("21%", 100))
     End Sub
 
+    <Fact>
+    Public Sub AmountWithAOneReadAsLowerCaseLOrIKeepsTheDigit()
+        Dim mgr As New PELMEVEL.Lib.OcrFieldMgr()
+        Assert.Equal(121.5D, mgr.GetDecimalValue(mgr.CleanupField("12l,50", PELMEVEL.OcrResults.OcrEngineResultFieldDataType.Currency)))
+        Assert.Equal(12.5D, mgr.GetDecimalValue(mgr.CleanupField("i2,50", PELMEVEL.OcrResults.OcrEngineResultFieldDataType.Currency)))
+    End Sub
+
 End Class
