@@ -41,4 +41,27 @@ Public Class SharePointTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UploadIntoSubfolderAndDownloadOverALongerFile()
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim sRoot As String = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Dim sDir As String = Path.Combine(Path.GetTempPath(), "engine-tests-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(sDir, "down"))
+        Dim sFile As String = Path.Combine(sDir, "invoice-0118.txt")
+        File.WriteAllText(sFile, "scanned invoice")
+        File.WriteAllText(Path.Combine(sDir, "down", "invoice-0118.txt"), "an older and longer scanned invoice")
+
+        Using server As New Stubs.SharePointServer(sRoot & "/")
+            server.Start()
+            Dim sp As New PELMEVEL.Engine.SharePoint.SharePointEngine()
+            Assert.Equal(0, sp.UploadFile(sRoot & "/sites", "acme", "Invoices", "2024", "user", "pwd", sFile, Nothing))
+            Assert.Equal("sites/acme/Invoices/2024/invoice-0118.txt", Assert.Single(server.Items).Path)
+
+            Assert.True(sp.DownloadFile(sRoot, "acme", "Invoices", "", "user", "pwd", Path.Combine(sDir, "down"), "invoice-0118.txt"))
+            Assert.Equal("scanned invoice", File.ReadAllText(Path.Combine(sDir, "down", "invoice-0118.txt")))
+        End Using
+    End Sub
+
 End Class
