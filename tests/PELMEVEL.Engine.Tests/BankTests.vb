@@ -45,4 +45,29 @@ Public Class BankTests
         Assert.Equal(850D, Math.Abs(CDec(rows(2).Element("Amount").Value)))
     End Sub
 
+    ' A statement of two pages (text pages, split at the form feed): the table starts again on the second.
+    <Fact>
+    Public Sub SecondPageKeepsItsFirstTransactions()
+        Dim page1 As String() = {
+            "ING Bank N.V.", "REKENINGAFSCHRIFT", "Rekeningnummer 12.34.56.789", "Datum afschrift 31-03-2024",
+            "Vorig saldo 1.000,00", "",
+            "Datum      Omschrijving           Af       Bij",
+            "01-03-2024 Bakkerij De Molen BV   60,50",
+            "15-03-2024 Salaris Janssen                 2.500,00"}
+        Dim page2 As String() = {
+            "ING Bank N.V.", "",
+            "Datum      Omschrijving           Af       Bij",
+            "20-03-2024 Garage Bosman          120,00",
+            "28-03-2024 Huur april Woonstede   850,00", "",
+            "Nieuw saldo 2.469,50"}
+        Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
+        Dim pages = engine.CreateTxtDigitalDocument(String.Join(vbLf, page1) & vbFormFeed & String.Join(vbLf, page2))
+        Dim statement As XElement = XElement.Parse(engine.ProcessBankForms(pages, "statement.txt", 2, False))
+
+        Dim rows = statement.Element("BankStatementLine").Elements("BankStatementLine").ToList()
+        Assert.Equal(4, rows.Count)
+        Assert.Equal("Garage Bosman", rows(2).Element("Description").Value.Trim())
+        Assert.Equal(-120D, CDec(rows(2).Element("Amount").Value))
+    End Sub
+
 End Class
