@@ -84,6 +84,7 @@ Public Class FixedPatternInputTranslator
             End If
 
         Loop Until sr.EndOfStream
+        sr.Close()
 
     End Sub
 
@@ -208,6 +209,7 @@ Public Class FixedPatternInputTranslator
                 End If
             End If
         Loop Until sr.EndOfStream
+        sr.Close()
 
         ' Emits the last transaction, because no later 200 line closes it.
         If vOmschrijving <> "" Then
@@ -309,6 +311,7 @@ Public Class FixedPatternInputTranslator
             End If
 
         Loop
+        sr.Close()
 
     End Sub
 
@@ -401,6 +404,7 @@ Public Class FixedPatternInputTranslator
             End If
 
         Loop
+        sr.Close()
 
     End Sub
 
@@ -456,6 +460,7 @@ Public Class FixedPatternInputTranslator
             mNVP.Add(newNVP)
 
         Loop
+        sr.Close()
 
     End Sub
 
@@ -529,6 +534,7 @@ Public Class FixedPatternInputTranslator
             mNVP.Add(newNVP)
 
         Loop
+        sr.Close()
 
     End Sub
 
