@@ -76,4 +76,22 @@ Public Class BankTests
         Assert.False(Run.NewManager().CreateFile("ABNAMRO", "CSV", Run.Sample("abnamro.mt940"), "", output))
         Assert.False(IO.File.Exists(output))
     End Sub
+
+    <Fact>
+    Public Sub AMissingFileAfterAnEarlierCallStartsNothing()
+        Dim m = Run.NewManager()
+        Assert.True(m.CreateFile("ABNAMRO", "MT940", Run.Sample("abnamro.mt940"), "", Run.NewOutput()))
+        Dim output = Run.NewOutput()
+        Assert.False(m.CreateFile("ABNAMRO", "MT940", Run.Sample("missing.mt940"), "", output))
+        Assert.False(IO.File.Exists(output))
+    End Sub
+
+    <Fact>
+    Public Sub AnAmountBelowOneKeepsItsZeroBeforeTheComma()
+        Dim input = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(input, String.Join(vbTab, "PGBNTRF001XX240105", "0987654321 JANSEN KOFFIE", "000000000050A 0,50;", "A", "-", "-", "-") & vbCrLf)
+        Dim output = Run.NewOutput()
+        Assert.True(Run.NewManager().CreateFile("PostBank", "TAB", input, "", output))
+        Assert.Contains(":61:240105D0,50NTRF001", IO.File.ReadAllLines(output))
+    End Sub
 End Class

@@ -42,6 +42,14 @@ Public Class LedgerMatchingTests
         Assert.True(remarks.All(Function(r) written.Contains(r)))
     End Sub
 
+    ' FortisCSV "FIXED MT940" reads back the statement it has rewritten, so its remark is matched as well.
+    <Fact>
+    Public Sub FortisCsvMT940IsMatched()
+        Dim m = Run.NewManager()
+        Assert.True(m.ProcessFile("FortisCSV", "FIXED MT940", Run.Sample("fortiscsv.mt940"), "", Run.NewOutput()))
+        Assert.Equal({"0987654321"}, m.Lines86.Cast(Of Line86).Select(Function(l) l.ThirdPartyAccount).ToArray())
+    End Sub
+
     <Fact>
     Public Sub ConversionAloneAsksNothing()
         Dim m = Run.NewManager()
