@@ -92,7 +92,7 @@ Public Class ProcessDocPages
 
         m_sOwnerPhoneNumber = obFldInfoMgr.StripPhoneNumbers(m_oLibGlobals, libTemplatenName.PhoneNumber)
 
-        m_sOwnerAccountNumber = obFldInfoMgr.StripAccountNumbers(m_oLibGlobals, libTemplatenName.CustomerNumber)
+        m_sOwnerAccountNumber = obFldInfoMgr.StripAccountNumbers(m_oLibGlobals, libTemplatenName.AccountNumber)
         m_sOwnerKvkNumbers = obFldInfoMgr.StripNumbers(m_oLibGlobals, libTemplatenName.KvkNumber)
         m_sOwnerInternetAddress = obFldInfoMgr.StripSpecialFields(m_oLibGlobals, libTemplatenName.InternetAddress)
         ' PopulateFirmInfo reads OwnerID back from obResults, so this field must be added before
