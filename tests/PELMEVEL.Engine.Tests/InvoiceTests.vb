@@ -71,6 +71,28 @@ Public Class InvoiceTests
     End Sub
 
     <Fact>
+    Public Sub DepositIsNotTaxedWhenNetAndVatComeFromTheTotal()
+        ' Only a total of 121,00 at 21% and a deposit of 10,00 read: net and VAT come from the total, the deposit is added after.
+        Dim perc As Decimal = 21, vat As Decimal = 0, deposit As Decimal = 10, discount As Decimal = 0, net As Decimal = 0, total As Decimal = 121
+        Call New PELMEVEL.InvoiceLib.InvoiceUtil().FuzzyLogicLine(perc, vat, False, deposit, False, discount, False, net, False, total, False, New ArrayList From {21.0, 9.0, 0.0})
+        Assert.Equal({100D, 21D, 131D}, {net, vat, total})
+    End Sub
+
+    <Fact>
+    Public Sub OwnersVatNumberOnTheInvoiceIsNotLookedUpAsSupplier()
+        Dim lines As New List(Of String)(s_Invoice)
+        lines.Insert(3, "BTW NL123456789B01")
+        lines.Insert(9, "Uw BTW NL999999999B01")
+        Dim engine As PELMEVEL.Lib.OcrEngine = NewEngine()
+        AddHandler engine.InvoiceFirm.OcrLibDossier, Sub(s, e) e.VATNumber = "NL999999999B01"
+        Dim asked As New List(Of String)
+        AddHandler engine.InvoiceFirm.OcrLibFirm, Sub(s, e) If e.VATNumber <> "" Then asked.Add(e.VATNumber)
+        engine.ProcessText(engine.CreateTxtDigitalDocument(String.Join(vbLf, lines)), "1", True, False)
+
+        Assert.Equal({"nl123456789b01"}, asked)
+    End Sub
+
+    <Fact>
     Public Sub PageGivesSupplierByVatNumberAndInvoiceInfo()
         Dim lines As New List(Of String)(s_Invoice)
         lines.Insert(3, "BTW NL123456789B01")
