@@ -79,6 +79,13 @@ Public Class InvoiceTests
     End Sub
 
     <Fact>
+    Public Sub InvoiceDateKeepsItsPlaceOnThePage()
+        Dim found = CType(TextInvoice(s_Invoice).Fields.Find("Invoice Date"), OcrEngineResultField)
+        Assert.Equal("05-03-2024", found.Value)
+        Assert.False(found.ResultRectangle.IsEmpty)
+    End Sub
+
+    <Fact>
     Public Sub OwnersVatNumberOnTheInvoiceIsNotLookedUpAsSupplier()
         Dim lines As New List(Of String)(s_Invoice)
         lines.Insert(3, "BTW NL123456789B01")
