@@ -175,10 +175,9 @@ Namespace InvoiceLib
 
                         Dim obLine As PELMEVEL.OcrResults.OcrEngineRecognizedLine = obLines(lineIdx)
 
-                        ' For columns built on this page, the column rectangle has the table's Y
-                        ' and height. This test then picks the same lines as the row test above,
-                        ' which keeps rowIdx in step with obTable.Rows.
-                        If obLine.RecognizedRectangle.Y >= dbCol.ResultRectangle.Top AndAlso obLine.RecognizedRectangle.Y <= dbCol.ResultRectangle.Bottom Then
+                        ' This test picks the same lines as the row test above, also for columns
+                        ' reused from an earlier page, which keeps rowIdx in step with obTable.Rows.
+                        If obLine.RecognizedRectangle.Y >= obPage.RecognizedTableRectangle.Top AndAlso obLine.RecognizedRectangle.Y <= obPage.RecognizedTableRectangle.Bottom Then
 
                             Dim dbRow As PELMEVEL.OcrResults.OcrEngineResultTableRow
                             dbRow = obTable.Rows(rowIdx)
