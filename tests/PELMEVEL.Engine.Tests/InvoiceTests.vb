@@ -127,6 +127,68 @@ Public Class InvoiceTests
         Assert.Equal("05/03/2024", Field(results, "Invoice Date"))
     End Sub
 
+    ' Text pages with the table rectangles the table finder leaves (empty: no table on that page); a line every 20
+    ' pixels from Y 20, 10 pixels a character. The lines of page 2 stand lower than those of page 0.
+    Private Shared ReadOnly s_TablePages As (Lines As String(), Table As Rectangle)() = {
+        ({"FACTUUR 2024-0117", "Art   Aantal Prijs   Totaal", "1001  2      12,50   25,00", "1002  3      10,00   30,00"}, New Rectangle(0, 50, 300, 50)),
+        ({"Algemene voorwaarden"}, Rectangle.Empty),
+        ({"FACTUUR 2024-0117", "", "", "", "Art   Aantal Prijs   Totaal", "1003  4      5,00    20,00", "1004  1      7,50    7,50"}, New Rectangle(0, 110, 300, 50))}
+
+    Private Shared Function TablePages(ByVal ParamArray pages() As (Lines As String(), Table As Rectangle)) As OcrEngineDocumentPageCollection
+        Dim doc = New PELMEVEL.Lib.OcrEngine().CreateTxtDigitalDocument(String.Join(vbFormFeed, pages.Select(Function(p) String.Join(vbLf, p.Lines))))
+        For i As Integer = 0 To pages.Length - 1
+            doc(i).RecognizedTableRectangle = pages(i).Table
+        Next
+        Return doc
+    End Function
+
+    ' The table lines read under the columns of the table the first page gave: article, quantity, price, discount
+    ' (no word under it) and total.
+    Private Shared Function TableRows(ByVal pages As OcrEngineDocumentPageCollection) As List(Of OcrEngineResultTableRow)
+        Dim oGlobals As New PELMEVEL.Engine.OcrLibGlobals(False) With {.StartupPath = AppDomain.CurrentDomain.BaseDirectory}
+        oGlobals.LoadSearchFormats("NL", Nothing, Nothing)
+        Dim results As New OcrEngineProcessingResults With {.VATPercentages = New ArrayList From {21.0, 9.0, 0.0}}
+        Call New PELMEVEL.Lib.OcrFieldMgr().CreateListAmountsPerc(oGlobals, pages, results.VATPercentages)
+        Dim table As New OcrEngineResultTable With {.Name = "Result Table"}
+        For Each column In {("Table Article", 0), ("Table Quantity", 60), ("Table Price", 130), ("Table Discount", 300), ("Table Total", 210)}
+            table.Columns.Add(New OcrEngineResultTableColumn With {.Name = column.Item1, .ResultRectangle = New Rectangle(column.Item2, pages(0).RecognizedTableRectangle.Y, 40, pages(0).RecognizedTableRectangle.Height)})
+        Next
+        results.Tables.Add(table)
+        Call New PELMEVEL.InvoiceLib.InvoiceFreeformTable(Defines.DocumentLanguage.Dutch).PopulateTableRows(oGlobals, Defines.OcrDocumentScanType.Invoice, Defines.DocumentLanguage.Dutch, pages, 1, 1, results, False)
+        Return results.Tables(0).Rows.Cast(Of OcrEngineResultTableRow)().ToList()
+    End Function
+
+    Private Shared Function Cell(ByVal row As OcrEngineResultTableRow, ByVal sName As String) As OcrEngineResultField
+        Return CType(row.Fields.Find(sName), OcrEngineResultField)
+    End Function
+
+    <Fact>
+    Public Sub TableOnSeveralPagesFillsTheRowsOfEachPage()
+        Dim rows = TableRows(TablePages(s_TablePages))
+        Assert.Equal({"1001", "1002", "1003", "1004"}, rows.Select(Function(r) Cell(r, "Table Article")?.Value))
+        Assert.Equal({"2", "3", "4", "1"}, rows.Select(Function(r) Cell(r, "Table Quantity").Value))
+        Assert.All(rows, Sub(r) Assert.Equal(5, r.Fields.Count))
+    End Sub
+
+    <Fact>
+    Public Sub TableLineThatDoesNotAddUpGetsItsDiscountOrIsSuspect()
+        Dim rows = TableRows(TablePages(({"FACTUUR 2024-0117", "Art   Aantal Prijs   Totaal", "1001  3      10,00   27,00", "1002  3      10,00   25,00"}, New Rectangle(0, 50, 300, 50))))
+        ' 27,00 is 3 x 10,00 less 1,00 a piece; 25,00 fits no discount of whole cents, so that line is suspect.
+        Assert.Equal(1D, Decimal.Parse(Cell(rows(0), "Table Discount").Value))
+        Assert.False(Cell(rows(0), "Table Total").IsSuspect)
+        Assert.True(Cell(rows(1), "Table Total").IsSuspect)
+    End Sub
+
+    <Fact>
+    Public Sub TableDumpsCoverEveryPageWithATableNumberedInTurn()
+        Dim results As New OcrEngineProcessingResults()
+        Call New PELMEVEL.InvoiceLib.InvoiceFreeformTable(Defines.DocumentLanguage.Dutch).ProcessTableDumps(TablePages(s_TablePages), results)
+        Dim dumps = results.TableDumps.Cast(Of OcrEngineResultTableDump)().ToList()
+        Assert.Equal({0, 2}, dumps.Select(Function(d) d.PageNumber))
+        Assert.Equal({1, 2}, dumps(1).Rows.Cast(Of OcrEngineResultTableRow)().Select(Function(r) r.Number))
+        Assert.Equal("1004 1 7,50 7,50", CType(dumps(1).Rows(1), OcrEngineResultTableRow).RecognizedText)
+    End Sub
+
     <Fact>
     Public Sub OwnersVatNumberBelowTheFirstLineIsNoSupplierKey()
         Dim lines As New List(Of String)(s_Invoice)
