@@ -283,8 +283,12 @@ Public Class OcrFlexiCapture
 
         Dim imgMgr As New PELMEVEL.Util.TiffManager(sImageFile)
 
-        Dim ImageFiles As ArrayList = imgMgr.SplitTiffImage(sTempPath)
-        imgMgr.Dispose()
+        Dim ImageFiles As ArrayList = Nothing
+        Try
+            ImageFiles = imgMgr.SplitTiffImage(sTempPath)
+        Finally
+            imgMgr.Dispose()
+        End Try
         Return ExportImagesToXML(sProjectPath, ImageFiles, sTempPath)
     End Function
 
