@@ -433,9 +433,16 @@ Public Class TemplatePanel
     End Function
     ' Method to delete a particular column from the tables node.
     Public Function DeleteColumn(ByVal colRegion As OcrTemplateColumnRegion) As TreeNode
-        ' FindColumn(name) walks every table in tree order, so a column name used in two tables
-        ' matches the first table's column.
-        Dim objCurTreeNode As TreeNode = FindColumn(colRegion.TemplateRegionProperties.Name)
+        ' Column nodes show the display name set in AddTable, so the node is found by its Tag
+        ' first. FindColumn(name) walks every table in tree order, so a column name used in two
+        ' tables matches the first table's column.
+        Dim objCurTreeNode As TreeNode = Nothing
+        For Each objCurTableNode As TreeNode In objTablesNode.Nodes
+            For Each objSubTreeNode As TreeNode In objCurTableNode.Nodes
+                If objCurTreeNode Is Nothing AndAlso objSubTreeNode.Tag Is colRegion Then objCurTreeNode = objSubTreeNode
+            Next
+        Next
+        If objCurTreeNode Is Nothing Then objCurTreeNode = FindColumn(colRegion.TemplateRegionProperties.Name)
         If Not (objCurTreeNode Is Nothing) Then
             objCurTreeNode.Parent.Nodes.Remove(objCurTreeNode)
         End If
