@@ -638,10 +638,17 @@ Partial Public Class TemplatePanelDoc
         '          obDocument    The document
         ' Output:  Nothing
         '*********************************************************************
-        Dim obNode As TreeNode = FindDocument(obGroup.Name, obDocument.Name, False)
+        ' A renamed document still shows its old name, so its node is found by its Tag first.
+        Dim obNode As TreeNode = Nothing
+        Dim obGroupNode As TreeNode = FindGroup(obGroup.Name)
+        If obGroupNode IsNot Nothing Then
+            For Each obDocNode As TreeNode In obGroupNode.Nodes
+                If obNode Is Nothing AndAlso obDocNode.Tag Is obDocument Then obNode = obDocNode
+            Next
+        End If
+        If obNode Is Nothing Then obNode = FindDocument(obGroup.Name, obDocument.Name, False)
         If obNode IsNot Nothing Then
-            ' The node is found by this same name ignoring case, so the text can change only in
-            ' letter case. The Tag is always refreshed to the given document.
+            ' The Tag is always refreshed to the given document.
             obNode.Text = obDocument.Name
             obNode.Tag = obDocument
         End If
