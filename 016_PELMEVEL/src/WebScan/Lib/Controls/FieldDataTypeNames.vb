@@ -39,7 +39,7 @@ Namespace WebScan.Lib.Controls
 					Return CType(it.Key, OcrFieldDataType)
 				End If
 			End While
-			Throw New ArgumentException("Name", "Invalid name specified")
+			Throw New ArgumentException("Invalid name specified", "Name")
 		End Function
 
 		''' <summary>
