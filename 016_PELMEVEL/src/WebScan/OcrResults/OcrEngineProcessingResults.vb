@@ -506,7 +506,8 @@ Namespace WebScan.OcrResults
             Return Not o1 = o2
         End Operator
         Public Overrides Function GetHashCode() As Integer
-            Return MyBase.GetHashCode()
+            If m_strName Is Nothing Then Return 0
+            Return System.StringComparer.CurrentCultureIgnoreCase.GetHashCode(m_strName)
         End Function
         ''' <summary>
         ''' Objects are equal when they have the same runtime type and their names match ignoring
