@@ -689,10 +689,12 @@ Public Class DrawingTable
 
         For Each drCol In Me.Columns
             ' This sets the source column's parent to this table, and the memberwise clone copies
-            ' that reference. The new columns therefore point at this table, not at tblObj, and
-            ' are clamped against this table's Area when added.
+            ' that reference, so the new column is clamped against this table's Area when added.
+            ' It then points at tblObj.
             drCol.ParentTable = Me
-            tblObj.Columns.Add(CType(drCol.Clone(), DrawingColumn))
+            Dim drNewCol As DrawingColumn = CType(drCol.Clone(), DrawingColumn)
+            tblObj.Columns.Add(drNewCol)
+            drNewCol.ParentTable = tblObj
         Next
         Return tblObj
 
