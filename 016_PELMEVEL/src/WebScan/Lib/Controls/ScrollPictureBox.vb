@@ -108,6 +108,7 @@ Namespace WebScan.Lib.Controls
             metaZoomCounter = New System.Timers.Timer()
             metaZoomCounter.Enabled = False
             metaZoomCounter.Interval = 300
+            metaZoomCounter.SynchronizingObject = Me
             AddHandler metaZoomCounter.Elapsed, AddressOf OnScrollTimedEvent
 
             ' Opaque and AllPaintingInWmPaint leave all erasing to OnPaint, which must fill each
@@ -1187,7 +1188,7 @@ Namespace WebScan.Lib.Controls
         Private Sub OnScrollTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
             ' Scroll the control.
             Dim iDeltaX As Integer = 0
-            ' No SynchronizingObject is set on the timer, so Elapsed runs on a thread-pool thread.
+            ' The timer's SynchronizingObject is this control, so Elapsed runs on the UI thread.
             ' It fires every 300 ms while the pointer stays past an edge during a drag.
             Dim iDeltaY As Integer = 0
             ' The end point is stored in scrolled content coordinates. It is turned into client
