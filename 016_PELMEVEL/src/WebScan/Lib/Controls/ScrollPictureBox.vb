@@ -1660,11 +1660,12 @@ Namespace WebScan.Lib.Controls
                 ' until a later rebuild with it True.
                 If m_bRun Then
                     metaScratchImage = New Bitmap(iNewWidth, iNewHeight)
-                    Dim obGraphic1 As Graphics = Graphics.FromImage(metaScratchImage)
-                    ' Low interpolation favours speed over quality when the page is rebuilt at
-                    ' each zoom step.
-                    obGraphic1.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.Low
-                    obGraphic1.DrawImage(metaImage, 0, 0, iNewWidth, iNewHeight)
+                    Using obGraphic1 As Graphics = Graphics.FromImage(metaScratchImage)
+                        ' Low interpolation favours speed over quality when the page is rebuilt
+                        ' at each zoom step.
+                        obGraphic1.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.Low
+                        obGraphic1.DrawImage(metaImage, 0, 0, iNewWidth, iNewHeight)
+                    End Using
                 End If
 
             End If
