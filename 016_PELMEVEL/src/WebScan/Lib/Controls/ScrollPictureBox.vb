@@ -1790,8 +1790,10 @@ Namespace WebScan.Lib.Controls
 
         'Handles the Zoom Out menu item.
         Public Sub OnZoomOut(ByVal sender As [Object], ByVal e As EventArgs)
-            ' As for zoom in, the step at 100% is 75, so one click goes to 25.
+            ' As for zoom in, the step at 100% is 75, so one click goes to 25. A step that would
+            ' reach 0% or below is not taken.
             Dim iFactor As Integer = CalculateZoomFactor(m_iCurrentZoomValue)
+            If m_iCurrentZoomValue - iFactor <= 0 Then Exit Sub
             ZoomOut(iFactor)
         End Sub
 
