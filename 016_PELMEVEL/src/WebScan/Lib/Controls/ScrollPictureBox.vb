@@ -1271,6 +1271,10 @@ Namespace WebScan.Lib.Controls
         Public Sub ZoomIn(ByVal rc As Rectangle, ByVal factor As Integer)
             'preserve the current image and temp rectangle during zoom
             If metaImage Is Nothing Then Exit Sub
+            ' On any exception the zoom, zoom count and pipelines are put back to their values from
+            ' before the call, and the view is rebuilt at that zoom.
+            Dim iSavedZoomValue As Integer = m_iCurrentZoomValue
+            Dim iSavedZoomCount As Integer = _iZoomCount
             Try
                 'resize the image based on the current zoom value
                 Dim iFactor As Integer
@@ -1397,6 +1401,12 @@ Namespace WebScan.Lib.Controls
                     Me.Invalidate()
                 End If
             Catch
+                m_iCurrentZoomValue = iSavedZoomValue
+                _iZoomCount = iSavedZoomCount
+                Me.metaPipeLine.ZoomFactor = m_iCurrentZoomValue
+                Me.metaTempPipeLine.ZoomFactor = m_iCurrentZoomValue
+                Me.metaAnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
+                Redraw()
             End Try
         End Sub
 
