@@ -241,11 +241,10 @@ Namespace Bank
                                 obFirm.m_rcKeyword = rc
                                 Return True
                             End If
-                            ' The reversed form is only used to test validity. The stored value is
-                            ' the unreversed sFldValue.
+                            ' A value that parses only in reversed order is stored reversed.
                             Dim sDateReverse As String = obFieldMgr.ReverseDate(obLanguage, sFldValue)
                             If obFieldMgr.IsDate(sDateReverse, New Globalization.CultureInfo(StringResources.ReverseDateCultureName)) = True Then
-                                obFirm.m_sKeyword = sFldValue
+                                obFirm.m_sKeyword = sDateReverse
                                 obFirm.m_rcKeyword = rc
                                 Return True
                             Else
