@@ -371,8 +371,7 @@ Namespace TrainerLib
                             sFieldText = GetHearingDate(oGlobals, obLines, iCurLine, sFldName, rc, bIstxt, KeywordTitle, obFirm)
 
                             ' A date is accepted when it parses in the beNL culture, or when its
-                            ' ReverseDate form parses in the beEN culture. Either way the
-                            ' unreversed text is stored.
+                            ' ReverseDate form parses in the beEN culture, which is then stored.
                             If Not oFieldMgr.IsDate(sFieldText, New CultureInfo(LanguageStr.beNL)) Then
                                 Dim revDate As String = oFieldMgr.ReverseDate(obLanguage, sFieldText)
                                 If Not oFieldMgr.IsDate(revDate, New CultureInfo(LanguageStr.beEN)) Then ' Value only if it is a correct date value'
@@ -380,7 +379,7 @@ Namespace TrainerLib
                                     ' words on the line are not tried and False is returned.
                                     Exit For
                                 Else
-                                    obFirm.m_sKeyword = sFieldText
+                                    obFirm.m_sKeyword = revDate
                                     obFirm.m_rcKeyword = rc
                                     Return True
                                 End If
