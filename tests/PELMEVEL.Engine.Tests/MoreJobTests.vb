@@ -87,6 +87,17 @@ Public Class MoreJobTests
     End Sub
 
     <Fact>
+    Public Sub ViewerZoomsOutByClickNoFurtherThanItCan()
+        Dim box As New PELMEVEL.Lib.Controls.ScrollPictureBox("ANY-KEY", True)
+        box.Size = New Size(800, 400)
+        box.Image = Image.FromFile(MakePage("zoom.tif", "INVOICE 2024-117"))
+        ' Shift-click zooms out: 100% gives 25%, and the next step of 50 would pass 0%.
+        box.OnZoomOut(box, EventArgs.Empty)
+        box.OnZoomOut(box, EventArgs.Empty)
+        Assert.Equal(25, box.CurrentZoomValue)
+    End Sub
+
+    <Fact>
     Public Sub FlexiCaptureExportBecomesResultTableForItsSupplier()
         Dim sCopy As String = Path.Combine(m_sDir, "fc.xml")
         File.Copy(Path.Combine(m_sSamples, "flexicapture-export.xml"), sCopy)
@@ -102,6 +113,18 @@ Public Class MoreJobTests
         Dim other As New PELMEVEL.OcrResults.OcrEngineProcessingResults()
         Call New PELMEVEL.Lib.OcrFlexiCapture("ANY-KEY").UpdateResultTableInfo(sCopy, m_sDir, "OTHER", other)
         Assert.Equal(0, other.Tables.Count)
+    End Sub
+
+    <Fact>
+    Public Sub FlexiCaptureExportWithTheSupplierInALaterSectionKeepsItsLinesAndUnits()
+        Dim sCopy As String = Path.Combine(m_sDir, "fc2.xml")
+        File.WriteAllText(sCopy, File.ReadAllText(Path.Combine(m_sSamples, "flexicapture-export.xml")).Replace("<_SEA_Template>",
+            "<_SEA_Template><_Document_Section1><_Supplier>OTHER</_Supplier><_Document_Type>Invoice</_Document_Type><_Order_Number>PO-1</_Order_Number></_Document_Section1>"))
+        Dim results As New PELMEVEL.OcrResults.OcrEngineProcessingResults()
+        Call New PELMEVEL.Lib.OcrFlexiCapture("ANY-KEY").UpdateResultTableInfo(sCopy, m_sDir, "ACME", results)
+        Assert.Equal(1, results.Tables.Count)
+        Assert.Equal(2, results.Tables(0).Rows.Count)
+        Assert.Equal("pcs", CType(results.Tables(0).Rows(0).Fields.Find("Unit Of Quantity"), PELMEVEL.OcrResults.OcrEngineResultField).Value)
     End Sub
 
 End Class
