@@ -25,4 +25,13 @@ Public Class TemplateTrainerTests
         Assert.Equal(template, catalogue.SelectSingleNode("ocrtemplate/group[name='invoice']/documents/document[name='acme']/templatefile").InnerText)
     End Sub
 
+    <Fact>
+    Public Sub ColumnMarkedPastTheTableEdgesEndsInsideTheTable()
+        ' The table and column as the canvas's Add column makes them: a selection running past the table's right and bottom.
+        Dim table As New PELMEVEL.Lib.Drawing.DrawingTable With {.Area = New Rectangle(40, 200, 480, 200)}
+        Dim column As New PELMEVEL.Lib.Drawing.DrawingColumn(table) With {.Area = New Rectangle(450, 210, 100, 250)}
+        table.Columns.Add(column)
+        Assert.Equal(New Rectangle(450, 210, 69, 189), column.Area)
+    End Sub
+
 End Class
