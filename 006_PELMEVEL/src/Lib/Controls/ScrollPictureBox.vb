@@ -1623,6 +1623,9 @@ Namespace [Lib].Controls
                 Exit Sub
             End If
 
+            ' On any exception the zoom, zoom count and pipelines are put back, as in ZoomIn.
+            Dim iSavedZoomValue As Integer = m_iCurrentZoomValue
+            Dim iSavedZoomCount As Integer = m_iZoomCount
             Try
 
                 If factor = 0 Then
@@ -1712,7 +1715,12 @@ Namespace [Lib].Controls
                 End If
 
             Catch
-
+                m_iCurrentZoomValue = iSavedZoomValue
+                m_iZoomCount = iSavedZoomCount
+                m_PipeLine.ZoomFactor = m_iCurrentZoomValue
+                m_TempPipeLine.ZoomFactor = m_iCurrentZoomValue
+                m_AnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
+                Redraw()
             End Try
 
 
