@@ -1417,6 +1417,9 @@ Namespace WebScan.Lib.Controls
         Public Sub Zoom(ByVal rc As Rectangle, ByVal factor As Integer)
             'preserve the current image and temp rectangle during zoom
             If metaImage Is Nothing Then Exit Sub
+            ' On any exception the zoom, zoom count and pipelines are put back, as in ZoomIn.
+            Dim iSavedZoomValue As Integer = m_iCurrentZoomValue
+            Dim iSavedZoomCount As Integer = _iZoomCount
             Try
                 'resize the image based on the current zoom value
                 Dim iFactor As Integer
@@ -1508,6 +1511,12 @@ Namespace WebScan.Lib.Controls
                     Me.Invalidate()
                 End If
             Catch
+                m_iCurrentZoomValue = iSavedZoomValue
+                _iZoomCount = iSavedZoomCount
+                Me.metaPipeLine.ZoomFactor = m_iCurrentZoomValue
+                Me.metaTempPipeLine.ZoomFactor = m_iCurrentZoomValue
+                Me.metaAnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
+                Redraw()
             End Try
         End Sub
 
