@@ -427,8 +427,11 @@ Namespace [Lib]
             Dim sTxtFile As String = ""
 
             Dim oPdfWvnEngine As New PdfWvnEngine(OcrLibGlobals.g_sDevLicKey)
-            oPdfWvnEngine.ExtractText2File(sPDF, sTxtFile)
-            oPdfWvnEngine.Dispose()
+            Try
+                oPdfWvnEngine.ExtractText2File(sPDF, sTxtFile)
+            Finally
+                oPdfWvnEngine.Dispose()
+            End Try
 
             Dim oDocPageCol As OcrEngineDocumentPageCollection = CreateTxtDigitalDocument(sPDF)
 

@@ -960,10 +960,13 @@ Partial Public NotInheritable Class OcrEngine
             ' ------------------------
             Dim oPdfWvnEngine As PELMEVEL.Image.PdfWvnEngine = New PELMEVEL.Image.PdfWvnEngine(OcrLibGlobals.g_sDevLicKey)
             ' The PDF's text is extracted into a text file, whose path comes back in sPdfText.
-            oPdfWvnEngine.ExtractText2File(sPdfFile, sPdfText)
-            ' The extraction engine is released before the pages are built, because only the
-            ' extracted text file is needed afterwards.
-            oPdfWvnEngine.Dispose()
+            Try
+                oPdfWvnEngine.ExtractText2File(sPdfFile, sPdfText)
+            Finally
+                ' The extraction engine is released before the pages are built, because only the
+                ' extracted text file is needed afterwards.
+                oPdfWvnEngine.Dispose()
+            End Try
 
             ' Index Document from PDF
             ' -----------------------
