@@ -70,4 +70,16 @@ Public Class BankTests
         Assert.Equal(-120D, CDec(rows(2).Element("Amount").Value))
     End Sub
 
+    ' One statement line on its own: the description ends at the amount, words after the amount are not taken in.
+    <Fact>
+    Public Sub BankLineDescriptionEndsAtItsAmount()
+        Dim sLine As String = "05-03-2024 Huur maart Woonstede           850,00 D"
+        Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
+        Dim line = engine.CreateTxtDigitalDocument(sLine)(0).Lines(0)
+        Dim bankLine = engine.ExtractBankLine(line, 2024, 0, sLine.Length * 10)
+        Assert.Equal("Huur maart Woonstede", bankLine.Description)
+        Assert.Equal(850D, bankLine.Amount)
+        Assert.Equal(New DateTime(2024, 3, 5), bankLine.TransactionDate)
+    End Sub
+
 End Class
