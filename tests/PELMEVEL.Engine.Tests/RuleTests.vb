@@ -35,4 +35,12 @@ Public Class RuleTests
         Assert.Equal(12.5D, mgr.GetDecimalValue(mgr.CleanupField("i2,50", PELMEVEL.OcrResults.OcrEngineResultFieldDataType.Currency)))
     End Sub
 
+    ' A result field added as suspect is suspect, also when it is new to the results.
+    <Fact>
+    Public Sub NewResultFieldKeepsItsSuspectFlag()
+        Dim results As New PELMEVEL.OcrResults.OcrEngineProcessingResults()
+        Call New PELMEVEL.Lib.OcrFieldMgr().AddResultField("Zone Number", 0, PELMEVEL.OcrResults.OcrEngineResultFieldDataType.Text, "2024-O117", New System.Drawing.Rectangle, True, 0, results)
+        Assert.True(CType(results.Fields.Find("Zone Number"), PELMEVEL.OcrResults.OcrEngineResultField).IsSuspect)
+    End Sub
+
 End Class
