@@ -897,9 +897,8 @@ Namespace WebScan.Lib.Controls
                     Dim objOcrEngineResultField As New PELMEVEL.WebScan.OcrResults.OcrEngineResultField()
 
                     objOcrEngineResultField.IsSuspect = True
-                    ' Every field made here has PageNumber 0 and IsSuspect True, whichever page
-                    ' was read.
-                    objOcrEngineResultField.PageNumber = 0
+                    ' Every field made here is suspect and carries the page it was read from.
+                    objOcrEngineResultField.PageNumber = iPageNumber
                     'Name is only required on retrieval for cache default
                     objOcrEngineResultField.Name = "SelectedField"
                     objOcrEngineResultField.DataType = _
