@@ -3,7 +3,7 @@ Imports System.IO
 Imports PELMEVEL.Reporting.Charts
 Imports Xunit
 
-''' <summary>The chart job (Host verb chart) and the value-axis scaling it rests on.</summary>
+''' <summary>The chart job (Host verb chart), the value-axis scaling it rests on and the chart engine's drawing.</summary>
 Public Class ChartTests
 
     ''' <summary>The verb's picture of the data, from a file data.csv in a folder of its own (the title is the file's name).</summary>
@@ -66,6 +66,86 @@ Public Class ChartTests
         Assert.True(axis.MaxValue >= 170, "max " & axis.MaxValue)
         Assert.True(axis.MaxValue < 400, "max " & axis.MaxValue)
         Assert.True(axis.MinValue <= 0, "min " & axis.MinValue)
+    End Sub
+
+    ''' <summary>A chart of one series of these values, 400 by 300, drawn to a picture.</summary>
+    Private Shared Function Draw(ByVal chart As Chart, ByVal ParamArray values() As Double) As Bitmap
+        Dim table As New DataTable("t")
+        table.Columns.Add("Name", GetType(String))
+        For i = 1 To values.Length
+            table.Columns.Add("V" & i, GetType(Double))
+        Next
+        table.Rows.Add(New Object() {"a"}.Concat(values.Cast(Of Object)()).ToArray())
+        chart.ChartDimensions.Width = 400
+        chart.ChartDimensions.Height = 300
+        chart.ChartDataSource.UseEachRowAsSet = True
+        chart.ChartDataSource.UseFirstColumnAsIslandLegend = True
+        chart.ChartDataSource.Source = table
+        Dim stream As New MemoryStream()
+        chart.RenderChart(Imaging.ImageFormat.Png, CType(stream, Stream))
+        stream.Position = 0
+        Return New Bitmap(stream)
+    End Function
+
+    ''' <summary>A tick spacing set by hand below 1 is drawn, not divided by a spacing truncated to 0.</summary>
+    <Fact>
+    Public Sub ManualTickSpacingBelowOne()
+        Dim chart As New ColumnChart2D("")
+        chart.ValueAxis.AutoCalculateTickSpacing = False
+        chart.ValueAxis.AxisTicker.TickSpacing = 0.5F
+        Draw(chart, 1, 2, 3).Dispose()
+        Assert.Equal(0.5F, chart.ValueAxis.AxisTicker.TickSpacing)
+    End Sub
+
+    ''' <summary>A cylinder bar of length 0 (the value at the origin) with gradient colours is drawn.</summary>
+    <Fact>
+    Public Sub ZeroCylinderBarWithGradients()
+        Dim chart As New BarChart3D("")
+        chart.BarAttributes.BarColumnType = BarColumnType.Cylinderical
+        chart.ChartColors.UseGradientColors = True
+        Draw(chart, 0, 20, 30).Dispose()
+    End Sub
+
+    ''' <summary>Drawn again, the same chart gives the same picture: its series legend box does not grow.</summary>
+    <Fact>
+    Public Sub SecondRenderDrawsTheSame()
+        Dim chart As New ColumnChart2D("")
+        chart.ColumnAttributes.ColorType = ColorType.SingleColor
+        chart.SeriesLegends.Draw = True
+        Using first = Draw(chart, 10, 20, 30), second = Draw(chart, 10, 20, 30)
+            For x = 0 To first.Width - 1
+                For y = 0 To first.Height - 1
+                    Assert.True(first.GetPixel(x, y) = second.GetPixel(x, y), "differs at " & x & "," & y)
+                Next
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>A border one pixel wide is seen on all four edges of the picture.</summary>
+    <Fact>
+    Public Sub BorderOnEveryEdge()
+        Dim chart As New ColumnChart2D("")
+        chart.BorderAttributes.Draw = True
+        chart.BorderAttributes.Color = Color.Red
+        Using picture = Draw(chart, 10, 20, 30)
+            For Each edge In {New Point(0, 150), New Point(399, 150), New Point(200, 0), New Point(200, 299)}
+                Dim c = picture.GetPixel(edge.X, edge.Y)
+                Assert.True(c.R > c.G + 60 AndAlso c.R > c.B + 60, edge.ToString() & " " & c.ToString())
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>A data reader whose rows cannot be charted (one column) is closed all the same.</summary>
+    <Fact>
+    Public Sub ReaderClosedWhenItsRowsFail()
+        Dim table As New DataTable("t")
+        table.Columns.Add("Name", GetType(String))
+        table.Rows.Add("a")
+        Dim chart As New ColumnChart2D("")
+        Dim reader = table.CreateDataReader()
+        chart.ChartDataSource.Source = reader
+        Assert.ThrowsAny(Of Exception)(Sub() chart.RenderChart(Imaging.ImageFormat.Png, CType(New MemoryStream(), Stream)))
+        Assert.True(reader.IsClosed)
     End Sub
 
 End Class
