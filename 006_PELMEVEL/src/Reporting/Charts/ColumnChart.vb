@@ -575,9 +575,10 @@ Namespace Reporting.Charts
                         rfText.Y = pt.Y
                         rfText.Height = SeriesLegends.MarkerSize
                         rfText.Width = SeriesLegends.LegendRectangle.Right - rfText.X - fWidthBuffer
-                        Dim obStringFormat As New StringFormat()
-                        obStringFormat.Trimming = StringTrimming.EllipsisCharacter
-                        g_obGraphics.DrawString(SeriesLegends.m_collLegends(CInt(iCount)), SeriesLegends.Font, obBrush, rfText, obStringFormat)
+                        Using obStringFormat As New StringFormat()
+                            obStringFormat.Trimming = StringTrimming.EllipsisCharacter
+                            g_obGraphics.DrawString(SeriesLegends.m_collLegends(CInt(iCount)), SeriesLegends.Font, obBrush, rfText, obStringFormat)
+                        End Using
                     Else
                         g_obGraphics.DrawString(SeriesLegends.m_collLegends(CInt(iCount)), SeriesLegends.Font, obBrush, pt)
                     End If
@@ -668,9 +669,10 @@ Namespace Reporting.Charts
                         rfText.Y = pt.Y
                         rfText.Height = DataLegends.MarkerSize
                         rfText.Width = DataLegends.LegendRectangle.Right - rfText.X - fWidthBuffer
-                        Dim obStringFormat As New StringFormat()
-                        obStringFormat.Trimming = StringTrimming.EllipsisCharacter
-                        g_obGraphics.DrawString(DataLegends.m_collLegends(CInt(iCount)), DataLegends.Font, obBrush, rfText, obStringFormat)
+                        Using obStringFormat As New StringFormat()
+                            obStringFormat.Trimming = StringTrimming.EllipsisCharacter
+                            g_obGraphics.DrawString(DataLegends.m_collLegends(CInt(iCount)), DataLegends.Font, obBrush, rfText, obStringFormat)
+                        End Using
                     Else
                         g_obGraphics.DrawString(DataLegends.m_collLegends(CInt(iCount)), DataLegends.Font, obBrush, pt)
                     End If
