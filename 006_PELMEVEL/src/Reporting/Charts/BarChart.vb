@@ -883,14 +883,15 @@ Namespace Reporting.Charts
             Me.ValueAxis.Label.m_Rectangle.Width = Me.ValueAxis.m_AxisLabelRectangle.Width
             Me.ValueAxis.Label.m_Rectangle.Height = Me.ValueAxis.m_AxisLabelRectangle.Height
 
-            Dim sf As New StringFormat
-            sf.Alignment = StringAlignment.Center
-            ' The rectangle comes from CalculateValueAxisDimensions, which must have run first.
-            ' The label text is centred in it.
-            Me.ValueAxis.Label.m_StringFormat = sf
+            Using sf As New StringFormat
+                sf.Alignment = StringAlignment.Center
+                ' The rectangle comes from CalculateValueAxisDimensions, which must have run first.
+                ' The label text is centred in it.
+                Me.ValueAxis.Label.m_StringFormat = sf
 
-            ' Render the label
-            Me.ValueAxis.Label.Render()
+                ' Render the label
+                Me.ValueAxis.Label.Render()
+            End Using
         End Sub
 
 

@@ -461,11 +461,12 @@ Namespace Reporting.Charts
             End If
             Me.ValueAxis.Label.m_Rectangle.Width -= Me.ValueAxis.LabelBuffer
 
-            Dim str As StringFormat = New StringFormat()
-            str.Alignment = StringAlignment.Center
+            Using str As StringFormat = New StringFormat()
+                str.Alignment = StringAlignment.Center
 
-            Me.ValueAxis.Label.m_StringFormat = str
-            Me.ValueAxis.Label.Render()
+                Me.ValueAxis.Label.m_StringFormat = str
+                Me.ValueAxis.Label.Render()
+            End Using
         End Sub
 
         Friend Overrides Sub RenderSeriesLegends()
