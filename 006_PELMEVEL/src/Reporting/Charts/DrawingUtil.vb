@@ -645,7 +645,9 @@ Public Class DrawingUtil
             End If
             obGraphics.TextRenderingHint = TextRenderingHint.AntiAlias
             ' The start of the text is moved 3 units back along the rotated baseline.
-            obGraphics.DrawString(strText, font, New SolidBrush(color), New Point(-3, 0))
+            Using sb As New SolidBrush(color)
+                obGraphics.DrawString(strText, font, sb, New Point(-3, 0))
+            End Using
 
         Finally
             If (gContainer Is Nothing = False) Then
