@@ -201,9 +201,10 @@ Namespace Reporting.Charts
         Friend Overridable Sub CalculateBarWidth()
             Dim nDataPoints As Integer
             Dim obArray As ArrayList
-            ' At least one series is needed. Only the first series' count is read, so every series
+            ' With no series nothing is sized. Only the first series' count is read, so every series
             ' is taken to have that many points. An empty first series makes the Single division
             ' produce Infinity instead of throwing.
+            If Me.m_obSeriesList.Count = 0 Then Exit Sub
             obArray = CType(Me.m_obSeriesList(0), ArrayList)
             nDataPoints = obArray.Count
 

@@ -44,7 +44,7 @@ Namespace Reporting.Charts
 
             ' Only the first series is checked. If it is Nothing or empty, the chart throws before
             ' anything is drawn, and its count sizes the bar color array.
-            Dim obDataList As ArrayList = CType(m_obSeriesList(0), ArrayList)
+            Dim obDataList As ArrayList = If(m_obSeriesList.Count = 0, Nothing, CType(m_obSeriesList(0), ArrayList))
             If obDataList Is Nothing OrElse obDataList.Count = 0 Then
                 Throw New ArgumentException("There is no data for display")
             End If

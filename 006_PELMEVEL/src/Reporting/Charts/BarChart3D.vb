@@ -287,7 +287,7 @@ Public Class BarChart3D
         CalculateIslandLegendTextDirection()
         ' Only series 0 is checked. A Nothing or empty first series throws, and its item count
         ' alone is passed to SetBarColors.
-        Dim list As System.Collections.ArrayList = CType(m_obSeriesList(0), System.Collections.ArrayList)
+        Dim list As System.Collections.ArrayList = If(m_obSeriesList.Count = 0, Nothing, CType(m_obSeriesList(0), System.Collections.ArrayList))
         If (list Is Nothing) OrElse (list.Count = 0) Then
             Throw New System.ArgumentException("There is no data list present in the array.")
         End If
