@@ -157,7 +157,7 @@ Public Class BarChart3D
             darkSidePts(3).X = darkTopPts(3).X
             darkSidePts(3).Y = darkTopPts(3).Y
 
-            If Me.BarAttributes.UseGradientColors Then
+            If Me.BarAttributes.UseGradientColors AndAlso fWidth <> 0 Then
                 ' Math.Abs keeps the gradient rectangle's width positive when fWidth is negative.
                 b = DrawingUtil.GetLinearGradientBrush(New RectangleF(pts(0).X, pts(0).Y, Math.Abs(CType(pts(0).X - pts(1).X, Single)), fHeight), faceColor, Me.BarAttributes.GradientFactor, LinearGradientMode.Horizontal)
             Else
