@@ -97,11 +97,13 @@ Public Class ChartTests
         Assert.Equal(0.5F, chart.ValueAxis.AxisTicker.TickSpacing)
     End Sub
 
-    ''' <summary>A cylinder bar of length 0 (the value at the origin) with gradient colours is drawn.</summary>
-    <Fact>
-    Public Sub ZeroCylinderBarWithGradients()
+    ''' <summary>A 3D bar of length 0 (the value at the origin) with gradient colours is drawn.</summary>
+    <Theory>
+    <InlineData(BarColumnType.Rectangular)>
+    <InlineData(BarColumnType.Cylinderical)>
+    Public Sub ZeroBar3DWithGradients(ByVal type As BarColumnType)
         Dim chart As New BarChart3D("")
-        chart.BarAttributes.BarColumnType = BarColumnType.Cylinderical
+        chart.BarAttributes.BarColumnType = type
         chart.ChartColors.UseGradientColors = True
         Draw(chart, 0, 20, 30).Dispose()
     End Sub
