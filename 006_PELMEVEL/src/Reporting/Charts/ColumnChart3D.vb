@@ -383,14 +383,14 @@ Namespace Reporting.Charts
             Me.CalculateTickerTextDirection()
             Me.CalculateIslandLegendTextDirection()
 
-            ' Only the first series is checked for being empty, and its item count sets the number
+            ' Only the first series is checked for being empty. The longest series sets the number
             ' of colours.
             Dim obSeriesList As System.Collections.ArrayList = DirectCast(m_obSeriesList(0), System.Collections.ArrayList)
             If obSeriesList Is Nothing OrElse obSeriesList.Count = 0 Then
                 Throw New ArgumentException("There is no data list present in the array.")
             End If
             Dim iCount As Integer
-            iCount = obSeriesList.Count
+            iCount = Math.Max(obSeriesList.Count, DataPointCount)
             ' The height scale must be ready before DrawData, which reads m_fColumnHeightScale.
             Me.CalculateBarHeightScale()
 
