@@ -220,7 +220,7 @@ Namespace Reporting.Charts
                 RightPts(3).X = TopPts(3).X
                 RightPts(3).Y = TopPts(3).Y
 
-                If ColumnAttributes.UseGradientColors = True Then
+                If ColumnAttributes.UseGradientColors = True AndAlso sz.Height <> 0 Then
                     obFaceBrush = _
                         DrawingUtil.GetSigmaBellLinearGradientBrush(New RectangleF() With {.X = FrontPts(2).X, .Y = FrontPts(2).Y, .Width = Math.Abs(FrontPts(0).X - FrontPts(1).X), .Height = sz.Height}, faceColor, ColumnAttributes.GradientFactor, 0.0F)
                 Else
@@ -321,11 +321,10 @@ Namespace Reporting.Charts
             ' column reads them from ColumnAttributes.
             startColor = ColorUtil.GetDarkColor(faceColor, -Me.ChartColors.GradientFactor)
 
-            If Me.ChartColors.UseGradientColors Then
+            If Me.ChartColors.UseGradientColors AndAlso sz.Height <> 0 Then
                 ' Vertical gradient (angle 90) from startColor at the top to faceColor.
                 ' SetSigmaBellShape(0.7) puts the peak of faceColor at 70% of the column height. A
-                ' zero-sized rectangle, such as a zero-height column, is rejected by the
-                ' LinearGradientBrush constructor with an exception.
+                ' zero-height column, which LinearGradientBrush rejects, is filled solid.
                 Using brush1 As LinearGradientBrush = _
                     New LinearGradientBrush(New RectangleF(ptNewLocation, sz), startColor, faceColor, 90)
 
