@@ -1016,11 +1016,12 @@ Namespace Reporting.Charts
             rc.Width = fWidth
             rc.Y = pt.Y - szLabel.Height
 
-            Dim sf As New StringFormat
-            sf.Alignment = StringAlignment.Center
+            Using sf As New StringFormat
+                sf.Alignment = StringAlignment.Center
 
-            Using obBrush As New SolidBrush(Me.CategoryAxis.AxisTicker.TickerLabelColor)
-                g_obGraphics.DrawString(strText, Me.CategoryAxis.AxisTicker.TickerLabelFont, obBrush, rc, sf)
+                Using obBrush As New SolidBrush(Me.CategoryAxis.AxisTicker.TickerLabelColor)
+                    g_obGraphics.DrawString(strText, Me.CategoryAxis.AxisTicker.TickerLabelFont, obBrush, rc, sf)
+                End Using
             End Using
 
         End Sub
@@ -1065,11 +1066,12 @@ Namespace Reporting.Charts
                 ' pixels left of pt.X.
                 rc.X = pt.X + (fWidth - szText.Width) / 2
 
-                Dim sf As New StringFormat
-                sf.Alignment = StringAlignment.Center
+                Using sf As New StringFormat
+                    sf.Alignment = StringAlignment.Center
 
-                Using obBrush As New SolidBrush(Me.CategoryAxis.AxisTicker.TickerLabelColor)
-                    g_obGraphics.DrawString(strText, Me.CategoryAxis.AxisTicker.TickerLabelFont, obBrush, rc, sf)
+                    Using obBrush As New SolidBrush(Me.CategoryAxis.AxisTicker.TickerLabelColor)
+                        g_obGraphics.DrawString(strText, Me.CategoryAxis.AxisTicker.TickerLabelFont, obBrush, rc, sf)
+                    End Using
                 End Using
             End If
         End Sub
