@@ -248,9 +248,10 @@ Namespace Reporting.Charts
 
 		Friend Sub SetMarkerColors(ByVal nCount As Integer)
 
-			' When markers follow the line colors, this copies m_arrLineColors and appends it to
-			' the existing marker list. The list is not cleared first.
+			' When markers follow the line colors, this copies m_arrLineColors into a new marker
+			' list.
 			If Me.LineAttributes.MarkerColorsSameAsLine = True Then
+				Me.LineAttributes.m_arrMarkerColors = New ColorCollection()
 				For Each obLineColor As DalmerenColor In Me.LineAttributes.m_arrLineColors
 					Me.LineAttributes.m_arrMarkerColors.Add(obLineColor)
 				Next
@@ -271,6 +272,7 @@ Namespace Reporting.Charts
 					ColorUtil.GenerateColorValues(Me.ChartColors.ColorNames, Me.LineAttributes.m_arrMarkerColors)
 				Case ColorType.SingleColor
 					Dim i As Integer
+					Me.LineAttributes.m_arrMarkerColors = New ColorCollection()
 					For i = 0 To nCount - 1
 						Me.LineAttributes.m_arrMarkerColors.Add(New DalmerenColor(Me.LineAttributes.SingleColor))
 					Next
@@ -675,6 +677,7 @@ Namespace Reporting.Charts
 					ColorUtil.GenerateColorValues(Me.ChartColors.ColorNames, Me.LineAttributes.m_arrLineColors)
 				Case ColorType.SingleColor
 					Dim i As Integer
+					Me.LineAttributes.m_arrLineColors = New ColorCollection()
 					For i = 0 To nCount - 1
 						Me.LineAttributes.m_arrLineColors.Add(New DalmerenColor(Me.LineAttributes.SingleColor))
 					Next

@@ -347,6 +347,7 @@ Namespace Reporting.Charts
 			' Copies the line colours in order, so row i uses the same colour for its line and
 			' marker. This needs m_arrLineColors already filled by SetLineColors.
 			If LineAttributes.MarkerColorsSameAsLine Then
+				LineAttributes.m_arrMarkerColors = New ColorCollection()
 				Dim clr As DalmerenColor
 				For Each clr In LineAttributes.m_arrLineColors
 					LineAttributes.m_arrMarkerColors.Add(clr)
@@ -366,6 +367,7 @@ Namespace Reporting.Charts
 
 				Case ColorType.SingleColor
 					Dim i As Integer
+					LineAttributes.m_arrMarkerColors = New ColorCollection()
 					For i = 0 To nCount - 1
 						LineAttributes.m_arrMarkerColors.Add(New DalmerenColor(LineAttributes.SingleColor))
 					Next
@@ -392,6 +394,7 @@ Namespace Reporting.Charts
 
 				Case ColorType.SingleColor
 					Dim i As Integer
+					LineAttributes.m_arrLineColors = New ColorCollection()
 					For i = 0 To nCount - 1
 						LineAttributes.m_arrLineColors.Add(New DalmerenColor(LineAttributes.SingleColor))
 					Next
