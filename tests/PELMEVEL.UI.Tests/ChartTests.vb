@@ -43,6 +43,20 @@ Public Class ChartTests
         End Using
     End Sub
 
+    ''' <summary>Plain data that stopped the verb is drawn: a second series longer than the first (colours were made for
+    ''' the first only) and a zero in 3D columns (a gradient of height 0).</summary>
+    <Theory>
+    <InlineData("ColumnChart2D", "North,40,30|South,25,25,25")>
+    <InlineData("ColumnChart3D", "North,40,30|South,25,25,25")>
+    <InlineData("PieChart2D", "North,40,30|South,25,25,25")>
+    <InlineData("PieChart3D", "North,40,30|South,25,25,25")>
+    <InlineData("ColumnChart3D", "North,0,20,30")>
+    Public Sub ChartVerbDrawsUnevenAndZeroData(ByVal type As String, ByVal rows As String)
+        Using picture = Render(type, "Region,Q1,Q2,Q3" & vbLf & rows.Replace("|", vbLf) & vbLf)
+            Assert.Equal(New Size(640, 480), picture.Size)
+        End Using
+    End Sub
+
     ''' <summary>The value axis covers the largest value of every series, not only of the last one.</summary>
     <Theory>
     <InlineData(GetType(ColumnChart2D))>
@@ -148,6 +162,23 @@ Public Class ChartTests
         chart.ChartDataSource.Source = reader
         Assert.ThrowsAny(Of Exception)(Sub() chart.RenderChart(Imaging.ImageFormat.Png, CType(New MemoryStream(), Stream)))
         Assert.True(reader.IsClosed)
+    End Sub
+
+    ''' <summary>Values near 1E-7 get a value axis: its scaling no longer loops for ever at the smallest standard unit.</summary>
+    <Fact>
+    Public Sub ValueAxisScalesTinyValues()
+        Dim table As New DataTable("t")
+        table.Columns.Add("Name", GetType(String))
+        table.Columns.Add("A", GetType(Double))
+        table.Columns.Add("B", GetType(Double))
+        table.Rows.Add("tiny", 0.000000105, 0.00000011)
+        Dim chart As New ColumnChart2D("")
+        chart.ChartDataSource.UseEachRowAsSet = True
+        chart.ChartDataSource.UseFirstColumnAsIslandLegend = True
+        chart.ChartDataSource.Source = table
+        Using stream As New MemoryStream()
+            Assert.True(Threading.Tasks.Task.Run(Sub() chart.RenderChart(Imaging.ImageFormat.Png, CType(stream, Stream))).Wait(60000))
+        End Using
     End Sub
 
 End Class
