@@ -48,6 +48,8 @@ Public Class ChartTests
     <Theory>
     <InlineData("ColumnChart2D", "North,40,30|South,25,25,25")>
     <InlineData("ColumnChart3D", "North,40,30|South,25,25,25")>
+    <InlineData("BarChart2D", "North,40,30|South,25,25,25")>
+    <InlineData("BarChart3D", "North,40,30|South,25,25,25")>
     <InlineData("PieChart2D", "North,40,30|South,25,25,25")>
     <InlineData("PieChart3D", "North,40,30|South,25,25,25")>
     <InlineData("ColumnChart3D", "North,0,20,30")>

@@ -43,19 +43,19 @@ Namespace Reporting.Charts
             CalculateIslandLegendTextDirection()
 
             ' Only the first series is checked. If it is Nothing or empty, the chart throws before
-            ' anything is drawn, and its count sizes the bar color array.
+            ' anything is drawn. The longest series sizes the bar color array.
             Dim obDataList As ArrayList = If(m_obSeriesList.Count = 0, Nothing, CType(m_obSeriesList(0), ArrayList))
             If obDataList Is Nothing OrElse obDataList.Count = 0 Then
                 Throw New ArgumentException("There is no data for display")
             End If
 
-            Dim nDataCount As Integer = obDataList.Count
+            Dim nDataCount As Integer = Math.Max(obDataList.Count, DataPointCount)
 
             ' Calculate bar height scaling factor
             CalculateBarHeightScale()
 
             ' Generate an array of colors to populate bars
-            ' based on the size of the primary data collection
+            ' based on the size of the longest data collection
             SetBarColors(nDataCount)
 
             ' Kept after the calculation calls above, because DrawData reads the bar width and bar

@@ -285,13 +285,13 @@ Public Class BarChart3D
         CalculateBarWidth()
         CalculateTickerTextDirection()
         CalculateIslandLegendTextDirection()
-        ' Only series 0 is checked. A Nothing or empty first series throws, and its item count
-        ' alone is passed to SetBarColors.
+        ' Only series 0 is checked. A Nothing or empty first series throws. The longest series'
+        ' item count is passed to SetBarColors.
         Dim list As System.Collections.ArrayList = If(m_obSeriesList.Count = 0, Nothing, CType(m_obSeriesList(0), System.Collections.ArrayList))
         If (list Is Nothing) OrElse (list.Count = 0) Then
             Throw New System.ArgumentException("There is no data list present in the array.")
         End If
-        Dim nPlotsPerSeries As Integer = list.Count
+        Dim nPlotsPerSeries As Integer = Math.Max(list.Count, DataPointCount)
         CalculateBarHeightScale()
         SetBarColors(nPlotsPerSeries)
         DrawData()
