@@ -1603,12 +1603,7 @@ Namespace [Lib].Controls
                 End If
 
             Catch
-                m_iCurrentZoomValue = iSavedZoomValue
-                m_iZoomCount = iSavedZoomCount
-                m_PipeLine.ZoomFactor = m_iCurrentZoomValue
-                m_TempPipeLine.ZoomFactor = m_iCurrentZoomValue
-                m_AnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
-                Redraw()
+                RestoreZoom(iSavedZoomValue, iSavedZoomCount)
             End Try
 
 
@@ -1715,15 +1710,23 @@ Namespace [Lib].Controls
                 End If
 
             Catch
-                m_iCurrentZoomValue = iSavedZoomValue
-                m_iZoomCount = iSavedZoomCount
-                m_PipeLine.ZoomFactor = m_iCurrentZoomValue
-                m_TempPipeLine.ZoomFactor = m_iCurrentZoomValue
-                m_AnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
-                Redraw()
+                RestoreZoom(iSavedZoomValue, iSavedZoomCount)
             End Try
 
 
+        End Sub
+
+        ''' <summary>
+        ''' Puts the zoom, zoom count and pipelines back to the values from before a failed zoom, and
+        ''' rebuilds the view at that zoom.
+        ''' </summary>
+        Private Sub RestoreZoom(ByVal iSavedZoomValue As Integer, ByVal iSavedZoomCount As Integer)
+            m_iCurrentZoomValue = iSavedZoomValue
+            m_iZoomCount = iSavedZoomCount
+            m_PipeLine.ZoomFactor = m_iCurrentZoomValue
+            m_TempPipeLine.ZoomFactor = m_iCurrentZoomValue
+            m_AnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
+            Redraw()
         End Sub
 
         Public Sub ZoomIn(ByVal factor As Integer)

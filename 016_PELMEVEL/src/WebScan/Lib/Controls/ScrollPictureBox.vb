@@ -1400,12 +1400,7 @@ Namespace WebScan.Lib.Controls
                     Me.Invalidate()
                 End If
             Catch
-                m_iCurrentZoomValue = iSavedZoomValue
-                _iZoomCount = iSavedZoomCount
-                Me.metaPipeLine.ZoomFactor = m_iCurrentZoomValue
-                Me.metaTempPipeLine.ZoomFactor = m_iCurrentZoomValue
-                Me.metaAnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
-                Redraw()
+                RestoreZoom(iSavedZoomValue, iSavedZoomCount)
             End Try
         End Sub
 
@@ -1510,13 +1505,21 @@ Namespace WebScan.Lib.Controls
                     Me.Invalidate()
                 End If
             Catch
-                m_iCurrentZoomValue = iSavedZoomValue
-                _iZoomCount = iSavedZoomCount
-                Me.metaPipeLine.ZoomFactor = m_iCurrentZoomValue
-                Me.metaTempPipeLine.ZoomFactor = m_iCurrentZoomValue
-                Me.metaAnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
-                Redraw()
+                RestoreZoom(iSavedZoomValue, iSavedZoomCount)
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' Puts the zoom, zoom count and pipelines back to the values from before a failed zoom, and
+        ''' rebuilds the view at that zoom.
+        ''' </summary>
+        Private Sub RestoreZoom(ByVal iSavedZoomValue As Integer, ByVal iSavedZoomCount As Integer)
+            m_iCurrentZoomValue = iSavedZoomValue
+            _iZoomCount = iSavedZoomCount
+            Me.metaPipeLine.ZoomFactor = m_iCurrentZoomValue
+            Me.metaTempPipeLine.ZoomFactor = m_iCurrentZoomValue
+            Me.metaAnalysisPipeLine.ZoomFactor = m_iCurrentZoomValue
+            Redraw()
         End Sub
 
         'Zooms in on the image by the specified factor.
