@@ -257,14 +257,14 @@ Partial Class InvoiceFreeformTable
                             If oPriceColumn IsNot Nothing Then
                                 oPriceColumn.HasFieldNames = ""
                                 oPriceColumn.Name = MasterTokens.TWO_FIND_NAME_5
-                                K = GetColumnIndex(obTable, oPriceColumn)
+                                K = obTable.Columns.IndexOf(oPriceColumn)
                                 oColumn.HasFieldNames = ""
                             End If
                             oPriceColumn = obTable.Columns.Find(MasterTokens.TWO_FIND_5B)
                             If oPriceColumn IsNot Nothing Then
                                 oPriceColumn.HasFieldNames = ""
                                 oPriceColumn.Name = MasterTokens.TWO_FIND_NAME_5B
-                                K = GetColumnIndex(obTable, oPriceColumn)
+                                K = obTable.Columns.IndexOf(oPriceColumn)
                                 oColumn.HasFieldNames = ""
                             End If
                         ElseIf bPu AndAlso sColumnName = MasterTokens.TWO_PATTERN_6 Then
@@ -390,16 +390,6 @@ Partial Class InvoiceFreeformTable
         ' Return the result of columns count
         Return (obTable.Columns.Count > 0)
 
-    End Function
-
-    Private Function GetColumnIndex(ByVal obTable As InvoiceTable, ByVal oColumn As InvoiceTableColumn) As Integer
-        Dim n As Integer
-        For n = 0 To obTable.Columns.Count - 1
-            If obTable.Columns.Item(n) Is oColumn Then
-                Return n
-            End If
-        Next
-        Return -1
     End Function
 
 #End Region
