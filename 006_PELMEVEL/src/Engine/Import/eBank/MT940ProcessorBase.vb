@@ -51,21 +51,19 @@ Namespace Engine.Import.eBank
             If Not IO.File.Exists(inputFile) Then
                 Throw New IO.FileNotFoundException("Input file not found.", inputFile)
             End If
-            If IO.File.Exists(inputFile) Then
-                mInputFile = inputFile
-                mOutputFile = outputFile
-                ' Each instance gets its own GUID-named path without extension in the user's temp
-                ' folder.
-                mTemporaryFile = IO.Path.Combine(FileIO.SpecialDirectories.Temp, Guid.NewGuid.ToString)
+            mInputFile = inputFile
+            mOutputFile = outputFile
+            ' Each instance gets its own GUID-named path without extension in the user's temp
+            ' folder.
+            mTemporaryFile = IO.Path.Combine(FileIO.SpecialDirectories.Temp, Guid.NewGuid.ToString)
 
-                mGeneralPatterns = generalPatterns
-                mSpecificPatterns = specificPatterns
-                mPrivateAccounts = privateAccounts
+            mGeneralPatterns = generalPatterns
+            mSpecificPatterns = specificPatterns
+            mPrivateAccounts = privateAccounts
 
-                ' Only the reference is stored, so this is the caller's own collection; whatever
-                ' MatchAndEdit adds to it through the match processor is visible to the caller.
-                mLines86 = lines86
-            End If
+            ' Only the reference is stored, so this is the caller's own collection; whatever
+            ' MatchAndEdit adds to it through the match processor is visible to the caller.
+            mLines86 = lines86
         End Sub
 #End Region
         '============================================================================== Constructors'
