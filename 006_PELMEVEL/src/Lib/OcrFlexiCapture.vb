@@ -110,19 +110,8 @@ Public Class OcrFlexiCapture
     End Sub
 
     Public Function ProcessFirmFlexiLayouts(ByVal sImageFile As String, ByVal sTempPath As String) As String
-        Dim imgMgr As New PELMEVEL.Util.TiffManager(sImageFile)
-
-        Dim ImageFiles As ArrayList = Nothing
-        Try
-            ImageFiles = imgMgr.SplitTiffImage(sTempPath)
-        Finally
-            ' The source image is released as soon as it has been split into single pages in
-            ' sTempPath, or when splitting fails.
-            imgMgr.Dispose()
-        End Try
         ' A relative project path, always the SEA layout here.
-        Dim sProjectPath As String = "Layouts/SEA.fcproj"
-        Return ExportImagesToXML(sProjectPath, ImageFiles, sTempPath)
+        Return ProcessFlexiLayouts("Layouts/SEA.fcproj", sImageFile, sTempPath)
     End Function
 
     Public Sub UpdateResultTableInfo(ByVal sXMLFile As String, ByVal sTempPath As String, ByVal sSupplier As String, _
@@ -287,6 +276,8 @@ Public Class OcrFlexiCapture
         Try
             ImageFiles = imgMgr.SplitTiffImage(sTempPath)
         Finally
+            ' The source image is released as soon as it has been split into single pages in
+            ' sTempPath, or when splitting fails.
             imgMgr.Dispose()
         End Try
         Return ExportImagesToXML(sProjectPath, ImageFiles, sTempPath)
