@@ -31,11 +31,7 @@ Namespace Reporting.Charts
 			If obSingleSeries Is Nothing OrElse obSingleSeries.Count = 0 Then
 				Throw New ArgumentException("There is no data for display")
 			End If
-			Dim iTotalValues As Integer = obSingleSeries.Count
-			For iSeries As Integer = 1 To m_obDataSeriesNodes.Count - 1
-				Dim obSeries As ArrayList = m_obSeriesList(iSeries)
-				iTotalValues = Math.Max(iTotalValues, obSeries.Count)
-			Next
+			Dim iTotalValues As Integer = Math.Max(obSingleSeries.Count, DataPointCount)
 
 			CalculateBarHeightScale()
 			SetBarColors(iTotalValues)
