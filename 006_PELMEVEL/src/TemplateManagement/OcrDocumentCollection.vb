@@ -89,7 +89,8 @@ Namespace TemplateManagement
             Dim nodeQuery As String = "document"
             Dim listDocuments As XmlNodeList = m_obCollectionNode.SelectNodes(nodeQuery)
             If listDocuments Is Nothing Then Exit Sub
-            For Each nodeDocument As XmlNode In listDocuments
+            For i As Integer = 0 To listDocuments.Count - 1
+                Dim nodeDocument As XmlNode = listDocuments(i)
                 ' Each node is parsed into a temporary document only to compare names. Every node
                 ' with a matching name is removed, not just the first.
                 Dim doc As OcrDocument = New OcrDocument()
