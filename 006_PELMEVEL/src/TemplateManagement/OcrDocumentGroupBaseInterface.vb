@@ -223,7 +223,11 @@ Public Class OcrGroupDocumentPair
     End Operator
 
     Public Overrides Function GetHashCode() As Integer
-        Return MyBase.GetHashCode()
+        Dim cmp As StringComparer = StringComparer.CurrentCultureIgnoreCase
+        Dim h As Integer = 0
+        If Group IsNot Nothing Then h = cmp.GetHashCode(Group)
+        If Document IsNot Nothing Then h = (h << 5) Xor cmp.GetHashCode(Document)
+        Return h
     End Function
 
 #End Region
