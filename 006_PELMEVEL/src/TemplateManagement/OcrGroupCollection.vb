@@ -69,13 +69,17 @@ Public Class OcrGroupCollection
         End If
         ' Each node is fully loaded as an OcrGroup just to read its name. Every node whose name
         ' matches, ignoring case, is removed.
+        Dim obMatchingNodes As ArrayList = New ArrayList
         For Each obClientNode As XmlNode In obNodes
             Dim obChildClient As OcrGroup = New OcrGroup()
             obChildClient.Load(obClientNode)
             If (String.Compare(obChildClient.Name, obClient.Name, True) = 0) Then
-                m_obCollectionNode.RemoveChild(obClientNode)
+                obMatchingNodes.Add(obClientNode)
             End If
         Next obClientNode
+        For Each obMatchingNode As XmlNode In obMatchingNodes
+            m_obCollectionNode.RemoveChild(obMatchingNode)
+        Next obMatchingNode
         ' The list entry is removed with ArrayList.Remove, which matches by Equals on the object,
         ' while the XML above was matched by name.
         Remove(obClient)
