@@ -183,10 +183,16 @@ Public Class OcrGroupMgr
 
 #Region "Group Xml"
     Public Function FindGroupNode(ByVal sGroupName As String) As System.Xml.XmlNode
-        ' The name is placed inside single quotes in the XPath. A name containing an apostrophe
-        ' makes the expression invalid and SelectSingleNode throws. This match is case-sensitive,
-        ' while OcrGroupCollection.Find ignores case.
-        Dim obNode As System.Xml.XmlNode = m_obXmlDocument.DocumentElement.SelectSingleNode("group[name='" + sGroupName + "']")
+        ' Group nodes are compared by the text of their "name" child, ignoring case as
+        ' OcrGroupCollection.Find does.
+        Dim obNode As System.Xml.XmlNode = Nothing
+        For Each obCandidate As System.Xml.XmlNode In m_obXmlDocument.DocumentElement.SelectNodes("group")
+            Dim obName As System.Xml.XmlNode = obCandidate.SelectSingleNode("name")
+            If Not obName Is Nothing AndAlso System.String.Compare(obName.InnerText, sGroupName, True) = 0 Then
+                obNode = obCandidate
+                Exit For
+            End If
+        Next
         Return obNode
     End Function
 #End Region ' Group Xml
@@ -238,8 +244,13 @@ Public Class OcrGroupMgr
         Dim obGroupNode As System.Xml.XmlNode = FindGroupNode(sGroup)
         If Not obGroupNode Is Nothing Then
             ' Find the document
-            Dim sDocNodeXPath As String = "documents/document[name='" + sDocument + "']"
-            obDocNode = obGroupNode.SelectSingleNode(sDocNodeXPath)
+            For Each obCandidate As System.Xml.XmlNode In obGroupNode.SelectNodes("documents/document")
+                Dim obName As System.Xml.XmlNode = obCandidate.SelectSingleNode("name")
+                If Not obName Is Nothing AndAlso obName.InnerText = sDocument Then
+                    obDocNode = obCandidate
+                    Exit For
+                End If
+            Next
         End If
         Return obDocNode
     End Function
