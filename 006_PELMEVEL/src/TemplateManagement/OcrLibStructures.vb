@@ -93,7 +93,10 @@ Namespace TemplateManagement
         End Function
 
         Public Overrides Function GetHashCode() As Integer
-            Return MyBase.GetHashCode()
+            Dim iHash As Integer = 0
+            If Not Name Is Nothing Then iHash = StringComparer.CurrentCultureIgnoreCase.GetHashCode(Name)
+            If Not GroupName Is Nothing Then iHash = iHash Xor StringComparer.CurrentCultureIgnoreCase.GetHashCode(GroupName)
+            Return iHash
         End Function
 
         ''' <summary>
@@ -333,7 +336,8 @@ Namespace TemplateManagement
         End Function
 
         Public Overrides Function GetHashCode() As Integer
-            Return MyBase.GetHashCode()
+            If Name Is Nothing Then Return 0
+            Return StringComparer.CurrentCultureIgnoreCase.GetHashCode(Name)
         End Function
 
         Public Sub Load(ByVal obNode As System.Xml.XmlNode)
