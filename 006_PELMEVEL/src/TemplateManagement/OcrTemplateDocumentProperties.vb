@@ -300,6 +300,15 @@ Namespace TemplateManagement
 
             Me.SelectKeywords = xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "dockeyword", String.Empty)
             Me.NotSelectKeywords = xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "docnotkeyword", String.Empty)
+
+            Dim strCreated As String = xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "created", String.Empty)
+            If Not String.IsNullOrEmpty(strCreated) Then
+                Me.CreateDate = XmlConvert.ToDateTime(strCreated, XmlDateTimeSerializationMode.RoundtripKind)
+            End If
+            Dim strLastModified As String = xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "lastmodified", String.Empty)
+            If Not String.IsNullOrEmpty(strLastModified) Then
+                Me.LastModifiedDate = XmlConvert.ToDateTime(strLastModified, XmlDateTimeSerializationMode.RoundtripKind)
+            End If
         End Sub
 
 
@@ -400,9 +409,11 @@ Namespace TemplateManagement
             obRoot.AppendChild(obNode)
 
             obNode = obDoc.CreateElement("created")
+            If Me.CreateDate <> DateTime.MinValue Then obNode.InnerText = XmlConvert.ToString(Me.CreateDate, XmlDateTimeSerializationMode.RoundtripKind)
             obRoot.AppendChild(obNode)
 
             obNode = obDoc.CreateElement("lastmodified")
+            If Me.LastModifiedDate <> DateTime.MinValue Then obNode.InnerText = XmlConvert.ToString(Me.LastModifiedDate, XmlDateTimeSerializationMode.RoundtripKind)
             obRoot.AppendChild(obNode)
 
 
