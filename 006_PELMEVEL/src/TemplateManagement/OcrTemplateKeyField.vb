@@ -120,7 +120,7 @@ Namespace TemplateManagement
             ' obj = target
             Dim obTarget As OcrTemplateKeyField = CType(obj, OcrTemplateKeyField)
             ' compare name
-            Return String.Compare(obTarget.FieldName, Me.m_strName, True)
+            Return String.Compare(Me.m_strName, obTarget.FieldName, True)
         End Function
 
 
