@@ -157,7 +157,10 @@ Namespace TemplateManagement
         End Function
 
         Public Overrides Function GetHashCode() As Integer
-            Return MyBase.GetHashCode()
+            If Me.Name Is Nothing Then
+                Return 0
+            End If
+            Return System.StringComparer.CurrentCultureIgnoreCase.GetHashCode(Me.Name)
         End Function
 
         ''' <summary>
