@@ -378,7 +378,7 @@ Namespace TemplateManagement
         End Function
 
         Public Overrides Function GetHashCode() As Integer
-            Return MyBase.GetHashCode()
+            Return m_iX Xor (m_iY << 8) Xor (m_iWidth << 16) Xor (m_iHeight << 24) Xor (m_iPadding << 4) Xor (m_iPageNumber << 12)
         End Function
 #End Region
 
