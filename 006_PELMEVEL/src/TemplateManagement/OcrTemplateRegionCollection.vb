@@ -97,8 +97,10 @@ Namespace TemplateManagement
 
         Public Sub Remove(ByVal value As OcrTemplateRegion)
             ' Check if a region with this name exists
-            If Not Me.Find(value.TemplateRegionProperties.Name) Is Nothing Then
-                List.Remove(value)
+            Dim obFound As OcrTemplateRegion = Me.Find(value.TemplateRegionProperties.Name)
+            If Not obFound Is Nothing Then
+                If List.Contains(value) Then obFound = value
+                List.Remove(obFound)
             End If
         End Sub
 
