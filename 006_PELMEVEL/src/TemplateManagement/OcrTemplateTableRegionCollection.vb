@@ -86,8 +86,10 @@ Public Class OcrTemplateTableRegionCollection
     Public Sub Remove(ByVal value As OcrTemplateTableRegion)
         Dim obOrcTemplateTable As OcrTemplateTableRegion
         obOrcTemplateTable = Me.Find(value.TemplateRegionProperties.Name)
-        If Not obOrcTemplateTable Is Nothing Then
+        If List.Contains(value) Then
             List.Remove(value)
+        ElseIf Not obOrcTemplateTable Is Nothing Then
+            List.Remove(obOrcTemplateTable)
         End If
     End Sub
     Public Function Contains(ByVal value As OcrTemplateTableRegion) As Boolean
