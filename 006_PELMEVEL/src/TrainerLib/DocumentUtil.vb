@@ -852,7 +852,7 @@ Namespace TrainerLib
                         ' such word at 400 and character width 10 give width 270.
                         Dim tempXCoordnate As Rectangle = Rectangle.Empty
                         Dim count As Integer = 1
-                        While wordCount < ocrWordCollection.Count
+                        While wordCount + count < ocrWordCollection.Count
                             If ocrWordCollection(wordCount + count).RecognizedText.Length >= 3 Then
                                 tempXCoordnate = ocrWordCollection(wordCount + 1).RecognizedRectangle
                                 Exit While
@@ -1153,7 +1153,7 @@ Namespace TrainerLib
                                             While aboveLine <= 3
                                                 If Not field Is Nothing AndAlso Not field = "" Then Exit While
 
-                                                totalWords = procResults.DocumentPages(pageNumber).Lines(lineNum + 1).Words.Count
+                                                totalWords = procResults.DocumentPages(pageNumber).Lines(lineNum + aboveLine).Words.Count
                                                 Dim wrdCount As Integer = 0
                                                 While wrdCount < totalWords
                                                     Try
