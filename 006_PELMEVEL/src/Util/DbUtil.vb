@@ -27,11 +27,11 @@ Namespace Util
             'Delete Files
             For Each strFilePath As String In entries
                 Try
-                    ' Matches the base name anywhere in the full path, case-sensitively, so one
+                    ' Matches the base name anywhere in the file name, case-sensitively, so one
                     ' image removes every file carrying its name. If sImageFile has no base name,
-                    ' IndexOf returns 0 for every path and the whole folder is emptied. A file
+                    ' nothing is deleted. A file
                     ' that cannot be deleted is skipped and the loop goes on.
-                    If strFilePath.IndexOf(Path.GetFileNameWithoutExtension(sImageFile)) <> -1 Then
+                    If Path.GetFileNameWithoutExtension(sImageFile) <> "" AndAlso Path.GetFileName(strFilePath).IndexOf(Path.GetFileNameWithoutExtension(sImageFile)) <> -1 Then
                         File.Delete(strFilePath)
                     End If
                 Catch
