@@ -17,7 +17,7 @@ Namespace Util
 			' A missing file and any error both return String.Empty, as does an empty file.
 			Try
 				If File.Exists(filePath) Then
-					Dim fs As FileStream = New FileStream(filePath, FileMode.Open, FileAccess.Read)
+					Using fs As FileStream = New FileStream(filePath, FileMode.Open, FileAccess.Read)
 					' Files larger than Int32.MaxValue bytes make CInt throw, and the catch turns
 					' that into String.Empty.
 					Dim filebuf(CInt(fs.Length) - 1) As Byte
@@ -26,6 +26,7 @@ Namespace Util
 					' InsertLineBreaks puts a line break after every 76 output characters.
 					Dim inFileString As String = Convert.ToBase64String(filebuf, Base64FormattingOptions.InsertLineBreaks)
 					Return inFileString
+					End Using
 				End If
 			Catch
 			End Try
@@ -50,11 +51,12 @@ Namespace Util
 					Dim binaryData As Byte() = Convert.FromBase64String(base64String)
 
 					'Extract the original binary data
-					Dim fileForWriting As New FileStream(outputPath, FileMode.CreateNew, FileAccess.Write, FileShare.None)
+					Using fileForWriting As New FileStream(outputPath, FileMode.CreateNew, FileAccess.Write, FileShare.None)
 
 					'... and save them as a file
 					fileForWriting.Write(binaryData, 0, binaryData.Length)
 					fileForWriting.Close()
+					End Using
 				End If
 			Catch
 				Return False
