@@ -94,6 +94,8 @@ Namespace Wages
 			' end also hides lines on the next page until a "-----" line.
 			For iPageNbr As Integer = 0 To documentPages.Count - 1
 				recognizedPage = documentPages(iPageNbr)
+				' A blank page has no lines to read, and the column search below needs one.
+				If recognizedPage.Lines.Count = 0 Then Continue For
 
                 Dim xpos_column1 As Integer = documentUtil.GetXCoordinateOfFirstColumn(documentPages, wagesKeyword.StartRowIdentifier, iPageNbr, Nothing)
 
@@ -101,7 +103,9 @@ Namespace Wages
 				Dim xCoordinate As Integer() = documentUtil.GetXCoordinateForEachColumn(xpos_column1, rightMostXCoordinate, wagesKeyword.ColumnProportionalSize)
                 ' The pattern can match nothing, which gives "" when the first word of the page
                 ' does not start with a digit.
-                m_sClientNumber = Regex.Match(DirectCast(recognizedPage.Lines(0).Words(0), OcrResults.OcrEngineRecognizedObject).RecognizedText, "[0-9]*", RegexOptions.Singleline).Value
+                If recognizedPage.Lines(0).Words.Count > 0 Then
+                    m_sClientNumber = Regex.Match(DirectCast(recognizedPage.Lines(0).Words(0), OcrResults.OcrEngineRecognizedObject).RecognizedText, "[0-9]*", RegexOptions.Singleline).Value
+                End If
 
                 For iLineNbr As Integer = 0 To recognizedPage.Lines.Count - 1
                     recognisedLine = DirectCast(recognizedPage.Lines(iLineNbr), OcrResults.OcrEngineRecognizedObject).RecognizedText
@@ -169,6 +173,8 @@ Namespace Wages
                     End If
                 Next
             Next
+			sPeriod = m_sPeriod
+			sClientNbr = m_sClientNumber
 			Return wageFieldsCol
 
         End Function
