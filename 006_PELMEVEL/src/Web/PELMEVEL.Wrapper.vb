@@ -161,9 +161,9 @@ Namespace Web
         ' Any failure, including a missing file, is rethrown as PELMEVELConfigException. During a
         ' reload, fields already reset stay reset.
         Throw New PELMEVELConfigException(Msg.PELMEVELConfigException_LoadFailure, ex)
+      Finally
+        If textReader IsNot Nothing Then textReader.Close()
       End Try
-
-      textReader.Close()
 
     End Sub
 
