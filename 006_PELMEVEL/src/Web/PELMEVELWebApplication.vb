@@ -18,6 +18,8 @@ Namespace Web
         ' customised stylesheets 
         Public ReadOnly CustomStyleSheets As New System.Collections.Specialized.StringCollection()
         Private _configuration As PELMEVELConfiguration
+        Private _configurationPath As String
+        Private Const ConfigurationPathKey As String = "PELMEVELWeb.ConfigurationPath"
         Private _htmlRendererFactory As IHtmlRendererFactory = New Html4RendererFactory()
         Private _templateRendererFactory As ITemplateRendererFactory = New BasicTemplateRendererFactory()
         Private _securityManager As SecurityManager = New BasicSecurityManager()
@@ -35,6 +37,7 @@ Namespace Web
             AddHandler PreRequestHandlerExecute, AddressOf NewSessionHandler
 
             _configuration = New PELMEVELConfiguration(Server.MapPath("~/PELMEVELWeb.config"))
+            _configurationPath = Server.MapPath("~/PELMEVELWeb.config")
         End Sub
         ''' <summary>
         ''' This clears the shared _instance for every pooled object, not only this one.
@@ -47,13 +50,13 @@ Namespace Web
         Public Sub ResetMenu(ByVal sLanguage As String)
             Select Case sLanguage
                 Case "nl"
-                    _configuration = New PELMEVELConfiguration(Server.MapPath("~/PELMEVELWeb-nl.config"))
+                    _configuration = LoadConfiguration(Server.MapPath("~/PELMEVELWeb-nl.config"))
                 Case "fr"
-                    _configuration = New PELMEVELConfiguration(Server.MapPath("~/PELMEVELWeb-fr.config"))
+                    _configuration = LoadConfiguration(Server.MapPath("~/PELMEVELWeb-fr.config"))
                 Case "de"
-                    _configuration = New PELMEVELConfiguration(Server.MapPath("~/PELMEVELWeb-de.config"))
+                    _configuration = LoadConfiguration(Server.MapPath("~/PELMEVELWeb-de.config"))
                 Case Else
-                    _configuration = New PELMEVELConfiguration(Server.MapPath("~/PELMEVELWeb.config"))
+                    _configuration = LoadConfiguration(Server.MapPath("~/PELMEVELWeb.config"))
             End Select
 
             Dim webSession As New PELMEVELWebSession(Me._securityManager.CreateSession(Me.User.Identity.Name), "")
@@ -81,17 +84,25 @@ Namespace Web
 
             Select Case sLanguage
                 Case "nl"
-                    _configuration = New PELMEVELConfiguration(Server.MapPath("~/PELMEVELWeb-nl" & sFirm & ".config"))
+                    _configuration = LoadConfiguration(Server.MapPath("~/PELMEVELWeb-nl" & sFirm & ".config"))
                 Case "fr"
-                    _configuration = New PELMEVELConfiguration(Server.MapPath("~/PELMEVELWeb-fr" & sFirm & ".config"))
+                    _configuration = LoadConfiguration(Server.MapPath("~/PELMEVELWeb-fr" & sFirm & ".config"))
                 Case "de"
-                    _configuration = New PELMEVELConfiguration(Server.MapPath("~/PELMEVELWeb-de" & sFirm & ".config"))
+                    _configuration = LoadConfiguration(Server.MapPath("~/PELMEVELWeb-de" & sFirm & ".config"))
                 Case Else
-                    _configuration = New PELMEVELConfiguration(Server.MapPath("~/PELMEVELWeb" & sFirm & ".config"))
+                    _configuration = LoadConfiguration(Server.MapPath("~/PELMEVELWeb" & sFirm & ".config"))
             End Select
 
             Dim webSession As New PELMEVELWebSession(Me._securityManager.CreateSession(sLoginID), sSessionID)
         End Sub
+
+        Private Function LoadConfiguration(ByVal sPath As String) As PELMEVELConfiguration
+            _configurationPath = sPath
+            If Not (Context.Session Is Nothing) Then
+                Context.Session(ConfigurationPathKey) = sPath
+            End If
+            Return New PELMEVELConfiguration(sPath)
+        End Function
 
 
         Public ReadOnly Property Security() As SecuritySession
@@ -170,6 +181,18 @@ Namespace Web
         End Property
 
         Private Sub NewSessionHandler(ByVal sender As Object, ByVal e As EventArgs)
+            Dim sConfigurationPath As String = Nothing
+            If Not (Context.Session Is Nothing) Then
+                sConfigurationPath = TryCast(Context.Session(ConfigurationPathKey), String)
+            End If
+            If sConfigurationPath Is Nothing Then
+                sConfigurationPath = Server.MapPath("~/PELMEVELWeb.config")
+            End If
+            If sConfigurationPath <> _configurationPath Then
+                _configuration = New PELMEVELConfiguration(sConfigurationPath)
+                _configurationPath = sConfigurationPath
+            End If
+
             ' Runs outside the Try, so a configuration failure is not swallowed and stops the
             ' request.
             _configuration.VerifyConfiguration()
