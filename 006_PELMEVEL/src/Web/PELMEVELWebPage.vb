@@ -149,11 +149,13 @@ Namespace Web
             End Try
 
             Response.Write("<h2>" & Server.HtmlEncode(ex.Message) & "</h2>")
-            Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>Type:</font></td><td valign=top>" & Server.HtmlEncode(ex.GetType.ToString) & "</td></tr>")
-            Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>Source:</font></td><td valign=top>" & Server.HtmlEncode(ex.Source) & "</td></tr>")
-            If ex.TargetSite IsNot Nothing Then Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>TargetSite:</font></td><td valign=top>" & Server.HtmlEncode(ex.TargetSite.ToString) & "</td></tr>")
-            If ex.HelpLink IsNot Nothing Then Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>HelpLink:</font></td><td valign=top>" & Server.HtmlEncode(ex.HelpLink.ToString) & "</td></tr>")
-            If ex.StackTrace IsNot Nothing Then Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>StackTrace:</font></td><td valign=top>" & Server.HtmlEncode(ex.StackTrace).Replace(vbCrLf, "<br>") & "</td></tr>")
+            If Not Context.IsCustomErrorEnabled Then
+                Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>Type:</font></td><td valign=top>" & Server.HtmlEncode(ex.GetType.ToString) & "</td></tr>")
+                Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>Source:</font></td><td valign=top>" & Server.HtmlEncode(ex.Source) & "</td></tr>")
+                If ex.TargetSite IsNot Nothing Then Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>TargetSite:</font></td><td valign=top>" & Server.HtmlEncode(ex.TargetSite.ToString) & "</td></tr>")
+                If ex.HelpLink IsNot Nothing Then Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>HelpLink:</font></td><td valign=top>" & Server.HtmlEncode(ex.HelpLink.ToString) & "</td></tr>")
+                If ex.StackTrace IsNot Nothing Then Response.Write("<tr><td valign=top bgcolor=#883333><font color=white>StackTrace:</font></td><td valign=top>" & Server.HtmlEncode(ex.StackTrace).Replace(vbCrLf, "<br>") & "</td></tr>")
+            End If
             If PELMEVELWebSession.Current IsNot Nothing AndAlso Not bFailed Then TemplateRenderer.EndPage()
             Server.ClearError()
             MyBase.OnError(e)
