@@ -66,8 +66,8 @@ Namespace Web.Rendering.Specialized
     End Sub
 
     Public Overloads Overrides Sub EndPage(ByVal sFirm As String, ByVal bShowFooter As Boolean)
-      ' The three divs opened in BeginPage are closed only when bShowFooter is True.
-      If bShowFooter Then Writer.WriteLine("</div></div></div>")
+      ' The three divs opened in BeginPage are always closed here.
+      Writer.WriteLine("</div></div></div>")
       Writer.Write(HtmlRenderer.CloseBodySection())
       Writer.Write(HtmlRenderer.CloseHtmlSection())
     End Sub
