@@ -82,7 +82,7 @@ Namespace Web.Rendering
 
         Public Function Render(ByVal table As DataTable, ByVal firstRow As Integer, ByVal maxCount As Integer) As String
             Dim sb As New StringBuilder
-            sb.AppendFormat(page.HtmlRenderer.WriteRemark(String.Format("Showing {0} elements of {2} starting at row {1}", maxCount, firstRow + 1, table.Rows.Count)))
+            sb.AppendFormat(page.HtmlRenderer.WriteRemark(String.Format("Showing {0} elements of {2} starting at row {1}", Math.Min(maxCount, Math.Max(0, table.Rows.Count - firstRow)), firstRow + 1, table.Rows.Count)))
             WriteTableHeader(sb)
 
             While maxCount > 0 AndAlso firstRow < table.Rows.Count
@@ -165,10 +165,10 @@ Namespace Web.Rendering
                     text = column.FieldMask
                 ElseIf column.FieldMask = "" Then
                     ' no mask - use only property
-                    text = getValue.Invoke(row, column.FieldName).ToString
+                    text = System.Web.HttpUtility.HtmlEncode(getValue.Invoke(row, column.FieldName).ToString)
                 Else
                     ' mask and property
-                    text = String.Format(column.FieldMask, getValue.Invoke(row, column.FieldName).ToString)
+                    text = String.Format(column.FieldMask, System.Web.HttpUtility.HtmlEncode(getValue.Invoke(row, column.FieldName).ToString))
                 End If
 
                 If column.UrlFieldName <> "" OrElse column.UrlTransform IsNot Nothing Then
@@ -177,10 +177,10 @@ Namespace Web.Rendering
                         url = column.UrlTransform.Invoke(row, getValue)
                     ElseIf column.UrlFieldMask = "" Then
                         ' no mask - use only property
-                        url = getValue.Invoke(row, column.UrlFieldName).ToString
+                        url = System.Web.HttpUtility.HtmlAttributeEncode(getValue.Invoke(row, column.UrlFieldName).ToString)
                     Else
                         ' mask and property
-                        url = String.Format(column.UrlFieldMask, getValue.Invoke(row, column.UrlFieldName).ToString)
+                        url = String.Format(column.UrlFieldMask, System.Web.HttpUtility.HtmlAttributeEncode(getValue.Invoke(row, column.UrlFieldName).ToString))
                     End If
                 End If
 
