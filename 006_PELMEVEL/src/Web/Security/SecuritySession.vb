@@ -25,6 +25,7 @@ Public MustInherit Class SecuritySession
     ''' </summary>
     Public Sub New(ByVal manager As SecurityManager, ByVal userName As String)
         Me.Manager = manager
+        Me.IsSimulateClientCert = Me.Manager.SimulateClientCert
         If Me.Manager.UseNTLM Then
             Dim userTokens As String() = userName.Split("\".ToCharArray())
             Me.Manager = manager
@@ -51,6 +52,7 @@ Public MustInherit Class SecuritySession
     End Sub
     Public Sub New(ByVal manager As SecurityManager)
         Me.Manager = manager
+        Me.IsSimulateClientCert = Me.Manager.SimulateClientCert
         If Not (SecuritySession.OnSessionCreate Is Nothing) Then
             SecuritySession.OnSessionCreate(Me)
         End If
