@@ -63,7 +63,7 @@ Namespace Web.UI.WebControls
         ' the message below.
         Me.EnsureChildControls()
         If Not _labelMessage Is Nothing Then
-          _labelMessage.Text = Value.Message
+          _labelMessage.Text = If(Value Is Nothing, String.Empty, Value.Message)
         End If
       End Set
     End Property
