@@ -178,7 +178,7 @@ Namespace Web.UI.WebControls
                     ' image is chosen from the SortASC attribute.
                     If _grid.Attributes("SortExpression") = f.ColumnName Then
                         Dim sPath As String = "../../Images/ImagineGrid/icon_orderasc.gif"
-                        If _grid.Attributes("SortASC") = "no" Then
+                        If _grid.Attributes("SortASC") = "No" Then
                             sPath = "../../Images/ImagineGrid/icon_orderdesc.gif"
                         End If
                         CType(dci, BoundColumn).HeaderText &= "&nbsp;<image src='" & sPath & "' align=absMiddle border=0 width='10' height='9'/>"
@@ -224,7 +224,7 @@ Namespace Web.UI.WebControls
 
                 _dtList.DefaultView.Sort = _grid.Attributes("SortExpression")
                 'Add the sort direction 
-                If _grid.Attributes("SortASC") = "no" Then 'Set the sort order
+                If _grid.Attributes("SortASC") = "No" Then 'Set the sort order
                     _dtList.DefaultView.Sort &= " DESC"
                 End If
 
@@ -578,6 +578,7 @@ Namespace Web.UI.WebControls
                         OnFormDelete() ' Push event
                     End If
                 Catch
+                    Throw
                 End Try
             End If
 
@@ -591,10 +592,10 @@ Namespace Web.UI.WebControls
                     OnBeforeStart() ' Push event
 
                     If SkipStart = False Then
-                        BO.Delete()
                         OnFormStart() ' Push event
                     End If
                 Catch
+                    Throw
                 End Try
             End If
 
@@ -679,11 +680,11 @@ Namespace Web.UI.WebControls
                 End If
 
 
-                ' Only in data rows, text over 50 characters is cut to its first 50 plus "..." and
+                ' Only in data rows, text over 50 characters that is not HTML markup is cut to its first 50 plus "..." and
                 ' the full decoded text goes into the tooltip. An 80-character value shows 53
                 ' characters.
                 If (e.Item.ItemType = ListItemType.Item) OrElse (e.Item.ItemType = ListItemType.AlternatingItem) Then
-                    If _showTooltip AndAlso tc.Text.Length > 50 Then
+                    If _showTooltip AndAlso tc.Text.Length > 50 AndAlso Not tc.Text.StartsWith("<", StringComparison.Ordinal) Then
                         tc.ToolTip = HttpUtility.HtmlDecode(tc.Text)
                         tc.Text = tc.Text.Substring(0, 50) & "..."
                     End If
@@ -825,10 +826,10 @@ Namespace Web.UI.WebControls
 
     Public Property PKeyString() As String
         Get
-            Return ViewState("PKeyString")
+            Return ViewState("PkString")
         End Get
         Set(ByVal Value As String)
-            ViewState("PKeyString") = Value
+            ViewState("PkString") = Value
         End Set
     End Property
 
