@@ -55,6 +55,7 @@ Public Class BulletList
         End Get
         Set(ByVal newBulletCharacter As Char)
             _bulletCharacter = newBulletCharacter
+            Invalidate()
         End Set
     End Property
 
