@@ -23,6 +23,8 @@ namespace Windows.Forms
 
 		Private _enterText As String
 
+		Private _ownFont As Font
+
 		Private _value As BLL.IOptionalValue = New BLL.OptionalInt(DBNull.Value)
 
         Public Sub New()
@@ -61,10 +63,10 @@ namespace Windows.Forms
                         If fire Then OnValueChanged()
                     ElseIf boc.Count < 1 Then
                         _selectedBO = Nothing
-                        ' ValueChanged fires before SetUnderline clears _value, so handlers still
-                        ' read the previous Value.
-                        OnValueChanged()
+                        ' SetUnderline clears _value before ValueChanged fires, so handlers read
+                        ' the cleared Value.
                         SetUnderline(False)
+                        OnValueChanged()
                     Else
                         Dim frm As ILookupForm = New LookupForm
                         Dim bo As BLL.BOBase = frm.ShowForm(DataSource, EditForm, textBox1.Text)
@@ -91,7 +93,7 @@ namespace Windows.Forms
 
 		Private Sub textBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
 			' Any keystroke drops the underline until the text resolves again.
-			textBox1.Font = New System.Drawing.Font(textBox1.Font.FontFamily, textBox1.Font.Size, FontStyle.Regular)
+			SetFontStyle(FontStyle.Regular)
 		End Sub 'textBox1_KeyPress
 
 #End Region
@@ -153,8 +155,10 @@ namespace Windows.Forms
             Set(ByVal Value As BLL.IOptionalValue)
                 'Watch out!! not a nice if
                 If Value.IsDBNull Then
-                    ' A null value clears the text but keeps _selectedBO.
+                    ' A null value clears the text, the selection and the underline.
                     textBox1.Text = String.Empty
+                    _selectedBO = Nothing
+                    SetFontStyle(FontStyle.Regular)
                 Else
                     Try
                         _selectedBO = _dataSource.FindId(Value)
@@ -183,15 +187,23 @@ namespace Windows.Forms
 		''' </summary>
 		Private Sub SetUnderline(ByVal value As Boolean)
 			If value Then
-				textBox1.Font = New System.Drawing.Font(textBox1.Font.FontFamily, textBox1.Font.Size, FontStyle.Underline)
+				SetFontStyle(FontStyle.Underline)
 			Else
-				textBox1.Font = New System.Drawing.Font(textBox1.Font.FontFamily, textBox1.Font.Size, FontStyle.Regular)
+				SetFontStyle(FontStyle.Regular)
 				_value = New BLL.OptionalInt(DBNull.Value)
 				textBox1.Text = ""
 			End If
 			' A Cancel set by a handler of this event is ignored.
 			OnValidating(New CancelEventArgs)
 		End Sub 'SetUnderline
+
+		Private Sub SetFontStyle(ByVal style As FontStyle)
+			Dim old As Font = textBox1.Font
+			If old.Style = style Then Exit Sub
+			textBox1.Font = New System.Drawing.Font(old.FontFamily, old.Size, style)
+			If old Is _ownFont Then old.Dispose()
+			_ownFont = textBox1.Font
+		End Sub 'SetFontStyle
 
 		#Region " Button Events "
 
