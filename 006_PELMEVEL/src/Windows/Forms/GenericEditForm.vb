@@ -30,7 +30,7 @@ Namespace Windows.Forms
 					Me.buttonCancel.Text = "Annuler"
 					strAdd = "Ajouter"
 					strUpdate = "Modifier"
-				Case "de", "de-AT", "de-LI", "de-LU", "de-CH"
+				Case "de", "de-AT", "de-DE", "de-LI", "de-LU", "de-CH"
 					Me.buttonOK.Text = "OK"
 					Me.buttonCancel.Text = "Abbrechen"
 					strAdd = "Hinzufügen"
