@@ -91,6 +91,7 @@ Namespace Windows.Forms
             Try
                 ' The master is saved first so that its Id is available to the children.
                 BoundObject.Save()
+                If _col IsNot Nothing Then
                 'save child objects
                 For Each bo As BOBase In _col
                     ' This overwrites the foreign key of every child, not only the new ones.
@@ -103,6 +104,7 @@ Namespace Windows.Forms
                     ' children have been saved.
                     bo.Delete()
                 Next
+                End If
 
                 Saved = True
                 ' buttonOK has no DialogResult, so Close is what ends ShowDialog.
