@@ -94,9 +94,10 @@ Namespace Windows.Forms
                     MyBase.SelectedValue = Value
                 Else
                     For Each item As ListDisplayItem In Me.Items
-                        ' An item matches when the hash codes of the two values are equal, and the
+                        ' An item matches when Value equals the item's value (an optional value such
+                        ' as the BO's OptionalInt converts the row value to compare it), and the
                         ' first match wins. If nothing matches, the current selection is kept.
-                        If item.Value.GetHashCode = Value.GetHashCode Then
+                        If Object.Equals(Value, item.Value) Then
                             Me.SelectedItem = item
                             Return
                         End If
