@@ -234,10 +234,12 @@ Public Class ConcatenatorTransformer
                                     If Not IsNumeric(ref, 100) Then
                                         fieldvalue = text.TrimEnd(" "c)
                                     Else
-                                        If ref.Substring(0, 3) = "000" Then
+                                        If ref.Replace(".", "").TrimStart("0"c) = "" Then
+                                            fieldvalue = text.TrimEnd(" "c)
+                                        ElseIf ref.Substring(0, 3) = "000" Then
                                             Dim bank = ref.Replace(".", "")
                                             ref = ""
-                                            For i As Integer = 0 To 10
+                                            For i As Integer = 0 To bank.Length - 1
                                                 If (bank.Substring(i, 1) <> "0") Then
                                                     ref = ref & bank.Substring(i)
                                                     Exit For
