@@ -104,7 +104,7 @@ Namespace Wrapper.eBank.Shared.Copiers
             newValue = ParseNewValue(sourceValue)
 
             If Not newValue Is Nothing Then
-              If RemoveFoundPart Then
+              If RemoveFoundPart AndAlso newValue <> "" Then
                 ' Replace swaps every occurrence of the found text in the source for a space, not
                 ' only the part that was read.
                 NameValuePair.NameValuePairsFound.Item(0).Value = NameValuePair.NameValuePairsFound.Item(0).Value.Replace(newValue, " ")
@@ -136,7 +136,7 @@ Namespace Wrapper.eBank.Shared.Copiers
 
     ''' <summary>
     ''' Returns Nothing for empty input, for a missing EndChar, or for EndChar at index 0, and
-    ''' nothing is then written. With "AB/CD" and "/", Left gives Substring(0, 1) = "A", and Right
+    ''' nothing is then written. With "AB/CD" and "/", Left gives Substring(0, 2) = "AB", and Right
     ''' gives the text after the last "/", "CD".
     ''' </summary>
     Private Function ParseNewValue(ByVal value As String) As String
@@ -148,7 +148,7 @@ Namespace Wrapper.eBank.Shared.Copiers
           Case Orientation.Left
             endCharIndex = value.IndexOf(EndChar)
             If endCharIndex > 0 Then
-              newValue = value.Substring(0, endCharIndex - 1)
+              newValue = value.Substring(0, endCharIndex)
               Return newValue
             Else
               Return Nothing
