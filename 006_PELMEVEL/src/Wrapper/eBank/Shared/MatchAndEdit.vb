@@ -213,6 +213,24 @@ Public Class MatchAndEditProcessor
     End Function
 
     ''' <summary>
+    ''' Returns the position in sText just after the account, matched with dots ignored and
+    ''' without regard to case, or -1 when the account does not occur.
+    ''' </summary>
+    Private Function IndexAfterAccount(ByVal sText As String, ByVal sAccount As String) As Integer
+        Dim index As Integer = sText.Replace(".", "").IndexOf(sAccount, StringComparison.OrdinalIgnoreCase)
+        If index = -1 OrElse sAccount.Length = 0 Then Return -1
+        Dim target As Integer = index + sAccount.Length
+        Dim count As Integer = 0
+        For i As Integer = 0 To sText.Length - 1
+            If sText(i) <> "."c Then
+                count += 1
+                If count = target Then Return i + 1
+            End If
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
     ''' Steps run in order: own account, known firm, specific patterns, general patterns, then
     ''' standard ledger. The first step that sets found stops the later ones. The remark NVP's Value
     ''' is rewritten and copied to LineInfoAfter.
@@ -371,11 +389,11 @@ Public Class MatchAndEditProcessor
                             If line86.ThirdPartyAccount <> "" Then
                                 ' Dots are removed before searching, so "12.34.56" in the text
                                 ' matches ThirdPartyAccount "123456".
-                                Dim lowestIndex As Integer = patternNVP.Value.Replace(".", "").IndexOf(line86.ThirdPartyAccount)
+                                Dim lowestIndex As Integer = IndexAfterAccount(patternNVP.Value, line86.ThirdPartyAccount)
                                 If lowestIndex <> -1 Then
                                     ' The insert after the account comes first, while lowestIndex
                                     ' still refers to the unmodified text.
-                                    patternNVP.Value = patternNVP.Value.Insert(lowestIndex + line86.ThirdPartyAccount.Length, " " & pattern.AddLeft.ToUpper & " ")
+                                    patternNVP.Value = patternNVP.Value.Insert(lowestIndex, " " & pattern.AddLeft.ToUpper & " ")
                                     patternNVP.Value = patternNVP.Value.Insert(4, additionalLeft & " ")
                                 End If
                             Else
@@ -643,9 +661,9 @@ Public Class MatchAndEditProcessor
                     If addFirmAddLeft Then
                         If pattern.AddLeft <> "" Then
                             If line86.ThirdPartyAccount <> "" Then
-                                Dim lowestIndex As Integer = patternNVP.Value.Replace(".", "").IndexOf(line86.ThirdPartyAccount)
+                                Dim lowestIndex As Integer = IndexAfterAccount(patternNVP.Value, line86.ThirdPartyAccount)
                                 If lowestIndex <> -1 Then
-                                    patternNVP.Value = patternNVP.Value.Insert(lowestIndex + line86.ThirdPartyAccount.Length, " " & pattern.AddLeft.ToUpper & " ")
+                                    patternNVP.Value = patternNVP.Value.Insert(lowestIndex, " " & pattern.AddLeft.ToUpper & " ")
                                     patternNVP.Value = patternNVP.Value.Insert(4, additionalLeft & " ")
                                 End If
                             Else
