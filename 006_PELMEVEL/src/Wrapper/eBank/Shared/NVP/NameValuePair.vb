@@ -131,6 +131,7 @@ Public Class NameValuePair
                 End If
             Next
         End If
+        Return mAllNVPsFound
     End Function
 
     ''' <summary>
