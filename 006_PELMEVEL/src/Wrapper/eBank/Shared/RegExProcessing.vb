@@ -93,14 +93,15 @@ Public Class FieldManager
             Return mRegEx
         End Get
         Set(ByVal Value As String)
-            ' An empty value throws ArgumentException. An invalid pattern does not throw; if no
-            ' Regex was ever built, the manager stays non-viable and Match does nothing.
+            ' An empty value throws ArgumentException. An invalid pattern does not throw; the
+            ' manager becomes non-viable and Match does nothing.
             If Not Value = "" Then
                 mRegEx = Value
                 Try
                     mProcessor = New System.Text.RegularExpressions.Regex(mRegEx)
                 Catch
                     'nothing, just do not throw errors.
+                    mProcessor = Nothing
                 End Try
                 ' Viability must be rechecked after every new pattern.
                 CheckObjectViability()
@@ -147,7 +148,7 @@ Public Class FieldManager
         Match()
     End Sub
     Public Sub Match(ByVal matchString As String, ByVal regExString As String)
-        mRegEx = regExString
+        Me.RegExString = regExString
         mMatchString = matchString
         Match()
     End Sub
