@@ -44,10 +44,14 @@ Namespace Wrapper.eBank.Shared.ScanXml
         End Sub
         Public Sub Process()
             mFileReader = System.IO.File.OpenText(MyClass.mInputFile)
-            ' The header must be read first, because header and records consume the same reader in
-            ' sequence.
-            Me.ReadHeader()
-            Me.ReadRecords()
+            Try
+                ' The header must be read first, because header and records consume the same reader in
+                ' sequence.
+                Me.ReadHeader()
+                Me.ReadRecords()
+            Finally
+                mFileReader.Close()
+            End Try
         End Sub
 #Region " Read File "
         Private Sub ReadHeader()
@@ -60,6 +64,9 @@ Namespace Wrapper.eBank.Shared.ScanXml
             Do
                 'read a new line
                 currentLine = mFileReader.ReadLine()
+                If currentLine Is Nothing Then
+                    Exit Do
+                End If
                 'check if it is a header 
                 For Each inforow As RowInfo In Me.mConfig.Header.Rows
                     ' A line can match several rows when one sign is a prefix of another, and each
@@ -67,9 +74,9 @@ Namespace Wrapper.eBank.Shared.ScanXml
                     If currentLine.StartsWith(inforow.Sign) Then
                         nvp = New [Shared].NVP.NameValuePair(inforow.Name)
                         ' Skips the sign plus one separator character. For sign "ID", the line
-                        ' "ID: 42" gives "42". A line that is exactly the sign throws, because the
-                        ' start index passes the end.
-                        nvp.Value = currentLine.Substring(inforow.Sign.Length + 1).Trim()
+                        ' "ID: 42" gives "42". A line that is exactly the sign gives an empty
+                        ' value.
+                        nvp.Value = currentLine.Substring(Math.Min(inforow.Sign.Length + 1, currentLine.Length)).Trim()
                         Me.mHeaderNVP.Add(nvp)
                     End If
                 Next
@@ -105,7 +112,7 @@ Namespace Wrapper.eBank.Shared.ScanXml
                 For Each inforow As RowInfo In Me.mConfig.Record.Rows
                     If currentLine.StartsWith(inforow.Sign) Then
                         nvp = New [Shared].NVP.NameValuePair(inforow.Name)
-                        nvp.Value = currentLine.Substring(inforow.Sign.Length + 1).Trim()
+                        nvp.Value = currentLine.Substring(Math.Min(inforow.Sign.Length + 1, currentLine.Length)).Trim()
                         record.Add(nvp)
                     End If
                 Next
