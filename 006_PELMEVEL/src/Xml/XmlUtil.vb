@@ -216,7 +216,7 @@ Namespace Xml
                     serializer.Serialize(writer, objToXml)
                 End If
 
-                xmlResult = Encoding.ASCII.GetString(result.ToArray())
+                xmlResult = Encoding.UTF8.GetString(result.ToArray())
 
             Catch ex As Exception
                 Throw ex
@@ -250,10 +250,10 @@ Namespace Xml
 
                 ' put the string into a byte array so we can open it
                 ' into a memory stream
-                Dim buffer As Byte() = New Byte(xmlString.Length - 1) {}
-                ' ASCII uses one byte per character, so a buffer sized by xmlString.Length holds
-                ' the encoded text exactly.
-                Encoding.ASCII.GetBytes(xmlString, 0, xmlString.Length, buffer, 0)
+                Dim buffer As Byte() = New Byte(Encoding.UTF8.GetByteCount(xmlString) - 1) {}
+                ' UTF-8 may use several bytes per character, so the buffer is sized by the
+                ' encoded byte count to hold the encoded text exactly.
+                Encoding.UTF8.GetBytes(xmlString, 0, xmlString.Length, buffer, 0)
                 reader = New MemoryStream(buffer)
 
                 ' recreate the data
