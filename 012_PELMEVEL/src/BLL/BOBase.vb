@@ -110,6 +110,7 @@ Namespace BLL
             If Existing Then
                 If crud.Connection.IsTransactionOpen And _
                         Me._inTransaction = False Then
+                    _backupCrud = crud
                     Backup()
                 End If
                 crud.Delete(_metaObject, FieldValues)
@@ -184,6 +185,7 @@ Namespace BLL
             Validate()
             If crud.Connection.IsTransactionOpen And _
                     Me._inTransaction = False Then
+                _backupCrud = crud
                 Backup()
             End If
             If Existing Then
@@ -246,6 +248,7 @@ Namespace BLL
         End Sub
 
         Private _backupExisting As Boolean
+        Private _backupCrud As CrudBase
 
         ''' <summary>
         ''' Original values are copied only for existing objects. A new object only needs its
@@ -253,8 +256,11 @@ Namespace BLL
         ''' transaction.
         ''' </summary>
         Protected Overridable Sub Backup()
-            AddHandler MetaObject.Crud.Connection.TransactionCommitted, AddressOf CrudTransactionCommitted
-            AddHandler MetaObject.Crud.Connection.TransactionRollbacked, AddressOf CrudTransactionRollbacked
+            If _backupCrud Is Nothing Then
+                _backupCrud = MetaObject.Crud
+            End If
+            AddHandler _backupCrud.Connection.TransactionCommitted, AddressOf CrudTransactionCommitted
+            AddHandler _backupCrud.Connection.TransactionRollbacked, AddressOf CrudTransactionRollbacked
             _backupExisting = _existing
             If _backupExisting Then
                 For Each fv As FieldValue In FieldValues
@@ -277,8 +283,9 @@ Namespace BLL
 
         Protected Overridable Sub CrudTransactionCommitted(ByVal sender As Object, ByVal e As EventArgs)
             ' Unsubscribing and clearing the flag lets the next transaction take a fresh backup.
-            RemoveHandler MetaObject.Crud.Connection.TransactionCommitted, AddressOf CrudTransactionCommitted
-            RemoveHandler MetaObject.Crud.Connection.TransactionRollbacked, AddressOf CrudTransactionRollbacked
+            RemoveHandler _backupCrud.Connection.TransactionCommitted, AddressOf CrudTransactionCommitted
+            RemoveHandler _backupCrud.Connection.TransactionRollbacked, AddressOf CrudTransactionRollbacked
+            _backupCrud = Nothing
             _inTransaction = False
         End Sub
 
