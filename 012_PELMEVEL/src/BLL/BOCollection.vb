@@ -55,20 +55,14 @@ Namespace BLL
 
         ''' <summary>
         ''' Shadows, not Overrides: calls made through CollectionBase or IList reach the base
-        ''' RemoveAt and skip the RemovedItems tracking.
+        ''' RemoveAt; RemovedItems tracking is done in OnRemoveComplete, so every path records it.
         ''' </summary>
         Public Shadows Sub RemoveAt(ByVal index As Integer)
-            ' Keep removed BOs to delete them later
-            Dim bo As BOBase = Item(index)
-            ' A new, unsaved object has no row to delete, so it is dropped without being recorded.
-            If bo.Existing Then
-                _removedItems.Add(bo)
-            End If
             MyBase.RemoveAt(index)
         End Sub
 
         ''' <summary>
-        ''' The object must be in the list. IndexOf returns -1 otherwise, and Item(-1) throws.
+        ''' The object must be in the list. IndexOf returns -1 otherwise, and RemoveAt(-1) throws.
         ''' </summary>
         Public Shadows Sub Remove(ByVal bo As BOBase)
             RemoveAt(IndexOf(bo))
@@ -251,6 +245,15 @@ Namespace BLL
 
 #Region "CollectionBase Events"
 
+        Protected Overrides Sub OnClear()
+            For Each o As Object In InnerList
+                Dim bo As BOBase = TryCast(o, BOBase)
+                If bo IsNot Nothing Then
+                    RemoveHandler bo.PropertyChanged, AddressOf PropertyChanged
+                End If
+            Next
+        End Sub
+
         ''' <summary>
         ''' Clear does not go through RemoveAt, so cleared items are not recorded in RemovedItems.
         ''' Reset with -1 tells binders to reread the whole list.
@@ -270,6 +273,15 @@ Namespace BLL
         End Sub
 
         Protected Overrides Sub OnRemoveComplete(ByVal index As Integer, ByVal value As Object)
+            ' Keep removed BOs to delete them later
+            Dim removedBo As BOBase = TryCast(value, BOBase)
+            If removedBo IsNot Nothing Then
+                RemoveHandler removedBo.PropertyChanged, AddressOf PropertyChanged
+                ' A new, unsaved object has no row to delete, so it is dropped without being recorded.
+                If removedBo.Existing Then
+                    _removedItems.Add(removedBo)
+                End If
+            End If
             If ListChangedEvent IsNot Nothing Then
                 Dim e As New ListChangedEventArgs(ListChangedType.ItemDeleted, index, -1)
                 RaiseEvent ListChanged(Me, e)
@@ -281,6 +293,14 @@ Namespace BLL
         ''' it already exists.
         ''' </summary>
         Protected Overrides Sub OnSetComplete(ByVal index As Integer, ByVal oldValue As Object, ByVal newValue As Object)
+            Dim oldBo As BOBase = TryCast(oldValue, BOBase)
+            If oldBo IsNot Nothing Then
+                RemoveHandler oldBo.PropertyChanged, AddressOf PropertyChanged
+            End If
+            Dim newBo As BOBase = TryCast(newValue, BOBase)
+            If newBo IsNot Nothing Then
+                AddHandler newBo.PropertyChanged, AddressOf PropertyChanged
+            End If
             If ListChangedEvent IsNot Nothing Then
                 Dim bo As BOBase = TryCast(newValue, BOBase)
                 If Not bo.Existing Then
