@@ -13,6 +13,7 @@ Public Class BOPropertyDescriptor
     Private _optionalType As Type
     Private _baseType As Type
     Private _meta As MetaField
+    Private _componentType As Type
 
     Public Shared Function GetProperty(ByVal p As System.ComponentModel.PropertyDescriptor, _
             ByVal metaField As Metadata.MetaField) As BOPropertyDescriptor
@@ -72,6 +73,11 @@ Public Class BOPropertyDescriptor
         Me._optionalType = optionalType
         Me._baseType = baseType
         Me._meta = metaField
+        Dim propDescr As System.ComponentModel.PropertyDescriptor = _
+            TryCast(descr, System.ComponentModel.PropertyDescriptor)
+        If propDescr IsNot Nothing Then
+            Me._componentType = propDescr.ComponentType
+        End If
     End Sub
 
     ''' <summary>
@@ -128,7 +134,7 @@ Public Class BOPropertyDescriptor
 
     Public Overrides ReadOnly Property ComponentType() As System.Type
         Get
-            Return Me._baseType
+            Return Me._componentType
         End Get
     End Property
 
@@ -157,6 +163,7 @@ Public Class BOPropertyDescriptor
                 New System.Object() {value})
             propertyInfo.SetValue(component, obj, Nothing)
         Catch
+            Throw
         End Try
 
     End Sub
@@ -180,6 +187,10 @@ Public Class BOPropertyDescriptor
     ''' </summary>
     Public Overrides Sub AddValueChanged(ByVal component As Object, ByVal handler As System.EventHandler)
         AddHandler CType(component, BOBase).Changed, handler
+    End Sub
+
+    Public Overrides Sub RemoveValueChanged(ByVal component As Object, ByVal handler As System.EventHandler)
+        RemoveHandler CType(component, BOBase).Changed, handler
     End Sub
 
 End Class
