@@ -74,6 +74,7 @@ Namespace BLL
         ''' Equals.
         ''' </summary>
         Public Overrides Function GetHashCode() As Integer
+            If val Is Nothing Then Return 0
             Return val.GetHashCode
         End Function
 
