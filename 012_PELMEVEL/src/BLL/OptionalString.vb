@@ -14,10 +14,10 @@ Namespace BLL
         Private dbNullValue As Boolean
 
         ''' <summary>
-        ''' Length is checked before trimming. "" becomes null, and "ab  " becomes "ab".
+        ''' Length is checked after trimming. "" and "   " become null, and "ab  " becomes "ab".
         ''' </summary>
         Public Sub New(ByVal value As String)
-            If (value.Length = 0) Then
+            If (value.TrimEnd.Length = 0) Then
                 dbNullValue = True
                 val = String.Empty
             Else
