@@ -39,7 +39,7 @@ Namespace DAL
     End Function
 
     Public Function [And](ByVal condition As ConditionClause) As ConditionClause
-      If Not condition Is Nothing Then
+      If Not condition Is Nothing AndAlso Not condition.Empty Then
         If Not Empty Then
           List.Add(New Keyword(vbCrLf & "and "))
         End If
@@ -47,7 +47,9 @@ Namespace DAL
         ' Drops the argument's prefix keyword and splices in its remaining tokens, so the clause
         ' passed here loses its prefix.
         condition.List.RemoveAt(0)
+        List.Add(New Keyword("("))
         List.Add(condition.List)
+        List.Add(New Keyword(")"))
         Empty = False
       End If
 
@@ -55,7 +57,7 @@ Namespace DAL
     End Function
 
     Public Function [Or](ByVal condition As ConditionClause) As ConditionClause
-      If Not condition Is Nothing Then
+      If Not condition Is Nothing AndAlso Not condition.Empty Then
         If Not Empty Then
           List.Add(New Keyword(vbCrLf & "or "))
         End If
