@@ -126,7 +126,7 @@ Namespace DAL
       ' parameters are traced. At Verbose both were already traced when the command ran.
       If Switch.Level = TraceLevel.Error Then
         Trace(SqlText.StarMarked, cmd, TraceLevel.Error, True)
-      ElseIf (Switch.Level > TraceLevel.Error) And (Switch.Level < TraceLevel.Verbose) Then
+      ElseIf (Switch.Level > TraceLevel.Error) And (Switch.Level < TraceLevel.Verbose) AndAlso TraceEnabled Then
         Trace(cmd.Parameters)
       End If
       ' Trace exception
