@@ -251,7 +251,7 @@ Namespace DAL
         updateStmt.Where.And(New ConditionEqual(pk.ColumnName, New Constant(fieldValues(pk.PropertyName).OriginalValue.Value)))
 
         ' Timestamps field (only one of those, only required for client server/sql server)
-        If metaObject.LockType = MetaData.LockTypes.Optimistic Then
+        If metaObject.LockType = MetaData.LockTypes.Timestamp Then
           For Each field As MetaData.MetaField In metaObject.MetaFields
             If field.Type = MetaData.MetaType.Timestamp Then
               updateStmt.Where.And(New ConditionEqual(field.ColumnName, New Constant(fieldValues(field.PropertyName).OriginalValue.Value)))
