@@ -25,11 +25,12 @@ Namespace DAL
                             insert.Values.Add(metaField.ColumnName, New Constant(value.Value))
                     End If
                 Next
-                Dim cmd As SqlCommand = CType(insert.CreateCommand, SqlCommand)
+                Using cmd As SqlCommand = CType(insert.CreateCommand, SqlCommand)
                 ' SCOPE_IDENTITY in the same batch returns the identity created by this insert.
                 cmd.CommandText &= " select SCOPE_IDENTITY()"
                 ' Stored as OriginalValue so that later updates and deletes address the new row.
                 fieldValues(pk.PropertyName).OriginalValue = New BLL.OptionalInt(Connection.ExecuteScalar(cmd))
+                End Using
 
             Else
                 MyBase.Create(metaObject, fieldValues)
