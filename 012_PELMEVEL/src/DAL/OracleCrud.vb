@@ -64,14 +64,14 @@ Namespace DAL
                             Dim select1 As DAL.SelectStatementBase = Connection.CreateSelect()
                             select1.Select.AddCount()
                             select1.From.Add(metaObject.PhysicalName)
-                            select1.Where.And(New ConditionEqual(pk.PropertyName, New Constant(newId.ToString.ToUpper)))
+                            select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(newId.ToString.ToUpper)))
                             Dim count As Object = select1.ExecuteScalar(0)
                             While Integer.Parse(count.ToString) > 0
                                 newId = System.Guid.NewGuid
                                 select1 = Connection.CreateSelect()
                                 select1.Select.AddCount()
                                 select1.From.Add(metaObject.PhysicalName)
-                                select1.Where.And(New ConditionEqual(pk.PropertyName, New Constant(newId.ToString.ToUpper)))
+                                select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(newId.ToString.ToUpper)))
                             End While
                             ' Upper-case text, the same as every other Guid written by this class.
                             insert.Values.Add(metaField.ColumnName, New Constant(newId.ToString.ToUpper))
@@ -134,6 +134,7 @@ Namespace DAL
             Dim reader As IDataReader
             reader = select1.ExecuteDataReader
 
+            Try
             If reader.Read() Then
                 For Each metaField As MetaData.MetaField In metaObject.MetaFields
                     ' Only fields flagged DisplayNameInTable are loaded. Columns are found by
@@ -149,7 +150,9 @@ Namespace DAL
                     metaObject.LogicalName, id))
             End If
 
-            reader.Close()
+            Finally
+                reader.Close()
+            End Try
         End Sub
 
         ''' <summary>
