@@ -145,7 +145,7 @@ Namespace DAL
                 ' Each assignment replaces the token at position 1 with its own, so the last Top
                 ' or DistinctTop assignment wins.
                 Try
-                    List.RemoveAt(1)
+                    If _distinct OrElse _top IsNot Nothing Then List.RemoveAt(1)
                 Catch
                     'Je krijgt een fout als de lijst niet gevuld is
                 End Try
@@ -164,7 +164,7 @@ Namespace DAL
             End Get
             Set(ByVal Value As String)
                 Try
-                    List.RemoveAt(1)
+                    If _distinct OrElse _top IsNot Nothing Then List.RemoveAt(1)
                 Catch
                     'Je krijgt een fout als de lijst niet gevuld is
                 End Try
