@@ -49,14 +49,14 @@ Public Class SqlCrud
                         Dim select1 As SelectStatementBase = MyBase.Connection.CreateSelect()
                         select1.Select.AddCount()
                         select1.From.Add(metaObject.PhysicalName)
-                        select1.Where.And(New ConditionEqual(pk.PropertyName, New Constant(v)))
+                        select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(v)))
 
                         While CInt(select1.ExecuteScalar(0)) > 0
                             v = Guid.NewGuid
                             select1 = MyBase.Connection.CreateSelect()
                             select1.Select.AddCount()
                             select1.From.Add(metaObject.PhysicalName)
-                            select1.Where.And(New ConditionEqual(pk.PropertyName, New Constant(v)))
+                            select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(v)))
                         End While
 
                         insert.Values.Add(mf.ColumnName, New Constant(v))
