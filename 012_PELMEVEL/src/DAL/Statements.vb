@@ -96,9 +96,8 @@ Namespace DAL
 			SyncLock GetType(ConnectionBase)
 				Connection.CommandTimeout = mCmd.CommandTimeout
 				Dim o As Object = Connection.ExecuteScalar(mCmd)
-				' Only a Nothing result is replaced. A DBNull value is not Nothing and is returned
-				' as is.
-				If o Is Nothing Then o = valueForNull
+				' Both a Nothing result and a DBNull value are replaced.
+				If o Is Nothing OrElse o Is DBNull.Value Then o = valueForNull
 				Return o
 			End SyncLock
 		End Function
