@@ -119,7 +119,7 @@ Public Class ScrollPictureBoxWeb
                 ZoomReset()
                 b = True
             Catch objException As Exception
-                MessageBox.Show(objException.Message, Me.m_strImageFileStream.Substring(1, 15) & "...")
+                MessageBox.Show(objException.Message, Microsoft.VisualBasic.Strings.Mid(Me.m_strImageFileStream, 2, 15) & "...")
                 Me.m_ctlPageScrollPictureBox.Image = Nothing
                 Me.m_ctlPageScrollPictureBox.Refresh()
             End Try
