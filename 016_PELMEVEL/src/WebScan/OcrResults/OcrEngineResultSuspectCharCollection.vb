@@ -10,7 +10,7 @@ Namespace WebScan.OcrResults
 Friend Class OcrEngineResultSuspectCharCollection
     Implements IList
 
-    Private mo_List As ArrayList
+    Private mo_List As ArrayList = New ArrayList()
 
 
     ReadOnly Property IsReadOnly() As Boolean Implements IList.IsReadOnly
