@@ -101,7 +101,12 @@ Public Class OcrDocument
     End Function
 
     Public Overrides Function GetHashCode() As Integer
-        Return MyBase.GetHashCode()
+        Dim iHash As Integer = 0
+        If Me.Name IsNot Nothing Then iHash = System.StringComparer.CurrentCultureIgnoreCase.GetHashCode(Me.Name)
+        If Me.GroupName IsNot Nothing Then
+            iHash = (iHash << 5) Xor System.StringComparer.CurrentCultureIgnoreCase.GetHashCode(Me.GroupName)
+        End If
+        Return iHash
     End Function
 
 
