@@ -124,7 +124,10 @@ Public Class OcrDocumentCollection
 
         Dim obDocuments As OcrDocument
 
-        For Each obNode As XmlNode In obNodeList
+        ' Count reads every match before any element is removed.
+        For iIndex As Integer = 0 To obNodeList.Count - 1
+
+            Dim obNode As XmlNode = obNodeList(iIndex)
 
             obDocuments = New OcrDocument
             obDocuments.Load(obNode)
