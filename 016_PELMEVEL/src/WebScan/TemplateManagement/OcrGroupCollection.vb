@@ -71,7 +71,11 @@ Namespace WebScan.TemplateManagement
 			sTag = "group"
 			Dim obGroupNodes As XmlNodeList = Me.m_obParentNode.SelectNodes(sTag)
 			If (obGroupNodes Is Nothing) Then Return
-			For Each obGroupNode As XmlNode In obGroupNodes
+			Dim obNodeArray As New ArrayList()
+			For Each obNode As XmlNode In obGroupNodes
+				obNodeArray.Add(obNode)
+			Next
+			For Each obGroupNode As XmlNode In obNodeArray
 				' Each node is parsed into a full group, documents included, only so its name can
 				' be compared.
 				Dim obGroup As OcrGroup = New OcrGroup
