@@ -199,6 +199,7 @@ Namespace WebScan.TemplateManagement
             End If
 
             'Load each region sequentially and add it to collection.
+            _fieldRegionCollection = New OcrTemplateFieldRegionCollection
             strNodeName = Cnsts.NodeOcrFieldRegion
             ' The name is evaluated as XPath relative to the section node, so only matching
             ' children are read and other children are ignored.
@@ -226,6 +227,7 @@ Namespace WebScan.TemplateManagement
             End If
 
             'Load each region sequentially and add it to collection.
+            _tableRegionCollection = New OcrTemplateTableRegionCollection
             strNodeName = Cnsts.NodeOcrTableRegion
             Dim regNodes As XmlNodeList = totalRegionsNode.SelectNodes(strNodeName)
             For Each regNode As XmlNode In regNodes
@@ -249,6 +251,7 @@ Namespace WebScan.TemplateManagement
             End If
 
             'Load each region sequentially and add it to collection.
+            _imageRegionCollection = New OcrTemplateImageRegionCollection
             strNodeName = Cnsts.NodeOcrImageRegion
             Dim regNodes As XmlNodeList = totalRegionsNode.SelectNodes(strNodeName)
             For Each regNode As XmlNode In regNodes
@@ -272,6 +275,7 @@ Namespace WebScan.TemplateManagement
             End If
 
             'Load each Key Field sequentially and add it to collection.
+            _keyFieldCollection = New OcrTemplateKeyFieldCollection
             strNodeName = Cnsts.NodeOcrKeyField
             Dim keyFieldNodes As XmlNodeList = totalKeyFieldsNode.SelectNodes(strNodeName)
             For Each keyFieldNode As XmlNode In keyFieldNodes
