@@ -250,6 +250,11 @@ Namespace WebScan.TemplateManagement
 
             SelectKeywords = Xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "dockeyword", String.Empty)
             NotSelectKeywords = Xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "docnotkeyword", String.Empty)
+
+            Dim dateText As String = Xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "created", String.Empty)
+            If dateText <> String.Empty Then CreateDate = XmlConvert.ToDateTime(dateText, XmlDateTimeSerializationMode.RoundtripKind)
+            dateText = Xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "lastmodified", String.Empty)
+            If dateText <> String.Empty Then LastModifiedDate = XmlConvert.ToDateTime(dateText, XmlDateTimeSerializationMode.RoundtripKind)
         End Sub
 
         ' Methods    
@@ -354,9 +359,11 @@ Namespace WebScan.TemplateManagement
             dt.AppendChild(propNode)
 
             propNode = obDoc.CreateElement("created")
+            If CreateDate <> DateTime.MinValue Then propNode.InnerText = XmlConvert.ToString(CreateDate, XmlDateTimeSerializationMode.RoundtripKind)
             dt.AppendChild(propNode)
 
             propNode = obDoc.CreateElement("lastmodified")
+            If LastModifiedDate <> DateTime.MinValue Then propNode.InnerText = XmlConvert.ToString(LastModifiedDate, XmlDateTimeSerializationMode.RoundtripKind)
             dt.AppendChild(propNode)
 
             Return dt
