@@ -40,13 +40,13 @@ Public Class OcrTemplateKeyFieldCollection
             nodCoor.AppendChild(obElement)
             obElement = obDoc.CreateElement("y")
             obElement.InnerText = keyField.TemplateRectangle.Y.ToString()
-            nodSettings.AppendChild(obElement)
+            nodCoor.AppendChild(obElement)
             obElement = obDoc.CreateElement("w")
             obElement.InnerText = keyField.TemplateRectangle.Width.ToString()
-            nodSettings.AppendChild(obElement)
+            nodCoor.AppendChild(obElement)
             obElement = obDoc.CreateElement("h")
             obElement.InnerText = keyField.TemplateRectangle.Height.ToString()
-            nodSettings.AppendChild(obElement)
+            nodCoor.AppendChild(obElement)
 
             nodCoor = obDoc.CreateElement("recognizedrectangle")
             nodSettings.AppendChild(nodCoor)
@@ -55,13 +55,13 @@ Public Class OcrTemplateKeyFieldCollection
             nodCoor.AppendChild(obElement)
             obElement = obDoc.CreateElement("y")
             obElement.InnerText = keyField.RecognizedRectangle.Y.ToString()
-            nodSettings.AppendChild(obElement)
+            nodCoor.AppendChild(obElement)
             obElement = obDoc.CreateElement("w")
             obElement.InnerText = keyField.RecognizedRectangle.Width.ToString()
-            nodSettings.AppendChild(obElement)
+            nodCoor.AppendChild(obElement)
             obElement = obDoc.CreateElement("h")
             obElement.InnerText = keyField.RecognizedRectangle.Height.ToString()
-            nodSettings.AppendChild(obElement)
+            nodCoor.AppendChild(obElement)
         Next
         Return nodFolder
     End Function
