@@ -49,7 +49,10 @@ Namespace WebScan.TemplateManagement
 		End Function
 
 		Public Overrides Function GetHashCode() As Integer
-			Return MyBase.GetHashCode
+			If (Me.Name Is Nothing) Then
+				Return 0
+			End If
+			Return StringComparer.CurrentCultureIgnoreCase.GetHashCode(Me.Name)
 		End Function
 
 		''' <summary>
