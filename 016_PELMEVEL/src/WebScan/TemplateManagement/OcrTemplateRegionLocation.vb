@@ -49,6 +49,8 @@ Namespace WebScan.TemplateManagement
             Me.mnY = loc.Y
             Me.Height = loc.Height
             Me.Width = loc.Width
+            Me.mnPadding = loc.Padding
+            Me.mnPageNumber = loc.PageNumber
 
         End Sub
 
@@ -152,7 +154,7 @@ Namespace WebScan.TemplateManagement
 
 
         Public Overloads Overrides Function GetHashCode() As Integer
-            Return MyBase.GetHashCode()
+            Return Me.mnX Xor (Me.mnY << 7) Xor (Me.mnWidth << 13) Xor (Me.mnHeight << 19) Xor (Me.mnPadding << 3) Xor (Me.mnPageNumber << 25)
         End Function
 
         '================================================================================
