@@ -101,7 +101,8 @@ Namespace WebScan.TemplateManagement
 			Dim obRgns As OcrTemplateTableRegion
 			obRgns = Find(value.TemplateRegionProperties.Name)
 			If Not obRgns Is Nothing Then
-				MyBase.List.Remove(value)
+				If MyBase.List.Contains(value) Then obRgns = value
+				MyBase.List.Remove(obRgns)
 			End If
 		End Sub
 
