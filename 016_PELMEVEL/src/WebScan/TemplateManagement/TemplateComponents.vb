@@ -170,7 +170,8 @@ Namespace WebScan.TemplateManagement
         Public Sub Remove(ByVal value As OcrTemplateRegion)
             Dim objTestRegion As OcrTemplateRegion = Find(value.TemplateRegionProperties.Name)
             If Not objTestRegion Is Nothing Then
-                List.Remove(value)
+                If List.Contains(value) Then objTestRegion = value
+                List.Remove(objTestRegion)
             End If
         End Sub
 
