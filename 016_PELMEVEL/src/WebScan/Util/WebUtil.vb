@@ -14,7 +14,7 @@ Namespace WebScan.Util
             If (obWsUrl.IsSSL) Then
                 Dim strSchemeSSL As String = "https://"
                 Dim strSchemeHTTP As String = "http://"
-                strSrvUrl = strSrvUrl.Replace(strSchemeHTTP, strSchemeSSL)
+                If strSrvUrl.StartsWith(strSchemeHTTP, StringComparison.OrdinalIgnoreCase) Then strSrvUrl = strSchemeSSL & strSrvUrl.Substring(strSchemeHTTP.Length)
             End If
 
             Dim obReq As HttpWebRequest = TryCast(WebRequest.Create(strSrvUrl), HttpWebRequest)
