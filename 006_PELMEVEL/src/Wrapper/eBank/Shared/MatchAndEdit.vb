@@ -479,9 +479,9 @@ Public Class MatchAndEditProcessor
                     If addFirmAddLeft Then
                         If pattern.AddLeft <> "" Then
                             If line86.ThirdPartyAccount <> "" Then
-                                Dim lowestIndex As Integer = patternNVP.Value.Replace(".", "").IndexOf(line86.ThirdPartyAccount)
+                                Dim lowestIndex As Integer = IndexAfterAccount(patternNVP.Value, line86.ThirdPartyAccount)
                                 If lowestIndex <> -1 Then
-                                    patternNVP.Value = patternNVP.Value.Insert(lowestIndex + line86.ThirdPartyAccount.Length, " " & pattern.AddLeft.ToUpper & " ")
+                                    patternNVP.Value = patternNVP.Value.Insert(lowestIndex, " " & pattern.AddLeft.ToUpper & " ")
                                     patternNVP.Value = patternNVP.Value.Insert(4, additionalLeft & " ")
                                 End If
                             Else
@@ -740,9 +740,9 @@ Public Class MatchAndEditProcessor
                     If addFirmAddLeft Then
                         If pattern.AddLeft <> "" Then
                             If line86.ThirdPartyAccount <> "" Then
-                                Dim lowestIndex As Integer = patternNVP.Value.Replace(".", "").IndexOf(line86.ThirdPartyAccount)
+                                Dim lowestIndex As Integer = IndexAfterAccount(patternNVP.Value, line86.ThirdPartyAccount)
                                 If lowestIndex <> -1 Then
-                                    patternNVP.Value = patternNVP.Value.Insert(lowestIndex + line86.ThirdPartyAccount.Length, " " & pattern.AddLeft.ToUpper & " ")
+                                    patternNVP.Value = patternNVP.Value.Insert(lowestIndex, " " & pattern.AddLeft.ToUpper & " ")
                                     patternNVP.Value = patternNVP.Value.Insert(4, additionalLeft & " ")
                                 End If
                             Else
