@@ -59,4 +59,23 @@ Public Class LedgerMatchingTests
         Assert.Equal(0, asked)
         Assert.Empty(m.Lines86)
     End Sub
+
+    ' AddLeft goes right after the counter account, also where the remark writes it with dots: a specific pattern
+    ' on a debit, a general one on a credit.
+    <Fact>
+    Public Sub AddLeftFollowsADottedAccount()
+        Dim m As New PELMEVEL.Engine.eBank.Manager("")
+        AddHandler m.OcrLibSearch, Sub(s As Object, e As OcrLibSearchEventArgs)
+                                       e.SearchFormatDS = Run.AccountFormats()
+                                       e.SearchFormatDS.Rows.Add("", "All", PELMEVEL.Wrapper.OcrWrapperGlobals.BankFields_GROUP, "00.00.00.00.00", 0, 14, True, 1)
+                                   End Sub
+        m.SpecificPatterns.Add(New Patterns("*HUUR*", "", "", "4100", "", 0, False))
+        m.GeneralPatterns.Add(New Patterns("*GAS*", "", "", "4200", "", 0, False))
+        Dim input = Path.GetTempFileName()
+        File.WriteAllLines(input, {"ABNANL2A", "940", "ABNANL2A", ":20:ABN", ":25:123456789", ":28:1/1", ":60F:C240104EUR1000,00",
+            ":61:240105D12,50N426NONREF", ":86:55.44.33.22.11 JANSEN HUUR", ":61:240106C5,00N196NONREF", ":86:11.22.33.44.55 ENECO GAS",
+            ":62F:C240106EUR992,50", "-"})
+        Assert.True(m.ProcessFile("ABNAMRO", "MT940", input, "", Run.NewOutput()))
+        Assert.Equal({":86: 55.44.33.22.11 4100  JANSEN HUUR", ":86: 11.22.33.44.55 4200  ENECO GAS"}, m.Lines86.Cast(Of Line86).Select(Function(l) l.LineInfoAfter.TrimEnd()).ToArray())
+    End Sub
 End Class
