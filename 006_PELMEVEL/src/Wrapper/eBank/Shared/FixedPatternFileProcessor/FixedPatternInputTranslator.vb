@@ -43,6 +43,7 @@ Public Class FixedPatternInputTranslator
         Dim pattern As String
 
         sr = File.OpenText(mSourceFile)
+        Try
         mNVP = New PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair(mConfig.Identification)
         ' The body runs before the end check. ReadLine on an empty file gives Nothing, which VB
         ' compares equal to "", so the line is skipped.
@@ -84,7 +85,9 @@ Public Class FixedPatternInputTranslator
             End If
 
         Loop Until sr.EndOfStream
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
     End Sub
 
@@ -106,6 +109,7 @@ Public Class FixedPatternInputTranslator
 
 
         sr = File.OpenText(mSourceFile)
+        Try
 
         mNVP = New PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair(mConfig.Identification)
 
@@ -209,7 +213,9 @@ Public Class FixedPatternInputTranslator
                 End If
             End If
         Loop Until sr.EndOfStream
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
         ' Emits the last transaction, because no later 200 line closes it.
         If vOmschrijving <> "" Then
@@ -245,6 +251,7 @@ Public Class FixedPatternInputTranslator
         Dim newNVP As PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair = Nothing
         Dim newField As PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair = Nothing
         Dim sr As StreamReader = New StreamReader(mSourceFile)
+        Try
 
         sr.Peek()
 
@@ -311,7 +318,9 @@ Public Class FixedPatternInputTranslator
             End If
 
         Loop
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
     End Sub
 
@@ -321,6 +330,7 @@ Public Class FixedPatternInputTranslator
         Dim newField As PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair = Nothing
         Dim skip As Boolean = True
         Dim sr As StreamReader = New StreamReader(mSourceFile)
+        Try
 
         sr.Peek()
 
@@ -404,7 +414,9 @@ Public Class FixedPatternInputTranslator
             End If
 
         Loop
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
     End Sub
 
@@ -413,6 +425,7 @@ Public Class FixedPatternInputTranslator
         Dim newNVP As PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair = Nothing
         Dim newField As PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair = Nothing
         Dim sr As StreamReader = New StreamReader(mSourceFile)
+        Try
 
         sr.Peek()
 
@@ -460,7 +473,9 @@ Public Class FixedPatternInputTranslator
             mNVP.Add(newNVP)
 
         Loop
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
     End Sub
 
@@ -469,6 +484,7 @@ Public Class FixedPatternInputTranslator
         Dim newNVP As PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair = Nothing
         Dim newField As PELMEVEL.Wrapper.eBank.Shared.NVP.NameValuePair = Nothing
         Dim sr As StreamReader = New StreamReader(mSourceFile)
+        Try
 
         sr.Peek()
 
@@ -534,7 +550,9 @@ Public Class FixedPatternInputTranslator
             mNVP.Add(newNVP)
 
         Loop
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
 
     End Sub
 
