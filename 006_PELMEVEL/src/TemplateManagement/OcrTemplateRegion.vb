@@ -263,15 +263,16 @@ Namespace TemplateManagement
         End Sub
 
         ''' <summary>
-        ''' Copies X, Y, Width and Height only, and Padding and PageNumber stay 0. Under Equals, the
-        ''' copy matches the source only when the source also has 0 for both. A Nothing argument
-        ''' throws NullReferenceException.
+        ''' Copies all six values, so the copy is equal to the source. A Nothing argument throws
+        ''' NullReferenceException.
         ''' </summary>
         Public Sub New(ByVal loc As OcrTemplateRegionLocation)
             Me.m_iX = loc.X
             Me.m_iY = loc.Y
             Me.Height = loc.Height
             Me.Width = loc.Width
+            Me.m_iPadding = loc.Padding
+            Me.m_iPageNumber = loc.PageNumber
         End Sub
 #End Region
 
