@@ -31,7 +31,7 @@ Namespace TemplateManagement
         ''' </summary>
         ''' <remarks></remarks>
         Public Sub New()
-            ' The collections are created here and only appended to while loading, so the
+            ' The collections are created here and only cleared and filled while loading, so the
             ' collection properties never return Nothing.
             m_oTemplateDocumentProperties = New OcrTemplateDocumentProperties
             m_obFieldRegions = New OcrTemplateFieldRegionCollection
@@ -118,9 +118,9 @@ Namespace TemplateManagement
             m_Template.XmlResolver = Nothing
             m_Template.Load(sTemplateFile)
 
-            ' The load methods append to the existing collections without clearing them, so
-            ' loading twice into the same instance duplicates regions and key fields. Each section
-            ' is optional; a missing one leaves its collection as it was.
+            ' The load methods clear the region and key field collections first, so loading again
+            ' into the same instance replaces them. Each section is optional; a missing one leaves
+            ' its collection empty.
             LoadDocumentProperties()
             LoadFieldRegions()
             LoadTableRegions()
@@ -209,6 +209,7 @@ Namespace TemplateManagement
             Trace.WriteLine(TemplateDocumentStructure.FieldRegionCollectionPath, TemplateDocumentStructure.TemplateDocumentTraceInfo)
             Dim strNodePath As String = TemplateDocumentStructure.FieldRegionCollectionPath
             Dim objRootNode As XmlNode = m_Template.DocumentElement.SelectSingleNode(strNodePath)
+            m_obFieldRegions.Clear()
             If objRootNode Is Nothing Then Return
 
             strNodePath = TemplateDocumentStructure.FieldRegionPath
@@ -231,6 +232,7 @@ Namespace TemplateManagement
             Trace.WriteLine(TemplateDocumentStructure.TableRegionCollectionPath, TemplateDocumentStructure.TemplateDocumentTraceInfo)
             Dim strNodePath As String = TemplateDocumentStructure.TableRegionCollectionPath
             Dim obRootNode As XmlNode = m_Template.DocumentElement.SelectSingleNode(strNodePath)
+            m_obTableRegions.Clear()
             If obRootNode Is Nothing Then
                 Return
             End If
@@ -254,6 +256,7 @@ Namespace TemplateManagement
             Trace.WriteLine(TemplateDocumentStructure.ImageRegionCollectionPath, TemplateDocumentStructure.TemplateDocumentTraceInfo)
             Dim strNodePath As String = TemplateDocumentStructure.ImageRegionCollectionPath
             Dim obRootNode As XmlNode = m_Template.DocumentElement.SelectSingleNode(strNodePath)
+            m_obImageRegions.Clear()
             If obRootNode Is Nothing Then
                 Return
             End If
@@ -276,6 +279,7 @@ Namespace TemplateManagement
             Trace.WriteLine(TemplateDocumentStructure.ImageRegionCollectionPath, TemplateDocumentStructure.TemplateDocumentTraceInfo)
             Dim strNodePath As String = TemplateDocumentStructure.KeyFieldsCollection
             Dim objRootNode As XmlNode = m_Template.DocumentElement.SelectSingleNode(strNodePath)
+            m_ocrKeyFields.Clear()
             If objRootNode Is Nothing Then
                 Return
             End If
