@@ -127,4 +127,19 @@ Public Class MoreJobTests
         Assert.Equal("pcs", CType(results.Tables(0).Rows(0).Fields.Find("Unit Of Quantity"), PELMEVEL.OcrResults.OcrEngineResultField).Value)
     End Sub
 
+    ' A template's created and last-modified dates come back after a save.
+    <Fact>
+    Public Sub TemplateDatesSurviveSaveAndLoad()
+        Dim doc As New PELMEVEL.TemplateManagement.OcrTemplateDocument()
+        doc.LoadFile(Path.Combine(m_sSamples, "invoice-template.xml"))
+        doc.TemplateDocumentProperties.CreateDate = New DateTime(2024, 1, 5, 10, 30, 0)
+        doc.TemplateDocumentProperties.LastModifiedDate = New DateTime(2024, 2, 7, 16, 45, 0)
+        Dim sOut As String = Path.Combine(m_sDir, "dates.xml")
+        doc.SaveToFile(sOut)
+        Dim doc2 As New PELMEVEL.TemplateManagement.OcrTemplateDocument()
+        doc2.LoadFile(sOut)
+        Assert.Equal(New DateTime(2024, 1, 5, 10, 30, 0), doc2.TemplateDocumentProperties.CreateDate)
+        Assert.Equal(New DateTime(2024, 2, 7, 16, 45, 0), doc2.TemplateDocumentProperties.LastModifiedDate)
+    End Sub
+
 End Class

@@ -34,4 +34,19 @@ Public Class TemplateTrainerTests
         Assert.Equal(New Rectangle(450, 210, 69, 189), column.Area)
     End Sub
 
+    ' The catalogue holds the group as "Invoice" and the template's name has an apostrophe: the document goes into that group.
+    <Fact>
+    Public Sub TemplateIsCataloguedInAGroupOfOtherCaseUnderANameWithAnApostrophe()
+        Dim dir = Path.Combine(Path.GetTempPath(), "ui-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim image = Path.Combine(dir, "invoice.png"), template = Path.Combine(dir, "o'brien.xml"), catalogue = Path.Combine(dir, "catalogue.xml")
+        Using bmp As New Bitmap(800, 600), g = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            bmp.Save(image, Imaging.ImageFormat.Png)
+        End Using
+        File.WriteAllText(catalogue, "<ocrtemplate><group><name>Invoice</name><id>invoice</id><dossier /><documents /></group></ocrtemplate>")
+        Dim output = HostRun.Run("engtrain", """" & image & """", "invoice", """" & template & """", "0")
+        Assert.Contains("catalogue " & catalogue & ": Invoice / o'brien: template " & template, output)
+    End Sub
+
 End Class
