@@ -215,4 +215,67 @@ Public Class WebTests
         Assert.False(Menu().Authorize("nowhere", session))
     End Sub
 
+    ' The last page of a paged table counts the rows it shows; a value holding markup characters is shown as text.
+    <Fact>
+    Public Sub TableRendererCountsTheLastPageAndShowsMarkupCharactersAsText()
+        Dim t = Table()
+        t.Rows(2)("Name") = "R&D <Sales>"
+        Dim r As New TableRenderer(Page())
+        r.Columns.Add(New TableColumn("Name", "Name", "Name", "item.aspx?n={0}"))
+        Dim last = r.Render(t, 2, 2)
+        Assert.Contains("Showing 1 elements of 3 starting at row 3", last)
+        Assert.Contains(">R&amp;D &lt;Sales&gt;</a>", last)
+        Assert.DoesNotContain("<Sales>", last)
+    End Sub
+
+    ''' <summary>A group of the example site's table, for a ListEdit on its own.</summary>
+    Public Class StartGroup
+        Inherits PELMEVEL.BLL.BOBase
+        Public Shared ReadOnly Meta As PELMEVEL.MetaData.MetaObject = Define()
+        Private Shared Function Define() As PELMEVEL.MetaData.MetaObject
+            Dim m As New PELMEVEL.MetaData.MetaObject("web_group", "Group", "Groups", New PELMEVEL.DAL.MySqlCrud(HostRun.Db))
+            m.MetaFields.Add(New PELMEVEL.MetaData.MetaField("GroupId", "GroupId", "Id", PELMEVEL.MetaData.MetaType.AutoNumber, 10, True) With {.PrimaryKey = True})
+            m.MetaFields.Add(New PELMEVEL.MetaData.MetaField("Code", "Code", "Code", PELMEVEL.MetaData.MetaType.VarChar, 10, 10, True))
+            Return m
+        End Function
+        Public Sub New(ByVal id As Object, ByVal crud As PELMEVEL.DAL.CrudBase)
+            MyBase.New(Meta, New PELMEVEL.BLL.OptionalInt(id), crud)
+        End Sub
+    End Class
+
+    ''' <summary>Raises a row command on the first row, as the grid does on a postback.</summary>
+    Private Class StartList
+        Inherits PELMEVEL.Web.UI.WebControls.ListEdit
+        Public Sub Command(ByVal name As String)
+            Dim grid = CType(FindControl("GridList"), System.Web.UI.WebControls.DataGrid)
+            Grid_ItemCommand(grid, New System.Web.UI.WebControls.DataGridCommandEventArgs(grid.Items(0), grid, New System.Web.UI.WebControls.CommandEventArgs(name, Nothing)))
+        End Sub
+    End Class
+
+    ' A row's Start raises FormStart with the row's key and leaves the record in the database.
+    <Fact>
+    Public Sub ListEditStartKeepsTheRowAndGivesItsKey()
+        Dim code = NewCode()
+        ExampleSite.Sql("INSERT INTO web_group (Code) VALUES (?)", code)
+        Try
+            Dim id = Convert.ToInt32(ExampleSite.Sql("SELECT GroupId FROM web_group WHERE Code = ?", code))
+            Dim rows As New DataTable()
+            rows.Columns.Add("GroupId", GetType(Integer))
+            rows.Columns.Add("Code", GetType(String))
+            rows.Rows.Add(id, code)
+            Dim list As New StartList()
+            list.Manager = New PELMEVEL.BLL.BOManager(GetType(StartGroup)) With {.MetaObject = StartGroup.Meta}
+            list.StartVisible = True
+            list.DataTable = rows
+            list.FillGrid()
+            Dim started As String = Nothing
+            AddHandler list.FormStart, Sub() started = list.PKeyString
+            list.Command("START")
+            Assert.Equal(id.ToString(), started)
+            Assert.Equal(1L, Convert.ToInt64(ExampleSite.Sql("SELECT COUNT(*) FROM web_group WHERE Code = ?", code)))
+        Finally
+            ExampleSite.Sql("DELETE FROM web_group WHERE Code = ?", code)
+        End Try
+    End Sub
+
 End Class
