@@ -142,4 +142,22 @@ Public Class MoreJobTests
         Assert.Equal(New DateTime(2024, 2, 7, 16, 45, 0), doc2.TemplateDocumentProperties.LastModifiedDate)
     End Sub
 
+    ' Cleaning the temp folder after an image deletes that image's work files only, also where the folder's name holds the image's name.
+    <Fact>
+    Public Sub TempFolderCleanupKeepsTheFilesOfOtherImages()
+        Dim sTemp As String = Path.Combine(m_sDir, "scan7")
+        Directory.CreateDirectory(sTemp)
+        File.WriteAllText(Path.Combine(sTemp, "7_1.tif"), "")
+        File.WriteAllText(Path.Combine(sTemp, "8_1.tif"), "")
+        Dim sOld As String = OcrWrapperGlobals.g_strOcrTempPath
+        OcrWrapperGlobals.g_strOcrTempPath = sTemp
+        Try
+            Call New PELMEVEL.Util.DbUtil().DeleteFilesInFolder(Path.Combine(m_sDir, "7.tif"))
+        Finally
+            OcrWrapperGlobals.g_strOcrTempPath = sOld
+        End Try
+        Assert.False(File.Exists(Path.Combine(sTemp, "7_1.tif")))
+        Assert.True(File.Exists(Path.Combine(sTemp, "8_1.tif")))
+    End Sub
+
 End Class
