@@ -128,8 +128,8 @@ Namespace Web.Rendering
             sb.Append(page.HtmlRenderer.EndTableHeader)
             For Each key As String In coll
                 sb.Append(page.HtmlRenderer.BeginTableRow)
-                sb.Append(page.HtmlRenderer.WriteTableCell(key))
-                sb.Append(page.HtmlRenderer.WriteTableCell(coll.Item(key)))
+                sb.Append(page.HtmlRenderer.WriteTableCell(System.Web.HttpUtility.HtmlEncode(key)))
+                sb.Append(page.HtmlRenderer.WriteTableCell(System.Web.HttpUtility.HtmlEncode(coll.Item(key))))
                 sb.Append(page.HtmlRenderer.EndTableRow)
             Next
             sb.Append(page.HtmlRenderer.EndTable)
