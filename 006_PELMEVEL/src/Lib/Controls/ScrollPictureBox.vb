@@ -127,7 +127,6 @@ Namespace [Lib].Controls
             SetStyle(ControlStyles.AllPaintingInWmPaint, True)
             InitializeComponent()
             Me.ContextMenu = New ContextMenu
-            RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, "Initialize", ""))
             m_bCentreImage = True
             m_TempRectFillColor = Color.Cyan
             m_TempRectOutlineColor = Color.Red
@@ -145,6 +144,12 @@ Namespace [Lib].Controls
             ' The hover handler is attached for the control's lifetime, unlike the drag handlers.
             AddHandler MouseMove, m_MouseMoveNoClick
 
+        End Sub
+
+        ' The owner is asked for the context menu once its handlers can be attached.
+        Protected Overrides Sub OnCreateControl()
+            MyBase.OnCreateControl()
+            RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, "Initialize", ""))
         End Sub
 
         Public Property FieldMgr() As TrainerFieldMgr

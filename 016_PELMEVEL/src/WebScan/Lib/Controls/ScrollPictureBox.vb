@@ -123,9 +123,6 @@ Namespace WebScan.Lib.Controls
             ' Create the context menu.
             Me.ContextMenu = New ContextMenu()
 
-            ' Fire an event asking our owner for the context menu.
-            RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, "Initialize", ""))
-
             metaCentreImage = True
             metaTemporaryRectangleFillColor = Color.Cyan
             metaTemporaryRectangleOutlineColor = Color.Red
@@ -136,6 +133,12 @@ Namespace WebScan.Lib.Controls
             MouseDownHandler = New MouseEventHandler(AddressOf OnMouseDownHandler)
             MouseMoveHandler = New MouseEventHandler(AddressOf OnMouseMoveHandler)
             MouseUpHandler = New MouseEventHandler(AddressOf OnMouseUpHandler)
+        End Sub
+
+        ' Fire an event asking our owner for the context menu, once its handlers can be attached.
+        Protected Overrides Sub OnCreateControl()
+            MyBase.OnCreateControl()
+            RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, "Initialize", ""))
         End Sub
 
         'GLI#603 support for setting the field mgr
