@@ -342,8 +342,8 @@ Namespace [Lib].Controls
             Set(ByVal Value As System.Drawing.Image)
 
                 ' The control takes ownership of the assigned image and disposes it, together with
-                ' its scratch copy, when it is replaced or cleared.
-                If m_obImage Is Nothing = False Then
+                ' its scratch copy, when it is replaced or cleared; the same image set again is kept.
+                If m_obImage Is Nothing = False AndAlso m_obImage Is Value = False Then
                     m_obImage.Dispose()
                 End If
                 If m_obScratchImage Is Nothing = False Then

@@ -315,10 +315,10 @@ Namespace WebScan.Lib.Controls
             End Get
             Set(ByVal Value As Image)
                 ' Dispose of any old image.
-                If Not (metaImage Is Nothing) Then
+                If Not (metaImage Is Nothing) AndAlso Not (metaImage Is Value) Then
                     ' The control disposes the image it holds when a new one or Nothing is set, so
                     ' the caller should not keep using the old one. Setting the same instance
-                    ' again disposes it first.
+                    ' again keeps it.
                     metaImage.Dispose()
                 End If
                 If Not (metaScratchImage Is Nothing) Then
