@@ -1041,8 +1041,8 @@ Namespace WebScan.Lib.Controls
             Me.ContextMenu.MenuItems.Clear()
 
             ' Size.IsEmpty is True only when both width and height are 0, so a flat rectangle
-            ' still gets menu items. Without a table the field and table items are requested; with
-            ' one, the column items.
+            ' still gets menu items. Without a table the field items are requested, and the table
+            ' item while the pipeline holds no table; with one, the column items.
             If Not Me.TempRectangle.Size.IsEmpty Then
 
                 'Check whether the temp rectangle is in the Table rectangle area or not
@@ -1050,9 +1050,9 @@ Namespace WebScan.Lib.Controls
                     'GLI #503
                     RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.OPTAIN_FIELD_OR_TABLE, ""))
 
-                    RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.OPTAIN_FIELD_OR_TABLE, ""))
-
-                    RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.ADD_TABLE, ""))
+                    If (PipeLine.Tables.Count = 0) Then
+                        RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.ADD_TABLE, ""))
+                    End If
 
                     'GLI: 346: 
                     RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.CREATE_FIELD_1, ""))
