@@ -1438,7 +1438,8 @@ Namespace [Lib].Controls
             ' was saved.
             m_PipeLine.RemoveDrawRectangle(m_Table.ObjectId)
             Dim rc As Rectangle
-            rc = m_Table.Area
+            rc = DrawingPipeLine.OffsetRectangleForZoom(m_Table.Area, CurrentZoomValue)
+            rc.Offset(m_ImageOffset.X, m_ImageOffset.Y)
             rc.Offset(Me.AutoScrollPosition.X, Me.AutoScrollPosition.Y)
             Invalidate(rc, False)
             m_Table = Nothing

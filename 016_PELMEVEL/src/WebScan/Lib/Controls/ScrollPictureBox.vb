@@ -1232,6 +1232,8 @@ Namespace WebScan.Lib.Controls
             ' pipeline entry is found by its current ObjectId.
             metaPipeLine.RemoveDrawRectangle(metaDrawTable.ObjectId)
             Dim obRect As Rectangle = metaDrawTable.Area
+            obRect = Drawing.DrawingPipeLine.OffsetRectangleForZoom(obRect, CurrentZoomValue)
+            obRect.Offset(metaImageOffset.X, metaImageOffset.Y)
             obRect.Offset(Me.AutoScrollPosition.X, Me.AutoScrollPosition.Y)
             Me.Invalidate(obRect, False)
             metaDrawTable = Nothing
