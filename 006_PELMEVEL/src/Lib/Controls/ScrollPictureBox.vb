@@ -1477,7 +1477,9 @@ Namespace [Lib].Controls
                     AutoScrollPosition = obPoint
                     m_LastObjectInFocus = obObject
                     m_LastObjectInFocus.InFocus = True
+                    ' InvalidFocusRect clears the reference, so it is set again for the next call.
                     InvalidFocusRect()
+                    m_LastObjectInFocus = obObject
                 End If
 
             End If

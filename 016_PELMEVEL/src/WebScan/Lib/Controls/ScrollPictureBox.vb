@@ -1264,9 +1264,10 @@ Namespace WebScan.Lib.Controls
 
                     Me.metaMouseTip = obDrawingObject
                     Me.metaMouseTip.InFocus = True
-                    ' InvalidFocusRect repaints the area and sets metaMouseTip back to Nothing;
-                    ' the object's InFocus stays True.
+                    ' InvalidFocusRect repaints the area and sets metaMouseTip back to Nothing,
+                    ' so the reference is set again to keep track of the focused object.
                     InvalidFocusRect()
+                    Me.metaMouseTip = obDrawingObject
                 End If
             End If
 
