@@ -214,8 +214,9 @@ Namespace [Lib].Controls
 
         Public Sub InvalidFocusRect()
             If m_LastObjectInFocus Is Nothing = False Then
-                Dim rc As Rectangle = m_LastObjectInFocus.Area
+                Dim rc As Rectangle = DrawingPipeLine.OffsetRectangleForZoom(m_LastObjectInFocus.Area, CurrentZoomValue)
                 m_LastObjectInFocus = Nothing
+                rc.Offset(m_ImageOffset.X, m_ImageOffset.Y)
                 rc.Offset(Me.AutoScrollPosition.X, Me.AutoScrollPosition.Y)
                 Invalidate(rc, False)
             End If

@@ -191,7 +191,9 @@ Namespace WebScan.Lib.Controls
                 Dim obRect As Rectangle = metaMouseTip.Area
                 metaMouseTip = Nothing
 
-                'Offset rectangle for current scroll location.
+                'Offset rectangle for current zoom, centring and scroll location.
+                obRect = Drawing.DrawingPipeLine.OffsetRectangleForZoom(obRect, CurrentZoomValue)
+                obRect.Offset(metaImageOffset.X, metaImageOffset.Y)
                 obRect.Offset(Me.AutoScrollPosition.X, Me.AutoScrollPosition.Y)
                 Me.Invalidate(obRect, False)
             End If
