@@ -91,10 +91,12 @@ Public Class MoreJobTests
         Dim box As New PELMEVEL.Lib.Controls.ScrollPictureBox("ANY-KEY", True)
         box.Size = New Size(800, 400)
         box.Image = Image.FromFile(MakePage("zoom.tif", "INVOICE 2024-117"))
-        ' Shift-click zooms out: 100% gives 25%, and the next step of 50 would pass 0%.
-        box.OnZoomOut(box, EventArgs.Empty)
-        box.OnZoomOut(box, EventArgs.Empty)
-        Assert.Equal(25, box.CurrentZoomValue)
+        ' Shift-click zooms out by the zoom counter's steps (100% gives 85%, 75%, ... 25%, 20%); at 20% zoom out is
+        ' refused, so further clicks stay there.
+        For i As Integer = 1 To 20
+            box.OnZoomOut(box, EventArgs.Empty)
+        Next
+        Assert.Equal(20, box.CurrentZoomValue)
     End Sub
 
     <Fact>

@@ -1969,17 +1969,16 @@ Namespace [Lib].Controls
 
         Public Sub OnZoomIn(ByVal sender As Object, ByVal e As EventArgs)
 
-            ' The current percentage is passed as the counter, so any zoom of 30% or more steps by
-            ' 75. For example, 100% becomes 175%.
-            Dim iFactor As Integer = CalculateZoomFactor(m_iCurrentZoomValue)
+            ' The zoom counter chooses the step. For example, 100% becomes 115%.
+            Dim iFactor As Integer = CalculateZoomFactor(m_iZoomCount)
             ZoomIn(iFactor)
 
         End Sub
 
         Public Sub OnZoomOut(ByVal sender As Object, ByVal e As EventArgs)
 
-            ' For example, 100% zooms out to 25%. A step that would reach 0% or below is not taken.
-            Dim iFactor As Integer = CalculateZoomFactor(m_iCurrentZoomValue)
+            ' For example, 100% zooms out to 85%. A step that would reach 0% or below is not taken.
+            Dim iFactor As Integer = CalculateZoomFactor(m_iZoomCount)
             If m_iCurrentZoomValue - iFactor <= 0 Then
                 Exit Sub
             End If

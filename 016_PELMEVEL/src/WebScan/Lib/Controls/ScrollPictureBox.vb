@@ -1811,17 +1811,16 @@ Namespace WebScan.Lib.Controls
         End Sub 'ImageFitToScreen
         'Handles the Zoom In menu item.
         Public Sub OnZoomIn(ByVal sender As [Object], ByVal e As EventArgs)
-            ' The current percentage, not ZoomCount, chooses the step. At 100% it falls in the
-            ' 30-and-over band, so one click goes from 100 to 175.
-            Dim iFactor As Integer = CalculateZoomFactor(m_iCurrentZoomValue)
+            ' The zoom counter chooses the step.
+            Dim iFactor As Integer = CalculateZoomFactor(_iZoomCount)
             ZoomIn(iFactor)
         End Sub
 
         'Handles the Zoom Out menu item.
         Public Sub OnZoomOut(ByVal sender As [Object], ByVal e As EventArgs)
-            ' As for zoom in, the step at 100% is 75, so one click goes to 25. A step that would
-            ' reach 0% or below is not taken.
-            Dim iFactor As Integer = CalculateZoomFactor(m_iCurrentZoomValue)
+            ' As for zoom in, the zoom counter chooses the step. A step that would reach 0% or
+            ' below is not taken.
+            Dim iFactor As Integer = CalculateZoomFactor(_iZoomCount)
             If m_iCurrentZoomValue - iFactor <= 0 Then Exit Sub
             ZoomOut(iFactor)
         End Sub
