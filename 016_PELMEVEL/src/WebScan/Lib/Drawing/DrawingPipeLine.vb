@@ -198,9 +198,9 @@ Public Class DrawingPipeLine
         Dim strTableId As String = ""
 
         For Each drTableTmp In m_tableCollection
-            ' The screen point is scaled by the zoom factor itself, where FindDrawRectangle uses
-            ' its inverse. No scroll or offset correction is applied.
-            pt = OffsetPointForZoom(x, y, ZoomFactor)
+            ' The inverse zoom maps the screen point back to stored coordinates, as in
+            ' FindDrawRectangle. No scroll or offset correction is applied.
+            pt = OffsetPointForZoom(x, y, -ZoomFactor)
             strTableId = drTableTmp.ContainsPoint(pt.X, pt.Y)
             ' The hit is reported through the id. VB's <> treats Nothing as equal to String.Empty,
             ' so a table with an empty or Nothing ObjectId is never returned.
