@@ -263,9 +263,9 @@ Namespace [Lib].Drawing
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Function Find(ByVal x As Int32, ByVal y As Int32) As DrawingObject
-            ' Unlike FindDrawRectangle and FindDrawTable, this enlarges the point by ZoomFactor
-            ' rather than shrinking it, then searches with the Point overload.
-            Dim expsPt As Point = OffsetPointForZoom(x, y, ZoomFactor)
+            ' As FindDrawRectangle and FindDrawTable, this shrinks the point by ZoomFactor, then
+            ' searches with the Point overload.
+            Dim expsPt As Point = OffsetPointForZoom(x, y, -ZoomFactor)
             Return Find(expsPt)
         End Function
 

@@ -379,9 +379,9 @@ Public Class DrawingPipeLine
     End Function
 
     Public Function Find(ByVal x As Integer, ByVal y As Integer) As DrawingObject
-        ' Only the zoom is converted here, and with the positive factor. Scroll and offset are not
+        ' Only the zoom is converted here, and with the inverse factor. Scroll and offset are not
         ' accounted for.
-        Dim pt As Point = OffsetPointForZoom(x, y, ZoomFactor)
+        Dim pt As Point = OffsetPointForZoom(x, y, -ZoomFactor)
         Return Find(pt)
     End Function
 
