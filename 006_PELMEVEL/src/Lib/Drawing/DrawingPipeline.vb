@@ -319,6 +319,14 @@ Namespace [Lib].Drawing
                 If Not objCol Is Nothing Then
                     Return objCol
                 End If
+            Else
+                ' No table has this id, so a column with it is looked for in every table.
+                For Each tb As DrawingTable In m_DrawTables
+                    obj = tb.FindColumn(strId)
+                    If Not obj Is Nothing Then
+                        Return obj
+                    End If
+                Next
             End If
             Return obj
         End Function

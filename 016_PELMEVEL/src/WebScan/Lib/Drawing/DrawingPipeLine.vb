@@ -410,19 +410,26 @@ Public Class DrawingPipeLine
     Public Function Find(ByVal strId As String) As DrawingObject
         Dim drObject As DrawingObject
         Dim drColumn As DrawingObject
+        Dim drTable As DrawingTable
         drObject = m_RecCollection.Find(strId)
         If Not drObject Is Nothing Then
             Return drObject
         End If
         drObject = m_tableCollection.Find(strId)
         If Not drObject Is Nothing Then
-            ' The column is looked up with the same id that matched the table, so a column is
-            ' returned only when it shares the table's id. A column's own id alone never matches
-            ' here.
+            ' A column sharing the matched table's id takes precedence over the table.
             drColumn = DirectCast(drObject, DrawingTable).FindColumn(strId)
             If Not drColumn Is Nothing Then
                 Return drColumn
             End If
+        Else
+            ' No table has this id, so look for a column with it in every table.
+            For Each drTable In m_tableCollection
+                drColumn = drTable.FindColumn(strId)
+                If Not drColumn Is Nothing Then
+                    Return drColumn
+                End If
+            Next
         End If
         Return drObject
     End Function
