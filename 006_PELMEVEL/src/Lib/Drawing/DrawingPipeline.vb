@@ -339,10 +339,14 @@ Namespace [Lib].Drawing
         ''' <returns>true/false</returns>
         ''' <remarks></remarks>
         Public Function Add(ByVal ob As DrawingObject) As Boolean
-            ' Only DrawingRectangle instances are stored, and without an overlap check. Any other
-            ' type is not added, yet True is returned in every case.
-            If TypeOf ob Is DrawingRectangle Then
+            ' Tables go to the table collection, other DrawingRectangle instances to the
+            ' rectangles, both without an overlap check. Any other type is not added: False.
+            If TypeOf ob Is DrawingTable Then
+                m_DrawTables.Add(CType(ob, DrawingTable))
+            ElseIf TypeOf ob Is DrawingRectangle Then
                 m_DrawRectangles.Add(ob)
+            Else
+                Return False
             End If
             Return True
         End Function

@@ -435,13 +435,15 @@ Public Class DrawingPipeLine
     End Function
 
     Public Function Add(ByVal ob As DrawingObject) As Boolean
-        ' DrawingTable and DrawingColumn derive from DrawingRectangle, so they pass this test too
-        ' and land in the rectangle collection. ob is typed DrawingObject, so the base Add runs
-        ' and the empty-id check is skipped. The result is always True.
-        If TypeOf ob Is DrawingRectangle Then
+        ' Tables go to the table collection. DrawingColumn derives from DrawingRectangle, so it
+        ' lands in the rectangle collection. There ob is typed DrawingObject, so the base Add runs
+        ' and the empty-id check is skipped. Any other object is not added and False is returned.
+        If TypeOf ob Is DrawingTable Then
+            m_tableCollection.Add(DirectCast(ob, DrawingTable))
+        ElseIf TypeOf ob Is DrawingRectangle Then
             m_RecCollection.Add(ob)
         Else
-
+            Return False
         End If
         Return True
     End Function
