@@ -67,14 +67,14 @@ Namespace [Lib].Drawing
         End Function
 
         ''' <summary>
-        ''' Only the columns are copied. The new table otherwise starts from the constructor
-        ''' defaults.
+        ''' The table's own fields are copied, and each column is cloned into a new collection.
         ''' </summary>
         Public Function Clone() As Object Implements ICloneable.Clone
-            Dim newTable As New DrawingTable()
+            Dim newTable As DrawingTable = CType(MyBase.Clone(), DrawingTable)
+            newTable.m_DrawingColumns = New DrawingColumnCollection()
             For Each column As DrawingColumn In Columns
                 ' The copy is added while it still points at this table, so Add checks it against
-                ' this table's area and not the new table's empty one.
+                ' this table's area (the same as the new table's).
                 column.ParentTable = Me
                 Dim newColumn As DrawingColumn = CType(column.Clone(), DrawingColumn)
                 newTable.Columns.Add(newColumn)

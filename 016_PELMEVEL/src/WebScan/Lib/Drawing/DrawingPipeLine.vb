@@ -687,15 +687,16 @@ Public Class DrawingTable
 #End Region
 
     ''' <summary>
-    ''' Only the columns are copied. ObjectId, Area and colours of the new table keep the
-    ''' DrawingTable defaults. Because this Shadows Clone, a call through a DrawingRectangle
+    ''' The table's own fields are copied, and each column is cloned into a new collection.
+    ''' Because this Shadows Clone, a call through a DrawingRectangle
     ''' reference runs DrawingRectangle.Clone instead, a shallow copy sharing this table's column
     ''' collection.
     ''' </summary>
     Public Shadows Function Clone() As Object Implements System.ICloneable.Clone
-        Dim tblObj As New DrawingTable
+        Dim tblObj As DrawingTable = CType(MyBase.Clone(), DrawingTable)
         Dim drCol As DrawingColumn
 
+        tblObj.m_Columns = New DrawingColumnCollection
         For Each drCol In Me.Columns
             ' This sets the source column's parent to this table, and the memberwise clone copies
             ' that reference, so the new column is clamped against this table's Area when added.
