@@ -108,9 +108,8 @@ Public Class ScrollPictureBoxWeb
                 ZoomReset()
                 bIsLoaded = True
             Catch ex As Exception
-                ' A parse error in the rectangle data also ends up here and clears the image. If
-                ' this Substring throws, the outer Catch still returns False.
-                MessageBox.Show(ex.Message, m_strImage.Substring(1, 15) + "...")
+                ' A parse error in the rectangle data also ends up here and clears the image.
+                MessageBox.Show(ex.Message, Microsoft.VisualBasic.Strings.Mid(m_strImage, 2, 15) + "...")
                 m_ctlPagePictureBox.Image = Nothing
                 m_ctlPagePictureBox.Refresh()
             End Try
