@@ -73,4 +73,21 @@ Public Class RuleTests
     Public Sub IsCurrencyNeedsTwoDecimalsAfterASeparator(ByVal sValue As String, ByVal bExpected As Boolean)
         Assert.Equal(bExpected, OcrFieldMgr.IsCurrency(sValue, 100))
     End Sub
+
+    <Fact>
+    Public Sub CanvasKeepsTheImageItShowsWhenSetAgain()
+        Dim box As New PELMEVEL.WebScan.Lib.Controls.ScrollPictureBox(True)
+        Dim img As New Bitmap(60, 40)
+        box.Image = img
+        box.Image = img
+        Assert.Equal(New Size(60, 40), box.Image.Size)
+    End Sub
+
+    <Fact>
+    Public Sub CanvasZoomsInByClickOneCounterStep()
+        Dim box As New PELMEVEL.WebScan.Lib.Controls.ScrollPictureBox(True)
+        box.Image = New Bitmap(60, 40)
+        box.OnZoomIn(box, EventArgs.Empty)
+        Assert.Equal(115, box.CurrentZoomValue)
+    End Sub
 End Class
