@@ -105,16 +105,16 @@ Public Class OcrTemplateKeyField
     End Property
 
     ''' <summary>
-    ''' Compares the other name to this one, ignoring case, so a sort gives descending name order
-    ''' ("b" before "a"). An argument of another type throws InvalidCastException.
+    ''' Compares this name to the other one, ignoring case, so a sort gives ascending name order.
+    ''' An argument of another type throws InvalidCastException.
     ''' </summary>
     Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
 
         Dim obOtherField As OcrTemplateKeyField = CType(obj, OcrTemplateKeyField)
 
         Return String.Compare(
-            obOtherField.FieldName,
             Me.m_sFieldName,
+            obOtherField.FieldName,
             True)
 
     End Function
