@@ -135,4 +135,13 @@ Public Class JobTests
         Assert.Contains("field InvoiceDate ""Date"" DateTime DocumentHeader.invoice_date", sOut)
         Assert.Contains("fields 9, columns 5", sOut)
     End Sub
+
+    <Fact>
+    Public Sub TemplateCheckKeepsKeyFieldRectangles()
+        Dim sXml As String = Path.Combine(m_sDir, "key.xml")
+        File.WriteAllText(sXml, "<ocrtemplate><templatekeyfields><templatekeyfield><fieldname>InvoiceNumber</fieldname><fieldpriority>1</fieldpriority><fieldline>0</fieldline>" &
+            "<templaterectangle><x>10</x><y>20</y><w>30</w><h>40</h></templaterectangle><recognizedrectangle><x>11</x><y>21</y><w>31</w><h>41</h></recognizedrectangle>" &
+            "</templatekeyfield></templatekeyfields></ocrtemplate>")
+        Assert.Contains("saved and loaded back: equal", RunVerb("templatecheck", sXml))
+    End Sub
 End Class
