@@ -90,4 +90,16 @@ Public Class RuleTests
         box.OnZoomIn(box, EventArgs.Empty)
         Assert.Equal(115, box.CurrentZoomValue)
     End Sub
+
+    <Fact>
+    Public Sub TemplatePropertiesKeepTheirDates()
+        Dim doc As New OcrTemplateDocument()
+        doc.TemplateDocumentProperties.CreateDate = New DateTime(2024, 1, 5, 10, 30, 0)
+        doc.TemplateDocumentProperties.LastModifiedDate = New DateTime(2024, 2, 6, 11, 0, 0)
+        Dim back As New OcrTemplateDocument()
+        back.LoadTemplateData(doc.Save())
+        Assert.Equal(New DateTime(2024, 1, 5, 10, 30, 0), back.TemplateDocumentProperties.CreateDate)
+        Assert.Equal(New DateTime(2024, 2, 6, 11, 0, 0), back.TemplateDocumentProperties.LastModifiedDate)
+    End Sub
+
 End Class
