@@ -102,4 +102,20 @@ Public Class RuleTests
         Assert.Equal(New DateTime(2024, 2, 6, 11, 0, 0), back.TemplateDocumentProperties.LastModifiedDate)
     End Sub
 
+    <Fact>
+    Public Sub TemplateLoadedAgainHoldsOnlyTheNewRegions()
+        Dim doc As New OcrTemplateDocument()
+        Dim fld As New OcrTemplateFieldRegion()
+        fld.TemplateRegionProperties.Name = "TotalAmount"
+        doc.FieldRegions.Add(fld)
+        Dim key As New OcrTemplateKeyField()
+        key.FieldName = "InvoiceNumber"
+        doc.KeyFields.Add(key)
+        Dim back As New OcrTemplateDocument()
+        back.LoadTemplateData(doc.Save())
+        back.LoadTemplateData(doc.Save())
+        Assert.Equal(1, back.FieldRegions.Count)
+        Assert.Equal(1, back.KeyFields.Count)
+    End Sub
+
 End Class
