@@ -118,4 +118,22 @@ Public Class RuleTests
         Assert.Equal(1, back.KeyFields.Count)
     End Sub
 
+    <Fact>
+    Public Sub RegionRemoveTakesTheGivenRegionOrOneOfItsName()
+        Dim regions As New OcrTemplateFieldRegionCollection()
+        Dim first As New OcrTemplateFieldRegion(), second As New OcrTemplateFieldRegion(), other As New OcrTemplateFieldRegion()
+        first.TemplateRegionProperties.Name = "Total" : second.TemplateRegionProperties.Name = "Total" : other.TemplateRegionProperties.Name = "Total"
+        regions.Add(first)
+        regions.Add(second)
+        regions.Remove(second)
+        Assert.Same(first, regions(0))
+        regions.Remove(other)
+        Assert.Equal(0, regions.Count)
+        Dim tables As New OcrTemplateTableRegionCollection()
+        Dim table As New OcrTemplateTableRegion(), otherTable As New OcrTemplateTableRegion()
+        table.TemplateRegionProperties.Name = "Lines" : otherTable.TemplateRegionProperties.Name = "Lines"
+        tables.Add(table)
+        tables.Remove(otherTable)
+        Assert.Equal(0, tables.Count)
+    End Sub
 End Class
