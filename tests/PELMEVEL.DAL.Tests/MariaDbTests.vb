@@ -130,4 +130,27 @@ Public Class MariaDbTests
         keep.Delete()
     End Sub
 
+    <Fact>
+    Public Sub RowRemovedThroughTheListInterfaceIsKeptForDeletion()
+        Dim c = TestCustomer.Make("G1", "Grid")
+        c.Save()
+        Dim col As New BOCollection(TestCustomer.Meta, GetType(TestCustomer))
+        col.Add(c)
+        CType(col, IList).RemoveAt(0)
+        Assert.Same(c, Assert.Single(col.RemovedItems))
+        c.Delete()
+    End Sub
+
+    <Fact>
+    Public Sub RollbackOnTheCrudGivenToSaveMakesTheObjectNewAgain()
+        Dim other As New MySqlCrud(If(Environment.GetEnvironmentVariable("PELMEVEL_TEST_DB"),
+            "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Database=pelmevel_test;Uid=pelmevel;Pwd=pelmevel;"))
+        Dim c = TestCustomer.Make("X1", "Other crud")
+        other.Connection.BeginTransaction()
+        c.Save(other)
+        other.Connection.RollbackTransaction()
+        other.Connection.Dispose()
+        Assert.False(c.Existing)
+    End Sub
+
 End Class

@@ -74,4 +74,26 @@ Public Class SqlTextTests
         Assert.Equal("true", CType(i.CreateCommand().Parameters(0), IDataParameter).Value)
     End Sub
 
+    <Fact>
+    Public Sub TopSetAfterTheColumnsKeepsTheFirstColumn()
+        Dim s = New PELMEVEL.DAL.SqlConnection("Server=127.0.0.1;Database=dal").CreateSelect()
+        s.Select.Add("name").Add("city")
+        s.Select.Top = "5"
+        s.From.Add("customer")
+        Assert.Equal("select TOP 5 [name], [city] from [customer]", Regex.Replace(s.CreateCommand().CommandText, "\s+", " ").Trim())
+    End Sub
+
+    <Fact>
+    Public Sub OrClauseJoinedWithAndKeepsItsGrouping()
+        Dim conn As New PELMEVEL.DAL.SqlConnection("Server=127.0.0.1;Database=dal")
+        Dim s = conn.CreateSelect()
+        s.Select.Add("name")
+        s.From.Add("customer")
+        s.Where.And(conn.CreateSelect().Where).And(New ConditionEqual("active", New Constant(1)))
+        Dim o = conn.CreateSelect()
+        o.Where.Or(New ConditionEqual("city", New Constant("A"))).Or(New ConditionEqual("city", New Constant("B")))
+        s.Where.And(o.Where)
+        Assert.Equal("select [name] from [customer] where [active] = @p0 and ([city] = @p1 or [city] = @p2)", Regex.Replace(s.CreateCommand().CommandText, "\s+", " ").Trim())
+    End Sub
+
 End Class
