@@ -199,7 +199,7 @@ Namespace DAL
                     updateStatement.Where.And(New ConditionEqual(metaField1.ColumnName, New Constant(fieldValues(metaField1.PropertyName).OriginalValue.Value)))
                 End If
 
-                If metaObject.LockType = MetaData.LockTypes.Optimistic Then
+                If metaObject.LockType = MetaData.LockTypes.Timestamp Then
                     For Each metaField As MetaData.MetaField In metaObject.MetaFields
                         If metaField.Type = MetaData.MetaType.Timestamp Then _
                             updateStatement.Where.And(New ConditionEqual(metaField.ColumnName, New Constant(fieldValues(metaField.PropertyName).OriginalValue.Value)))
