@@ -15,7 +15,6 @@ Public Class SqlCrud
         Dim pk As MetaData.MetaField = metaObject.MetaFields.GetPrimaryKey()
 
         Dim insert As InsertStatementBase = Me.Connection.CreateInsert()
-        Dim cmd As New System.Data.SqlClient.SqlCommand
         Select Case pk.Type
             Case MetaData.MetaType.AutoNumber
                 insert.TableName = metaObject.PhysicalName
@@ -31,11 +30,12 @@ Public Class SqlCrud
                         End If
                     End If
                 Next
-                cmd = DirectCast(insert.CreateCommand, System.Data.SqlClient.SqlCommand)
+                Using cmd As System.Data.SqlClient.SqlCommand = DirectCast(insert.CreateCommand, System.Data.SqlClient.SqlCommand)
                 ' Sent in the same batch as the insert, so SCOPE_IDENTITY returns the identity
                 ' created by this insert and not one created by a trigger.
                 cmd.CommandText &= " select SCOPE_IDENTITY()"
                 fieldValues(pk.PropertyName).OriginalValue = New BLL.OptionalInt(Connection.ExecuteScalar(cmd))
+                End Using
                 Return
 
             Case MetaData.MetaType.Guid
@@ -71,8 +71,9 @@ Public Class SqlCrud
                         End If
                     End If
                 Next
-                cmd = DirectCast(insert.CreateCommand, System.Data.SqlClient.SqlCommand)
+                Using cmd As System.Data.SqlClient.SqlCommand = DirectCast(insert.CreateCommand, System.Data.SqlClient.SqlCommand)
                 Connection.ExecuteNonQuery(cmd)
+                End Using
                 Return
 
             Case Else
