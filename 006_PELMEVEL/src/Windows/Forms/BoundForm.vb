@@ -124,7 +124,7 @@ Namespace Windows.Forms
                                 Case "fr", "fr-BE", "fr-FR", "fr-LU", "fr-MC", "fr-CH"
                                     d.TodayButtonText = "Aujourd'hui"
                                     d.NullButtonText = "Aucun"
-                                Case "de", "de-AT", "de-LI", "de-LU", "de-CH"
+                                Case "de", "de-AT", "de-DE", "de-LI", "de-LU", "de-CH"
                                     d.TodayButtonText = "Heute"
                                     d.NullButtonText = "Keine"
                                 Case Else
