@@ -118,4 +118,88 @@ Public Class FormsTests
         Assert.True(item.Amount.IsDBNull)
     End Sub
 
+    ''' <summary>Finds one record by id and none by text, as a lookup whose typed text matches nothing.</summary>
+    Private Class OneItemManager
+        Inherits BOManager
+
+        Public Sub New()
+            MyBase.New(GetType(TestItem))
+            MetaObject = TestItem.Meta
+        End Sub
+
+        Public Overrides Function FindId(ByVal id As IOptionalValue) As BOBase
+            Return New TestItem() With {.Name = "Widget"}
+        End Function
+
+        Public Overrides Function FindWhere(ByVal where As ConditionBase) As BOCollection
+            Return New BOCollection(TestItem.Meta, GetType(TestItem))
+        End Function
+    End Class
+
+    Private Shared ReadOnly Lookup As New OneItemManager()
+
+    <Fact>
+    Public Sub LookupBoxClearedByTextOrValueHoldsNoRecord()
+        Dim box As New FKLookupBox With {.DataSource = Lookup, .DisplayMember = "Name"}
+        box.Value = New OptionalInt(7)
+        Dim seen As IOptionalValue = Nothing
+        AddHandler box.ValueChanged, Sub(s, e) seen = box.Value
+        Dim text = box.Controls.OfType(Of TextBox)().First()
+        text.Text = "Gadget"
+        GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(text, New Object() {New System.ComponentModel.CancelEventArgs()})
+        Assert.True(seen.IsDBNull)
+
+        box.Value = New OptionalInt(7)
+        Assert.NotNull(box.SelectedBO)
+        box.Value = New OptionalInt(DBNull.Value)
+        Assert.Null(box.SelectedBO)
+    End Sub
+
+    <Fact>
+    Public Sub OptionalComboBoxSelectsTheBoundValueAndKeepsItForNothing()
+        Dim table As New DataTable()
+        table.Columns.Add("Id", GetType(Integer))
+        table.Columns.Add("Name")
+        table.Rows.Add(1, "Retail")
+        table.Rows.Add(2, "Wholesale")
+        Dim combo As New OptionalComboBox With {.DisplayMember = "Name", .ValueMember = "Id"}
+        combo.DataSource = table
+        combo.SelectedValue = New OptionalInt(2)
+        Assert.Equal(Of Object)(2, combo.SelectedValue)
+        combo.SelectedValue = Nothing
+        Assert.Equal(Of Object)(2, combo.SelectedValue)
+    End Sub
+
+    ''' <summary>A master whose save needs no database.</summary>
+    Private Class SavedItem
+        Inherits TestItem
+
+        Public Overrides Sub Save()
+        End Sub
+    End Class
+
+    ''' <summary>MasterDetailForm opened through the single-object ShowBO: OK saves the master and closes.</summary>
+    <Fact>
+    Public Sub MasterDetailFormWithoutDetailSavesOnOK()
+        Dim clicked As Boolean = False
+        Dim timer As New Timer With {.Interval = 300}
+        AddHandler timer.Tick, Sub()
+                                   Dim open = Application.OpenForms.OfType(Of Form)().LastOrDefault(Function(f) f.Visible)
+                                   If open Is Nothing Then Return
+                                   If Not clicked AndAlso TypeOf open Is MasterDetailForm Then
+                                       clicked = True
+                                       open.BeginInvoke(New Action(AddressOf CType(open.AcceptButton, Button).PerformClick))
+                                   Else
+                                       ' A save error's message, then the form left open by it.
+                                       open.Close()
+                                   End If
+                               End Sub
+        timer.Start()
+        Try
+            Assert.True(New MasterDetailForm().ShowBO(New SavedItem()))
+        Finally
+            timer.Dispose()
+        End Try
+    End Sub
+
 End Class
