@@ -94,4 +94,16 @@ Public Class BankTests
         Assert.True(Run.NewManager().CreateFile("PostBank", "TAB", input, "", output))
         Assert.Contains(":61:240105D0,50NTRF001", IO.File.ReadAllLines(output))
     End Sub
+
+    ''' <summary>A Dalmeren statement read and written through 006's XmlUtil keeps the accented letter of a remark.</summary>
+    <Fact>
+    Public Sub ADalmerenRemarkKeepsItsAccentedLetter()
+        Dim input = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(input, IO.File.ReadAllText(Run.Sample("dalmeren.xml")).Replace("JANSEN HUUR", "JANSEN CAFÉ HUUR"))
+        Dim output = Run.NewOutput()
+        Assert.True(Run.NewManager().CreateFile("Dalmeren", "XML", input, "", output))
+        Assert.Contains(":86:00987654321 0987654321 JANSEN CAFÉ HUUR JANUARI", IO.File.ReadAllLines(output))
+        Dim statement = PELMEVEL.Xml.XmlUtil.XmlToFromFile(input, GetType(PELMEVEL.Engine.DocEngine.Classes.BankStatement))
+        Assert.Contains("JANSEN CAFÉ HUUR", PELMEVEL.Xml.XmlUtil.ToXml(statement, False))
+    End Sub
 End Class
