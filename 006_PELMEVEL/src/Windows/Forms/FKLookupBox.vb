@@ -85,8 +85,8 @@ namespace Windows.Forms
                 Catch
                     ' Any exception in the search is treated like no match.
                     _selectedBO = Nothing
-                    OnValueChanged()
                     SetUnderline(False)
+                    OnValueChanged()
                 End Try
             End If
         End Sub 'textBox1_Validating
