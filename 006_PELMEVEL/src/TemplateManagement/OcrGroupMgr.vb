@@ -183,17 +183,20 @@ Public Class OcrGroupMgr
 
 #Region "Group Xml"
     Public Function FindGroupNode(ByVal sGroupName As String) As System.Xml.XmlNode
-        ' Group nodes are compared by the text of their "name" child, ignoring case as
-        ' OcrGroupCollection.Find does.
-        Dim obNode As System.Xml.XmlNode = Nothing
-        For Each obCandidate As System.Xml.XmlNode In m_obXmlDocument.DocumentElement.SelectNodes("group")
+        ' Group names are compared ignoring case, as OcrGroupCollection.Find does.
+        Return FindNodeByName(m_obXmlDocument.DocumentElement, "group", sGroupName, System.StringComparison.CurrentCultureIgnoreCase)
+    End Function
+
+    ''' <summary>
+    ''' The first node under obParent at sPath whose "name" child holds sName, or Nothing. The text
+    ''' is compared in code, not in the XPath, so a name with an apostrophe is found too.
+    ''' </summary>
+    Private Shared Function FindNodeByName(ByVal obParent As System.Xml.XmlNode, ByVal sPath As String, ByVal sName As String, ByVal comparison As System.StringComparison) As System.Xml.XmlNode
+        For Each obCandidate As System.Xml.XmlNode In obParent.SelectNodes(sPath)
             Dim obName As System.Xml.XmlNode = obCandidate.SelectSingleNode("name")
-            If Not obName Is Nothing AndAlso System.String.Compare(obName.InnerText, sGroupName, True) = 0 Then
-                obNode = obCandidate
-                Exit For
-            End If
+            If Not obName Is Nothing AndAlso System.String.Equals(obName.InnerText, sName, comparison) Then Return obCandidate
         Next
-        Return obNode
+        Return Nothing
     End Function
 #End Region ' Group Xml
 
@@ -244,13 +247,7 @@ Public Class OcrGroupMgr
         Dim obGroupNode As System.Xml.XmlNode = FindGroupNode(sGroup)
         If Not obGroupNode Is Nothing Then
             ' Find the document
-            For Each obCandidate As System.Xml.XmlNode In obGroupNode.SelectNodes("documents/document")
-                Dim obName As System.Xml.XmlNode = obCandidate.SelectSingleNode("name")
-                If Not obName Is Nothing AndAlso obName.InnerText = sDocument Then
-                    obDocNode = obCandidate
-                    Exit For
-                End If
-            Next
+            obDocNode = FindNodeByName(obGroupNode, "documents/document", sDocument, System.StringComparison.Ordinal)
         End If
         Return obDocNode
     End Function
