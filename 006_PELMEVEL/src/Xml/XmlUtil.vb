@@ -250,10 +250,7 @@ Namespace Xml
 
                 ' put the string into a byte array so we can open it
                 ' into a memory stream
-                Dim buffer As Byte() = New Byte(Encoding.UTF8.GetByteCount(xmlString) - 1) {}
-                ' UTF-8 may use several bytes per character, so the buffer is sized by the
-                ' encoded byte count to hold the encoded text exactly.
-                Encoding.UTF8.GetBytes(xmlString, 0, xmlString.Length, buffer, 0)
+                Dim buffer As Byte() = Encoding.UTF8.GetBytes(xmlString)
                 reader = New MemoryStream(buffer)
 
                 ' recreate the data
