@@ -155,9 +155,9 @@ namespace MultiViewer
                     int diffX = _Point.X - e.X;
                     int diffY = _Point.Y - e.Y;
 
-                    PictureBox p = (PictureBox)sender;
-                    Panel img = (Panel)p.Parent;
-                    img.AutoScrollPosition = new Point(diffX - img.AutoScrollPosition.X, diffY - img.AutoScrollPosition.Y);
+                    PictureBox pictureBox = (PictureBox)sender;
+                    Panel picBoxHolder = (Panel)pictureBox.Parent;
+                    picBoxHolder.AutoScrollPosition = new Point(diffX - picBoxHolder.AutoScrollPosition.X, diffY - picBoxHolder.AutoScrollPosition.Y);
                 }
             }
             catch (UnexpectedViewException)
