@@ -567,7 +567,7 @@ namespace XMultiViewer
                 _CurrentPage = 0;
                 _IndexDocument++;
 
-                _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                _CurrentDocumentName = _FileList[_IndexDocument];
                 LoadDocument();
             }
             catch (UnexpectedViewException)
@@ -596,7 +596,7 @@ namespace XMultiViewer
                 // With an empty list nothing is loaded, and the form stays open with no document.
                 if (_FileList.Count > 0)
                 {
-                    _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                    _CurrentDocumentName = _FileList[_IndexDocument];
                     LoadDocument();
                 }
             }
@@ -734,7 +734,7 @@ namespace XMultiViewer
                 _CurrentPage = 0;
                 _IndexDocument--;
                 
-                _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                _CurrentDocumentName = _FileList[_IndexDocument];
                 LoadDocument();
             }
             catch (UnexpectedViewException ex)
@@ -781,7 +781,7 @@ namespace XMultiViewer
             {
                 _CurrentPage = 0;
                 _IndexDocument = 0;
-                _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                _CurrentDocumentName = _FileList[_IndexDocument];
                 LoadDocument();
             }
             catch (UnexpectedViewException ex)
@@ -804,7 +804,7 @@ namespace XMultiViewer
             {
                 _CurrentPage = 0;
                 _IndexDocument = _FileList.Count - 1;
-                _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                _CurrentDocumentName = _FileList[_IndexDocument];
                 LoadDocument();
             }
             catch (UnexpectedViewException ex)
@@ -1082,12 +1082,12 @@ namespace XMultiViewer
                     // 3 files, deleting index 2 leaves 2 files, and the index becomes 1.
                     if (_IndexDocument < _FileList.Count)
                     {
-                        _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                        _CurrentDocumentName = _FileList[_IndexDocument];
                     }
                     else
                     {
                         _IndexDocument--;
-                        _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                        _CurrentDocumentName = _FileList[_IndexDocument];
                     }
                     LoadDocument();
                 }

@@ -421,7 +421,7 @@ namespace MultiViewer
                 // No bounds check here: callers and the disabled Next button keep _IndexDocument
                 // below _FileList.Count - 1 before this runs.
                 _IndexDocument++;
-                _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                _CurrentDocumentName = _FileList[_IndexDocument];
                 LoadDocument();
             }
             catch (UnexpectedViewException)
@@ -456,7 +456,7 @@ namespace MultiViewer
                 // buttons in their designer state.
                 if (_FileList.Count > 0)
                 {
-                    _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                    _CurrentDocumentName = _FileList[_IndexDocument];
                     LoadDocument();
                 }
             }
@@ -576,7 +576,7 @@ namespace MultiViewer
             {
                 _CurrentPage = 0;
                 _IndexDocument--;
-                _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                _CurrentDocumentName = _FileList[_IndexDocument];
                 LoadDocument();
             }
             catch (UnexpectedViewException ex)
@@ -622,7 +622,7 @@ namespace MultiViewer
             {
                 _CurrentPage = 0;
                 _IndexDocument = 0;
-                _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                _CurrentDocumentName = _FileList[_IndexDocument];
                 LoadDocument();
             }
             catch (UnexpectedViewException ex)
@@ -645,7 +645,7 @@ namespace MultiViewer
             {
                 _CurrentPage = 0;
                 _IndexDocument = _FileList.Count - 1;
-                _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                _CurrentDocumentName = _FileList[_IndexDocument];
                 LoadDocument();
             }
             catch (UnexpectedViewException ex)
@@ -910,12 +910,12 @@ namespace MultiViewer
                     // last file was removed it moves back one.
                     if (_IndexDocument < _FileList.Count)
                     {
-                        _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                        _CurrentDocumentName = _FileList[_IndexDocument];
                     }
                     else
                     {
                         _IndexDocument = _IndexDocument - 1;
-                        _CurrentDocumentName = _FileList[_IndexDocument].ToString();
+                        _CurrentDocumentName = _FileList[_IndexDocument];
                     }
                     LoadDocument();
                 }
