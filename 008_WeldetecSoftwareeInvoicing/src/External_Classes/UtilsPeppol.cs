@@ -809,8 +809,7 @@ namespace Weldetec.Software.eInvoicing.External_Classes
             try
             {
                 JArray parsedJson = JArray.Parse(jsonString);
-                string result = JsonConvert.SerializeObject(parsedJson, Newtonsoft.Json.Formatting.Indented, new JsonConverter[] { new Newtonsoft.Json.Converters.StringEnumConverter() });
-                return result;
+                return JsonConvert.SerializeObject(parsedJson, Newtonsoft.Json.Formatting.Indented, new JsonConverter[] { new Newtonsoft.Json.Converters.StringEnumConverter() });
             }
             catch (ExpectedeInvoicingException exeInvoice)
             {
@@ -831,8 +830,7 @@ namespace Weldetec.Software.eInvoicing.External_Classes
             try
             {
                 JObject parsedJson = JObject.Parse(jsonString);
-                string result = JsonConvert.SerializeObject(parsedJson, Newtonsoft.Json.Formatting.Indented, new JsonConverter[] { new Newtonsoft.Json.Converters.StringEnumConverter() });
-                return result;
+                return JsonConvert.SerializeObject(parsedJson, Newtonsoft.Json.Formatting.Indented, new JsonConverter[] { new Newtonsoft.Json.Converters.StringEnumConverter() });
             }
             catch (ExpectedeInvoicingException exeInvoice)
             {
