@@ -97,8 +97,8 @@ namespace XMultiViewer
             {
                 // The stream and the source image are released by the using blocks, on success and
                 // after an exception.
-                using (FileStream oMemoryStream = System.IO.File.Open(sFileName, FileMode.Open, FileAccess.Read))
-                using (Bitmap orgImage = (Bitmap)Image.FromStream(oMemoryStream))
+                using (FileStream oFileStream = System.IO.File.Open(sFileName, FileMode.Open, FileAccess.Read))
+                using (Bitmap orgImage = (Bitmap)Image.FromStream(oFileStream))
                 {
                     // currentPage is zero-based; an index past the last frame throws and comes back as
                     // UnexpectedViewException.
@@ -113,7 +113,7 @@ namespace XMultiViewer
                     g.DrawImage(orgImage, 0, 0, orgImage.Width, orgImage.Height);
 
                     g.Dispose();
-                    oMemoryStream.Close();
+                    oFileStream.Close();
 
                     return bitmap;
                 }
@@ -525,7 +525,7 @@ namespace XMultiViewer
         {
             try
             {
-                string Frame = sOriginalFile + ".TIF";
+                string sMovedOriginalFile = sOriginalFile + ".TIF";
                 ImageCodecInfo info = null;
                 // SaveFlag parameters drive GDI+'s multi-frame save sequence: MultiFrame on the
                 // first Save, FrameDimensionPage on each SaveAdd, and Flush to close the file.
@@ -533,7 +533,7 @@ namespace XMultiViewer
                 EncoderParameters ep = new EncoderParameters(2);
                 MemoryStream oMemoryStream = new MemoryStream();
 
-                System.IO.File.Move(sOriginalFile, Frame);
+                System.IO.File.Move(sOriginalFile, sMovedOriginalFile);
 
                 foreach (ImageCodecInfo ice in ImageCodecInfo.GetImageEncoders())
                 {
@@ -552,13 +552,13 @@ namespace XMultiViewer
                 Bitmap masterBitmap = null;
                 Image tempImage = null;
 
-                int totalFrame = GetTiffFrameCount(Frame);
+                int totalFrame = GetTiffFrameCount(sMovedOriginalFile);
                 int frame;
                 for (frame = 0; frame < totalFrame; frame++)
                 {
                     if (frame == 0)
                     {
-                        tempImage = Image.FromFile(Frame);
+                        tempImage = Image.FromFile(sMovedOriginalFile);
                         tempImage.SelectActiveFrame(FrameDimension.Page, 0);
 
                         // Frame 0 goes through a PNG round-trip in memory, so it is re-encoded
@@ -576,7 +576,7 @@ namespace XMultiViewer
                         ep.Param[0] = new EncoderParameter(enc, (long)EncoderValue.FrameDimensionPage);
                         ep.Param[1] = new EncoderParameter(System.Drawing.Imaging.Encoder.Compression, (long)EncoderValue.CompressionCCITT3);
 
-                        Image bmpToAdd = GetImageFromTiff(Frame, frame);
+                        Image bmpToAdd = GetImageFromTiff(sMovedOriginalFile, frame);
                         masterBitmap.SaveAdd(bmpToAdd, ep);
                     }
                 }
@@ -594,7 +594,7 @@ namespace XMultiViewer
                 enc = null;
                 // The temporary copy is removed only after Flush has finished writing the merged
                 // file.
-                System.IO.File.Delete(Frame);
+                System.IO.File.Delete(sMovedOriginalFile);
             }
             catch (UnexpectedViewException)
             {
