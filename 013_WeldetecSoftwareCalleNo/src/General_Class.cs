@@ -412,7 +412,7 @@ namespace Weldetec.Software.CalleNo
                     case "System.String":
                         return ConHak((string)value);
                     case "System.Boolean":
-                        return SQLBool((bool)value);
+                        return SQLBool(value);
                     case "System.Int32":
                         return value.ToString();
                     case "System.Double":
