@@ -467,19 +467,19 @@ internal unsafe partial class Module1
     /// The GCHandle keeps the reader reachable from native memory. Each iib call must be paired
     /// with exactly one iic.
     /// </summary>
-    internal static unsafe nr* iib(nr* root, XmlTextReader t)
+    internal static unsafe nr* iib(nr* root, XmlTextReader reader)
     {
-        IntPtr handle = (IntPtr)GCHandle.Alloc(t);
+        IntPtr handle = (IntPtr)GCHandle.Alloc(reader);
         *(void**)root = handle.ToPointer();
         return root;
     }
 
     [System.Runtime.CompilerServices.SpecialName]
-    internal static unsafe nr* iib(nr* root, nr* r)
+    internal static unsafe nr* iib(nr* root, nr* otherRoot)
     {
         // Allocates a second, independent handle to the same reader. Both roots must be freed
         // separately.
-        GCHandle source = (GCHandle)new IntPtr(*(void**)r);
+        GCHandle source = (GCHandle)new IntPtr(*(void**)otherRoot);
         IntPtr handle = (IntPtr)GCHandle.Alloc(source.Target);
         *(void**)root = handle.ToPointer();
         return root;

@@ -384,14 +384,14 @@ internal partial class Module1
 
 	internal unsafe static CObject* grs()
 	{
-		void* p = null;
+		void* pAllocated = null;
 		CBOB50Page1* pBOB50Page;
 		try
 		{
 			// If the constructor throws, the 1032-byte block is freed and the exception rethrown.
 			// A failed allocation yields null.
 			pBOB50Page = (CBOB50Page1*)@new(1032u);
-			p = pBOB50Page;
+			pAllocated = pBOB50Page;
 			if (pBOB50Page == null)
 			{
 				pBOB50Page = null;
@@ -401,9 +401,9 @@ internal partial class Module1
 				pBOB50Page = grv(pBOB50Page);
 			}
 		}
-		catch when (p != null)
+		catch when (pAllocated != null)
 		{
-			___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), p);
+			___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), pAllocated);
 			throw;
 		}
 		return (CObject*)pBOB50Page;
@@ -481,12 +481,12 @@ internal partial class Module1
 	}
 	internal unsafe static CObject* gui()
 	{
-		void* p = null;
+		void* pAllocated = null;
 		CBOBPage1* pOtherSoft;
 		try
 		{
 			pOtherSoft = (CBOBPage1*)@new(1032u);
-			p = pOtherSoft;
+			pAllocated = pOtherSoft;
 			if (pOtherSoft == null)
 			{
 				pOtherSoft = null;
@@ -496,9 +496,9 @@ internal partial class Module1
 				pOtherSoft = gul(pOtherSoft);
 			}
 		}
-		catch when (p != null)
+		catch when (pAllocated != null)
 		{
-			___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), p);
+			___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), pAllocated);
 			throw;
 		}
 		return (CObject*)pOtherSoft;
@@ -660,12 +660,12 @@ internal partial class Module1
 	internal unsafe static int gxw(CStringArray* _this) => *(int*)((nint)_this + 8);
 	internal unsafe static CObject* gxx()
 	{
-		void* p = null;
+		void* pAllocated = null;
 		CCielPage1* pOtherSoft;
 		try
 		{
 			pOtherSoft = (CCielPage1*)@new(1032u);
-			p = pOtherSoft;
+			pAllocated = pOtherSoft;
 			if (pOtherSoft == null)
 			{
 				pOtherSoft = null;
@@ -675,9 +675,9 @@ internal partial class Module1
 				pOtherSoft = gya(pOtherSoft);
 			}
 		}
-		catch when (p != null)
+		catch when (pAllocated != null)
 		{
-			___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), p);
+			___CxxCallUnwindDelDtor((delegate*<void*, void>)(&gob), pAllocated);
 			throw;
 		}
 		return (CObject*)pOtherSoft;
