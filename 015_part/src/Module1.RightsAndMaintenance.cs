@@ -2,30 +2,30 @@
 
 
 internal partial class Module1 {
-    internal static unsafe void dnx(CRightsModel* o, CDataExchange* pDX) {
-        DDX_Control(pDX, 1286, (CWnd*)&o->m_listRightReal);
-        DDX_Control(pDX, 1, (CWnd*)&o->m_buttonOk);
-        DDX_Control(pDX, 2, (CWnd*)&o->m_buttonCancel);
-        DDX_Control(pDX, 1170, (CWnd*)&o->m_comboType1);
-        DDX_Control(pDX, 1171, (CWnd*)&o->m_comboType2);
+    internal static unsafe void dnx(CRightsModel* pThis, CDataExchange* pDX) {
+        DDX_Control(pDX, 1286, (CWnd*)&pThis->m_listRightReal);
+        DDX_Control(pDX, 1, (CWnd*)&pThis->m_buttonOk);
+        DDX_Control(pDX, 2, (CWnd*)&pThis->m_buttonCancel);
+        DDX_Control(pDX, 1170, (CWnd*)&pThis->m_comboType1);
+        DDX_Control(pDX, 1171, (CWnd*)&pThis->m_comboType2);
     }
 
-    internal static unsafe AFX_MSGMAP* dny(CRightsModel* o) {
+    internal static unsafe AFX_MSGMAP* dny(CRightsModel* pThis) {
         return dnz();
     }
 
-    internal static unsafe void dob(CRightsModel* o, tagNMHDR* pNMHDR, int* pResult) {
+    internal static unsafe void dob(CRightsModel* pThis, tagNMHDR* pNMHDR, int* pResult) {
         // Asks the list for the next item that is both focused and selected, starting from -1 so
         // the search covers the whole list. A negative result means no current row, and the
         // handler returns without touching pResult.
-        int nCurSel = SendMessageA(o->m_listRightReal.m_hWnd, 4108U, unchecked((uint)(-1)), 3);
+        int nCurSel = SendMessageA(pThis->m_listRightReal.m_hWnd, 4108U, unchecked((uint)(-1)), 3);
         if (nCurSel < 0) {
             return;
         }
         // The notification is read as a key-down record, whose virtual key follows the 12-byte
         // header. Only the space bar toggles the current row.
         if (*(ushort*)((byte*)pNMHDR + 12) == 32) {
-            dod(o, nCurSel);
+            dod(pThis, nCurSel);
         }
         *pResult = 0;
     }
@@ -34,17 +34,17 @@ internal partial class Module1 {
     /// Runs on any notification of this kind, not only space, provided a row is focused and
     /// selected.
     /// </summary>
-    internal static unsafe void doc(CRightsModel* o, tagNMHDR* __unnamed000, int* pResult) {
-        int nCurSel = SendMessageA(o->m_listRightReal.m_hWnd, 4108U, unchecked((uint)(-1)), 3);
+    internal static unsafe void doc(CRightsModel* pThis, tagNMHDR* __unnamed000, int* pResult) {
+        int nCurSel = SendMessageA(pThis->m_listRightReal.m_hWnd, 4108U, unchecked((uint)(-1)), 3);
         if (nCurSel < 0) {
             return;
         }
-        dod(o, nCurSel);
+        dod(pThis, nCurSel);
         *pResult = 0;
     }
 
-    internal static unsafe void dog(CRightsModel* o) {
-        elk((CDialog*)o, 2);
+    internal static unsafe void dog(CRightsModel* pThis) {
+        elk((CDialog*)pThis, 2);
     }
 
     internal static unsafe CObject* dom() {
@@ -75,117 +75,117 @@ internal partial class Module1 {
         return elb();
     }
 
-    internal static unsafe void dos(CSafetyLevelDlg* o, CDataExchange* pDX) {
-        DDX_Control(pDX, 1006, (CWnd*)&o->m_editUpdDir);
-        DDX_Control(pDX, 1013, (CWnd*)&o->m_editDosPath);
-        DDX_Control(pDX, 1005, (CWnd*)&o->m_editDosDrive);
-        DDX_Control(pDX, 3909, (CWnd*)&o->m_staReadOnlyFTEI);
-        DDX_Control(pDX, 1, (CWnd*)&o->m_listServer);
+    internal static unsafe void dos(CSafetyLevelDlg* pThis, CDataExchange* pDX) {
+        DDX_Control(pDX, 1006, (CWnd*)&pThis->m_editUpdDir);
+        DDX_Control(pDX, 1013, (CWnd*)&pThis->m_editDosPath);
+        DDX_Control(pDX, 1005, (CWnd*)&pThis->m_editDosDrive);
+        DDX_Control(pDX, 3909, (CWnd*)&pThis->m_staReadOnlyFTEI);
+        DDX_Control(pDX, 1, (CWnd*)&pThis->m_listServer);
     }
 
-    internal static unsafe AFX_MSGMAP* dot(CSafetyLevelDlg* o) {
+    internal static unsafe AFX_MSGMAP* dot(CSafetyLevelDlg* pThis) {
         return dou();
     }
 
-    internal static unsafe int dov(CSafetyLevelDlg* o, int bSaveAndValidate, int bCancelOnError, int bNewDoc) {
+    internal static unsafe int dov(CSafetyLevelDlg* pThis, int bSaveAndValidate, int bCancelOnError, int bNewDoc) {
         // Before the window exists there are no controls to exchange with, so the update reports
         // success and does nothing.
-        if (IsWindow(((CWnd*)o)->m_hWnd) == 0) {
+        if (IsWindow(((CWnd*)pThis)->m_hWnd) == 0) {
             return 1;
         }
         if (bSaveAndValidate != 0) {
-            ehf((CWnd*)o, 1);
+            ehf((CWnd*)pThis, 1);
         } else {
             // On load, the two preparation steps run before the data exchange so that the controls
             // receive prepared values.
-            dow(o);
-            dox(o, 0);
-            ehf((CWnd*)o, 0);
+            dow(pThis);
+            dox(pThis, 0);
+            ehf((CWnd*)pThis, 0);
         }
         return 1;
     }
 
-    internal static unsafe void dpj(CSafetyLevelDlg2* o, CDataExchange* pDX) {
+    internal static unsafe void dpj(CSafetyLevelDlg2* pThis, CDataExchange* pDX) {
         // Controls and their text, integer and check values share IDs (1209, 1104, 1219 to 1232,
         // 1210, 1224). Both bindings on one ID must be changed together.
-        DDX_Control(pDX, 1209, (CWnd*)&o->m_buttonCancel);
-        DDX_Control(pDX, 1104, (CWnd*)&o->m_buttonOk);
-        DDX_IntEditControl(pDX, 1219, &o->m_editSafetyLevel1);
-        DDX_IntEditControl(pDX, 1220, &o->m_editSafetyLevel2);
-        DDX_IntEditControl(pDX, 1221, &o->m_editSafetyLevel3);
-        DDX_IntEditControl(pDX, 1222, &o->m_editSafetyLevel4);
-        DDX_IntEditControl(pDX, 1231, &o->m_editSafetyLevel5);
-        DDX_IntEditControl(pDX, 1232, &o->m_editSafetyLevel6);
-        DDX_Control(pDX, 1210, (CWnd*)&o->m_checkReadOnly);
-        DDX_Control(pDX, 1224, (CWnd*)&o->m_checkClosedRepair);
+        DDX_Control(pDX, 1209, (CWnd*)&pThis->m_buttonCancel);
+        DDX_Control(pDX, 1104, (CWnd*)&pThis->m_buttonOk);
+        DDX_IntEditControl(pDX, 1219, &pThis->m_editSafetyLevel1);
+        DDX_IntEditControl(pDX, 1220, &pThis->m_editSafetyLevel2);
+        DDX_IntEditControl(pDX, 1221, &pThis->m_editSafetyLevel3);
+        DDX_IntEditControl(pDX, 1222, &pThis->m_editSafetyLevel4);
+        DDX_IntEditControl(pDX, 1231, &pThis->m_editSafetyLevel5);
+        DDX_IntEditControl(pDX, 1232, &pThis->m_editSafetyLevel6);
+        DDX_Control(pDX, 1210, (CWnd*)&pThis->m_checkReadOnly);
+        DDX_Control(pDX, 1224, (CWnd*)&pThis->m_checkClosedRepair);
         // The update directory and path strings are exchanged through the IDs also bound as the
         // Cancel and OK buttons.
-        DDX_Text(pDX, 1209, &o->m_strUpdDir);
-        DDX_Text(pDX, 1104, &o->m_strDosPath);
-        DDX_IntEditInt(pDX, 1219, &o->m_nSafetyLevel1);
-        DDX_IntEditInt(pDX, 1220, &o->m_nSafetyLevel2);
-        DDX_IntEditInt(pDX, 1221, &o->m_nSafetyLevel3);
-        DDX_IntEditInt(pDX, 1222, &o->m_nSafetyLevel4);
-        DDX_IntEditInt(pDX, 1231, &o->m_nSafetyLevel5);
-        DDX_IntEditInt(pDX, 1232, &o->m_nSafetyLevel6);
-        DDX_Check(pDX, 1210, &o->m_bReadOnly);
-        DDX_Check(pDX, 1224, &o->m_bClosedRepair);
+        DDX_Text(pDX, 1209, &pThis->m_strUpdDir);
+        DDX_Text(pDX, 1104, &pThis->m_strDosPath);
+        DDX_IntEditInt(pDX, 1219, &pThis->m_nSafetyLevel1);
+        DDX_IntEditInt(pDX, 1220, &pThis->m_nSafetyLevel2);
+        DDX_IntEditInt(pDX, 1221, &pThis->m_nSafetyLevel3);
+        DDX_IntEditInt(pDX, 1222, &pThis->m_nSafetyLevel4);
+        DDX_IntEditInt(pDX, 1231, &pThis->m_nSafetyLevel5);
+        DDX_IntEditInt(pDX, 1232, &pThis->m_nSafetyLevel6);
+        DDX_Check(pDX, 1210, &pThis->m_bReadOnly);
+        DDX_Check(pDX, 1224, &pThis->m_bClosedRepair);
     }
 
-    internal static unsafe AFX_MSGMAP* dpk(CSafetyLevelDlg2* o) {
+    internal static unsafe AFX_MSGMAP* dpk(CSafetyLevelDlg2* pThis) {
         return dpl();
     }
 
-    internal static unsafe void dpo(CSelectAllRights* o) {
-        dqq(o, 1);
+    internal static unsafe void dpo(CSelectAllRights* pThis) {
+        dqq(pThis, 1);
     }
 
-    internal static unsafe void dpp(CSelectAllRights* o) {
-        dqq(o, 0);
+    internal static unsafe void dpp(CSelectAllRights* pThis) {
+        dqq(pThis, 0);
     }
 
-    internal static unsafe void dpt(CSelectAllRights* o, CDataExchange* pDX) {
-        DDX_Control(pDX, 1212, (CWnd*)&o->m_buttonExpandAll);
-        DDX_Control(pDX, 1213, (CWnd*)&o->m_buttonExpandNode);
-        DDX_Control(pDX, 1214, (CWnd*)&o->m_buttonCollapseAll);
-        DDX_Control(pDX, 1215, (CWnd*)&o->m_buttonCollapseNode);
-        DDX_Control(pDX, 1216, (CWnd*)&o->m_treeRights);
-        DDX_Control(pDX, 1234, (CWnd*)&o->m_buttonUncheckNode);
+    internal static unsafe void dpt(CSelectAllRights* pThis, CDataExchange* pDX) {
+        DDX_Control(pDX, 1212, (CWnd*)&pThis->m_buttonExpandAll);
+        DDX_Control(pDX, 1213, (CWnd*)&pThis->m_buttonExpandNode);
+        DDX_Control(pDX, 1214, (CWnd*)&pThis->m_buttonCollapseAll);
+        DDX_Control(pDX, 1215, (CWnd*)&pThis->m_buttonCollapseNode);
+        DDX_Control(pDX, 1216, (CWnd*)&pThis->m_treeRights);
+        DDX_Control(pDX, 1234, (CWnd*)&pThis->m_buttonUncheckNode);
         // ID 1210 is bound both as the Cancel button and as the m_bCancel check value.
-        DDX_Control(pDX, 1210, (CWnd*)&o->m_buttonCancel);
-        DDX_Control(pDX, 1218, (CWnd*)&o->m_buttonOk);
-        DDX_Check(pDX, 1217, &o->m_bCheck);
-        DDX_Check(pDX, 1210, &o->m_bCancel);
+        DDX_Control(pDX, 1210, (CWnd*)&pThis->m_buttonCancel);
+        DDX_Control(pDX, 1218, (CWnd*)&pThis->m_buttonOk);
+        DDX_Check(pDX, 1217, &pThis->m_bCheck);
+        DDX_Check(pDX, 1210, &pThis->m_bCancel);
     }
 
-    internal static unsafe AFX_MSGMAP* dpu(CSelectAllRights* o) {
+    internal static unsafe AFX_MSGMAP* dpu(CSelectAllRights* pThis) {
         return dpv();
     }
 
-    internal static unsafe void dpx(CSelectAllRights* o, tagNMHDR* pNMHDR, int* pResult) {
+    internal static unsafe void dpx(CSelectAllRights* pThis, tagNMHDR* pNMHDR, int* pResult) {
         // Space on the tree flips the check of the caret item. The new state is the inverse of its
         // current check.
         if (*(ushort*)((byte*)pNMHDR + 12) == 32) {
-            _TREEITEM* hCurrent = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 9U, 0);
-            int nStatus = eww((CTreeCtrl*)&o->m_treeRights, hCurrent) == 0 ? 1 : 0;
+            _TREEITEM* hCurrent = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 9U, 0);
+            int nStatus = eww((CTreeCtrl*)&pThis->m_treeRights, hCurrent) == 0 ? 1 : 0;
             // The caret item is fetched again after the check state is read, and that second
             // handle is the one passed on.
-            _TREEITEM* hCurrent1 = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 9U, 0);
-            dqr(o, hCurrent1, nStatus);
+            _TREEITEM* hCurrent1 = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 9U, 0);
+            dqr(pThis, hCurrent1, nStatus);
         }
         *pResult = 0;
     }
 
-    internal static unsafe void dqb(CSelectAllRights* o) {
-        elk((CDialog*)o, 2);
+    internal static unsafe void dqb(CSelectAllRights* pThis) {
+        elk((CDialog*)pThis, 2);
     }
 
-    internal static unsafe void dqf(CSelectAllRights* o) {
+    internal static unsafe void dqf(CSelectAllRights* pThis) {
         // Reads the control values first so m_bCheck decides, below, whether every node is
         // expanded or collapsed.
-        ehf((CWnd*)o, 1);
-        _TREEITEM* hRoot = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 4U, 0);
-        dqm(o, hRoot);
+        ehf((CWnd*)pThis, 1);
+        _TREEITEM* hRoot = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 4U, 0);
+        dqm(pThis, hRoot);
     }
 
     /// <summary>
@@ -193,12 +193,12 @@ internal partial class Module1 {
     /// parent. For example, with a stack of 3 and a new item at level 1, slots 2 and 1 are dropped,
     /// and slot 0 becomes the parent.
     /// </summary>
-    internal static unsafe int dqk(CSelectAllRights* o, int nPrevious, int nCurrentLvl, CAllRightsItem* AllItem, short nIDA) {
+    internal static unsafe int dqk(CSelectAllRights* pThis, int nPrevious, int nCurrentLvl, CAllRightsItem* AllItem, short nIDA) {
         // Moving up to a shallower level removes every stack entry deeper than nCurrentLvl-1.
         if (nPrevious > nCurrentLvl) {
-            int nPtr = o->m_aAroa.GetCount() - 1;
+            int nPtr = pThis->m_aAroa.GetCount() - 1;
             if (nPtr > nCurrentLvl - 1) {
-                eu* pArray = (eu*)&o->m_aAroa;
+                eu* pArray = (eu*)&pThis->m_aAroa;
                 do {
                     dcw(pArray, nPtr, 1);
                     nPtr--;
@@ -208,25 +208,25 @@ internal partial class Module1 {
 
         // Levels below 1, or deeper than the stack plus one, do not fit the stack and raise an
         // invalid-argument exception. The trailing return is never reached.
-        if (nCurrentLvl - 1 >= 0 && nCurrentLvl - 1 < o->m_aAroa.GetCount()) {
+        if (nCurrentLvl - 1 >= 0 && nCurrentLvl - 1 < pThis->m_aAroa.GetCount()) {
             int nIndex = nCurrentLvl - 1;
-            _TREEITEM* ParentItem = dql(o, o->m_aAroa.m_pData[nIndex]);
+            _TREEITEM* ParentItem = dql(pThis, pThis->m_aAroa.m_pData[nIndex]);
             // -1 means the item carries no id, so the parent's check state is left unchanged.
             if (nIDA != -1) {
-                ewx((CTreeCtrl*)&o->m_treeRights, ParentItem, fdt(o->m_liCLevelIds, nIDA));
+                ewx((CTreeCtrl*)&pThis->m_treeRights, ParentItem, fdt(pThis->m_liCLevelIds, nIDA));
             }
 
             // A sibling at the same level replaces the top of the stack instead of stacking on top
             // of it.
             if (nPrevious == nCurrentLvl) {
-                dcw((eu*)&o->m_aAroa, o->m_aAroa.GetCount() - 1, 1);
+                dcw((eu*)&pThis->m_aAroa, pThis->m_aAroa.GetCount() - 1, 1);
             }
 
             // The new parent item becomes the top of the stack and is also recorded on the item,
             // which is then appended to m_AARItem.
-            ddg((eu*)&o->m_aAroa, o->m_aAroa.GetCount(), ParentItem);
+            ddg((eu*)&pThis->m_aAroa, pThis->m_aAroa.GetCount(), ParentItem);
             AllItem->hItemWnd = ParentItem;
-            ddj((ev*)&o->m_AARItem, o->m_AARItem.GetCount(), AllItem);
+            ddj((ev*)&pThis->m_AARItem, pThis->m_AARItem.GetCount(), AllItem);
 
             return nCurrentLvl;
         }
@@ -239,23 +239,23 @@ internal partial class Module1 {
     /// Expands or collapses (per m_bCheck) every sibling from TreeItem onward, recursing into
     /// children. Recursion depth equals tree depth.
     /// </summary>
-    internal static unsafe void dqm(CSelectAllRights* o, _TREEITEM* TreeItem) {
+    internal static unsafe void dqm(CSelectAllRights* pThis, _TREEITEM* TreeItem) {
         if (TreeItem != null) {
             do {
-                if (o->m_bCheck != 0) {
-                    SendMessageA(o->m_treeRights.m_hWnd, 4354U, 2U, (int)TreeItem);
+                if (pThis->m_bCheck != 0) {
+                    SendMessageA(pThis->m_treeRights.m_hWnd, 4354U, 2U, (int)TreeItem);
                 } else {
-                    SendMessageA(o->m_treeRights.m_hWnd, 4354U, 1U, (int)TreeItem);
+                    SendMessageA(pThis->m_treeRights.m_hWnd, 4354U, 1U, (int)TreeItem);
                 }
 
                 // The child is looked up twice. The first lookup only tests whether a child
                 // exists.
-                if (SendMessageA(o->m_treeRights.m_hWnd, 4362U, 4U, (int)TreeItem) != 0) {
-                    _TREEITEM* hChild = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 4U, (int)TreeItem);
-                    dqm(o, hChild);
+                if (SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 4U, (int)TreeItem) != 0) {
+                    _TREEITEM* hChild = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 4U, (int)TreeItem);
+                    dqm(pThis, hChild);
                 }
 
-                TreeItem = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 1U, (int)TreeItem);
+                TreeItem = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 1U, (int)TreeItem);
             } while (TreeItem != null);
         }
     }
@@ -264,17 +264,17 @@ internal partial class Module1 {
     /// Sets the check state of every sibling from hCurrent and all their descendants. A null start
     /// does nothing.
     /// </summary>
-    internal static unsafe void dqn(CSelectAllRights* o, _TREEITEM* hCurrent, int bCheck) {
+    internal static unsafe void dqn(CSelectAllRights* pThis, _TREEITEM* hCurrent, int bCheck) {
         if (hCurrent != null) {
             do {
-                ewx((CTreeCtrl*)&o->m_treeRights, hCurrent, bCheck);
+                ewx((CTreeCtrl*)&pThis->m_treeRights, hCurrent, bCheck);
 
-                if (SendMessageA(o->m_treeRights.m_hWnd, 4362U, 4U, (int)hCurrent) != 0) {
-                    _TREEITEM* hChild = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 4U, (int)hCurrent);
-                    dqn(o, hChild, bCheck);
+                if (SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 4U, (int)hCurrent) != 0) {
+                    _TREEITEM* hChild = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 4U, (int)hCurrent);
+                    dqn(pThis, hChild, bCheck);
                 }
 
-                hCurrent = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 1U, (int)hCurrent);
+                hCurrent = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 1U, (int)hCurrent);
             } while (hCurrent != null);
         }
     }
@@ -283,30 +283,30 @@ internal partial class Module1 {
     /// Counts only the checked direct children of the parent. Deeper levels are not visited, and a
     /// leaf gives 0.
     /// </summary>
-    internal static unsafe int dqp(CSelectAllRights* o, _TREEITEM* hCurrentParent) {
+    internal static unsafe int dqp(CSelectAllRights* pThis, _TREEITEM* hCurrentParent) {
         int nCount = 0;
-        _TREEITEM* hCurrent = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 4U, (int)hCurrentParent);
+        _TREEITEM* hCurrent = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 4U, (int)hCurrentParent);
 
         if (hCurrent != null) {
             do {
-                if (eww((CTreeCtrl*)&o->m_treeRights, hCurrent) != 0) {
+                if (eww((CTreeCtrl*)&pThis->m_treeRights, hCurrent) != 0) {
                     nCount++;
                 }
-                hCurrent = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 1U, (int)hCurrent);
+                hCurrent = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 1U, (int)hCurrent);
             } while (hCurrent != null);
         }
         return nCount;
     }
 
-    internal static unsafe void dqq(CSelectAllRights* o, int bCheck) {
+    internal static unsafe void dqq(CSelectAllRights* pThis, int bCheck) {
         // Redraw is turned off during the recursive walk so that the tree is repainted once at the
         // end and not after every item.
-        SendMessageA(o->m_treeRights.m_hWnd, 11U, 0U, 0);
-        _TREEITEM* hCurentRoot = (_TREEITEM*)SendMessageA(o->m_treeRights.m_hWnd, 4362U, 0U, 0);
-        dqn(o, hCurentRoot, bCheck);
+        SendMessageA(pThis->m_treeRights.m_hWnd, 11U, 0U, 0);
+        _TREEITEM* hCurentRoot = (_TREEITEM*)SendMessageA(pThis->m_treeRights.m_hWnd, 4362U, 0U, 0);
+        dqn(pThis, hCurentRoot, bCheck);
         // Redraw has to be turned back on, and the tree invalidated, or the control stays stale.
-        SendMessageA(o->m_treeRights.m_hWnd, 11U, 1U, 0);
-        InvalidateRect(o->m_treeRights.m_hWnd, null, 1);
+        SendMessageA(pThis->m_treeRights.m_hWnd, 11U, 1U, 0);
+        InvalidateRect(pThis->m_treeRights.m_hWnd, null, 1);
     }
 
     internal static unsafe CRuntimeClass* dqw() {
@@ -317,18 +317,18 @@ internal partial class Module1 {
     /// Copies every field, including the tree handle. The copy therefore refers to the same tree
     /// item as the source.
     /// </summary>
-    internal static unsafe void dra(CAllRightsItem* o, CAllRightsItem* RightsAllItem) {
-        ehs(&o->strItem, &RightsAllItem->strItem);
-        o->nType = RightsAllItem->nType;
-        o->nAccess = RightsAllItem->nAccess;
-        o->bFlagFirst = RightsAllItem->bFlagFirst;
-        o->bAvailable = RightsAllItem->bAvailable;
-        o->nLevel = RightsAllItem->nLevel;
-        o->nFIdLink = RightsAllItem->nFIdLink;
-        o->nParent = RightsAllItem->nParent;
-        o->nIndex = RightsAllItem->nIndex;
-        o->hItemWnd = RightsAllItem->hItemWnd;
-        o->nId = RightsAllItem->nId;
+    internal static unsafe void dra(CAllRightsItem* pThis, CAllRightsItem* RightsAllItem) {
+        ehs(&pThis->strItem, &RightsAllItem->strItem);
+        pThis->nType = RightsAllItem->nType;
+        pThis->nAccess = RightsAllItem->nAccess;
+        pThis->bFlagFirst = RightsAllItem->bFlagFirst;
+        pThis->bAvailable = RightsAllItem->bAvailable;
+        pThis->nLevel = RightsAllItem->nLevel;
+        pThis->nFIdLink = RightsAllItem->nFIdLink;
+        pThis->nParent = RightsAllItem->nParent;
+        pThis->nIndex = RightsAllItem->nIndex;
+        pThis->hItemWnd = RightsAllItem->hItemWnd;
+        pThis->nId = RightsAllItem->nId;
     }
 
     internal static unsafe void dre(CSelectBUSociety* dlg, CDataExchange* pDX) {
@@ -342,8 +342,8 @@ internal partial class Module1 {
         return drg();
     }
 
-    internal static unsafe void dri(CSelectBUSociety* o, fo* aDosList) {
-        o->m_aDosList = aDosList;
+    internal static unsafe void dri(CSelectBUSociety* pThis, fo* aDosList) {
+        pThis->m_aDosList = aDosList;
     }
 
     internal static unsafe void drp() {
@@ -456,19 +456,19 @@ internal partial class Module1 {
         }
     }
 
-    internal static unsafe void dti(fz.CAssoc* o) {
-        eib(&o->sSelectedText);
+    internal static unsafe void dti(fz.CAssoc* pThis) {
+        eib(&pThis->sSelectedText);
     }
 
     internal static unsafe CRuntimeClass* dtj() {
         return elb();
     }
 
-    internal static unsafe void dto(CSelectSociety* o, CDataExchange* pDX) {
-        DDX_Control(pDX, 1105, (CWnd*)&o->m_treeSociety);
+    internal static unsafe void dto(CSelectSociety* pThis, CDataExchange* pDX) {
+        DDX_Control(pDX, 1105, (CWnd*)&pThis->m_treeSociety);
     }
 
-    internal static unsafe AFX_MSGMAP* dtp(CSelectSociety* o) {
+    internal static unsafe AFX_MSGMAP* dtp(CSelectSociety* pThis) {
         return dtq();
     }
 
@@ -545,27 +545,27 @@ internal partial class Module1 {
         ehe((CDialog*)dlg);
     }
 
-    internal static unsafe void dvn(CSqlRightsWinNTDlg* o, CDataExchange* pDX) {
+    internal static unsafe void dvn(CSqlRightsWinNTDlg* pThis, CDataExchange* pDX) {
     }
 
-    internal static unsafe AFX_MSGMAP* dvo(CSqlRightsWinNTDlg* o) {
+    internal static unsafe AFX_MSGMAP* dvo(CSqlRightsWinNTDlg* pThis) {
         return dvp();
     }
 
-    internal static unsafe void dvx(CSqlRightsWinNTDlg* o) {
-        dvu(o, 1);
+    internal static unsafe void dvx(CSqlRightsWinNTDlg* pThis) {
+        dvu(pThis, 1);
     }
 
-    internal static unsafe void dvy(CSqlRightsWinNTDlg* o) {
-        dvu(o, 0);
+    internal static unsafe void dvy(CSqlRightsWinNTDlg* pThis) {
+        dvu(pThis, 0);
     }
 
-    internal static unsafe void dvz(CSqlRightsWinNTDlg* o) {
-        dvt(o, 1);
+    internal static unsafe void dvz(CSqlRightsWinNTDlg* pThis) {
+        dvt(pThis, 1);
     }
 
-    internal static unsafe void dwa(CSqlRightsWinNTDlg* o) {
-        dvt(o, 0);
+    internal static unsafe void dwa(CSqlRightsWinNTDlg* pThis) {
+        dvt(pThis, 0);
     }
 
     internal static unsafe void dwb() {
@@ -583,7 +583,7 @@ internal partial class Module1 {
         return dwn();
     }
 
-    internal static unsafe AFX_MSGMAP* dwq(CTreeCtrlEx* o) {
+    internal static unsafe AFX_MSGMAP* dwq(CTreeCtrlEx* pThis) {
         return dwr();
     }
 
@@ -591,31 +591,31 @@ internal partial class Module1 {
         return fgp();
     }
 
-    internal static unsafe void dwv(CTreeCtrlEx* o, uint nFlags, CPoint point) {
+    internal static unsafe void dwv(CTreeCtrlEx* pThis, uint nFlags, CPoint point) {
         // A deferred button-down action runs only once, on the matching button-up. The flags are
         // cleared in every case.
-        if (o->m_bBtnDownDone != 0) {
-            dwx(o, o->m_nBtnDownFlags, nFlags, point);
-            o->m_bBtnDownDone = 0;
+        if (pThis->m_bBtnDownDone != 0) {
+            dwx(pThis, pThis->m_nBtnDownFlags, nFlags, point);
+            pThis->m_bBtnDownDone = 0;
         }
-        o->m_nBtnDownFlags = 0;
-        ewj((CWnd*)o);
+        pThis->m_nBtnDownFlags = 0;
+        ewj((CWnd*)pThis);
     }
 
     /// <summary>
     /// Counts selected items among the visible ones only. Items inside collapsed nodes are not
     /// counted.
     /// </summary>
-    internal static unsafe uint dxa(CTreeCtrlEx* o) {
+    internal static unsafe uint dxa(CTreeCtrlEx* pThis) {
         uint unMultiCount = 0U;
-        _TREEITEM* pItem = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 0U, 0);
+        _TREEITEM* pItem = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 0U, 0);
 
         if (pItem != null) {
             do {
-                if ((fep((CTreeCtrl*)o, pItem, 2U) & 2U) != 0U) {
+                if ((fep((CTreeCtrl*)pThis, pItem, 2U) & 2U) != 0U) {
                     unMultiCount++;
                 }
-                pItem = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 6U, (int)pItem);
+                pItem = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 6U, (int)pItem);
             } while (pItem != null);
         }
         return unMultiCount;
@@ -625,8 +625,8 @@ internal partial class Module1 {
     /// Selects the visible range between two items, inclusive, in either order, and clears the
     /// selection outside it. Returns 0 if neither end is visible.
     /// </summary>
-    internal static unsafe int dxb(CTreeCtrlEx* o, _TREEITEM* hFromItem, _TREEITEM* hToItem) {
-        _TREEITEM* pItem = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 0U, 0);
+    internal static unsafe int dxb(CTreeCtrlEx* pThis, _TREEITEM* hFromItem, _TREEITEM* hToItem) {
+        _TREEITEM* pItem = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 0U, 0);
 
         if (pItem != null) {
             do {
@@ -634,7 +634,7 @@ internal partial class Module1 {
                     break;
                 }
 
-                pItem = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 6U, (int)pItem);
+                pItem = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 6U, (int)pItem);
 
             } while (pItem != null);
         }
@@ -646,8 +646,8 @@ internal partial class Module1 {
         int bPushing = pItem == hToItem ? 1 : 0;
         // The caret is moved to hToItem before the states are set, because moving the caret can
         // change the selection.
-        SendMessageA(((CWnd*)o)->m_hWnd, 4363U, 9U, (int)hToItem);
-        pItem = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 0U, 0);
+        SendMessageA(((CWnd*)pThis)->m_hWnd, 4363U, 9U, (int)hToItem);
+        pItem = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 0U, 0);
         int bLeave = 0;
 
         if (pItem != null) {
@@ -666,12 +666,12 @@ internal partial class Module1 {
                 }
 
                 if (bLeave != 0) {
-                    if ((fep((CTreeCtrl*)o, pItem, 2U) & 2U) == 0U) {
-                        fgn((CTreeCtrl*)o, pItem, 8U, null, 0, 0, 2U, 2U, 0);
+                    if ((fep((CTreeCtrl*)pThis, pItem, 2U) & 2U) == 0U) {
+                        fgn((CTreeCtrl*)pThis, pItem, 8U, null, 0, 0, 2U, 2U, 0);
                     }
                 } else {
-                    if ((fep((CTreeCtrl*)o, pItem, 2U) & 2U) != 0U) {
-                        fgn((CTreeCtrl*)o, pItem, 8U, null, 0, 0, 0U, 2U, 0);
+                    if ((fep((CTreeCtrl*)pThis, pItem, 2U) & 2U) != 0U) {
+                        fgn((CTreeCtrl*)pThis, pItem, 8U, null, 0, 0, 0U, 2U, 0);
                     }
                 }
 
@@ -686,7 +686,7 @@ internal partial class Module1 {
                     bLeave = 0;
                 }
 
-                pItem = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 6U, (int)pItem);
+                pItem = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 6U, (int)pItem);
 
             } while (pItem != null);
         }
@@ -696,52 +696,52 @@ internal partial class Module1 {
     /// <summary>
     /// Clears the selected state on every visible item. bMultiOnly is not used.
     /// </summary>
-    internal static unsafe void dxc(CTreeCtrlEx* o, int bMultiOnly) {
-        _TREEITEM* pRoot = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 0U, 0);
+    internal static unsafe void dxc(CTreeCtrlEx* pThis, int bMultiOnly) {
+        _TREEITEM* pRoot = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 0U, 0);
 
         if (pRoot != null) {
             do {
-                if ((fep((CTreeCtrl*)o, pRoot, 2U) & 2U) != 0U) {
-                    fgn((CTreeCtrl*)o, pRoot, 8U, null, 0, 0, 0U, 2U, 0);
+                if ((fep((CTreeCtrl*)pThis, pRoot, 2U) & 2U) != 0U) {
+                    fgn((CTreeCtrl*)pThis, pRoot, 8U, null, 0, 0, 0U, 2U, 0);
                 }
 
-                pRoot = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 6U, (int)pRoot);
+                pRoot = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 6U, (int)pRoot);
 
             } while (pRoot != null);
         }
     }
 
-    internal static unsafe int dxd(CTreeCtrlEx* o, tagNMHDR* pNMHDR, int* pResult) {
+    internal static unsafe int dxd(CTreeCtrlEx* pThis, tagNMHDR* pNMHDR, int* pResult) {
         // Acts only on a collapse. Items hidden under the collapsed node lose their selection so
         // that no selected item stays out of view.
         if (*(int*)((byte*)pNMHDR + 12) == 1) {
             // The handle of the item being collapsed lies inside the new-item record, 60 bytes
             // into the notification.
             _TREEITEM* pNewSelItem = *(_TREEITEM**)((byte*)pNMHDR + 60);
-            _TREEITEM* pItem = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 4U, (int)pNewSelItem);
+            _TREEITEM* pItem = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 4U, (int)pNewSelItem);
             if (pItem != null) {
                 _TREEITEM* hNextValid;
                 do {
-                    if ((fep((CTreeCtrl*)o, pItem, 2U) & 2U) != 0U) {
-                        fgn((CTreeCtrl*)o, pItem, 8U, null, 0, 0, 0U, 2U, 0);
+                    if ((fep((CTreeCtrl*)pThis, pItem, 2U) & 2U) != 0U) {
+                        fgn((CTreeCtrl*)pThis, pItem, 8U, null, 0, 0, 0U, 2U, 0);
                     }
 
                     // Walks the subtree depth first: child, then next sibling, then the next
                     // sibling of the nearest ancestor.
-                    hNextValid = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 4U, (int)pItem);
+                    hNextValid = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 4U, (int)pItem);
                     if (hNextValid == null) {
-                        hNextValid = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 1U, (int)pItem);
+                        hNextValid = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 1U, (int)pItem);
                         if (hNextValid == null) {
                             _TREEITEM* hRoot = pItem;
                             do {
-                                hRoot = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 3U, (int)hRoot);
+                                hRoot = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 3U, (int)hRoot);
 
                                 // The walk stops on reaching the collapsed node itself, so no
                                 // items outside it are touched.
                                 if (hRoot == null || hRoot == pNewSelItem) {
                                     break;
                                 }
-                                hNextValid = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 1U, (int)hRoot);
+                                hNextValid = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 1U, (int)hRoot);
 
                             } while (hNextValid == null);
                             if (hRoot == pNewSelItem) {
@@ -758,70 +758,70 @@ internal partial class Module1 {
         return 0;
     }
 
-    internal static unsafe int dxe(CTreeCtrlEx* o, tagNMHDR* pNMHDR, int* pResult) {
+    internal static unsafe int dxe(CTreeCtrlEx* pThis, tagNMHDR* pNMHDR, int* pResult) {
         // Returning nonzero while no drag is active lets the default handling proceed. During a
         // drag the notification is blocked.
-        return o->m_bDragging == 0 ? 1 : 0;
+        return pThis->m_bDragging == 0 ? 1 : 0;
     }
 
-    internal static unsafe int dxf(CTreeCtrlEx* o, tagNMHDR* pNMHDR, int* pResult) {
-        InvalidateRect(((CWnd*)o)->m_hWnd, null, 1);
+    internal static unsafe int dxf(CTreeCtrlEx* pThis, tagNMHDR* pNMHDR, int* pResult) {
+        InvalidateRect(((CWnd*)pThis)->m_hWnd, null, 1);
         *pResult = 0;
         return 0;
     }
 
-    internal static unsafe int dxg(CTreeCtrlEx* o, tagNMHDR* pNMHDR, int* pResult) {
-        InvalidateRect(((CWnd*)o)->m_hWnd, null, 1);
+    internal static unsafe int dxg(CTreeCtrlEx* pThis, tagNMHDR* pNMHDR, int* pResult) {
+        InvalidateRect(((CWnd*)pThis)->m_hWnd, null, 1);
         *pResult = 0;
         return 0;
     }
 
-    internal static unsafe void dxh(CTreeCtrlEx* o, uint nFlags, CPoint point) {
-        o->m_bShortClick = 0;
-        ewj((CWnd*)o);
+    internal static unsafe void dxh(CTreeCtrlEx* pThis, uint nFlags, CPoint point) {
+        pThis->m_bShortClick = 0;
+        ewj((CWnd*)pThis);
     }
 
-    internal static unsafe void dxi(CTreeCtrlEx* o, uint nIDEvent) {
+    internal static unsafe void dxi(CTreeCtrlEx* pThis, uint nIDEvent) {
         if (nIDEvent == 1U) {
             // The timer fires once, and it is stopped before the short-click check. A click that
             // became something else therefore does not start a label edit.
-            KillTimer(((CWnd*)o)->m_hWnd, o->m_unTimer);
+            KillTimer(((CWnd*)pThis)->m_hWnd, pThis->m_unTimer);
 
-            if (o->m_bShortClick != 0) {
-                _TREEITEM* pSelection = (_TREEITEM*)SendMessageA(((CWnd*)o)->m_hWnd, 4362U, 9U, 0);
+            if (pThis->m_bShortClick != 0) {
+                _TREEITEM* pSelection = (_TREEITEM*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4362U, 9U, 0);
                 // A short click on the caret item starts label editing, and the edit control
                 // handle is then wrapped.
-                eno((HWND__*)SendMessageA(((CWnd*)o)->m_hWnd, 4366U, 0U, (int)pSelection));
+                eno((HWND__*)SendMessageA(((CWnd*)pThis)->m_hWnd, 4366U, 0U, (int)pSelection));
             }
-            o->m_bShortClick = 0;
+            pThis->m_bShortClick = 0;
         } else {
-            ewj((CWnd*)o);
+            ewj((CWnd*)pThis);
         }
     }
 
-    internal static unsafe _TREEITEM* dxj(CTreeCtrl* o, _TREEITEM* hItem) {
-        return (_TREEITEM*)SendMessageA(o->m_hWnd, 4362U, 7U, (int)hItem);
+    internal static unsafe _TREEITEM* dxj(CTreeCtrl* pThis, _TREEITEM* hItem) {
+        return (_TREEITEM*)SendMessageA(pThis->m_hWnd, 4362U, 7U, (int)hItem);
     }
 
-    internal static unsafe int dxk(CTreeCtrl* o, _TREEITEM* hItem, uint nState, uint nStateMask) {
-        return fgn(o, hItem, 8U, null, 0, 0, nState, nStateMask, 0);
+    internal static unsafe int dxk(CTreeCtrl* pThis, _TREEITEM* hItem, uint nState, uint nStateMask) {
+        return fgn(pThis, hItem, 8U, null, 0, 0, nState, nStateMask, 0);
     }
 
-    internal static unsafe HWND__* dxl(CWnd* o) {
+    internal static unsafe HWND__* dxl(CWnd* pThis) {
         HWND__* hWnd;
         // Tolerates a null wrapper and returns a null handle.
-        if (o == null) {
+        if (pThis == null) {
             hWnd = null;
         } else {
-            hWnd = o->m_hWnd;
+            hWnd = pThis->m_hWnd;
         }
 
         return hWnd;
     }
 
-    internal static unsafe CWnd* dxm(CWnd* o) {
+    internal static unsafe CWnd* dxm(CWnd* pThis) {
         // Requires a non-null object, because the window handle is read without a check.
-        HWND__* parent = GetParent(o->m_hWnd);
+        HWND__* parent = GetParent(pThis->m_hWnd);
 
         return eno(parent);
     }
@@ -836,8 +836,8 @@ internal partial class Module1 {
         dyi(dlg, (CTreeCtrl*)&dlg->m_treeRights, 0, 0);
     }
 
-    internal static unsafe void dxr(hn* o) {
-        ekw((CObArray*)o);
+    internal static unsafe void dxr(hn* pThis) {
+        ekw((CObArray*)pThis);
     }
 
     internal static unsafe void dxu(CUpdateRightsDlg* dlg, CDataExchange* pDX) {

@@ -484,8 +484,8 @@ internal partial class Module1
     [DebuggerStepThrough]
     internal static unsafe void ReportRoot_Destroy(ReportRoot* pThis)
     {
-        IntPtr intPtr = new IntPtr(*(int*)pThis);
-        GCHandle gcHandle = (GCHandle)intPtr;
+        IntPtr handleValue = new IntPtr(*(int*)pThis);
+        GCHandle gcHandle = (GCHandle)handleValue;
         gcHandle.Free();
         *(int*)pThis = 0;
     }
@@ -498,8 +498,8 @@ internal partial class Module1
     [DebuggerStepThrough]
     internal static unsafe ReportRoot* ReportRoot_Assign(ReportRoot* pThis, PrintEngine.CCReport report)
     {
-        IntPtr intPtr = new IntPtr(*(int*)pThis);
-        GCHandle gcHandle = (GCHandle)intPtr;
+        IntPtr handleValue = new IntPtr(*(int*)pThis);
+        GCHandle gcHandle = (GCHandle)handleValue;
         gcHandle.Target = report;
         return pThis;
     }
@@ -880,8 +880,8 @@ internal partial class Module1
     [SecurityCritical]
     internal static unsafe void JallavioLightRoot_Destroy(JallavioLightRoot* pThis)
     {
-        IntPtr intPtr = new IntPtr(*(int*)pThis);
-        GCHandle gcHandle = (GCHandle)intPtr;
+        IntPtr handleValue = new IntPtr(*(int*)pThis);
+        GCHandle gcHandle = (GCHandle)handleValue;
         gcHandle.Free();
         *(int*)pThis = 0;
     }
@@ -890,8 +890,8 @@ internal partial class Module1
     [SecurityCritical]
     internal static unsafe JallavioLightRoot* JallavioLightRoot_Assign(JallavioLightRoot* pThis, ZenneBex.CJallavioLight server)
     {
-        IntPtr intPtr = new IntPtr(*(int*)pThis);
-        GCHandle gcHandle = (GCHandle)intPtr;
+        IntPtr handleValue = new IntPtr(*(int*)pThis);
+        GCHandle gcHandle = (GCHandle)handleValue;
         gcHandle.Target = server;
         return pThis;
     }
@@ -903,16 +903,16 @@ internal partial class Module1
     [SecuritySafeCritical]
     internal static unsafe ZenneBex.CJallavioLight JallavioLightRoot_Deref(JallavioLightRoot* pThis)
     {
-        IntPtr intPtr = new IntPtr(*(int*)pThis);
-        GCHandle gcHandle = (GCHandle)intPtr;
+        IntPtr handleValue = new IntPtr(*(int*)pThis);
+        GCHandle gcHandle = (GCHandle)handleValue;
         return (ZenneBex.CJallavioLight)gcHandle.Target;
     }
 
     [SecuritySafeCritical]
     internal static unsafe ZenneBex.CJallavioLight JallavioLightRoot_Get(JallavioLightRoot* pThis)
     {
-        IntPtr intPtr = new IntPtr(*(int*)pThis);
-        GCHandle gcHandle = (GCHandle)intPtr;
+        IntPtr handleValue = new IntPtr(*(int*)pThis);
+        GCHandle gcHandle = (GCHandle)handleValue;
         return (ZenneBex.CJallavioLight)gcHandle.Target;
     }
 
