@@ -334,8 +334,7 @@ internal partial class Module1
         {
             argsOk = 1;
         }
-        int valid = argsOk;
-        if (valid == 0)
+        if (argsOk == 0)
         {
             AfxThrowInvalidArgException();
         }
@@ -414,8 +413,7 @@ internal partial class Module1
         {
             argsOk = 1;
         }
-        int valid = argsOk;
-        if (valid == 0)
+        if (argsOk == 0)
         {
             AfxThrowInvalidArgException();
         }
@@ -480,8 +478,7 @@ internal partial class Module1
         {
             argsOk = 1;
         }
-        int valid = argsOk;
-        if (valid == 0)
+        if (argsOk == 0)
         {
             AfxThrowInvalidArgException();
         }
@@ -542,9 +539,7 @@ internal partial class Module1
         {
             argsOk = 0;
         }
-        int result;
-        int valid = argsOk;
-        if (valid == 0)
+        if (argsOk == 0)
         {
             AfxThrowInvalidArgException();
         }
@@ -557,8 +552,7 @@ internal partial class Module1
         {
             equal = 0;
         }
-        result = equal;
-        return result;
+        return equal;
     }
     /// <summary>
     /// Destroying an association destroys its pair, which releases the string at offset 4.
@@ -597,7 +591,6 @@ internal partial class Module1
             {
                 byteCount = uint.MaxValue;
             }
-            int valid;
             lm.CAssoc** table = (lm.CAssoc**)eff(byteCount);
             *(lm.CAssoc***)((nint)self + 4) = table;
             int allocated;
@@ -609,10 +602,9 @@ internal partial class Module1
             {
                 allocated = 0;
             }
-            valid = allocated;
             // An allocation that yields null throws instead of continuing to memset through a null
             // table.
-            if (valid == 0)
+            if (allocated == 0)
             {
                 AfxThrowInvalidArgException();
             }
@@ -635,9 +627,7 @@ internal partial class Module1
         {
             argsOk = 0;
         }
-        int result;
-        int valid = argsOk;
-        if (valid == 0)
+        if (argsOk == 0)
         {
             AfxThrowInvalidArgException();
         }
@@ -650,8 +640,7 @@ internal partial class Module1
         {
             equal = 0;
         }
-        result = equal;
-        return result;
+        return equal;
     }
     /// <summary>
     /// Same rebuild as dcg, for the sr map.
@@ -676,7 +665,6 @@ internal partial class Module1
             {
                 byteCount = uint.MaxValue;
             }
-            int valid;
             sr.CAssoc** table = (sr.CAssoc**)eff(byteCount);
             *(sr.CAssoc***)((nint)self + 4) = table;
             int allocated;
@@ -688,8 +676,7 @@ internal partial class Module1
             {
                 allocated = 0;
             }
-            valid = allocated;
-            if (valid == 0)
+            if (allocated == 0)
             {
                 AfxThrowInvalidArgException();
             }
@@ -1064,7 +1051,7 @@ internal partial class Module1
     /// </summary>
     internal static unsafe int dgi(CStockJrnlDocPage* self, uint wParam, int lParam)
     {
-        int code, result;
+        int code;
         HWND__* control;
         ushort id;
         ushort notifyCode = (ushort)(wParam >> 16 & 65535u);
@@ -1087,7 +1074,6 @@ internal partial class Module1
             // again.
             bti = 0;
         }
-        result = egj((CWnd*)self, wParam, lParam);
-        return result;
+        return egj((CWnd*)self, wParam, lParam);
     }
 }

@@ -211,10 +211,8 @@ internal partial class Module1 {
     /// Clears the stored handle, so the object no longer closes it and the caller now owns it.
     /// </summary>
     internal static unsafe void* DetachHandle(ATL.CHandle* self) {
-        void* h;
-        void* o = (void*)*(int*)self;
+        void* h = (void*)*(int*)self;
         *(int*)self = 0;
-        h = o;
         return h;
     }
 
@@ -237,13 +235,11 @@ internal partial class Module1 {
     /// Clears the handle and both following fields, so the object no longer releases the key.
     /// </summary>
     internal static unsafe HKEY__* DetachRegKey(ATL.CRegKey* self) {
-        HKEY__* h;
         HKEY__* hKey = (HKEY__*)*(int*)self;
         *(int*)self = 0;
         *(int*)((nint)self + 4) = 0;
         *(int*)((nint)self + 8) = 0;
-        h = hKey;
-        return h;
+        return hKey;
     }
 
     internal static unsafe void AttachRegKey(ATL.CRegKey* self, HKEY__* hKey) {
