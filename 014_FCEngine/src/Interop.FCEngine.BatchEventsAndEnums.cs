@@ -145,7 +145,7 @@ namespace FCEngine {
         /// Without it, two concurrent adds could both see a null connection point and run Init
         /// twice.
         /// </summary>
-        public void add_OnPageProgress(IFCBatchEvents_OnPageProgressEventHandler a) {
+        public void add_OnPageProgress(IFCBatchEvents_OnPageProgressEventHandler handler) {
             lock (this) {
                 // Init call will check if outgoing interface is supported and throw exception if it isn't.
                 if ((m_ConnectionPoint == null)) {
@@ -157,7 +157,7 @@ namespace FCEngine {
                 // added, and the list never holds a helper that lacks a valid cookie.
                 m_ConnectionPoint.Advise(tempSinkHelper, out cookie);
                 tempSinkHelper.m_dwCookie = cookie;
-                tempSinkHelper.m_OnPageProgressDelegate = a;
+                tempSinkHelper.m_OnPageProgressDelegate = handler;
                 // Adding the same delegate twice gives two helpers and two connections, so the
                 // engine invokes it twice per event. Each remove_ call detaches only one of them.
                 m_aEventSinkHelpers.Add(tempSinkHelper);
@@ -168,7 +168,7 @@ namespace FCEngine {
         /// Only the first helper whose delegate equals the argument is removed. Nothing happens if
         /// there is no match or if nothing was ever added.
         /// </summary>
-        public void remove_OnPageProgress(IFCBatchEvents_OnPageProgressEventHandler a) {
+        public void remove_OnPageProgress(IFCBatchEvents_OnPageProgressEventHandler handler) {
             lock (this) {
                 // Check if outgoing interface has been initialized.
                 if ((m_aEventSinkHelpers != null)) {
@@ -180,7 +180,7 @@ namespace FCEngine {
                         do {
                             IFCBatchEvents_SinkHelper currSinkHelper = ((IFCBatchEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                             if ((((currSinkHelper.m_OnPageProgressDelegate != null) 
-                                        && (currSinkHelper.m_OnPageProgressDelegate.Equals(a) != false)) 
+                                        && (currSinkHelper.m_OnPageProgressDelegate.Equals(handler) != false)) 
                                         == true)) {
                                 // The helper is taken out of the list before Unadvise. If Unadvise
                                 // throws, the helper is already gone and will not be matched
@@ -211,7 +211,7 @@ namespace FCEngine {
         /// Same subscribe pattern as add_OnPageProgress. Only the batch-progress delegate is set on
         /// the new helper.
         /// </summary>
-        public void add_OnBatchProgress(IFCBatchEvents_OnBatchProgressEventHandler a) {
+        public void add_OnBatchProgress(IFCBatchEvents_OnBatchProgressEventHandler handler) {
             lock (this) {
                 // Init call will check if outgoing interface is supported and throw exception if it isn't.
                 if ((m_ConnectionPoint == null)) {
@@ -221,7 +221,7 @@ namespace FCEngine {
                 int cookie = 0;
                 m_ConnectionPoint.Advise(tempSinkHelper, out cookie);
                 tempSinkHelper.m_dwCookie = cookie;
-                tempSinkHelper.m_OnBatchProgressDelegate = a;
+                tempSinkHelper.m_OnBatchProgressDelegate = handler;
                 m_aEventSinkHelpers.Add(tempSinkHelper);
             }
         }
@@ -229,7 +229,7 @@ namespace FCEngine {
         /// <summary>
         /// Same removal rules as remove_OnPageProgress, matched on the batch-progress delegate.
         /// </summary>
-        public void remove_OnBatchProgress(IFCBatchEvents_OnBatchProgressEventHandler a) {
+        public void remove_OnBatchProgress(IFCBatchEvents_OnBatchProgressEventHandler handler) {
             lock (this) {
                 // Check if outgoing interface has been initialized.
                 if ((m_aEventSinkHelpers != null)) {
@@ -239,7 +239,7 @@ namespace FCEngine {
                         do {
                             IFCBatchEvents_SinkHelper currSinkHelper = ((IFCBatchEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                             if ((((currSinkHelper.m_OnBatchProgressDelegate != null) 
-                                        && (currSinkHelper.m_OnBatchProgressDelegate.Equals(a) != false)) 
+                                        && (currSinkHelper.m_OnBatchProgressDelegate.Equals(handler) != false)) 
                                         == true)) {
                                 m_aEventSinkHelpers.RemoveAt(index);
                                 m_ConnectionPoint.Unadvise(currSinkHelper.m_dwCookie);
@@ -262,7 +262,7 @@ namespace FCEngine {
         /// <summary>
         /// Same subscribe pattern, with the page-rectangle delegate set.
         /// </summary>
-        public void add_OnPageRectProcessed(IFCBatchEvents_OnPageRectProcessedEventHandler a) {
+        public void add_OnPageRectProcessed(IFCBatchEvents_OnPageRectProcessedEventHandler handler) {
             lock (this) {
                 // Init call will check if outgoing interface is supported and throw exception if it isn't.
                 if ((m_ConnectionPoint == null)) {
@@ -272,7 +272,7 @@ namespace FCEngine {
                 int cookie = 0;
                 m_ConnectionPoint.Advise(tempSinkHelper, out cookie);
                 tempSinkHelper.m_dwCookie = cookie;
-                tempSinkHelper.m_OnPageRectProcessedDelegate = a;
+                tempSinkHelper.m_OnPageRectProcessedDelegate = handler;
                 m_aEventSinkHelpers.Add(tempSinkHelper);
             }
         }
@@ -280,7 +280,7 @@ namespace FCEngine {
         /// <summary>
         /// Same removal rules, matched on the page-rectangle delegate.
         /// </summary>
-        public void remove_OnPageRectProcessed(IFCBatchEvents_OnPageRectProcessedEventHandler a) {
+        public void remove_OnPageRectProcessed(IFCBatchEvents_OnPageRectProcessedEventHandler handler) {
             lock (this) {
                 // Check if outgoing interface has been initialized.
                 if ((m_aEventSinkHelpers != null)) {
@@ -290,7 +290,7 @@ namespace FCEngine {
                         do {
                             IFCBatchEvents_SinkHelper currSinkHelper = ((IFCBatchEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                             if ((((currSinkHelper.m_OnPageRectProcessedDelegate != null) 
-                                        && (currSinkHelper.m_OnPageRectProcessedDelegate.Equals(a) != false)) 
+                                        && (currSinkHelper.m_OnPageRectProcessedDelegate.Equals(handler) != false)) 
                                         == true)) {
                                 m_aEventSinkHelpers.RemoveAt(index);
                                 m_ConnectionPoint.Unadvise(currSinkHelper.m_dwCookie);
@@ -313,7 +313,7 @@ namespace FCEngine {
         /// <summary>
         /// Same subscribe pattern, with the recognizer-tip delegate set.
         /// </summary>
-        public void add_OnRecognizerTip(IFCBatchEvents_OnRecognizerTipEventHandler a) {
+        public void add_OnRecognizerTip(IFCBatchEvents_OnRecognizerTipEventHandler handler) {
             lock (this) {
                 // Init call will check if outgoing interface is supported and throw exception if it isn't.
                 if ((m_ConnectionPoint == null)) {
@@ -323,7 +323,7 @@ namespace FCEngine {
                 int cookie = 0;
                 m_ConnectionPoint.Advise(tempSinkHelper, out cookie);
                 tempSinkHelper.m_dwCookie = cookie;
-                tempSinkHelper.m_OnRecognizerTipDelegate = a;
+                tempSinkHelper.m_OnRecognizerTipDelegate = handler;
                 m_aEventSinkHelpers.Add(tempSinkHelper);
             }
         }
@@ -331,7 +331,7 @@ namespace FCEngine {
         /// <summary>
         /// Same removal rules, matched on the recognizer-tip delegate.
         /// </summary>
-        public void remove_OnRecognizerTip(IFCBatchEvents_OnRecognizerTipEventHandler a) {
+        public void remove_OnRecognizerTip(IFCBatchEvents_OnRecognizerTipEventHandler handler) {
             lock (this) {
                 // Check if outgoing interface has been initialized.
                 if ((m_aEventSinkHelpers != null)) {
@@ -341,7 +341,7 @@ namespace FCEngine {
                         do {
                             IFCBatchEvents_SinkHelper currSinkHelper = ((IFCBatchEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                             if ((((currSinkHelper.m_OnRecognizerTipDelegate != null) 
-                                        && (currSinkHelper.m_OnRecognizerTipDelegate.Equals(a) != false)) 
+                                        && (currSinkHelper.m_OnRecognizerTipDelegate.Equals(handler) != false)) 
                                         == true)) {
                                 m_aEventSinkHelpers.RemoveAt(index);
                                 m_ConnectionPoint.Unadvise(currSinkHelper.m_dwCookie);
@@ -364,7 +364,7 @@ namespace FCEngine {
         /// <summary>
         /// Same subscribe pattern, with the process-messages delegate set.
         /// </summary>
-        public void add_OnProcessMessages(IFCBatchEvents_OnProcessMessagesEventHandler a) {
+        public void add_OnProcessMessages(IFCBatchEvents_OnProcessMessagesEventHandler handler) {
             lock (this) {
                 // Init call will check if outgoing interface is supported and throw exception if it isn't.
                 if ((m_ConnectionPoint == null)) {
@@ -374,7 +374,7 @@ namespace FCEngine {
                 int cookie = 0;
                 m_ConnectionPoint.Advise(tempSinkHelper, out cookie);
                 tempSinkHelper.m_dwCookie = cookie;
-                tempSinkHelper.m_OnProcessMessagesDelegate = a;
+                tempSinkHelper.m_OnProcessMessagesDelegate = handler;
                 m_aEventSinkHelpers.Add(tempSinkHelper);
             }
         }
@@ -382,7 +382,7 @@ namespace FCEngine {
         /// <summary>
         /// Same removal rules, matched on the process-messages delegate.
         /// </summary>
-        public void remove_OnProcessMessages(IFCBatchEvents_OnProcessMessagesEventHandler a) {
+        public void remove_OnProcessMessages(IFCBatchEvents_OnProcessMessagesEventHandler handler) {
             lock (this) {
                 // Check if outgoing interface has been initialized.
                 if ((m_aEventSinkHelpers != null)) {
@@ -392,7 +392,7 @@ namespace FCEngine {
                         do {
                             IFCBatchEvents_SinkHelper currSinkHelper = ((IFCBatchEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                             if ((((currSinkHelper.m_OnProcessMessagesDelegate != null) 
-                                        && (currSinkHelper.m_OnProcessMessagesDelegate.Equals(a) != false)) 
+                                        && (currSinkHelper.m_OnProcessMessagesDelegate.Equals(handler) != false)) 
                                         == true)) {
                                 m_aEventSinkHelpers.RemoveAt(index);
                                 m_ConnectionPoint.Unadvise(currSinkHelper.m_dwCookie);
@@ -415,7 +415,7 @@ namespace FCEngine {
         /// <summary>
         /// Same subscribe pattern, with the error delegate set.
         /// </summary>
-        public void add_OnError(IFCBatchEvents_OnErrorEventHandler a) {
+        public void add_OnError(IFCBatchEvents_OnErrorEventHandler handler) {
             lock (this) {
                 // Init call will check if outgoing interface is supported and throw exception if it isn't.
                 if ((m_ConnectionPoint == null)) {
@@ -425,7 +425,7 @@ namespace FCEngine {
                 int cookie = 0;
                 m_ConnectionPoint.Advise(tempSinkHelper, out cookie);
                 tempSinkHelper.m_dwCookie = cookie;
-                tempSinkHelper.m_OnErrorDelegate = a;
+                tempSinkHelper.m_OnErrorDelegate = handler;
                 m_aEventSinkHelpers.Add(tempSinkHelper);
             }
         }
@@ -433,7 +433,7 @@ namespace FCEngine {
         /// <summary>
         /// Same removal rules, matched on the error delegate.
         /// </summary>
-        public void remove_OnError(IFCBatchEvents_OnErrorEventHandler a) {
+        public void remove_OnError(IFCBatchEvents_OnErrorEventHandler handler) {
             lock (this) {
                 // Check if outgoing interface has been initialized.
                 if ((m_aEventSinkHelpers != null)) {
@@ -443,7 +443,7 @@ namespace FCEngine {
                         do {
                             IFCBatchEvents_SinkHelper currSinkHelper = ((IFCBatchEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                             if ((((currSinkHelper.m_OnErrorDelegate != null) 
-                                        && (currSinkHelper.m_OnErrorDelegate.Equals(a) != false)) 
+                                        && (currSinkHelper.m_OnErrorDelegate.Equals(handler) != false)) 
                                         == true)) {
                                 m_aEventSinkHelpers.RemoveAt(index);
                                 m_ConnectionPoint.Unadvise(currSinkHelper.m_dwCookie);
@@ -466,7 +466,7 @@ namespace FCEngine {
         /// <summary>
         /// Same subscribe pattern, with the warning delegate set.
         /// </summary>
-        public void add_OnWarning(IFCBatchEvents_OnWarningEventHandler a) {
+        public void add_OnWarning(IFCBatchEvents_OnWarningEventHandler handler) {
             lock (this) {
                 // Init call will check if outgoing interface is supported and throw exception if it isn't.
                 if ((m_ConnectionPoint == null)) {
@@ -476,7 +476,7 @@ namespace FCEngine {
                 int cookie = 0;
                 m_ConnectionPoint.Advise(tempSinkHelper, out cookie);
                 tempSinkHelper.m_dwCookie = cookie;
-                tempSinkHelper.m_OnWarningDelegate = a;
+                tempSinkHelper.m_OnWarningDelegate = handler;
                 m_aEventSinkHelpers.Add(tempSinkHelper);
             }
         }
@@ -484,7 +484,7 @@ namespace FCEngine {
         /// <summary>
         /// Same removal rules, matched on the warning delegate.
         /// </summary>
-        public void remove_OnWarning(IFCBatchEvents_OnWarningEventHandler a) {
+        public void remove_OnWarning(IFCBatchEvents_OnWarningEventHandler handler) {
             lock (this) {
                 // Check if outgoing interface has been initialized.
                 if ((m_aEventSinkHelpers != null)) {
@@ -494,7 +494,7 @@ namespace FCEngine {
                         do {
                             IFCBatchEvents_SinkHelper currSinkHelper = ((IFCBatchEvents_SinkHelper)(m_aEventSinkHelpers[index]));
                             if ((((currSinkHelper.m_OnWarningDelegate != null) 
-                                        && (currSinkHelper.m_OnWarningDelegate.Equals(a) != false)) 
+                                        && (currSinkHelper.m_OnWarningDelegate.Equals(handler) != false)) 
                                         == true)) {
                                 m_aEventSinkHelpers.RemoveAt(index);
                                 m_ConnectionPoint.Unadvise(currSinkHelper.m_dwCookie);
@@ -518,8 +518,8 @@ namespace FCEngine {
         /// The cast throws InvalidCastException when the object is not a connection point
         /// container. Connecting is deferred until the first add_.
         /// </summary>
-        public IFCBatchEvents_EventProvider(object a) {
-            m_ConnectionPointContainer = ((System.Runtime.InteropServices.ComTypes.IConnectionPointContainer)(a));
+        public IFCBatchEvents_EventProvider(object objectWithConnectionPoints) {
+            m_ConnectionPointContainer = ((System.Runtime.InteropServices.ComTypes.IConnectionPointContainer)(objectWithConnectionPoints));
             return;
         }
         

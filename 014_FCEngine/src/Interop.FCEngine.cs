@@ -179,7 +179,7 @@ namespace FCEngine {
             this.m_aEventSinkHelpers = new ArrayList();
         }
         
-        public void add_OnPageProgress(DIFCBatchEvents_OnPageProgressEventHandler a) {
+        public void add_OnPageProgress(DIFCBatchEvents_OnPageProgressEventHandler handler) {
             // All add_ and remove_ methods lock the provider itself. Subscriptions to different
             // events are therefore serialized as well, since they share one list and one
             // connection point.
@@ -201,14 +201,14 @@ namespace FCEngine {
                 sinkHelper.m_dwCookie = dwCookie;
                 // The delegate is set only after Advise. An event that arrives between the two
                 // finds a null delegate, and the null check in the sink turns it into a no-op.
-                sinkHelper.m_OnPageProgressDelegate = a;
+                sinkHelper.m_OnPageProgressDelegate = handler;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
                 Monitor.Exit(this);
             }
         }
         
-        public void remove_OnPageProgress(DIFCBatchEvents_OnPageProgressEventHandler a) {
+        public void remove_OnPageProgress(DIFCBatchEvents_OnPageProgressEventHandler handler) {
             Monitor.Enter(this);
             try {
                 // The list is null before any subscription and after the last removal. Removing a
@@ -222,7 +222,7 @@ namespace FCEngine {
                         // Delegate Equals compares target and method, so only the first matching
                         // sink is removed. A handler added twice must be removed twice.
                         if (((helper.m_OnPageProgressDelegate != null) 
-                                    && helper.m_OnPageProgressDelegate.Equals(a))) {
+                                    && helper.m_OnPageProgressDelegate.Equals(handler))) {
                             // The sink leaves the list before Unadvise is called with its cookie.
                             // The cookie is read from the helper, not from the list, so the order
                             // does not affect which advise is undone.
@@ -248,7 +248,7 @@ namespace FCEngine {
             }
         }
         
-        public void add_OnBatchProgress(DIFCBatchEvents_OnBatchProgressEventHandler a) {
+        public void add_OnBatchProgress(DIFCBatchEvents_OnBatchProgressEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
@@ -258,14 +258,14 @@ namespace FCEngine {
                 int dwCookie = 0;
                 this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
                 sinkHelper.m_dwCookie = dwCookie;
-                sinkHelper.m_OnBatchProgressDelegate = a;
+                sinkHelper.m_OnBatchProgressDelegate = handler;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
                 Monitor.Exit(this);
             }
         }
         
-        public void remove_OnBatchProgress(DIFCBatchEvents_OnBatchProgressEventHandler a) {
+        public void remove_OnBatchProgress(DIFCBatchEvents_OnBatchProgressEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
@@ -274,7 +274,7 @@ namespace FCEngine {
                     for (; (i < count); i = (i + 1)) {
                         DIFCBatchEvents_SinkHelper helper = ((DIFCBatchEvents_SinkHelper)(this.m_aEventSinkHelpers[i]));
                         if (((helper.m_OnBatchProgressDelegate != null) 
-                                    && helper.m_OnBatchProgressDelegate.Equals(a))) {
+                                    && helper.m_OnBatchProgressDelegate.Equals(handler))) {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                             if ((count > 1)) {
@@ -292,7 +292,7 @@ namespace FCEngine {
             }
         }
         
-        public void add_OnPageRectProcessed(DIFCBatchEvents_OnPageRectProcessedEventHandler a) {
+        public void add_OnPageRectProcessed(DIFCBatchEvents_OnPageRectProcessedEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
@@ -302,14 +302,14 @@ namespace FCEngine {
                 int dwCookie = 0;
                 this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
                 sinkHelper.m_dwCookie = dwCookie;
-                sinkHelper.m_OnPageRectProcessedDelegate = a;
+                sinkHelper.m_OnPageRectProcessedDelegate = handler;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
                 Monitor.Exit(this);
             }
         }
         
-        public void remove_OnPageRectProcessed(DIFCBatchEvents_OnPageRectProcessedEventHandler a) {
+        public void remove_OnPageRectProcessed(DIFCBatchEvents_OnPageRectProcessedEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
@@ -318,7 +318,7 @@ namespace FCEngine {
                     for (; (i < count); i = (i + 1)) {
                         DIFCBatchEvents_SinkHelper helper = ((DIFCBatchEvents_SinkHelper)(this.m_aEventSinkHelpers[i]));
                         if (((helper.m_OnPageRectProcessedDelegate != null) 
-                                    && helper.m_OnPageRectProcessedDelegate.Equals(a))) {
+                                    && helper.m_OnPageRectProcessedDelegate.Equals(handler))) {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                             if ((count > 1)) {
@@ -336,7 +336,7 @@ namespace FCEngine {
             }
         }
         
-        public void add_OnRecognizerTip(DIFCBatchEvents_OnRecognizerTipEventHandler a) {
+        public void add_OnRecognizerTip(DIFCBatchEvents_OnRecognizerTipEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
@@ -346,14 +346,14 @@ namespace FCEngine {
                 int dwCookie = 0;
                 this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
                 sinkHelper.m_dwCookie = dwCookie;
-                sinkHelper.m_OnRecognizerTipDelegate = a;
+                sinkHelper.m_OnRecognizerTipDelegate = handler;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
                 Monitor.Exit(this);
             }
         }
         
-        public void remove_OnRecognizerTip(DIFCBatchEvents_OnRecognizerTipEventHandler a) {
+        public void remove_OnRecognizerTip(DIFCBatchEvents_OnRecognizerTipEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
@@ -362,7 +362,7 @@ namespace FCEngine {
                     for (; (i < count); i = (i + 1)) {
                         DIFCBatchEvents_SinkHelper helper = ((DIFCBatchEvents_SinkHelper)(this.m_aEventSinkHelpers[i]));
                         if (((helper.m_OnRecognizerTipDelegate != null) 
-                                    && helper.m_OnRecognizerTipDelegate.Equals(a))) {
+                                    && helper.m_OnRecognizerTipDelegate.Equals(handler))) {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                             if ((count > 1)) {
@@ -380,7 +380,7 @@ namespace FCEngine {
             }
         }
         
-        public void add_OnProcessMessages(DIFCBatchEvents_OnProcessMessagesEventHandler a) {
+        public void add_OnProcessMessages(DIFCBatchEvents_OnProcessMessagesEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
@@ -390,14 +390,14 @@ namespace FCEngine {
                 int dwCookie = 0;
                 this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
                 sinkHelper.m_dwCookie = dwCookie;
-                sinkHelper.m_OnProcessMessagesDelegate = a;
+                sinkHelper.m_OnProcessMessagesDelegate = handler;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
                 Monitor.Exit(this);
             }
         }
         
-        public void remove_OnProcessMessages(DIFCBatchEvents_OnProcessMessagesEventHandler a) {
+        public void remove_OnProcessMessages(DIFCBatchEvents_OnProcessMessagesEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
@@ -406,7 +406,7 @@ namespace FCEngine {
                     for (; (i < count); i = (i + 1)) {
                         DIFCBatchEvents_SinkHelper helper = ((DIFCBatchEvents_SinkHelper)(this.m_aEventSinkHelpers[i]));
                         if (((helper.m_OnProcessMessagesDelegate != null) 
-                                    && helper.m_OnProcessMessagesDelegate.Equals(a))) {
+                                    && helper.m_OnProcessMessagesDelegate.Equals(handler))) {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                             if ((count > 1)) {
@@ -424,7 +424,7 @@ namespace FCEngine {
             }
         }
         
-        public void add_OnError(DIFCBatchEvents_OnErrorEventHandler a) {
+        public void add_OnError(DIFCBatchEvents_OnErrorEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
@@ -434,14 +434,14 @@ namespace FCEngine {
                 int dwCookie = 0;
                 this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
                 sinkHelper.m_dwCookie = dwCookie;
-                sinkHelper.m_OnErrorDelegate = a;
+                sinkHelper.m_OnErrorDelegate = handler;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
                 Monitor.Exit(this);
             }
         }
         
-        public void remove_OnError(DIFCBatchEvents_OnErrorEventHandler a) {
+        public void remove_OnError(DIFCBatchEvents_OnErrorEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
@@ -450,7 +450,7 @@ namespace FCEngine {
                     for (; (i < count); i = (i + 1)) {
                         DIFCBatchEvents_SinkHelper helper = ((DIFCBatchEvents_SinkHelper)(this.m_aEventSinkHelpers[i]));
                         if (((helper.m_OnErrorDelegate != null) 
-                                    && helper.m_OnErrorDelegate.Equals(a))) {
+                                    && helper.m_OnErrorDelegate.Equals(handler))) {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                             if ((count > 1)) {
@@ -468,7 +468,7 @@ namespace FCEngine {
             }
         }
         
-        public void add_OnWarning(DIFCBatchEvents_OnWarningEventHandler a) {
+        public void add_OnWarning(DIFCBatchEvents_OnWarningEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_ConnectionPoint == null))  {
@@ -478,14 +478,14 @@ namespace FCEngine {
                 int dwCookie = 0;
                 this.m_ConnectionPoint.Advise(sinkHelper, out dwCookie);
                 sinkHelper.m_dwCookie = dwCookie;
-                sinkHelper.m_OnWarningDelegate = a;
+                sinkHelper.m_OnWarningDelegate = handler;
                 this.m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
                 Monitor.Exit(this);
             }
         }
         
-        public void remove_OnWarning(DIFCBatchEvents_OnWarningEventHandler a) {
+        public void remove_OnWarning(DIFCBatchEvents_OnWarningEventHandler handler) {
             Monitor.Enter(this);
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
@@ -494,7 +494,7 @@ namespace FCEngine {
                     for (; (i < count); i = (i + 1)) {
                         DIFCBatchEvents_SinkHelper helper = ((DIFCBatchEvents_SinkHelper)(this.m_aEventSinkHelpers[i]));
                         if (((helper.m_OnWarningDelegate != null) 
-                                    && helper.m_OnWarningDelegate.Equals(a))) {
+                                    && helper.m_OnWarningDelegate.Equals(handler))) {
                             this.m_aEventSinkHelpers.RemoveAt(i);
                             this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                             if ((count > 1)) {
@@ -516,8 +516,8 @@ namespace FCEngine {
         /// The cast throws if a does not implement IConnectionPointContainer. No connection point
         /// is looked up here; that waits for the first add_ call.
         /// </summary>
-        public DIFCBatchEvents_EventProvider(object a) {
-            this.m_ConnectionPointContainer = ((IConnectionPointContainer)(a));
+        public DIFCBatchEvents_EventProvider(object objectWithConnectionPoints) {
+            this.m_ConnectionPointContainer = ((IConnectionPointContainer)(objectWithConnectionPoints));
         }
         
         /// <summary>
