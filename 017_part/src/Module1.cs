@@ -69,16 +69,16 @@ internal partial class Module1
 		int nSel0 = *(int*)((nint)_this + 1744);
 		// Message 336 is CB_GETITEMDATA. With no selection (index -1) it returns -1, and the
 		// checks below rely on that.
-		HWND__* m_hWnd = (HWND__*)*(int*)((nint)_this + 256);
-		*(int*)((nint)_this + 200) = SendMessageA(m_hWnd, 336u, (uint)nSel0, 0);
+		HWND__* hCombo0 = (HWND__*)*(int*)((nint)_this + 256);
+		*(int*)((nint)_this + 200) = SendMessageA(hCombo0, 336u, (uint)nSel0, 0);
 
 		int nSel1 = *(int*)((nint)_this + 1748);
-		HWND__* m_hWnd2 = (HWND__*)*(int*)((nint)_this + 372);
-		*(int*)((nint)_this + 204) = SendMessageA(m_hWnd2, 336u, (uint)nSel1, 0);
+		HWND__* hCombo1 = (HWND__*)*(int*)((nint)_this + 372);
+		*(int*)((nint)_this + 204) = SendMessageA(hCombo1, 336u, (uint)nSel1, 0);
 
 		int nSel2 = *(int*)((nint)_this + 1752);
-		HWND__* m_hWnd3 = (HWND__*)*(int*)((nint)_this + 488);
-		*(int*)((nint)_this + 208) = SendMessageA(m_hWnd3, 336u, (uint)nSel2, 0);
+		HWND__* hCombo2 = (HWND__*)*(int*)((nint)_this + 488);
+		*(int*)((nint)_this + 208) = SendMessageA(hCombo2, 336u, (uint)nSel2, 0);
 
 		int nSel3 = *(int*)((nint)_this + 1756);
 		nItem3 = SendMessageA(*(int*)((nint)_this + 604), 336u, (uint)nSel3, 0);
