@@ -114,8 +114,8 @@ Public MustInherit Class AxialChart
         m_obSeriesList = New ArrayList(SeriesCount)
 
         'Now iterate through each series node and fetch the data present
-        For int1 As Integer = 0 To SeriesCount - 1
-            Dim nodeSeries As XmlNode = m_obDataSeriesNodes(int1)
+        For nSeries As Integer = 0 To SeriesCount - 1
+            Dim nodeSeries As XmlNode = m_obDataSeriesNodes(nSeries)
             If Not nodeSeries Is Nothing Then
                 strSeriesLegend = ""
                 Try
@@ -127,7 +127,7 @@ Public MustInherit Class AxialChart
                 If strSeriesLegend.Length = 0 Then
                     ' Default names use the zero-based node index, so the first series is "Series
                     ' 0".
-                    strSeriesLegend = "Series " + int1.ToString
+                    strSeriesLegend = "Series " + nSeries.ToString
                 End If
                 ' The legend is recorded before the point check, so a series with no points still
                 ' gets an entry.
@@ -161,8 +161,8 @@ Public MustInherit Class AxialChart
                     Dim Y_min As Single, Y_max As Single
                     Dim Z_min As Single, Z_max As Single
 
-                    For int2 As Integer = 0 To nCount - 1
-                        Dim nodeData As XmlNode = nDataElementList(int2)
+                    For nPoint As Integer = 0 To nCount - 1
+                        Dim nodeData As XmlNode = nDataElementList(nPoint)
                         If Not nodeData Is Nothing Then
                             Dim cdo As New ChartDataObject
                             ' The category and value elements are required. A missing element
@@ -178,7 +178,7 @@ Public MustInherit Class AxialChart
                                 ' index.
                                 category = nodeData("category").Attributes("legend").Value
                             Catch
-                                category = "Item " + int2.ToString
+                                category = "Item " + nPoint.ToString
                             End Try
                             Try
                                 ' The depth element is optional; a missing or unparsable value

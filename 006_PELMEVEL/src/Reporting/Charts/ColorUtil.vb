@@ -20,7 +20,7 @@ Public Class ColorUtil
         Dim ranGen As New Random
         Try
             arrColors = New ArrayList
-            For int1 As Integer = 0 To nSize - 1
+            For nIndex As Integer = 0 To nSize - 1
                 ' Random.Next(255) yields 0 to 254, so no component is ever 255. Each color is
                 ' fully opaque. When nSize is zero or negative, the list is empty and the result
                 ' is True.
@@ -45,7 +45,7 @@ Public Class ColorUtil
         Dim ranGen As New Random
         Try
             arrColors = New ColorCollection
-            For int1 As Integer = 0 To nSize - 1
+            For nIndex As Integer = 0 To nSize - 1
                 Dim clr As New DalmerenColor
                 clr.Color = Color.FromArgb(ranGen.Next(255), ranGen.Next(255), ranGen.Next(255))
                 arrColors.Add(clr)
@@ -172,9 +172,9 @@ Public Class ColorUtil
             arrColors = New ArrayList(nCount)
             ' One entry is added per name, in the same order, so output index i always matches
             ' input index i.
-            For int1 As Integer = 0 To nCount - 1
+            For nIndex As Integer = 0 To nCount - 1
                 Try
-                    arrColors.Add(GetColorValue(strColorNames(int1)))
+                    arrColors.Add(GetColorValue(strColorNames(nIndex)))
                 Catch exp As Exception
                     Trace.WriteLine(exp.Message)
                     ' A Nothing or empty name becomes Black instead of aborting, which keeps the
@@ -203,9 +203,9 @@ Public Class ColorUtil
             End If
             ' Same rules as the ArrayList overload, with each value wrapped in a DalmerenColor.
             arrColors = New ColorCollection
-            For int1 As Integer = 0 To nCount - 1
+            For nIndex As Integer = 0 To nCount - 1
                 Try
-                    arrColors.Add(New DalmerenColor(GetColorValue(strColorNames(int1))))
+                    arrColors.Add(New DalmerenColor(GetColorValue(strColorNames(nIndex))))
                 Catch exp As Exception
                     Trace.WriteLine(exp.Message)
                     arrColors.Add(New DalmerenColor(GetColorValue("Black")))

@@ -36,10 +36,10 @@ Public Class PieChart2D
         fSliceAngle = 0.0F
 
         nTotalSeries = m_obDataSeriesNodes.Count
-        For int1 As Integer = 0 To nTotalSeries - 1
+        For nSeries As Integer = 0 To nTotalSeries - 1
             ' Each series gets its own square, placed from the axis origin X: half the gap between
             ' series, plus one series width per preceding series.
-            fHorizontalOffset = m_fActualDistanceBetweenSeries / 2.0F + (int1 * m_fSeriesWidth)
+            fHorizontalOffset = m_fActualDistanceBetweenSeries / 2.0F + (nSeries * m_fSeriesWidth)
             Dim origin As PointF = m_Axis.Origin
             rect.X = origin.X + fHorizontalOffset
             rect.Y = m_Axis.Origin.Y - Me.ChartDimensions.BottomMargin - BoundingSquareSize - m_fHeightPadding / 2.0F
@@ -53,14 +53,14 @@ Public Class PieChart2D
 
             'Now iterate through each data point in the series
             fCurrentAngle = StartSliceAngle
-            Dim series As ArrayList = CType(m_obSeriesList(int1), ArrayList)
-            Dim nCount2 As Integer = series.Count
-            For int2 As Integer = 0 To nCount2 - 1
+            Dim series As ArrayList = CType(m_obSeriesList(nSeries), ArrayList)
+            Dim nPointCount As Integer = series.Count
+            For nPoint As Integer = 0 To nPointCount - 1
                 ' Color and legend are chosen by point position, so a position has the same color
                 ' in every series. ChartColors.ColorValues and m_collLegends need at least as many
                 ' entries as the longest series.
-                clr = ChartColors.ColorValues(int2).Color
-                Dim cdo As ChartDataObject = CType(series(int2), ChartDataObject)
+                clr = ChartColors.ColorValues(nPoint).Color
+                Dim cdo As ChartDataObject = CType(series(nPoint), ChartDataObject)
                 If Not cdo Is Nothing Then
                     ' Y is read as a percentage of the pie, so Y=25 gives 90 degrees. The slices
                     ' close the circle only when a series totals 100.
@@ -71,7 +71,7 @@ Public Class PieChart2D
                         RenderDataValueText(cdo.Y, seriesCenter, fCenterOffset, fCurrentAngle, fSliceAngle)
                     End If
                     If Me.DataLegends.Draw Then
-                        RenderDataLegendText(DataLegends.m_collLegends(int2), seriesCenter, fCenterOffset, fCurrentAngle, fSliceAngle)
+                        RenderDataLegendText(DataLegends.m_collLegends(nPoint), seriesCenter, fCenterOffset, fCurrentAngle, fSliceAngle)
                     End If
                     ' A Nothing point draws nothing and leaves the angle unchanged, but its color
                     ' position is still used.
