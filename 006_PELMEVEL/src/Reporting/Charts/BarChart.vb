@@ -499,7 +499,7 @@ Namespace Reporting.Charts
                                 ' Column c starts at padding + c * (max text width + marker + 2 *
                                 ' text padding). Example: text 50, marker 10 and padding 4 put
                                 ' column 2 at 4 + 2 * 68 = 140.
-                                fOffset = fOffset + CType(Me.SeriesLegends.m_fMaxLegendTextWidth, Single) + Me.SeriesLegends.TextPadding
+                                fOffset = fOffset + Me.SeriesLegends.m_fMaxLegendTextWidth + Me.SeriesLegends.TextPadding
                             End If
 
                             fLegendX = fLegendX + fOffset
@@ -622,7 +622,7 @@ Namespace Reporting.Charts
                             If nDataIndex > 0 AndAlso nDataColCount > 0 Then
                                 ' This uses the same column spacing as the series legends, based
                                 ' on the widest data legend text.
-                                fOffset = fOffset + CType(Me.DataLegends.m_fMaxLegendTextWidth, Single) + Me.DataLegends.TextPadding
+                                fOffset = fOffset + Me.DataLegends.m_fMaxLegendTextWidth + Me.DataLegends.TextPadding
                             End If
 
                             fLegendX = fLegendX + fOffset
@@ -755,7 +755,7 @@ Namespace Reporting.Charts
                             If nDataIndex > 0 AndAlso nDataColCount > 0 Then
                                 ' The widest text width is truncated to a whole pixel before each
                                 ' column is spaced.
-                                nY = nY + CInt(Fix(CSng(Me.m_fMaxDataLegendTextWidth))) + Me.m_sLegendTextSpacing
+                                nY = nY + CInt(Fix(Me.m_fMaxDataLegendTextWidth)) + Me.m_sLegendTextSpacing
                             End If
 
                             nLegendX = nLegendX + nY
@@ -855,7 +855,7 @@ Namespace Reporting.Charts
                 size = ChartElement.g_obGraphics.MeasureString("9", Me.ValueAxis.AxisTicker.TickerLabelFont)
                 ' The reserved height is one digit's measured height plus a buffer, doubled.
                 ' Example: (12 + 5) * 2 = 34.
-                Me.ValueAxis.m_TickerLabelRectangle.Height = (CType(size.Height, Single) + Me.ChartArea.BufferSpace) * 2
+                Me.ValueAxis.m_TickerLabelRectangle.Height = (size.Height + Me.ChartArea.BufferSpace) * 2
             End If
 
         End Sub

@@ -506,7 +506,7 @@ Public Class BarChart3D
                     Dim startRunValue As Single = entryVal + Me.ValueAxis.AxisTicker.TickSpacing
                     ' Pixels per value unit across the width. 400 pixels over a 0..100 range gives
                     ' 4, so a TickSpacing of 20 puts ticks 80 pixels apart.
-                    Dim pointsPerUnitValue As Single = (CType(Me.ChartDimensions.m_ChartRectangle.Width, Single) / CType((Me.ValueAxis.MaxValue - Me.ValueAxis.MinValue), Single))
+                    Dim pointsPerUnitValue As Single = (Me.ChartDimensions.m_ChartRectangle.Width / CType((Me.ValueAxis.MaxValue - Me.ValueAxis.MinValue), Single))
                     Dim iValueTick As Integer = 0
                     Dim bContinue As Boolean = True
 
@@ -790,7 +790,7 @@ Public Class BarChart3D
                 ' Lines run for i = 0 to nLines, so there are nLines+1 of them. A range of 0..100
                 ' with spacing 30 gives nLines 3 and lines at 0, 30, 60 and 90, with none at 100.
                 Dim nLines As Integer = CInt(Fix((Me.ValueAxis.MaxValue - Me.ValueAxis.MinValue) / (Me.ValueAxis.AxisTicker.TickSpacing)))
-                Dim pointsPerUnitValue As Single = (CType(Me.ChartDimensions.m_ChartRectangle.Height, Single) / CType((Me.ValueAxis.MaxValue - Me.ValueAxis.MinValue), Single))
+                Dim pointsPerUnitValue As Single = (Me.ChartDimensions.m_ChartRectangle.Height / CType((Me.ValueAxis.MaxValue - Me.ValueAxis.MinValue), Single))
                 Dim hSpacing As Single = (Me.ValueAxis.AxisTicker.TickSpacing * pointsPerUnitValue)
 
                 If Me.ChartGrid.DrawSubGrid Then

@@ -528,10 +528,10 @@ Namespace Reporting.Charts
                             pt.Y = fTop
                             pt.X = fXLoc
                             ' The marker colour is looked up by the legend's index.
-                            DrawBar(ChartElement.g_obGraphics, fXLoc, fTop, SeriesLegends.MarkerSize, SeriesLegends.MarkerSize, 0.0, Me.ChartColors.ColorValues(CObj(nLegend)).Color)
+                            DrawBar(ChartElement.g_obGraphics, fXLoc, fTop, SeriesLegends.MarkerSize, SeriesLegends.MarkerSize, 0.0, Me.ChartColors.ColorValues(nLegend).Color)
                             pt.X += SeriesLegends.TextPadding + SeriesLegends.MarkerSize
                             'This would be drawn for the number of rows configured by the user
-                            g_obGraphics.DrawString(SeriesLegends.m_collLegends(CInt(nLegend)), SeriesLegends.Font, obBrush, pt)
+                            g_obGraphics.DrawString(SeriesLegends.m_collLegends(nLegend), SeriesLegends.Font, obBrush, pt)
                             nLegend += 1
                         End If
                     Next
@@ -566,7 +566,7 @@ Namespace Reporting.Charts
                     ' Each entry sits one marker size plus padding below the previous one.
                     fYLoc = fTop + iCount * (SeriesLegends.MarkerSize + SeriesLegends.LegendPadding)
                     pt.Y = fTop + iCount * (SeriesLegends.MarkerSize + SeriesLegends.LegendPadding)
-                    DrawBar(ChartElement.g_obGraphics, fLeft, fYLoc, SeriesLegends.MarkerSize, SeriesLegends.MarkerSize, 0.0, Me.ChartColors.ColorValues(CObj(iCount)).Color)
+                    DrawBar(ChartElement.g_obGraphics, fLeft, fYLoc, SeriesLegends.MarkerSize, SeriesLegends.MarkerSize, 0.0, Me.ChartColors.ColorValues(iCount).Color)
                     ' When MaxRectangleWidth is positive, the text is bounded by the legend's
                     ' right edge and trimmed with an ellipsis. Otherwise it is drawn unbounded
                     ' from the point.
@@ -627,10 +627,10 @@ Namespace Reporting.Charts
                             fXLoc += nXPerLine * (DataLegends.MarkerSize + DataLegends.TextPadding)
                             pt.Y = fTop
                             pt.X = fXLoc
-                            DrawBar(ChartElement.g_obGraphics, fXLoc, fTop, DataLegends.MarkerSize, DataLegends.MarkerSize, 0.0, Me.ChartColors.ColorValues(CObj(nLegend)).Color)
+                            DrawBar(ChartElement.g_obGraphics, fXLoc, fTop, DataLegends.MarkerSize, DataLegends.MarkerSize, 0.0, Me.ChartColors.ColorValues(nLegend).Color)
                             pt.X += DataLegends.TextPadding + DataLegends.MarkerSize
                             'This would be drawn for the number of rows configured by the user
-                            g_obGraphics.DrawString(DataLegends.m_collLegends(CInt(nLegend)), DataLegends.Font, obBrush, pt)
+                            g_obGraphics.DrawString(DataLegends.m_collLegends(nLegend), DataLegends.Font, obBrush, pt)
                             nLegend += 1
                         End If
                     Next
@@ -663,7 +663,7 @@ Namespace Reporting.Charts
                 For iCount = 0 To DataPointCount - 1
                     fYLoc = fTop + iCount * (DataLegends.MarkerSize + DataLegends.LegendPadding)
                     pt.Y = fTop + iCount * (DataLegends.MarkerSize + DataLegends.LegendPadding)
-                    DrawBar(ChartElement.g_obGraphics, fLeft, fYLoc, DataLegends.MarkerSize, DataLegends.MarkerSize, 0.0, Me.ChartColors.ColorValues(CObj(iCount)).Color)
+                    DrawBar(ChartElement.g_obGraphics, fLeft, fYLoc, DataLegends.MarkerSize, DataLegends.MarkerSize, 0.0, Me.ChartColors.ColorValues(iCount).Color)
                     If DataLegends.MaxRectangleWidth > 0 Then
                         Dim rfText As New RectangleF()
                         rfText.X = pt.X

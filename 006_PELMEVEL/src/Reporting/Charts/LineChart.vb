@@ -343,7 +343,7 @@ Namespace Reporting.Charts
 
 			' The legend box is right-aligned to the X axis end and its top is at Y1.
 			m_LegendRectangle.X = CInt(Fix(m_Axis.X2.X - nWidth))
-			m_LegendRectangle.Y = CType(m_Axis.Y1.Y, [Single])
+			m_LegendRectangle.Y = m_Axis.Y1.Y
 			m_LegendRectangle.Width = CInt(Fix(nWidth))
 			m_LegendRectangle.Height = CInt(Fix(nHeight))
 		End Sub
@@ -366,7 +366,7 @@ Namespace Reporting.Charts
 			nWidth += 2  ' add a buffer of 2 pixel to the right of the text
 
 			m_LegendRectangle.X = CInt(Fix(m_Axis.X2.X - nWidth))
-			m_LegendRectangle.Y = CType(m_Axis.Y1.Y, [Single])
+			m_LegendRectangle.Y = m_Axis.Y1.Y
 			m_LegendRectangle.Width = CInt(Fix(nWidth))
 			m_LegendRectangle.Height = CInt(Fix(nHeight))
 		End Sub
@@ -562,7 +562,7 @@ Namespace Reporting.Charts
 								Dim obColorBrush As SolidBrush = New SolidBrush(obColor)
 								obColorPen = New Pen(obColorBrush)
 
-								If (nCount > 0 AndAlso i > 0) Then fX += CType(Me.SeriesLegends.m_fMaxLegendTextWidth, Single) + Me.SeriesLegends.TextPadding
+								If (nCount > 0 AndAlso i > 0) Then fX += Me.SeriesLegends.m_fMaxLegendTextWidth + Me.SeriesLegends.TextPadding
 
 								obLocation.X += fX
 								obLocation.X += i * (Me.SeriesLegends.MarkerSize + Me.SeriesLegends.TextPadding)

@@ -259,9 +259,9 @@ Namespace Reporting.Charts
 					For sSeriesIndex As Short = 0 To CShort(m_obDataSeriesNodes.Count - 1)
 						' Set the data series line stroke color
 						'------------------------------------------
-						Dim clrLine As Color = CType(LineAttributes.m_arrLineColors.Item(CObj(sSeriesIndex)), DalmerenColor).Color
+						Dim clrLine As Color = LineAttributes.m_arrLineColors.Item(sSeriesIndex).Color
 
-						Dim clrPoint As Color = CType(LineAttributes.m_arrMarkerColors.Item(CObj(sSeriesIndex)), DalmerenColor).Color
+						Dim clrPoint As Color = LineAttributes.m_arrMarkerColors.Item(sSeriesIndex).Color
 
 						Dim sb_line As New System.Drawing.SolidBrush(clrLine)
 						oPen = New System.Drawing.Pen(clrLine)
