@@ -371,8 +371,7 @@ Namespace Reporting.Charts
         End Function
 
         Private Function ProcessDataTables(ByVal obTables As DataTableCollection) As XmlDocument
-            Dim xmlDoc As XmlDocument = Nothing
-            Return xmlDoc
+            Return Nothing
         End Function
 
         '''' <summary>

@@ -6,18 +6,15 @@ Namespace Reporting.Charts.Util
 		''' en-US gives "1,234.00".
 		''' </summary>
 		Friend Shared Function FormatNumber(ByVal iVal As Long, ByVal culture As Globalization.CultureInfo) As String
-			Dim sb As String = iVal.ToString("N", culture.NumberFormat)
-			Return sb
+			Return iVal.ToString("N", culture.NumberFormat)
 		End Function
 
 		Friend Shared Function FormatNumber(ByVal iVal As Integer, ByVal culture As Globalization.CultureInfo) As String
-			Dim sb As String = iVal.ToString("N", culture.NumberFormat)
-			Return sb
+			Return iVal.ToString("N", culture.NumberFormat)
 		End Function
 
 		Friend Shared Function FormatNumber(ByVal iVal As Short, ByVal culture As Globalization.CultureInfo) As String
-			Dim sb As String = iVal.ToString("N", culture.NumberFormat)
-			Return sb
+			Return iVal.ToString("N", culture.NumberFormat)
 		End Function
 
 		''' <summary>
