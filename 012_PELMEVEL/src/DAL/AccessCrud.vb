@@ -17,10 +17,10 @@ Public Class AccessCrud
         ' After the base insert, an AutoNumber key is read back as the column's max value. It is
         ' then stored as the field's original value, so the object knows its new key.
         If metaField.Type = MetaData.MetaType.AutoNumber Then
-            Dim select1 As SelectStatementBase = Connection.CreateSelect
-            select1.Select.Add(New Expression("max(").Add(New Identifier(metaField.ColumnName)).Add(")"))
-            select1.From.Add(metaObject.PhysicalName)
-            fieldValues(metaField.PropertyName).OriginalValue = New BLL.OptionalInt(Convert.ToInt32(select1.ExecuteScalar(0)))
+            Dim selectStatement As SelectStatementBase = Connection.CreateSelect
+            selectStatement.Select.Add(New Expression("max(").Add(New Identifier(metaField.ColumnName)).Add(")"))
+            selectStatement.From.Add(metaObject.PhysicalName)
+            fieldValues(metaField.PropertyName).OriginalValue = New BLL.OptionalInt(Convert.ToInt32(selectStatement.ExecuteScalar(0)))
         End If
     End Sub
 

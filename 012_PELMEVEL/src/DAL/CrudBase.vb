@@ -60,18 +60,18 @@ Namespace DAL
 
     Public Overridable Sub Read(ByVal metaObject As MetaData.MetaObject, ByVal fieldValues As BLL.FieldValueCollection, ByVal id As BLL.IOptionalValue)
       ' Uses the metaObject to build the sql to read a record
-      Dim select1 As SelectStatementBase = Me.mConnection.CreateSelect()
+      Dim selectStatement As SelectStatementBase = Me.mConnection.CreateSelect()
 
-      select1.Select.AddAstrix()
-      select1.From.Add(metaObject.PhysicalName)
+      selectStatement.Select.AddAstrix()
+      selectStatement.From.Add(metaObject.PhysicalName)
 
       ' for now limit on the prmary
       Dim pk As MetaData.MetaField = metaObject.MetaFields.GetPrimaryKey
       ' Filters on the primary key only. id.Value is sent as a parameter.
-      select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(id.Value)))
+      selectStatement.Where.And(New ConditionEqual(pk.ColumnName, New Constant(id.Value)))
 
       ' Execute the command
-      Dim reader As IDataReader = select1.ExecuteDataReader()
+      Dim reader As IDataReader = selectStatement.ExecuteDataReader()
 
       ' Only the first row is read.
       If reader.Read Then
@@ -102,72 +102,72 @@ Namespace DAL
 #Region "Read bypassing PMapping - OP"
     Public Overridable Function ReadDataTable(ByVal metaObject As MetaData.MetaObject) As DataTable
       ' Uses the metaObject to build the sql to read the records
-      Dim select1 As SelectStatementBase = Me.mConnection.CreateSelect()
-      select1.Select.AddAstrix()
-      select1.From.Add(metaObject.PhysicalName)
+      Dim selectStatement As SelectStatementBase = Me.mConnection.CreateSelect()
+      selectStatement.Select.AddAstrix()
+      selectStatement.From.Add(metaObject.PhysicalName)
 
-      Return select1.ExecuteDataTable
+      Return selectStatement.ExecuteDataTable
     End Function
 
     Public Overridable Function ReadDataTable(ByVal metaObject As MetaData.MetaObject, ByVal orderby As SortBase) As DataTable
       ' Uses the metaObject to build the sql to read the records
-      Dim select1 As SelectStatementBase = Me.mConnection.CreateSelect()
+      Dim selectStatement As SelectStatementBase = Me.mConnection.CreateSelect()
 
-      select1.Select.AddAstrix()
-      select1.From.Add(metaObject.PhysicalName)
+      selectStatement.Select.AddAstrix()
+      selectStatement.From.Add(metaObject.PhysicalName)
       ' Passes True where the overload below takes desc, so this orders the same as that overload
       ' with desc = True.
-      select1.OrderBy.Add(orderby, True)
+      selectStatement.OrderBy.Add(orderby, True)
 
-      Return select1.ExecuteDataTable
+      Return selectStatement.ExecuteDataTable
     End Function
 
     Public Overridable Function ReadDataTable(ByVal metaObject As MetaData.MetaObject, ByVal orderby As SortBase, ByVal desc As Boolean) As DataTable
       ' Uses the metaObject to build the sql to read the records
-      Dim select1 As SelectStatementBase = Me.mConnection.CreateSelect()
+      Dim selectStatement As SelectStatementBase = Me.mConnection.CreateSelect()
 
-      select1.Select.AddAstrix()
-      select1.From.Add(metaObject.PhysicalName)
-      select1.OrderBy.Add(orderby, desc)
+      selectStatement.Select.AddAstrix()
+      selectStatement.From.Add(metaObject.PhysicalName)
+      selectStatement.OrderBy.Add(orderby, desc)
 
-      Return select1.ExecuteDataTable
+      Return selectStatement.ExecuteDataTable
     End Function
 
     Public Overridable Function ReadDataTable(ByVal metaObject As MetaData.MetaObject, ByVal where As ConditionBase) As DataTable
       ' Uses the metaObject to build the sql to read the records
-      Dim select1 As SelectStatementBase = Me.mConnection.CreateSelect()
+      Dim selectStatement As SelectStatementBase = Me.mConnection.CreateSelect()
 
-      select1.Select.AddAstrix()
-      select1.From.Add(metaObject.PhysicalName)
-      select1.Where.And(where)
+      selectStatement.Select.AddAstrix()
+      selectStatement.From.Add(metaObject.PhysicalName)
+      selectStatement.Where.And(where)
 
-      Return select1.ExecuteDataTable
+      Return selectStatement.ExecuteDataTable
     End Function
 
     Public Overridable Function ReadDataTable(ByVal metaObject As MetaData.MetaObject, ByVal where As ConditionBase, ByVal orderby As SortBase) As DataTable
       ' Uses the metaObject to build the sql to read the records
-      Dim select1 As SelectStatementBase = Me.mConnection.CreateSelect()
+      Dim selectStatement As SelectStatementBase = Me.mConnection.CreateSelect()
 
-      select1.Select.AddAstrix()
-      select1.From.Add(metaObject.PhysicalName)
-      select1.Where.And(where)
+      selectStatement.Select.AddAstrix()
+      selectStatement.From.Add(metaObject.PhysicalName)
+      selectStatement.Where.And(where)
       ' Passes True where the overload below takes desc, so this orders the same as that overload
       ' with desc = True.
-      select1.OrderBy.Add(orderby, True)
+      selectStatement.OrderBy.Add(orderby, True)
 
-      Return select1.ExecuteDataTable
+      Return selectStatement.ExecuteDataTable
     End Function
 
     Public Overridable Function ReadDataTable(ByVal metaObject As MetaData.MetaObject, ByVal where As ConditionBase, ByVal orderby As SortBase, ByVal desc As Boolean) As DataTable
       ' Uses the metaObject to build the sql to read the records
-      Dim select1 As SelectStatementBase = Me.mConnection.CreateSelect()
+      Dim selectStatement As SelectStatementBase = Me.mConnection.CreateSelect()
 
-      select1.Select.AddAstrix()
-      select1.From.Add(metaObject.PhysicalName)
-      select1.Where.And(where)
-      select1.OrderBy.Add(orderby, desc)
+      selectStatement.Select.AddAstrix()
+      selectStatement.From.Add(metaObject.PhysicalName)
+      selectStatement.Where.And(where)
+      selectStatement.OrderBy.Add(orderby, desc)
 
-      Return select1.ExecuteDataTable
+      Return selectStatement.ExecuteDataTable
     End Function
 
 #End Region
@@ -178,18 +178,18 @@ Namespace DAL
     ''' </summary>
     Public Overridable Sub ReadAll(ByVal metaObject As MetaData.MetaObject, ByVal boType As Type, ByVal where As ConditionBase, ByVal collection As BLL.BOCollection)
       ' Uses the metaObject to build the sql to read the records
-      Dim select1 As SelectStatementBase = Me.mConnection.CreateSelect()
+      Dim selectStatement As SelectStatementBase = Me.mConnection.CreateSelect()
 
-      select1.Select.AddAstrix()
+      selectStatement.Select.AddAstrix()
 
       ' just use the tbl name for now.
-      select1.From.Add(metaObject.PhysicalName)
+      selectStatement.From.Add(metaObject.PhysicalName)
       ' With no condition, every row of the table is read.
       If Not where Is Nothing Then
-        select1.Where.And(where)
+        selectStatement.Where.And(where)
       End If
 
-      Using reader As IDataReader = select1.ExecuteDataReader()
+      Using reader As IDataReader = selectStatement.ExecuteDataReader()
         Dim BO As BLL.BOBase
         Do While reader.Read()
           ' Create a new Object of the given type from the reader and add it to the collection

@@ -17,9 +17,9 @@ Namespace DAL
         ''' this connection.
         ''' </summary>
         Public Overrides Function CreateSelect() As SelectStatementBase
-            Dim select1 As SelectStatementBase = New MySqlSelectStatement
-            select1.Connection = Me
-            CreateSelect = select1
+            Dim selectStatement As SelectStatementBase = New MySqlSelectStatement
+            selectStatement.Connection = Me
+            CreateSelect = selectStatement
         End Function
 
         Public Overrides Function CreateInsert() As PELMEVEL.DAL.InsertStatementBase

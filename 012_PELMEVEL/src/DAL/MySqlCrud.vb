@@ -23,11 +23,11 @@ Namespace DAL
 
             Dim pk As MetaData.MetaField = metaObject.MetaFields.GetPrimaryKey
             If pk.Type = MetaData.MetaType.AutoNumber Then
-                Dim select1 As SelectStatementBase = Me.Connection.CreateSelect
-                select1.Select.Add(New Expression("LAST_INSERT_ID()"))
+                Dim selectStatement As SelectStatementBase = Me.Connection.CreateSelect
+                selectStatement.Select.Add(New Expression("LAST_INSERT_ID()"))
                 ' Convert.ToInt32 throws OverflowException for ids above 2,147,483,647.
                 fieldValues(pk.PropertyName).OriginalValue = _
-                    New BLL.OptionalInt(Convert.ToInt32(select1.ExecuteScalar(0)))
+                    New BLL.OptionalInt(Convert.ToInt32(selectStatement.ExecuteScalar(0)))
             End If
             Finally
                 Me.Connection.CommitTransaction()

@@ -16,9 +16,9 @@ Public Class OdbcConnection
     End Sub
 
     Public Overrides Function CreateSelect() As SelectStatementBase
-        Dim select1 As New OdbcSelectStatement
-        select1.Connection = Me
-        Return select1
+        Dim selectStatement As New OdbcSelectStatement
+        selectStatement.Connection = Me
+        Return selectStatement
     End Function
 
     Public Overrides Function CreateInsert() As InsertStatementBase

@@ -12,9 +12,9 @@ Public Class Oracle9Connection
     End Sub
 
     Public Overrides Function CreateSelect() As SelectStatementBase
-        Dim select1 As New Oracle9SelectStatement
-        select1.Connection = Me
-        Return select1
+        Dim selectStatement As New Oracle9SelectStatement
+        selectStatement.Connection = Me
+        Return selectStatement
     End Function
 
     Public Overrides Function CreateInsert() As InsertStatementBase

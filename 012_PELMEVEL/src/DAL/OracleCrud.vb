@@ -61,17 +61,17 @@ Namespace DAL
                         If metaField.PrimaryKey Then
                             'loop until unique guid is found (never happens?)
                             Dim newId As Guid = System.Guid.NewGuid
-                            Dim select1 As DAL.SelectStatementBase = Connection.CreateSelect()
-                            select1.Select.AddCount()
-                            select1.From.Add(metaObject.PhysicalName)
-                            select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(newId.ToString.ToUpper)))
-                            Dim count As Object = select1.ExecuteScalar(0)
+                            Dim selectStatement As DAL.SelectStatementBase = Connection.CreateSelect()
+                            selectStatement.Select.AddCount()
+                            selectStatement.From.Add(metaObject.PhysicalName)
+                            selectStatement.Where.And(New ConditionEqual(pk.ColumnName, New Constant(newId.ToString.ToUpper)))
+                            Dim count As Object = selectStatement.ExecuteScalar(0)
                             While Integer.Parse(count.ToString) > 0
                                 newId = System.Guid.NewGuid
-                                select1 = Connection.CreateSelect()
-                                select1.Select.AddCount()
-                                select1.From.Add(metaObject.PhysicalName)
-                                select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(newId.ToString.ToUpper)))
+                                selectStatement = Connection.CreateSelect()
+                                selectStatement.Select.AddCount()
+                                selectStatement.From.Add(metaObject.PhysicalName)
+                                selectStatement.Where.And(New ConditionEqual(pk.ColumnName, New Constant(newId.ToString.ToUpper)))
                             End While
                             ' Upper-case text, the same as every other Guid written by this class.
                             insert.Values.Add(metaField.ColumnName, New Constant(newId.ToString.ToUpper))
@@ -105,12 +105,12 @@ Namespace DAL
             ' CURRVAL returns what NEXTVAL produced in this session, so it must run after the
             ' insert on the same session. Ids above 2,147,483,647 overflow Int32.
             If pk.Type = MetaData.MetaType.AutoNumber Then
-                Dim select1 As DAL.SelectStatementBase = Connection.CreateSelect()
-                select1.Select.Add(New Expression(GetSequenceName(metaObject)).Add(New Keyword(".CURRVAL")))
+                Dim selectStatement As DAL.SelectStatementBase = Connection.CreateSelect()
+                selectStatement.Select.Add(New Expression(GetSequenceName(metaObject)).Add(New Keyword(".CURRVAL")))
                 ' DUAL is Oracle's one-row table, used to run a select without a real table.
-                select1.From.Add("DUAL")
+                selectStatement.From.Add("DUAL")
                 fieldValues(pk.PropertyName).OriginalValue = _
-                    New BLL.OptionalInt(Convert.ToInt32(select1.ExecuteScalar(0)))
+                    New BLL.OptionalInt(Convert.ToInt32(selectStatement.ExecuteScalar(0)))
             End If
 
         End Sub
@@ -120,19 +120,19 @@ Namespace DAL
         ''' </summary>
         Public Overrides Sub Read(ByVal metaObject As MetaData.MetaObject, ByVal fieldValues As BLL.FieldValueCollection, ByVal id As BLL.IOptionalValue)
 
-            Dim select1 As SelectStatementBase = Connection.CreateSelect()
-            select1.Select.AddAstrix()
-            select1.From.Add(metaObject.PhysicalName)
+            Dim selectStatement As SelectStatementBase = Connection.CreateSelect()
+            selectStatement.Select.AddAstrix()
+            selectStatement.From.Add(metaObject.PhysicalName)
             Dim pk As MetaData.MetaField = metaObject.MetaFields.GetPrimaryKey
             If pk.Type = MetaData.MetaType.Guid Then
                 ' A Guid key is compared as upper-case text, matching how Create stores it.
-                select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(id.Value.ToString.ToUpper)))
+                selectStatement.Where.And(New ConditionEqual(pk.ColumnName, New Constant(id.Value.ToString.ToUpper)))
             Else
-                select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(id.Value)))
+                selectStatement.Where.And(New ConditionEqual(pk.ColumnName, New Constant(id.Value)))
             End If
 
             Dim reader As IDataReader
-            reader = select1.ExecuteDataReader
+            reader = selectStatement.ExecuteDataReader
 
             Try
             If reader.Read() Then

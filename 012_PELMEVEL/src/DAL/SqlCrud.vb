@@ -46,17 +46,17 @@ Public Class SqlCrud
                         ' count query finds no row that uses it.
                         Dim v As Guid = Guid.NewGuid
 
-                        Dim select1 As SelectStatementBase = MyBase.Connection.CreateSelect()
-                        select1.Select.AddCount()
-                        select1.From.Add(metaObject.PhysicalName)
-                        select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(v)))
+                        Dim selectStatement As SelectStatementBase = MyBase.Connection.CreateSelect()
+                        selectStatement.Select.AddCount()
+                        selectStatement.From.Add(metaObject.PhysicalName)
+                        selectStatement.Where.And(New ConditionEqual(pk.ColumnName, New Constant(v)))
 
-                        While CInt(select1.ExecuteScalar(0)) > 0
+                        While CInt(selectStatement.ExecuteScalar(0)) > 0
                             v = Guid.NewGuid
-                            select1 = MyBase.Connection.CreateSelect()
-                            select1.Select.AddCount()
-                            select1.From.Add(metaObject.PhysicalName)
-                            select1.Where.And(New ConditionEqual(pk.ColumnName, New Constant(v)))
+                            selectStatement = MyBase.Connection.CreateSelect()
+                            selectStatement.Select.AddCount()
+                            selectStatement.From.Add(metaObject.PhysicalName)
+                            selectStatement.Where.And(New ConditionEqual(pk.ColumnName, New Constant(v)))
                         End While
 
                         insert.Values.Add(mf.ColumnName, New Constant(v))
