@@ -166,8 +166,7 @@ Public Structure OptionalDecimal
         If Me.IsDBNull Then
             Return String.Empty
         Else
-            Dim tmp As String = _Value.ToString(format, fp)
-            Return tmp
+            Return _Value.ToString(format, fp)
         End If
     End Function
 
