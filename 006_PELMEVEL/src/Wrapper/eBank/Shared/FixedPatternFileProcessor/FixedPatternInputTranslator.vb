@@ -52,10 +52,10 @@ Public Class FixedPatternInputTranslator
             If str <> "" Then
                 ' The '@' in the configured pattern is tried as 2 first, then as 3, so one pattern
                 ' covers both line variants.
-                pattern = CStr(mConfig.Pattern).Replace("@", "2")
+                pattern = mConfig.Pattern.Replace("@", "2")
                 m = Regex.Match(str, pattern)
                 If Not m.Success Then
-                    pattern = CStr(mConfig.Pattern).Replace("@", "3")
+                    pattern = mConfig.Pattern.Replace("@", "3")
                     m = Regex.Match(str, pattern)
                 End If
 
