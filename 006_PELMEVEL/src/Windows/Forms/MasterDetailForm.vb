@@ -66,7 +66,7 @@ Namespace Windows.Forms
             Dim i As Integer
             For i = 0 To gridEXDetail.Tables(0).Columns.Count - 1
                 ' Each grid column's DataMember is looked up as a key in the child MetaFields.
-                If CType(_col.GetMetaObject.MetaFields.Item(gridEXDetail.Tables(0).Columns(i).DataMember), MetaData.MetaField).PrimaryKey Then
+                If _col.GetMetaObject.MetaFields.Item(gridEXDetail.Tables(0).Columns(i).DataMember).PrimaryKey Then
                     gridEXDetail.Tables(0).Columns(i).Visible = False
                 End If
             Next
