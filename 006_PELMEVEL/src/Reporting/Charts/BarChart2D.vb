@@ -575,7 +575,7 @@ Namespace Reporting.Charts
         ''' thickness, which extends upward from pt.Y.
         ''' </summary>
         Friend Sub RenderBar(ByVal pt As PointF, ByVal size As SizeF, ByVal faceColor As Color)
-            ' Fix for Scenario 28878, 'Draw-Nothing' chart should be immune to this
+            ' A 'Draw-Nothing' chart should be immune to this
             If size.Width = 0.0F OrElse size.Height = 0.0F Then
                 ' Do not draw zero size rectangle
                 Trace.WriteLine("Attempt to draw zero size rectangle")
