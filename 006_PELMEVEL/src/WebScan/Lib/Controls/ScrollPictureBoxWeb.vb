@@ -68,12 +68,10 @@ Public Class ScrollPictureBoxWeb
     ''' </summary>
     Public Sub SetRectangleDSFromString(sRectangles As String)
         Try
-            Dim strRects As String = sRectangles
-            Dim arrRect As String() = strRects.Split(";"c)
+            Dim arrRect As String() = sRectangles.Split(";"c)
             m_dsRectangle = New Engine.UI.DB.TRectangle
             For Each strRect As String In arrRect
-                Dim strNewRect As String = strRect
-                Dim arrRectangle As String() = strNewRect.Split("-"c)
+                Dim arrRectangle As String() = strRect.Split("-"c)
                 Dim dr As Engine.UI.DB.TRectangle.TRectangleRow = m_dsRectangle._TRectangle.NewTRectangleRow
                 dr.FieldName = arrRectangle(0)
                 dr.FieldRectangle = arrRectangle(1)
