@@ -434,7 +434,7 @@ Public Class BarChart3D
             End If
         Finally
             If Not (p Is Nothing) Then
-                CType(p, IDisposable).Dispose()
+                p.Dispose()
             End If
         End Try
 
@@ -449,7 +449,7 @@ Public Class BarChart3D
             ChartElement.g_obGraphics.DrawPolygon(p1, pts)
         Finally
             If Not (p1 Is Nothing) Then
-                CType(p1, IDisposable).Dispose()
+                p1.Dispose()
             End If
         End Try
 
@@ -613,7 +613,7 @@ Public Class BarChart3D
                         Try
                             ChartElement.g_obGraphics.DrawString(strValue, Me.ValueAxis.AxisTicker.TickerLabelFont, b, startPt)
                         Finally
-                            If Not (b Is Nothing) Then CType(b, IDisposable).Dispose()
+                            If Not (b Is Nothing) Then b.Dispose()
                         End Try
 
                         iValueTick = iValueTick + 1
@@ -687,7 +687,7 @@ Public Class BarChart3D
                                 ChartElement.g_obGraphics.DrawString(strValue, Me.ValueAxis.AxisTicker.TickerLabelFont, b, startPt)
                             Finally
                                 If Not (b Is Nothing) Then
-                                    CType(b, IDisposable).Dispose()
+                                    b.Dispose()
                                 End If
                             End Try
 

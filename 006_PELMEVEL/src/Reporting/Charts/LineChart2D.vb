@@ -204,7 +204,7 @@ Namespace Reporting.Charts
 
             Finally
                 ' The brush is released even if measuring or drawing throws.
-                If FontBrush IsNot Nothing Then CType(FontBrush, IDisposable).Dispose()
+                If FontBrush IsNot Nothing Then FontBrush.Dispose()
             End Try
         End Sub
 

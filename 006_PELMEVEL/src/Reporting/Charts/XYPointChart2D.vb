@@ -136,7 +136,7 @@ Namespace Reporting.Charts
 					g_obGraphics.DrawPath(obPen, gpath)
 				Finally
 					If (Not (obPen) Is Nothing) Then
-						DirectCast(obPen, System.IDisposable).Dispose()
+						obPen.Dispose()
 					End If
 				End Try
 			End If
@@ -182,7 +182,7 @@ Namespace Reporting.Charts
 					g_obGraphics.DrawPath(obPen, gpath)
 				Finally
 					If (Not (obPen) Is Nothing) Then
-						DirectCast(obPen, System.IDisposable).Dispose()
+						obPen.Dispose()
 					End If
 				End Try
 			End If
