@@ -47,7 +47,7 @@ Public Class Oracle9Connection
     End Function
 
     Public Overrides Function ExecuteDataTable(ByVal cmd As System.Data.IDbCommand) As System.Data.DataTable
-        Dim ds As New DataTable
+        Dim dt As New DataTable
         ' The command is bound to this connection and its timeout on every call.
         cmd.Connection = Me.Connection
         cmd.CommandTimeout = Me.CommandTimeout
@@ -61,14 +61,14 @@ Public Class Oracle9Connection
         Try
             OpenConnection()
             Trace("ExecuteDataTable: ", cmd, TraceLevel.Info, Switch.Level = TraceLevel.Verbose)
-            da.Fill(ds)
+            da.Fill(dt)
         Catch e As Exception
             CloseConnection()
             Throw Me.Translate(e, cmd)
         Finally
             CloseConnection()
         End Try
-        Return ds
+        Return dt
     End Function
 
     Protected Overrides Function Translate(ByVal e As System.Exception, ByVal cmd As System.Data.IDbCommand) As DALException
