@@ -168,11 +168,11 @@ Partial Public NotInheritable Class OcrEngine : Inherits PELMEVEL.Wrapper.OcrEng
       Dim bFreeformCaseFound As Boolean
 
       If bIsInvoice Then
-        Dim abc As New InvoiceFreeform(m_obLanguage)
+        Dim oFreeform As New InvoiceFreeform(m_obLanguage)
 
         ' The ExtraPageCase field gets "0" when FuzzyLogicFreeform reports a case and "1" when it
         ' does not. Readers of that field depend on this mapping exactly as written.
-        bFreeformCaseFound = abc.FuzzyLogicFreeform( _
+        bFreeformCaseFound = oFreeform.FuzzyLogicFreeform( _
                                         m_oLibGlobals, _
                                         m_obLanguage, _
                                         obPages, _
@@ -196,7 +196,7 @@ Partial Public NotInheritable Class OcrEngine : Inherits PELMEVEL.Wrapper.OcrEng
 
         ' The comparison runs only when at least one table was collected.
         If obTotalInfo.Tables.Count > 0 Then
-          abc.CompareTableWithFreeform( _
+          oFreeform.CompareTableWithFreeform( _
                                                     m_oLibGlobals, _
                                                      m_obLanguage, _
                                                      obPages, _
