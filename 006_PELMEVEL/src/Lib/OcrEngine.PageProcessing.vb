@@ -291,9 +291,7 @@ Partial Public NotInheritable Class OcrEngine : Inherits PELMEVEL.Wrapper.OcrEng
     Dim processedPages As OcrEngineDocProcessingResults = _
         ProcessDocument(oDocPages, "Bank", sImageFile, bDebugMode, True, True, New ArrayList, "", False)
     Dim oProcessor As PELMEVEL.Bank.Bankforms = New PELMEVEL.Bank.Bankforms
-    Dim outputXML As String = oProcessor.CreateOutputXML(m_oLibGlobals, processedPages, iScanDocType)
-
-    Return outputXML
+    Return oProcessor.CreateOutputXML(m_oLibGlobals, processedPages, iScanDocType)
 
 
   End Function
