@@ -274,15 +274,15 @@ Partial Friend Class InvoiceFreeform
     ' will work only on 2 totals 
     ' pentru fiecare total exista un vector procent cu campuri
     ' ca daca suma printre liniile de pe un vector total prin vector se obrine cea ghasita in documentul orginal
-    Private Function GetSol(ByVal obTableFieldsTemp As InvoiceTableTotalPerVATCollection, ByVal he As Decimal) As InvoiceTableTotalPerVATCollection
+    Private Function GetSol(ByVal obTableFieldsTemp As InvoiceTableTotalPerVATCollection, ByVal dRemaining As Decimal) As InvoiceTableTotalPerVATCollection
         For i0 As Integer = 0 To obTableFieldsTemp.Count - 1
-            ' Depth-first search for a subset of fields whose totals add up to he exactly. The
+            ' Depth-first search for a subset of fields whose totals add up to dRemaining exactly. The
             ' list is expected in ascending order, and an item smaller than the last one chosen is
             ' skipped, so each subset is tried once and never as a reordered copy. Example: fields
-            ' 10, 20, 30 and he 40 try 10+20, overshoot with 30, back out 20, then take 10+30.
+            ' 10, 20, 30 and dRemaining 40 try 10+20, overshoot with 30, back out 20, then take 10+30.
             If Not m_obFields.Count > 0 OrElse Not obTableFieldsTemp.Item(i0).Total < m_obFields.Item(m_obFields.Count - 1).Total Then
-                he -= obTableFieldsTemp.Item(i0).Total
-                If he = 0 Then
+                dRemaining -= obTableFieldsTemp.Item(i0).Total
+                If dRemaining = 0 Then
                     m_obFields.Add(obTableFieldsTemp.Item(i0))
                     ' m_obFieldsCollection is set only on an exact hit. If no subset exists, it
                     ' stays the empty collection the caller created, so every field falls through
@@ -292,19 +292,19 @@ Partial Friend Class InvoiceFreeform
                     ' On success the method returns without reinserting removed items, so the list
                     ' passed in comes back shorter. The caller rebuilds it afterwards.
                     Return m_obFieldsCollection
-                ElseIf he > 0 Then
+                ElseIf dRemaining > 0 Then
                     m_obFields.Add(obTableFieldsTemp.Item(i0))
                     obTableFieldsTemp.Remove(obTableFieldsTemp.Item(i0))
-                    GetSol(obTableFieldsTemp, he)
+                    GetSol(obTableFieldsTemp, dRemaining)
                     If isEnd Then
                         Return m_obFieldsCollection
                     Else
-                        he += m_obFields.Item(m_obFields.Count - 1).Total
+                        dRemaining += m_obFields.Item(m_obFields.Count - 1).Total
                         obTableFieldsTemp.Insert(i0, m_obFields.Item(m_obFields.Count - 1))
                         m_obFields.Remove(m_obFields.Item(m_obFields.Count - 1))
                     End If
                 Else
-                    he += obTableFieldsTemp.Item(i0).Total
+                    dRemaining += obTableFieldsTemp.Item(i0).Total
                 End If
             End If
         Next
