@@ -11,17 +11,17 @@ Partial Public NotInheritable Class OcrFieldMgr
     Inherits OcrEngineFieldMgr
 
     Public Function getPaymentReference(ByVal oGlobals As OcrLibGlobals, ByVal obLines As OcrEngineRecognizedLineCollection, ByRef obFirm As OcrFirmInfo, ByVal bFirmSpecific As Boolean) As Boolean
-        Dim StrMato As String = String.Empty
+        Dim sWordText As String = String.Empty
         Dim sVal As String
         ' Lines are scanned from the bottom of the page upward, so the lowest matching word wins.
         ' Spaces are removed first so that digit groups which OCR split with spaces can still
         ' match the format.
         For iLine As Integer = obLines.Count - 1 To 0 Step -1
             For iWord As Integer = 0 To obLines(iLine).Words.Count - 1
-                StrMato = CType(obLines(iLine).Words(iWord), OcrEngineRecognizedObject).RecognizedText
+                sWordText = CType(obLines(iLine).Words(iWord), OcrEngineRecognizedObject).RecognizedText
 
-                StrMato = StrMato.Replace(" ", "")
-                sVal = ContainsFormat(oGlobals, StrMato, "Payment Reference", 0, obFirm, bFirmSpecific)
+                sWordText = sWordText.Replace(" ", "")
+                sVal = ContainsFormat(oGlobals, sWordText, "Payment Reference", 0, obFirm, bFirmSpecific)
                 If sVal <> "" Then
                     obFirm.m_sKeyword = sVal
                     Return True
@@ -141,10 +141,10 @@ Partial Public NotInheritable Class OcrFieldMgr
                         lsNumber.Add("00'/'00000") '31/07936
                         lsNumber.Add("0'/'00'/'00") '2/07/07
 
-                        Dim sbStorm As String = ContainsFormatInWord(sFldName, lsNumber, sNextWord, 0)
-                        sbStorm = CleanupLine(oGlobals, sFldName, sbStorm)
+                        Dim sDateText As String = ContainsFormatInWord(sFldName, lsNumber, sNextWord, 0)
+                        sDateText = CleanupLine(oGlobals, sFldName, sDateText)
 
-                        If sbStorm = "" Then
+                        If sDateText = "" Then
                             lsNumber = New ArrayList
                             lsNumber.Add("00'mei'0000") '25 mei 1986
                             lsNumber.Add("00'-aug-'0000") '1-aug-2007
@@ -157,12 +157,12 @@ Partial Public NotInheritable Class OcrFieldMgr
                             lsNumber.Add("00'aprit'00")  '25 aprit 85
                             lsNumber.Add("0000' '00' '00")  '2011 09 03
 
-                            sbStorm = ContainsFormatInLine(sFldName, lsNumber, sNextWord, 0, False)
+                            sDateText = ContainsFormatInLine(sFldName, lsNumber, sNextWord, 0, False)
                         End If
 
                         ' The last argument is True here because the candidate came from the next
                         ' word rather than the keyword word.
-                        If IsFormatInText(oGlobals, obLanguage, obLines, iCurLine, iWd, sFldName, sbStorm, bFirmSpecific, obFirm, True) Then
+                        If IsFormatInText(oGlobals, obLanguage, obLines, iCurLine, iWd, sFldName, sDateText, bFirmSpecific, obFirm, True) Then
                             obFirm.m_sKeyword = CleanupDate(obLanguage, obFirm.m_sKeyword)
                             obFirm.m_iSuspectPercentage = obLines(iCurLine).Words(iWd).SuspectPercentage
                             obFirm.m_strKeyword_InvoiceDate = sDateKeyOption
@@ -273,7 +273,7 @@ Partial Public NotInheritable Class OcrFieldMgr
     ''' </summary>
     Private Function IsFormatInText(ByVal oGlobals As OcrLibGlobals, ByVal obLanguage As Defines.DocumentLanguage, ByVal obLines As OcrEngineRecognizedLineCollection, ByVal iCurLine As Integer, ByVal iCurWord As Integer, ByVal sFldName As String, ByVal sText As String, ByVal bFirmSpecific As Boolean, ByRef obFirm As OcrFirmInfo, ByVal IsNextWord As Boolean) As Boolean
         Dim rcKeyword As New Rectangle
-        Dim bStorm As Boolean = False
+        Dim bFound As Boolean = False
         Dim iStartWord As Integer = If(iCurWord <> -1, iCurWord, 0)
 
         Dim obNotKeywordDB As New OcrEngineDB
@@ -327,10 +327,10 @@ Partial Public NotInheritable Class OcrFieldMgr
                         Exit For
                     End If
                 Next
-                bStorm = True
+                bFound = True
             End If
         End If
-        Return bStorm
+        Return bFound
     End Function
 
     Friend Function HasKeyword(ByVal oGlobals As OcrLibGlobals, ByVal oPage As OcrEngineDocumentPage, ByVal rc As Rectangle, ByVal sFldName As String) As Boolean
