@@ -391,9 +391,9 @@ Namespace [Lib]
         ''' The suspect flag and percentage are discarded.
         ''' </summary>
         Friend Function GetAmountField(ByVal obResults As OcrEngineProcessingResults, ByVal sfield As String) As Decimal
-            Dim bssuspect As Boolean = False
-            Dim isusppc As Decimal = 0
-            Return GetAmountField(obResults, sfield, bssuspect, isusppc)
+            Dim bIsSuspect As Boolean = False
+            Dim iSuspectPerc As Decimal = 0
+            Return GetAmountField(obResults, sfield, bIsSuspect, iSuspectPerc)
         End Function
 
         ''' <summary>
@@ -534,7 +534,7 @@ Namespace [Lib]
             If HasFirmInfo(oGlobals, sTmpWord, True) Then Return False
 
 
-            Dim presav As String = ""
+            Dim sNumericMatch As String = ""
 
             ' Without a percent sign the word may be an amount. If any of the listed currency
             ' tokens, including a bare letter e, appears in the currency-list match, the word is
@@ -553,15 +553,15 @@ Namespace [Lib]
                     If tmp.Length < checkNumList.Length Then Return False
                 End If
 
-                presav = ContainsFormat(oGlobals, sTmpWord, "Numeric List", 0, Nothing, False)
+                sNumericMatch = ContainsFormat(oGlobals, sTmpWord, "Numeric List", 0, Nothing, False)
             End If
 
             sTmpWord = ContainsFormat(oGlobals, sTmpWord, "Percentage List", 0, Nothing, False)
             If sTmpWord = "" Then Return False
             ' Rejects a percentage that is only part of a longer number, e.g. a numeric match
             ' "121,00" that contains the percentage match "21".
-            If presav.Length > sTmpWord.Length Then
-                If presav.IndexOf(sTmpWord) <> -1 Then Return False
+            If sNumericMatch.Length > sTmpWord.Length Then
+                If sNumericMatch.IndexOf(sTmpWord) <> -1 Then Return False
             End If
 
             ' Drops anything after the first percent sign, so "21%abc" becomes "21%". A lone "%"
@@ -701,10 +701,10 @@ Namespace [Lib]
         ''' 400 and w = 10 the window is 380 to 430. Returns "" when no word falls inside.
         ''' </summary>
         Private Function getKnownVATPerc(ByVal obLine As OcrEngineRecognizedLine, ByVal iX As Integer) As String
-            Dim xco As Integer = getMaxCharWidth(obLine.Words(0))
-            Dim xbound As Integer = iX - 2 * xco
+            Dim iCharWidth As Integer = getMaxCharWidth(obLine.Words(0))
+            Dim xbound As Integer = iX - 2 * iCharWidth
             If xbound < 0 Then xbound = 0
-            Dim xubound As Integer = iX + 3 * xco
+            Dim xubound As Integer = iX + 3 * iCharWidth
             If xubound < 0 Then xubound = 0
             Dim strperc As String = ""
 
