@@ -37,8 +37,8 @@ Public Class OcrDocTypeFormat
     ' FormatException, while a null DocType becomes "".
     ID = Integer.Parse(dr("ID").ToString)
     DocType = dr("DocType").ToString
-    Dim u As New DbUtil
-    TemplateXml = u.GetRowValue_String(dr, "Doctemplate_xml")
+    Dim obDbUtil As New DbUtil
+    TemplateXml = obDbUtil.GetRowValue_String(dr, "Doctemplate_xml")
   End Sub
 
 #End Region
