@@ -210,28 +210,28 @@ Partial Public NotInheritable Class OcrEngine
 
 
             ' Search min X from all lines because of wrongly scanned docs
-            Dim R4 As New Rectangle
-            R4 = Nothing
+            Dim rcContent As New Rectangle
+            rcContent = Nothing
             ' minX starts at 1000, so a page whose lines all start further right still reports
             ' 1000 as its left edge.
             Dim minX As Integer = 1000
             Dim maxX As Integer = 0
             For y As Integer = 0 To obPage.Lines.Count - 1
-                Dim liRec22 As OcrEngineRecognizedLine = obPage.Lines(y)
+                Dim liLine As OcrEngineRecognizedLine = obPage.Lines(y)
 
                 ' Get minimum X Coord of current Line!
-                If liRec22.RecognizedRectangle.X <= minX Then
-                    minX = liRec22.RecognizedRectangle.X
+                If liLine.RecognizedRectangle.X <= minX Then
+                    minX = liLine.RecognizedRectangle.X
                 End If
 
                 ' Get maximum X coordinate of current line!
-                If liRec22.RecognizedRectangle.X + liRec22.RecognizedRectangle.Width >= maxX Then
-                    maxX = liRec22.RecognizedRectangle.X + liRec22.RecognizedRectangle.Width
+                If liLine.RecognizedRectangle.X + liLine.RecognizedRectangle.Width >= maxX Then
+                    maxX = liLine.RecognizedRectangle.X + liLine.RecognizedRectangle.Width
                 End If
             Next
 
             ' get height and width of document/img
-            R4 = New Rectangle(0, 0, maxX - minX, obPage.Lines(obPage.Lines.Count - 1).RecognizedRectangle.Bottom - obPage.Lines(0).RecognizedRectangle.Y)
+            rcContent = New Rectangle(0, 0, maxX - minX, obPage.Lines(obPage.Lines.Count - 1).RecognizedRectangle.Bottom - obPage.Lines(0).RecognizedRectangle.Y)
 
 
             ' Output of the long words
@@ -322,9 +322,9 @@ Partial Public NotInheritable Class OcrEngine
             ' Only the last page omits the "###" separator, so splitting on "###" gives exactly
             ' one record per page.
             If (Q = obPages.Count - 1) Then
-                sPageLinesVert = sPageLinesVert & sRefPoints & "|" & sVertLines & "|" & sHorzLines & "|" & sLine & "|Rectangle|" & minX & ";" & obPage.Lines(0).RecognizedRectangle.Y & ";" & R4.Width & ";" & R4.Height
+                sPageLinesVert = sPageLinesVert & sRefPoints & "|" & sVertLines & "|" & sHorzLines & "|" & sLine & "|Rectangle|" & minX & ";" & obPage.Lines(0).RecognizedRectangle.Y & ";" & rcContent.Width & ";" & rcContent.Height
             Else
-                sPageLinesVert = sPageLinesVert & sRefPoints & "|" & sVertLines & "|" & sHorzLines & "|" & sLine & "|Rectangle|" & minX & ";" & obPage.Lines(0).RecognizedRectangle.Y & ";" & R4.Width & ";" & R4.Height & "###"
+                sPageLinesVert = sPageLinesVert & sRefPoints & "|" & sVertLines & "|" & sHorzLines & "|" & sLine & "|Rectangle|" & minX & ";" & obPage.Lines(0).RecognizedRectangle.Y & ";" & rcContent.Width & ";" & rcContent.Height & "###"
             End If
         Next
 
