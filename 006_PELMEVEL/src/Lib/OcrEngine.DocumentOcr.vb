@@ -260,8 +260,8 @@ Namespace [Lib]
             ' The ratios scale positions against the reference page size. For example, an image
             ' 4678 high and 3328 wide gives yDiff = 2.0 and xDiff = 2.0. A zero-size image gives 0
             ' for both.
-            yDiff = rImgSize.Height / CSng(DEFAULT_IMG_HEIGHT)
-            xDiff = rImgSize.Width / CSng(DEFAULT_IMG_WIDTH)
+            yDiff = rImgSize.Height / DEFAULT_IMG_HEIGHT
+            xDiff = rImgSize.Width / DEFAULT_IMG_WIDTH
 
             Trace.WriteLine("OCR Document start: " & DateTime.Now.ToString)
             Dim oFREngineDoc As OcrEngineDocumentPageCollection = Nothing

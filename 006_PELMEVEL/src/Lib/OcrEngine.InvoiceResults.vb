@@ -126,7 +126,7 @@ ByVal bUseSFS As Boolean _
         If bIsInvoice Then 'Freeform processing
 
             ' determine the percentages for the DossierID                    
-            oLocalProcessingResults.VATPercentages = CType(m_obInvoiceFirm, InvoiceFirm).GetDossierVATPercentages(sDossierId)
+            oLocalProcessingResults.VATPercentages = m_obInvoiceFirm.GetDossierVATPercentages(sDossierId)
 
             Trace.WriteLine("Start creating amount list " & DateTime.Now.ToString)
 
@@ -151,7 +151,7 @@ ByVal bUseSFS As Boolean _
                 Trace.WriteLine("Start find firm/template " & DateTime.Now.ToString)
                 ' find the best fitting invoice firm, value for "IsPurchase"
                 ' based only on the non invoice specific records in the document                        
-                obFirm = CType(m_obInvoiceFirm, InvoiceFirm).FindInvoiceTemplate(m_oLibGlobals, m_obLanguage, obPages, sDossierId, bIsPurchase, oLocalProcessingResults, bUseSFS)
+                obFirm = m_obInvoiceFirm.FindInvoiceTemplate(m_oLibGlobals, m_obLanguage, obPages, sDossierId, bIsPurchase, oLocalProcessingResults, bUseSFS)
                 Trace.WriteLine("Einde find firm/template " & DateTime.Now.ToString)
             End If
             ' we either 
@@ -499,7 +499,7 @@ ByVal bUseSFS As Boolean _
                 ProcessEventArgs = New OCRLibProcessingEventArgs(eProcessing.InvoiceTemplate)
                 OnOcrLibProcessing(ProcessEventArgs)
                 ' get the data specific for the invoice from the template
-                obFirm = CType(m_obInvoiceFirm, InvoiceFirm).FindFirmTemplateInfo(m_oLibGlobals, obFirm, m_obLanguage, obPages, oLocalProcessingResults)
+                obFirm = m_obInvoiceFirm.FindFirmTemplateInfo(m_oLibGlobals, obFirm, m_obLanguage, obPages, oLocalProcessingResults)
 
             End If
 

@@ -619,13 +619,13 @@ Partial Public NotInheritable Class OcrEngine
 								' line. With no next line, the template position is scaled
 								' instead.
 								If (j + 1) < oPage.Lines.Count Then
-									obFieldRegion.RegionLocation.Y = CInt(oPage.Lines(j + 1).RecognizedRectangle.Y)
+									obFieldRegion.RegionLocation.Y = oPage.Lines(j + 1).RecognizedRectangle.Y
 								Else
 									obFieldRegion.RegionLocation.Y = Convert.ToInt32(Math.Round(Convert.ToDecimal(obFieldRegion.RegionLocation.Y * yDiff), 0, MidpointRounding.AwayFromZero))
 								End If
 
 							ElseIf obFieldRegion.RegionField.FieldKeywordsLine = OcrDocumentKeywordLine.OnLine Then
-								obFieldRegion.RegionLocation.Y = CInt(oWord.RecognizedRectangle.Y)
+								obFieldRegion.RegionLocation.Y = oWord.RecognizedRectangle.Y
 							ElseIf j <> 0 Then
 								' The keyword is below the field, so the region is placed to end
 								' at the bottom of the line before the keyword.

@@ -146,7 +146,7 @@ Partial Public NotInheritable Class OcrEngine
                 oOCRFieldMgr.AddCurrencyInWord(m_oLibGlobals, oLine.Words(iCurrencyIdx), 1, 1, False, False)
                 Dim oCurr As InvoiceLib.CalcNumberField
                 For iNewCurrIdx As Integer = iPrevCurrCount To m_oLibGlobals.CurrencyList.Count - 1
-                    oCurr = CType(m_oLibGlobals.CurrencyList(iNewCurrIdx), InvoiceLib.CalcNumberField)
+                    oCurr = m_oLibGlobals.CurrencyList(iNewCurrIdx)
                     ' Sign rules for an amount with no sign: a following "D" word makes it a
                     ' debit. On the last word, an X between the 70% and 90% cutoffs, or a "-" in
                     ' the word, makes it a debit.
