@@ -471,7 +471,7 @@ Namespace InvoiceLib
                         obFld.SearchFirm.Phone = obFirmEventArgs.PhoneNumber
                         obFld.SearchFirm.AccountNumber = obFirmEventArgs.AccountNumber
                         obFld.SearchFirm.CustomerNumber = obFirmEventArgs.CustomerNumber
-                        obFld.SearchFirm.m_bProcessLines = CType(obFirmEventArgs.ProcessLines, Boolean)
+                        obFld.SearchFirm.m_bProcessLines = obFirmEventArgs.ProcessLines
                         obFld.SearchFirm.CompanyWebInfo = obFirmEventArgs.CompanyWebInfo
                         obFld.SearchFirm.FCLayoutName = obFirmEventArgs.FCLayoutName
                         obFld.SearchFirm.RecognizedValue = obFirmEventArgs.RecognizedValue
@@ -566,7 +566,7 @@ Namespace InvoiceLib
                         obFld.SearchFirm.Phone = obFirmEventArgs.PhoneNumber
                         obFld.SearchFirm.AccountNumber = obFirmEventArgs.AccountNumber
                         obFld.SearchFirm.CustomerNumber = obFirmEventArgs.CustomerNumber
-                        obFld.SearchFirm.m_bProcessLines = CType(obFirmEventArgs.ProcessLines, Boolean)
+                        obFld.SearchFirm.m_bProcessLines = obFirmEventArgs.ProcessLines
                         obFld.SearchFirm.CompanyWebInfo = obFirmEventArgs.CompanyWebInfo
                         obFld.SearchFirm.FCLayoutName = obFirmEventArgs.FCLayoutName
                         obFld.SearchFirm.RecognizedValue = obFirmEventArgs.RecognizedValue
@@ -628,7 +628,7 @@ Namespace InvoiceLib
                     obFld.SearchFirm.Phone = obFirmEventArgs.PhoneNumber
                     obFld.SearchFirm.AccountNumber = obFirmEventArgs.AccountNumber
                     obFld.SearchFirm.CustomerNumber = obFirmEventArgs.CustomerNumber
-                    obFld.SearchFirm.m_bProcessLines = CType(obFirmEventArgs.ProcessLines, Boolean)
+                    obFld.SearchFirm.m_bProcessLines = obFirmEventArgs.ProcessLines
                     obFld.SearchFirm.CompanyWebInfo = obFirmEventArgs.CompanyWebInfo
                     obFld.SearchFirm.FCLayoutName = obFirmEventArgs.FCLayoutName
                     obFld.SearchFirm.RecognizedValue = obFirmEventArgs.RecognizedValue
