@@ -135,7 +135,7 @@ Namespace InvoiceLib
                     Else
                         ' The reused table is taken out here and added back at the end by the
                         ' Tables.Add below, so it moves to the last position.
-                        oResultTable = CType(obResults.Tables(0), OcrEngineResultTable)
+                        oResultTable = obResults.Tables(0)
                         obResults.Tables.RemoveAt(0)
                     End If
 
