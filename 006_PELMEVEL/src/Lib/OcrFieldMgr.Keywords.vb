@@ -666,7 +666,7 @@ Partial Public NotInheritable Class OcrFieldMgr
         Dim alAccounts As New ArrayList
         ' Values are separated by '|', and each part is stripped on its own. Empty parts give
         ' empty entries.
-        Dim astr As String() = sVal.Split(CType("|", Char))
+        Dim astr As String() = sVal.Split("|"c)
         If astr.Length <> 0 Then
             For lp As Integer = 0 To astr.Length - 1
                 alAccounts.Add(StripPhoneNumber(oGlobals, astr(lp).ToString()))
@@ -697,7 +697,7 @@ Partial Public NotInheritable Class OcrFieldMgr
 
     Friend Function StripAccountNumbers(ByVal oGlobals As OcrLibGlobals, ByVal sVal As String) As ArrayList
         Dim alAccounts As New ArrayList
-        Dim astr As String() = sVal.Split(CType("|", Char))
+        Dim astr As String() = sVal.Split("|"c)
         If astr.Length <> 0 Then
             For lp As Integer = 0 To astr.Length - 1
                 alAccounts.Add(StripAccountNumber(oGlobals, astr(lp).ToString()))
@@ -737,7 +737,7 @@ Partial Public NotInheritable Class OcrFieldMgr
 
     Friend Function StripNumbers(ByVal oGlobals As OcrLibGlobals, ByVal sVal As String) As ArrayList
         Dim alAccounts As New ArrayList
-        Dim astr As String() = sVal.Split(CType("|", Char))
+        Dim astr As String() = sVal.Split("|"c)
         If astr.Length <> 0 Then
             For lp As Integer = 0 To astr.Length - 1
                 alAccounts.Add(StripNumber(oGlobals, astr(lp).ToString()))
@@ -771,7 +771,7 @@ Partial Public NotInheritable Class OcrFieldMgr
     End Function
     Friend Function StripSpecialFields(ByVal oGlobals As OcrLibGlobals, ByVal sVal As String) As ArrayList
         Dim alAccounts As New ArrayList
-        Dim astr As String() = sVal.Split(CType("|", Char))
+        Dim astr As String() = sVal.Split("|"c)
         If astr.Length <> 0 Then
             For lp As Integer = 0 To astr.Length - 1
                 ' Each '|'-separated part gets only the "special field" cleanup and no character

@@ -711,7 +711,7 @@ Namespace [Lib]
             Dim word As OcrEngineRecognizedWord
             Dim wrect As Rectangle
             For wd As Integer = 0 To obLine.Words.Count - 1
-                word = CType(obLine.Words(wd), OcrEngineRecognizedWord)
+                word = obLine.Words(wd)
                 wrect = word.RecognizedRectangle
 
                 ' Words are expected in left-to-right order. The first word starting past the
