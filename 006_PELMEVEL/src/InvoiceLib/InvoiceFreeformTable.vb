@@ -537,7 +537,7 @@ Partial Friend Class InvoiceFreeformTable
                         iCount += 1
                     End If
 
-                    If (CType(MAX_MARGIN, Double) = Convert.ToDouble(0.01)) Then
+                    If (CType(MAX_MARGIN, Double) = 0.01) Then
                         iCount += 1
                     End If
                 End If
