@@ -150,7 +150,7 @@ Namespace InvoiceLib
         For iIndex As Integer = m_obAmountList.Count - 1 To 0 Step -1
           Dim obField As CalcNumberField = m_obAmountList(iIndex)
           Try
-            Dim dTmp As Decimal = oManager.GetDecimalValue(obField.Value) * System.Convert.ToDecimal(MAX_DISCOUNT * 4)
+            Dim dTmp As Decimal = oManager.GetDecimalValue(obField.Value) * (MAX_DISCOUNT * 4)
             If dTmp < iTotalExcl Then
               Return Decimal.Round(oManager.GetDecimalValue(obField.Value) / iTotalExcl * 100, 1, MidpointRounding.AwayFromZero)
             End If
