@@ -288,7 +288,7 @@ Public Class OcrFlexiCapture
         ' returned.
         For Each ocrResultField As PELMEVEL.OcrResults.OcrEngineResultField In obResults.Fields
             If fieldName = ocrResultField.Name Then
-                Return Convert.ToString(ocrResultField.Value)
+                Return ocrResultField.Value
             End If
         Next
         Return String.Empty
@@ -298,7 +298,7 @@ Public Class OcrFlexiCapture
 
         For Each ocrResultField As PELMEVEL.OcrResults.OcrEngineResultField In row.Fields
             If columnName = ocrResultField.Name Then
-                Return Convert.ToString(ocrResultField.Value)
+                Return ocrResultField.Value
             End If
         Next
         Return String.Empty
