@@ -577,24 +577,24 @@ Namespace [Lib]
                 ' A marker that is absent leaves its index at 0, and the ranges below then start
                 ' from the first entry.
                 For j As Integer = 0 To arr.Length - 1
-                    If arr(j).Split(";"c)(0).ToString = ᙵ.ayt Then
+                    If arr(j).Split(";"c)(0) = ᙵ.ayt Then
                         indexHorzFrom = j
                     End If
-                    If arr(j).Split(";"c)(0).ToString = ᙵ.ayv Then
+                    If arr(j).Split(";"c)(0) = ᙵ.ayv Then
                         indexHorzTo = j
                     End If
-                    If arr(j).Split(";"c)(0).ToString = ᙵ.ᠾᙉ Then
+                    If arr(j).Split(";"c)(0) = ᙵ.ᠾᙉ Then
                         indexVertFrom = j
                     End If
-                    If arr(j).Split(";"c)(0).ToString = ᙵ.ayy Then
+                    If arr(j).Split(";"c)(0) = ᙵ.ayy Then
                         indexVertTo = j
                     End If
                 Next
 
                 ' The entry right after the indexVertTo marker is the origin as "x;y", and every
                 ' point is measured from it.
-                Dim iImageLbX As Integer = Integer.Parse(arr(indexVertTo + 1).Split(";"c)(0).ToString)
-                Dim iImageLbY As Integer = Integer.Parse(arr(indexVertTo + 1).Split(";"c)(1).ToString)
+                Dim iImageLbX As Integer = Integer.Parse(arr(indexVertTo + 1).Split(";"c)(0))
+                Dim iImageLbY As Integer = Integer.Parse(arr(indexVertTo + 1).Split(";"c)(1))
 
                 Dim iAdjust As Integer = 0
                 Dim iCounter As Integer = 0
@@ -607,7 +607,7 @@ Namespace [Lib]
                     ' Entries between the indexHorzTo and indexVertFrom markers supply the Y
                     ' positions, read from the second field.
                     For p As Integer = indexHorzTo + 1 To indexVertFrom - 1
-                        Dim iPosY As Integer = Integer.Parse(arr(p).Split(";"c)(1).ToString)
+                        Dim iPosY As Integer = Integer.Parse(arr(p).Split(";"c)(1))
                         For q As Integer = 0 To obHorzList.Count - 1
                             Dim rcLine As Rectangle = CType(obHorzList(q), Rectangle)
                             Dim linepos As Integer = rcLine.Y
@@ -647,7 +647,7 @@ Namespace [Lib]
                     ' Entries between the indexHorzFrom and indexHorzTo markers supply the X
                     ' positions, read from the first field.
                     For p As Integer = indexHorzFrom + 1 To indexHorzTo - 1
-                        Dim iPosX As Integer = Integer.Parse(arr(p).Split(";"c)(0).ToString)
+                        Dim iPosX As Integer = Integer.Parse(arr(p).Split(";"c)(0))
                         For q As Integer = 0 To obVertList.Count - 1
                             Dim linepos As Integer = CType((obVertList(q)), Rectangle).X
                             ' Same test as for Y but against vertical line X positions, using

@@ -232,14 +232,14 @@ ByVal bUseSFS As Boolean _
                         ' When the name occurs more than once, the last match wins, because i is
                         ' overwritten on every hit.
                         For j = 0 To sPoints.Length - 1
-                            If sPoints(j).Split(";"c)(0).ToString = ReferencepointName Then
+                            If sPoints(j).Split(";"c)(0) = ReferencepointName Then
                                 i = j
                             End If
                         Next
-                        Dim X As Integer = Integer.Parse(sPoints(i + 1).Split(";"c)(0).ToString)
-                        Dim Y As Integer = Integer.Parse(sPoints(i + 1).Split(";"c)(1).ToString)
-                        Dim Width As Integer = Integer.Parse(sPoints(i + 1).Split(";"c)(2).ToString)
-                        Dim Height As Integer = Integer.Parse(sPoints(i + 1).Split(";"c)(3).ToString)
+                        Dim X As Integer = Integer.Parse(sPoints(i + 1).Split(";"c)(0))
+                        Dim Y As Integer = Integer.Parse(sPoints(i + 1).Split(";"c)(1))
+                        Dim Width As Integer = Integer.Parse(sPoints(i + 1).Split(";"c)(2))
+                        Dim Height As Integer = Integer.Parse(sPoints(i + 1).Split(";"c)(3))
                         rcPageContentTemplateDoc = New Rectangle(X, Y, Width, Height)
                         alTemplateDoc.Add(rcPageContentTemplateDoc)
                     Next

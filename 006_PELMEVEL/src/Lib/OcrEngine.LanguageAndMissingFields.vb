@@ -101,10 +101,10 @@ Partial Public NotInheritable Class OcrEngine
 			For i = 0 To ArrPageWords.Length - 1
 				' Page entries are separated by "|" and their fields by ";". Reference words lie
 				' between the start and end markers and have the form "word;X;Y".
-				If ArrPageWords(i).Split(";"c)(0).ToString = C_Start_RefPoint_Words Then
+				If ArrPageWords(i).Split(";"c)(0) = C_Start_RefPoint_Words Then
 					iStPos = i
 				End If
-				If ArrPageWords(i).Split(";"c)(0).ToString = C_End_RefPoint_Words Then
+				If ArrPageWords(i).Split(";"c)(0) = C_End_RefPoint_Words Then
 					iEndPos = i
 				End If
 			Next
@@ -112,8 +112,8 @@ Partial Public NotInheritable Class OcrEngine
 			' The entry right after the end marker holds the reference point as "X;Y". If a marker
 			' is missing, its position stays 0. A parse failure lands in the outer Catch and
 			' returns False.
-			iRefX = Integer.Parse(ArrPageWords(iEndPos + 1).Split(";"c)(0).ToString)
-			iRefY = Integer.Parse(ArrPageWords(iEndPos + 1).Split(";"c)(1).ToString)
+			iRefX = Integer.Parse(ArrPageWords(iEndPos + 1).Split(";"c)(0))
+			iRefY = Integer.Parse(ArrPageWords(iEndPos + 1).Split(";"c)(1))
 
 			iMinY = 0
 			Dim _Checkcounter As Integer = 0
@@ -125,13 +125,13 @@ Partial Public NotInheritable Class OcrEngine
 			For _cy = -100 To 100 Step 5
 				_Checkcounter = 0
 				For i = iStPos + 1 To iEndPos - 1
-					_CheckWord = ArrPageWords(i).Split(";"c)(0).ToString
-					_CheckWordY = Integer.Parse(ArrPageWords(i).Split(";"c)(2).ToString)
+					_CheckWord = ArrPageWords(i).Split(";"c)(0)
+					_CheckWordY = Integer.Parse(ArrPageWords(i).Split(";"c)(2))
 
 					For k = 0 To colWordsFromPage.Count - 1
 						_DataStr = colWordsFromPage.Item(k).ToString
-						_Datastr_Rec = _DataStr.Split(";"c)(0).ToString
-						_nWordY = Integer.Parse(_DataStr.Split(";"c)(2).ToString)
+						_Datastr_Rec = _DataStr.Split(";"c)(0)
+						_nWordY = Integer.Parse(_DataStr.Split(";"c)(2))
 						' A reference word counts at this offset when its text matches at least
 						' 80% and its Y (relative to the reference point, scaled by yDiff and
 						' shifted by the new page's Y) is less than 4 pixels from a recognized
@@ -171,13 +171,13 @@ Partial Public NotInheritable Class OcrEngine
 					' A malformed reference word is skipped here only; in the vertical pass the
 					' same failure aborts the whole method.
 					Try
-						_CheckWord = ArrPageWords(i).Split(";"c)(0).ToString
-						_CheckWordX = Integer.Parse(ArrPageWords(i).Split(";"c)(1).ToString)
+						_CheckWord = ArrPageWords(i).Split(";"c)(0)
+						_CheckWordX = Integer.Parse(ArrPageWords(i).Split(";"c)(1))
 
 						For k = 0 To colWordsFromPage.Count - 1
 							_DataStr = colWordsFromPage.Item(k).ToString
-							_Datastr_Rec = _DataStr.Split(";"c)(0).ToString
-							_nWordX = Integer.Parse(_DataStr.Split(";"c)(1).ToString)
+							_Datastr_Rec = _DataStr.Split(";"c)(0)
+							_nWordX = Integer.Parse(_DataStr.Split(";"c)(1))
 							If FuzzyMatching(_CheckWord, _Datastr_Rec) >= 0.8 AndAlso Math.Abs((_CheckWordX - iRefX) * xDiff - _nWordX - _cx + _NewPageRc.X) < 4 Then
 								_Checkcounter += 1
 								Exit For
