@@ -2253,9 +2253,9 @@ end_process:
                         End If
                     End If
                     'call credit keyword
-                    If obLine.RecognizedText.ToString.IndexOf(SearchNames.credit) > -1 Then
+                    If obLine.RecognizedText.IndexOf(SearchNames.credit) > -1 Then
                         obFieldMgr.UpdateResultField(OcrFieldNames.CREDIT, iPage, "2", m_obFirmTemplate.m_rcKeyword, m_obFirmTemplate.m_iSuspectPercentage, obResults)
-                    ElseIf obLine.RecognizedText.ToString.IndexOf(SearchNames.invoice) > -1 Then
+                    ElseIf obLine.RecognizedText.IndexOf(SearchNames.invoice) > -1 Then
                         obFieldMgr.UpdateResultField(OcrFieldNames.INVOICE, iPage, "1", m_obFirmTemplate.m_rcKeyword, m_obFirmTemplate.m_iSuspectPercentage, obResults)
                     End If
                     If bGetInvoiceDeliveryNote AndAlso m_obFirmTemplate.m_strInvoiceDeliveryNote = "" _
