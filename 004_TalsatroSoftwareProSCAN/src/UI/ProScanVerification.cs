@@ -440,15 +440,15 @@ namespace Talsatro.Software.ProSCAN.UI
 				// The root key must exist, since OpenSubKey returns null otherwise and the next
 				// call would throw.
 				RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(Global_Class.m_sJallavioRegistryLocation);
-				RegistryKey registryKey2 = registryKey.OpenSubKey("LAYOUT");
-				if (registryKey2 == null)
+				RegistryKey layoutKey = registryKey.OpenSubKey("LAYOUT");
+				if (layoutKey == null)
 				{
 					return false;
 				}
 				string sInputTotalInvoice;
 				try
 				{
-					sInputTotalInvoice = registryKey2.GetValue("InputTotalInvoice").ToString();
+					sInputTotalInvoice = layoutKey.GetValue("InputTotalInvoice").ToString();
 				}
 				catch (Exception)
 				{
@@ -480,54 +480,54 @@ namespace Talsatro.Software.ProSCAN.UI
 			try
 			{
 				RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(Global_Class.m_sJallavioRegistryLocation);
-				RegistryKey registryKey2 = registryKey.OpenSubKey("Settings");
-				if (registryKey2 == null)
+				RegistryKey subKey = registryKey.OpenSubKey("Settings");
+				if (subKey == null)
 				{
 					return false;
 				}
-				registryKey2 = registryKey2.OpenSubKey("ProscanVerif", true);
-				if (registryKey2 == null)
+				subKey = subKey.OpenSubKey("ProscanVerif", true);
+				if (subKey == null)
 				{
 					return false;
 				}
 				try
 				{
-					string text = registryKey2.GetValue("XMin").ToString();
-					int num;
-					// TryParse leaves num as 0 on failure, so a bad value yields 0 instead of the
+					string sValue = subKey.GetValue("XMin").ToString();
+					int iValue;
+					// TryParse leaves iValue as 0 on failure, so a bad value yields 0 instead of the
 					// previous value.
-					int.TryParse(text, out num);
-					this.m_iXMin = num;
-					text = registryKey2.GetValue("YMin").ToString();
-					int.TryParse(text, out num);
-					this.m_iYMin = num;
-					text = registryKey2.GetValue("XMax").ToString();
-					int.TryParse(text, out num);
-					this.m_iXMax = num;
-					text = registryKey2.GetValue("YMax").ToString();
-					int.TryParse(text, out num);
-					this.m_iYMax = num;
-					text = registryKey2.GetValue("Left").ToString();
-					int.TryParse(text, out num);
-					this.m_iLeft = num;
-					text = registryKey2.GetValue("Top").ToString();
-					int.TryParse(text, out num);
-					this.m_iTop = num;
-					text = registryKey2.GetValue("Right").ToString();
-					int.TryParse(text, out num);
-					this.m_iRight = num;
-					text = registryKey2.GetValue("Bottom").ToString();
-					int.TryParse(text, out num);
-					this.m_iBottom = num;
-					text = registryKey2.GetValue("Lenght").ToString();
-					int.TryParse(text, out num);
-					this.m_iLenght = num;
-					text = registryKey2.GetValue("Flag").ToString();
-					int.TryParse(text, out num);
-					this.m_iFlag = num;
-					text = registryKey2.GetValue("Show").ToString();
-					int.TryParse(text, out num);
-					this.m_iShow = num;
+					int.TryParse(sValue, out iValue);
+					this.m_iXMin = iValue;
+					sValue = subKey.GetValue("YMin").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iYMin = iValue;
+					sValue = subKey.GetValue("XMax").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iXMax = iValue;
+					sValue = subKey.GetValue("YMax").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iYMax = iValue;
+					sValue = subKey.GetValue("Left").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iLeft = iValue;
+					sValue = subKey.GetValue("Top").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iTop = iValue;
+					sValue = subKey.GetValue("Right").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iRight = iValue;
+					sValue = subKey.GetValue("Bottom").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iBottom = iValue;
+					sValue = subKey.GetValue("Lenght").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iLenght = iValue;
+					sValue = subKey.GetValue("Flag").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iFlag = iValue;
+					sValue = subKey.GetValue("Show").ToString();
+					int.TryParse(sValue, out iValue);
+					this.m_iShow = iValue;
 				}
 				catch (Exception)
 				{
@@ -597,33 +597,33 @@ namespace Talsatro.Software.ProSCAN.UI
 				// The root key is opened writable and must already exist; only Settings and
 				// ProscanVerif are created.
 				RegistryKey registryKey = Registry.CurrentUser.OpenSubKey(Global_Class.m_sJallavioRegistryLocation, true);
-				RegistryKey registryKey2 = registryKey.OpenSubKey("Settings", true);
-				if (registryKey2 == null)
+				RegistryKey subKey = registryKey.OpenSubKey("Settings", true);
+				if (subKey == null)
 				{
 					registryKey.CreateSubKey("Settings");
-					registryKey2 = registryKey.OpenSubKey("Settings", true);
+					subKey = registryKey.OpenSubKey("Settings", true);
 				}
-				registryKey2 = registryKey2.OpenSubKey("ProscanVerif", true);
-				if (registryKey2 == null)
+				subKey = subKey.OpenSubKey("ProscanVerif", true);
+				if (subKey == null)
 				{
-					registryKey2 = registryKey.OpenSubKey("Settings", true);
-					registryKey2.CreateSubKey("ProscanVerif");
-					registryKey2 = registryKey2.OpenSubKey("ProscanVerif", true);
+					subKey = registryKey.OpenSubKey("Settings", true);
+					subKey.CreateSubKey("ProscanVerif");
+					subKey = subKey.OpenSubKey("ProscanVerif", true);
 				}
-				registryKey2.SetValue("XMin", this.m_iXMin, RegistryValueKind.String);
-				registryKey2.SetValue("YMin", this.m_iYMin, RegistryValueKind.String);
-				registryKey2.SetValue("XMax", this.m_iXMax, RegistryValueKind.String);
-				registryKey2.SetValue("YMax", this.m_iYMax, RegistryValueKind.String);
-				registryKey2.SetValue("Left", this.m_iLeft, RegistryValueKind.String);
-				registryKey2.SetValue("Top", this.m_iTop, RegistryValueKind.String);
-				registryKey2.SetValue("Right", this.m_iRight, RegistryValueKind.String);
-				registryKey2.SetValue("Bottom", this.m_iBottom, RegistryValueKind.String);
-				registryKey2.SetValue("Lenght", this.m_iLenght, RegistryValueKind.String);
-				registryKey2.SetValue("Flag", this.m_iFlag, RegistryValueKind.String);
-				registryKey2.SetValue("Show", this.m_iShow, RegistryValueKind.String);
+				subKey.SetValue("XMin", this.m_iXMin, RegistryValueKind.String);
+				subKey.SetValue("YMin", this.m_iYMin, RegistryValueKind.String);
+				subKey.SetValue("XMax", this.m_iXMax, RegistryValueKind.String);
+				subKey.SetValue("YMax", this.m_iYMax, RegistryValueKind.String);
+				subKey.SetValue("Left", this.m_iLeft, RegistryValueKind.String);
+				subKey.SetValue("Top", this.m_iTop, RegistryValueKind.String);
+				subKey.SetValue("Right", this.m_iRight, RegistryValueKind.String);
+				subKey.SetValue("Bottom", this.m_iBottom, RegistryValueKind.String);
+				subKey.SetValue("Lenght", this.m_iLenght, RegistryValueKind.String);
+				subKey.SetValue("Flag", this.m_iFlag, RegistryValueKind.String);
+				subKey.SetValue("Show", this.m_iShow, RegistryValueKind.String);
 				// The working directory path is also stored, although LoadPositionInRegistry does
 				// not read it back.
-				registryKey2.SetValue("Dir", this.m_sWorkingDir, RegistryValueKind.String);
+				subKey.SetValue("Dir", this.m_sWorkingDir, RegistryValueKind.String);
 			}
 			catch (Exception ex)
 			{
