@@ -1444,20 +1444,20 @@ namespace Talsatro.Software.ProSCAN.UI
 				}
 				// The enum value is used as the percentage itself, e.g. Zoom150 gives 150. If the
 				// control is at 75, ZoomIn(75) is called.
-				int num = (int)this.m_ZoomValue;
+				int iZoomPercent = (int)this.m_ZoomValue;
 				int currentZoomValue = this.m_ctlPagePictureBox.CurrentZoomValue;
-				int num2 = unchecked(num - currentZoomValue);
-				if (num2 > 0)
+				int iZoomDifference = unchecked(iZoomPercent - currentZoomValue);
+				if (iZoomDifference > 0)
 				{
-					this.m_ctlPagePictureBox.ZoomIn(num - this.m_ctlPagePictureBox.CurrentZoomValue);
+					this.m_ctlPagePictureBox.ZoomIn(iZoomPercent - this.m_ctlPagePictureBox.CurrentZoomValue);
 				}
 				// The current value is read again after zooming in, so at most one of the two
 				// branches changes the zoom.
-				int currentZoomValue2 = this.m_ctlPagePictureBox.CurrentZoomValue;
-				int num3 = unchecked(num - currentZoomValue2);
-				if (num3 < 0)
+				int currentZoomValueAfterZoomIn = this.m_ctlPagePictureBox.CurrentZoomValue;
+				int iZoomDifferenceAfterZoomIn = unchecked(iZoomPercent - currentZoomValueAfterZoomIn);
+				if (iZoomDifferenceAfterZoomIn < 0)
 				{
-					this.m_ctlPagePictureBox.ZoomOut(this.m_ctlPagePictureBox.CurrentZoomValue - num);
+					this.m_ctlPagePictureBox.ZoomOut(this.m_ctlPagePictureBox.CurrentZoomValue - iZoomPercent);
 				}
 			}
 		}
