@@ -911,11 +911,9 @@ namespace Talsatro.Software.ProSCAN.UI
 		{
 			try
 			{
-				string result = sNumber;
-				TelephoneConverter telephoneConverter = new TelephoneConverter(result, "BE");
+				TelephoneConverter telephoneConverter = new TelephoneConverter(sNumber, "BE");
 				telephoneConverter.ScanCountryCodesWithoutInternatiolPrefix(true);
-				result = telephoneConverter.NationalNumber();
-				return result;
+				return telephoneConverter.NationalNumber();
 			}
 			catch (ExpectedProSCANException)
 			{
@@ -1048,8 +1046,7 @@ namespace Talsatro.Software.ProSCAN.UI
 			try
 			{
 				DialogResult dialogResult = MessageBox.Show(ProSCANTranslations.GetTranslatedString("CONFIRMDeletePage"), "ProSCAN", MessageBoxButtons.YesNo);
-				DialogResult dialogResult2 = dialogResult;
-				if (dialogResult2 == DialogResult.Yes)
+				if (dialogResult == DialogResult.Yes)
 				{
 					// Converts the 1-based page shown to the 0-based list index.
 					lock (this.m_oImagePagesLock)
@@ -1068,8 +1065,7 @@ namespace Talsatro.Software.ProSCAN.UI
 								{
 									if (ocrEngineResultField.PageNumber > this.m_iCurrentPageShown - 1)
 									{
-										OcrEngineResultField ocrEngineResultField2 = ocrEngineResultField;
-										ocrEngineResultField2.PageNumber -= 1;
+										ocrEngineResultField.PageNumber -= 1;
 									}
 								}
 							}
@@ -1082,8 +1078,7 @@ namespace Talsatro.Software.ProSCAN.UI
 								{
 									if (ocrEngineResultTable.PageNumber > this.m_iCurrentPageShown - 1)
 									{
-										OcrEngineResultTable ocrEngineResultTable2 = ocrEngineResultTable;
-										ocrEngineResultTable2.PageNumber -= 1;
+										ocrEngineResultTable.PageNumber -= 1;
 									}
 								}
 							}
@@ -1350,8 +1345,7 @@ namespace Talsatro.Software.ProSCAN.UI
 					case enumDocumentBatchType.Unknown:
 						{
 							result = false;
-							bool result2 = result;
-							return result2;
+							return result;
 						}
 					case enumDocumentBatchType.Sales:
 						cmdText2 = "Update D_AcctCustomer set firm_special  = ? where CustID = ?";
@@ -1370,8 +1364,7 @@ namespace Talsatro.Software.ProSCAN.UI
 					default:
 						{
 							result = false;
-							bool result2 = result;
-							return result2;
+							return result;
 						}
 					}
 				}
@@ -3116,8 +3109,7 @@ namespace Talsatro.Software.ProSCAN.UI
 			this.chkTemplateFields.Size = new Size(23, 22);
 			this.chkTemplateFields.Text = "Template fields";
 			this.chkTemplateFields.Click += this.chkTemplateFields_Click;
-			ToolStripItemCollection items = this.tsMenu.Items;
-			ToolStripItem[] array = new ToolStripItem[]
+			this.tsMenu.Items.AddRange(new ToolStripItem[]
 			{
 				this.cmdZoomIn,
 				this.cmdZoomOut,
@@ -3136,8 +3128,7 @@ namespace Talsatro.Software.ProSCAN.UI
 				this.toolStripSeparator5,
 				this.chkTemplateFields,
 				this.cmdImportFirm
-			};
-			items.AddRange(array);
+			});
 			this.tsMenu.Location = new Point(0, 0);
 			this.tsMenu.Name = "tsMenu";
 			this.tsMenu.Size = new Size(942, 25);
