@@ -1338,7 +1338,7 @@ namespace Talsatro.Software.ProSCAN.UI
 				oleDbDataReader.Close();
 				if (this._FirmId != 0)
 				{
-					string cmdText2 = "";
+					string cmdUpdateText = "";
 					OleDbCommand oleDbCommand = new OleDbCommand();
 					switch (this.m_oBatchType)
 					{
@@ -1348,15 +1348,15 @@ namespace Talsatro.Software.ProSCAN.UI
 							return result;
 						}
 					case enumDocumentBatchType.Sales:
-						cmdText2 = "Update D_AcctCustomer set firm_special  = ? where CustID = ?";
-						oleDbCommand = new OleDbCommand(cmdText2, oleDbConnection);
+						cmdUpdateText = "Update D_AcctCustomer set firm_special  = ? where CustID = ?";
+						oleDbCommand = new OleDbCommand(cmdUpdateText, oleDbConnection);
 						oleDbCommand.Parameters.AddWithValue("@FirmSpecial", this._FirmId.ToString());
 						oleDbCommand.Parameters.AddWithValue("@CompanyID", sCompanyID);
 						oleDbCommand.ExecuteNonQuery();
 						break;
 					case enumDocumentBatchType.Purchases:
-						cmdText2 = "Update D_AcctSupplier set firm_special  = ? where SuppID = ?";
-						oleDbCommand = new OleDbCommand(cmdText2, oleDbConnection);
+						cmdUpdateText = "Update D_AcctSupplier set firm_special  = ? where SuppID = ?";
+						oleDbCommand = new OleDbCommand(cmdUpdateText, oleDbConnection);
 						oleDbCommand.Parameters.AddWithValue("@FirmSpecial", this._FirmId.ToString());
 						oleDbCommand.Parameters.AddWithValue("@CompanyID", sCompanyID);
 						oleDbCommand.ExecuteNonQuery();
