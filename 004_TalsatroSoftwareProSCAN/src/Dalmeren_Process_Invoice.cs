@@ -1634,8 +1634,7 @@ namespace Talsatro.Software.ProSCAN
                 ArrayList Gst = new ArrayList();
                 foreach (double ok in lGst)
                 {
-                    double algo = (double)ok;
-                    Gst.Add(algo);
+                    Gst.Add(ok);
                 }
 
                 e.VATPercentages = Gst;

@@ -1408,7 +1408,7 @@ namespace Talsatro.Software.ProSCAN
                         return ConHak((string)value);
 
                     case "System.Boolean":
-                        return SQLBool((object)(bool)value);
+                        return SQLBool(value);
 
                     case "System.Int32":
                         return value.ToString();
@@ -1683,7 +1683,7 @@ namespace Talsatro.Software.ProSCAN
                 myConnection.Open();
                 foreach (double dbl in dblRates)
                 {
-                    dblCode = (double)dbl;
+                    dblCode = dbl;
                     iCounter = 0;
 
                     SQLQuery = new OleDbCommand("Select * From A_" + ZeroUp(iAccountingYear, 2) + "_ProScanVatCodes Where AcctType = 0 and JrnlType = " + iJrnltype.ToString() + " and VatRate = " + SQL(dblCode),

@@ -783,7 +783,7 @@ namespace Talsatro.Software.ProSCAN
                         if ((Global_Class.twScanner.SourcesCount > 0))
                         {
                             Global_Class.twScanner.SourceIndex = 0;
-                            cboScanner.Text = (string)Global_Class.GetCurrentScannerName();
+                            cboScanner.Text = Global_Class.GetCurrentScannerName();
                             m_ScanProfile.sScannerName = cboScanner.Text;
                         }
                         else

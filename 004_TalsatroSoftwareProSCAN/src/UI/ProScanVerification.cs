@@ -1221,7 +1221,7 @@ namespace Talsatro.Software.ProSCAN.UI
 					// Spaces are stripped first so thousands grouping like "1 234,56" can parse.
 					// The decimal separator follows the current culture, e.g. "1 234,56" parses as
 					// 1234.56 under a comma-decimal culture.
-					sOCRValue = sOCRValue.Replace(" ", "").ToString();
+					sOCRValue = sOCRValue.Replace(" ", "");
 					if (double.TryParse(sOCRValue, out dAmount))
 					{
 						onOCROnTheFlyEventArgs.OCRValue = dAmount;
