@@ -1674,10 +1674,10 @@ namespace Talsatro.Software.ProSCAN
                 switch (oBatchType)
                 {
                     case enumDocumentBatchType.Sales:
-                        iJrnltype = 1; //Market
+                        iJrnltype = (int)enumInvoiceType.Sales; //Market
                         break;
                     case enumDocumentBatchType.Purchases:
-                        iJrnltype = 2; //Bought
+                        iJrnltype = (int)enumInvoiceType.Purchase; //Bought
                         break;
                 }
                 myConnection.Open();

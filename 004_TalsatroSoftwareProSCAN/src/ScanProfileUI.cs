@@ -257,11 +257,11 @@ namespace Talsatro.Software.ProSCAN
 
                 // IDs 1 and 2 are the separator kinds offered, in the order shown in the combo.
                 drRow = dtSeparators.NewRow();
-                drRow["SeparatorID"] = 1;
+                drRow["SeparatorID"] = (int)enumScanProfileSeparatorType.BlankPage;
                 drRow["Wording"] = ProSCANTranslations.GetTranslatedString("BlankPage");
                 dtSeparators.Rows.Add(drRow);
                 drRow = dtSeparators.NewRow();
-                drRow["SeparatorID"] = 2;
+                drRow["SeparatorID"] = (int)enumScanProfileSeparatorType.BarCode;
                 drRow["Wording"] = ProSCANTranslations.GetTranslatedString("BarCode");
                 dtSeparators.Rows.Add(drRow);
 
