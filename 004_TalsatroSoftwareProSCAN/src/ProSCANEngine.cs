@@ -458,8 +458,7 @@ namespace Talsatro.Software.ProSCAN
                 }
 
                 //create a new instance of the verification function
-                ProSCANVerification objProSCANVerification = new ProSCANVerification(this, oBatchType);
-                return objProSCANVerification;
+                return new ProSCANVerification(this, oBatchType);
             }
             catch (ExpectedProSCANException)
             {
