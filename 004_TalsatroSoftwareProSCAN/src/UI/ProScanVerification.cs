@@ -1030,9 +1030,9 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
 		}
 
@@ -1575,9 +1575,9 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				throw;
 			}
-			catch (Exception ex2)
+			catch (Exception ex)
 			{
-				Global_Class.trTrace.SendTraceMessage(enumTraceType.Warning, "Could not Deserialize RecordID  " + iRecordID + " : " + ex2.Message);
+				Global_Class.trTrace.SendTraceMessage(enumTraceType.Warning, "Could not Deserialize RecordID  " + iRecordID + " : " + ex.Message);
 				Global_Class.trTrace.SendTraceMessage(enumTraceType.Informational, "End GetResultObjectForInvoice:  " + DateTime.Now.ToString());
 			}
 		}
@@ -1845,13 +1845,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -1865,13 +1865,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -1885,13 +1885,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -1905,13 +1905,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -1925,13 +1925,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -1945,13 +1945,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -1965,13 +1965,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -1985,13 +1985,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2005,13 +2005,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2025,13 +2025,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2045,13 +2045,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2065,13 +2065,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2085,13 +2085,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2105,13 +2105,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2125,13 +2125,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2145,13 +2145,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2165,13 +2165,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2185,13 +2185,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2205,13 +2205,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2225,13 +2225,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2245,13 +2245,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2265,13 +2265,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2290,13 +2290,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2311,13 +2311,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2332,13 +2332,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2353,13 +2353,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2374,13 +2374,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2395,13 +2395,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2419,13 +2419,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2439,13 +2439,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2461,13 +2461,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2484,13 +2484,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2506,13 +2506,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2526,13 +2526,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2546,13 +2546,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2569,13 +2569,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2589,13 +2589,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2726,13 +2726,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
@@ -2961,9 +2961,9 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
 			catch (Exception)
 			{
@@ -2981,13 +2981,13 @@ namespace Talsatro.Software.ProSCAN.UI
 			{
 				clsException.ShowException(ex);
 			}
-			catch (UnexpectedProSCANException ex2)
+			catch (UnexpectedProSCANException ex)
 			{
-				clsException.ShowException(ex2);
+				clsException.ShowException(ex);
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				clsException.ShowException(new UnexpectedProSCANException(ex3));
+				clsException.ShowException(new UnexpectedProSCANException(ex));
 			}
 		}
 
