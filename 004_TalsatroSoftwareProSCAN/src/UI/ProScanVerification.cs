@@ -754,11 +754,11 @@ namespace Talsatro.Software.ProSCAN.UI
 			ImageCodecInfo[] imageEncoders = ImageCodecInfo.GetImageEncoders();
 			// The last encoder with MIME type image/tiff wins; the codec is null if none is
 			// installed.
-			foreach (ImageCodecInfo imageCodecInfo2 in imageEncoders)
+			foreach (ImageCodecInfo imageEncoder in imageEncoders)
 			{
-				if (imageCodecInfo2.MimeType == "image/tiff")
+				if (imageEncoder.MimeType == "image/tiff")
 				{
-					imageCodecInfo = imageCodecInfo2;
+					imageCodecInfo = imageEncoder;
 				}
 			}
 			Bitmap bitmap = null;
