@@ -1442,30 +1442,30 @@ namespace Talsatro.Software.ProSCAN
         #endregion
 
         #region Nz
-        internal static object Nz(object value1)
+        internal static object Nz(object value)
         {
             try
             {
-                switch (value1.GetType().ToString())
+                switch (value.GetType().ToString())
                 {
                     case "System.String":
-                        return Nz(value1, "");
+                        return Nz(value, "");
                     case "System.DBNull":
-                        return Nz(value1, "");
+                        return Nz(value, "");
                     case "System.Boolean":
-                        return Nz(value1, false);
+                        return Nz(value, false);
                     case "System.Int32":
-                        return Nz(value1, 0);
+                        return Nz(value, 0);
                     case "System.Double":
-                        return Nz(value1, 0D);
+                        return Nz(value, 0D);
                     case "System.Single":
-                        return Nz(value1, 0F);
+                        return Nz(value, 0F);
                     case "System.Int64":
-                        return Nz(value1, 0L);
+                        return Nz(value, 0L);
                     case "System.Int16":
-                        return Nz(value1, (short)0);
+                        return Nz(value, (short)0);
                     case "System.DateTime":
-                        return Nz(value1, "");
+                        return Nz(value, "");
                     default:
                         return "Null";
                 }
@@ -1481,66 +1481,66 @@ namespace Talsatro.Software.ProSCAN
 
 
         }
-        internal static object Nz(object value1, object value2)
+        internal static object Nz(object value, object valueIfNull)
         {
             try
             {
-                object value3 = null;
-                if (value1 == null)
+                object emptyValue = null;
+                if (value == null)
                 {
-                    value3 = value2;
+                    emptyValue = valueIfNull;
                 }
                 else
                 {
-                    value3 = value1;
+                    emptyValue = value;
                 }
-                switch (value3.GetType().ToString())
+                switch (emptyValue.GetType().ToString())
                 {
                     case "System.String":
                     case "System.DBNull":
-                        value3 = "";
+                        emptyValue = "";
                         break;
                     case "System.Boolean":
-                        value3 = false;
+                        emptyValue = false;
                         break;
                     case "System.Int32":
                     case "System.Double":
                     case "System.Single":
                     case "System.Int64":
                     case "System.Int16":
-                        value3 = 0;
+                        emptyValue = 0;
                         break;
                     case "System.DateTime":
-                        value3 = DBNull.Value;
+                        emptyValue = DBNull.Value;
                         break;
                     default:
-                        value3 = "";
+                        emptyValue = "";
                         break;
                 }
 
-                if (value1 != null && value1 != DBNull.Value)
+                if (value != null && value != DBNull.Value)
                 {
-                    if (value3.GetType().ToString() == "System.String")
+                    if (emptyValue.GetType().ToString() == "System.String")
                     {
-                        if (value1.Equals(value3))
+                        if (value.Equals(emptyValue))
                         {
-                            if (value2 != null)
+                            if (valueIfNull != null)
                             {
-                                return value2;
+                                return valueIfNull;
                             }
                         }
-                        return value1;
+                        return value;
                     }
-                    return value1;
+                    return value;
                 }
                 else
                 {
-                    if (value2 != null)
+                    if (valueIfNull != null)
                     {
 
-                        return value2;
+                        return valueIfNull;
                     }
-                    return value3;
+                    return emptyValue;
                 }
             }
             catch (Exception ex)
