@@ -794,9 +794,9 @@ namespace Talsatro.Software.ProSCAN
                     try
                     {
                         PELMEVEL.OcrResults.OcrEngineDocumentPageCollection objOcrEngineDocumentPageCollection = new PELMEVEL.OcrResults.OcrEngineDocumentPageCollection();
-                        PELMEVEL.OcrResults.OcrEngineDocumentPage objOcrEngineDocumentPageCollection1 = new PELMEVEL.OcrResults.OcrEngineDocumentPage();
-                        objOcrEngineDocumentPageCollection1.FileName = strBaseFileName;
-                        objOcrEngineDocumentPageCollection.Add(objOcrEngineDocumentPageCollection1);
+                        PELMEVEL.OcrResults.OcrEngineDocumentPage objOcrEngineDocumentPage = new PELMEVEL.OcrResults.OcrEngineDocumentPage();
+                        objOcrEngineDocumentPage.FileName = strBaseFileName;
+                        objOcrEngineDocumentPageCollection.Add(objOcrEngineDocumentPage);
                         objOcrEngineProcessingResults.DocumentPages = objOcrEngineDocumentPageCollection;
                     }
                     catch (Exception ex)
