@@ -9,7 +9,7 @@ Namespace Global.Dictionary.SearchKeyword
 			' Keys are copied first because removing entries while enumerating Keys throws
 			' InvalidOperationException.
 			For Each type As Types In New System.Collections.Generic.List(Of Types)(Keys)
-				Dim disposable As IDisposable = TryCast(CObj(Me(type)), IDisposable)
+				Dim disposable As IDisposable = TryCast(Me(type), IDisposable)
 				If disposable IsNot Nothing Then disposable.Dispose()
 				Me(type).Clear()
 				Me.Remove(type)
