@@ -263,9 +263,9 @@ Namespace OrderMatching
                     Dim added_data As String()
                     Dim addedColumnList As New Hashtable
                     Dim data As Hashtable
-                    Dim yyy As Integer
-                    For yyy = karLine To fLine_key + 1 Step -1
-                        effective_lines = CType(withoutSameRowHashtable.Item(yyy), List(Of String))
+                    Dim iLine As Integer
+                    For iLine = karLine To fLine_key + 1 Step -1
+                        effective_lines = CType(withoutSameRowHashtable.Item(iLine), List(Of String))
                         ' A line with a single column entry is taken as wrapped text of the line
                         ' above. Its text is appended to every entry above whose string contains
                         ' that column name, ignoring case. Working bottom-up lets several wrapped
@@ -274,19 +274,19 @@ Namespace OrderMatching
                         ' dropped.
                         If effective_lines.Count = 1 Then
                             current_data = effective_lines(0).ToString.Split(sp_words, StringSplitOptions.RemoveEmptyEntries)
-                            Dim compare_data As List(Of String) = CType(withoutSameRowHashtable.Item(yyy - 1), List(Of String))
+                            Dim compare_data As List(Of String) = CType(withoutSameRowHashtable.Item(iLine - 1), List(Of String))
                             If compare_data IsNot Nothing Then
                                 Dim kk As Integer
                                 For kk = 0 To compare_data.Count - 1
                                     Dim s As String = compare_data(kk)
                                     If s.ToString.ToLower.Contains(current_data(0).ToString.ToLower) Then
-                                        added_data = CType(withoutSameRowHashtable.Item(yyy - 1), List(Of String))(kk).ToString.Split(sp_words, StringSplitOptions.RemoveEmptyEntries)
+                                        added_data = CType(withoutSameRowHashtable.Item(iLine - 1), List(Of String))(kk).ToString.Split(sp_words, StringSplitOptions.RemoveEmptyEntries)
                                         compare_data(kk) = added_data(0) + "~:~:~" + added_data(1) + " " + (current_data(1))
                                     End If
                                 Next
                             End If
                         Else
-                            addedColumnList.Add(yyy, effective_lines)
+                            addedColumnList.Add(iLine, effective_lines)
                         End If
                     Next
 
