@@ -115,9 +115,9 @@ Namespace Bank
                     End If
                     ' Only the first space-separated token is kept. An empty value stays empty.
                     If obKeyword.IsHaveOneWord Then
-                        Dim array() As String = sFldValue.Split(" "c)
-                        If array.Length <> 0 Then
-                            sFldValue = array(0).ToString
+                        Dim sWords() As String = sFldValue.Split(" "c)
+                        If sWords.Length <> 0 Then
+                            sFldValue = sWords(0).ToString
                         End If
                     End If
                 End If
@@ -142,9 +142,9 @@ Namespace Bank
                         sFldValue = obFieldMgr.ContainsKeyWordFormat(oGlobals, sFldValue, sFldName, 0, obFirm, False)
                     End If
                     If obKeyword.IsHaveOneWord Then
-                        Dim array() As String = sFldValue.Split(" "c)
-                        If array.Length <> 0 Then
-                            sFldValue = array(0).ToString
+                        Dim sWords() As String = sFldValue.Split(" "c)
+                        If sWords.Length <> 0 Then
+                            sFldValue = sWords(0).ToString
                         End If
                     End If
                     If sFldValue <> "" Then
@@ -160,9 +160,9 @@ Namespace Bank
                         sFldValue = obFieldMgr.ContainsKeyWordFormat(oGlobals, sFldValue, sFldName, 0, obFirm, False)
                     End If
                     If obKeyword.IsHaveOneWord Then
-                        Dim array() As String = sFldValue.Split(" "c)
-                        If array.Length <> 0 Then
-                            sFldValue = array(0).ToString
+                        Dim sWords() As String = sFldValue.Split(" "c)
+                        If sWords.Length <> 0 Then
+                            sFldValue = sWords(0).ToString
                         End If
                     End If
                     If sFldValue <> "" Then
