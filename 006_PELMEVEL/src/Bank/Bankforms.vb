@@ -451,9 +451,9 @@ Friend Class Bankforms
                                 End If
                             End If
                             If currentColumn > -1 Then
-                                Dim tempObj As New OcrFieldMgr
-                                Dim recognizedText As String = tempObj.CleanupField(DirectCast(obPage.Lines(i).Words(cnt), OcrEngineRecognizedObject).RecognizedText, OcrEngineResultFieldDataType.Currency)
-                                If tempObj.IsCurrency(recognizedText, 100) AndAlso resultRectangle.Y > previousAmountRegion.Y Then
+                                Dim fieldMgr As New OcrFieldMgr
+                                Dim recognizedText As String = fieldMgr.CleanupField(DirectCast(obPage.Lines(i).Words(cnt), OcrEngineRecognizedObject).RecognizedText, OcrEngineResultFieldDataType.Currency)
+                                If fieldMgr.IsCurrency(recognizedText, 100) AndAlso resultRectangle.Y > previousAmountRegion.Y Then
                                     Return resultRectangle
                                 End If
                             End If
