@@ -85,9 +85,9 @@ Namespace DocumentLib
                 Try
                     If strExt.ToLower = ".pdf" Then
                         Trace.WriteLine("Start switch PDF to TIF")
-                        Dim obj As New ImageEngine(PELMEVEL.Engine.OcrLibGlobals.g_sLicenseKey)
-                        obj.SwitchPDFtoTIF(sImageFileFromPDF, False, False)
-                        obj.Dispose()
+                        Dim imgEngine As New ImageEngine(PELMEVEL.Engine.OcrLibGlobals.g_sLicenseKey)
+                        imgEngine.SwitchPDFtoTIF(sImageFileFromPDF, False, False)
+                        imgEngine.Dispose()
                         Trace.WriteLine("End switch PDF to TIF")
                     End If
 
