@@ -81,23 +81,23 @@ Public Class ProcessDocPages
 
         m_oLibGlobals.LoadSearchFormats(GetLanguageCode(obLanguage), eventargs.SearchFormatDS, eventargs.SearchGrpFormatDS)
 
-        Dim libTemplatenName As OcrLibDossierEventArgs = New OcrLibDossierEventArgs(sDossierId)
+        Dim dossierargs As OcrLibDossierEventArgs = New OcrLibDossierEventArgs(sDossierId)
         ' The handler fills the dossier owner's numbers. They are stripped into the lists that
         ' CompareKeyFields uses to skip the recipient's own numbers.
-        OnOcrLibDossier(libTemplatenName)
+        OnOcrLibDossier(dossierargs)
 
         'Strip the OwnerNumbers!!!
 
-        m_sOwnerVatNumber = obFldInfoMgr.StripVatNumber(m_oLibGlobals, libTemplatenName.VATNumber)
+        m_sOwnerVatNumber = obFldInfoMgr.StripVatNumber(m_oLibGlobals, dossierargs.VATNumber)
 
-        m_sOwnerPhoneNumber = obFldInfoMgr.StripPhoneNumbers(m_oLibGlobals, libTemplatenName.PhoneNumber)
+        m_sOwnerPhoneNumber = obFldInfoMgr.StripPhoneNumbers(m_oLibGlobals, dossierargs.PhoneNumber)
 
-        m_sOwnerAccountNumber = obFldInfoMgr.StripAccountNumbers(m_oLibGlobals, libTemplatenName.AccountNumber)
-        m_sOwnerKvkNumbers = obFldInfoMgr.StripNumbers(m_oLibGlobals, libTemplatenName.KvkNumber)
-        m_sOwnerInternetAddress = obFldInfoMgr.StripSpecialFields(m_oLibGlobals, libTemplatenName.InternetAddress)
+        m_sOwnerAccountNumber = obFldInfoMgr.StripAccountNumbers(m_oLibGlobals, dossierargs.AccountNumber)
+        m_sOwnerKvkNumbers = obFldInfoMgr.StripNumbers(m_oLibGlobals, dossierargs.KvkNumber)
+        m_sOwnerInternetAddress = obFldInfoMgr.StripSpecialFields(m_oLibGlobals, dossierargs.InternetAddress)
         ' PopulateFirmInfo reads OwnerID back from obResults, so this field must be added before
         ' that call.
-        obFldInfoMgr.AddResultField("OwnerID", OcrEngineResultFieldDataType.SU_STRING, libTemplatenName.FirmID, Nothing, 0, obResults)
+        obFldInfoMgr.AddResultField("OwnerID", OcrEngineResultFieldDataType.SU_STRING, dossierargs.FirmID, Nothing, 0, obResults)
         obFldInfoMgr.AddResultField("OwnerVatNumberList", OcrEngineResultFieldDataType.SU_STRING, m_sOwnerVatNumber, Nothing, 0, obResults)
         Dim strOwnerPhoneList As String = ""
         For Each strPhone As String In m_sOwnerPhoneNumber
@@ -1073,7 +1073,7 @@ Evaluate:
         ' Empty text never counts as a match.
         If sText = "" Then Return False
 
-        Dim obFrmdFlg As New OcrFieldMgr
+        Dim obFldInfoMgr As New OcrFieldMgr
         Dim arrExcluded As New ArrayList
 
         Dim i As Integer
@@ -1093,7 +1093,7 @@ Evaluate:
         End Select
 
         For i = 0 To arrExcluded.Count - 1
-            sText = obFrmdFlg.CleanupLine(oGlobals, sFldName, sText)
+            sText = obFldInfoMgr.CleanupLine(oGlobals, sFldName, sText)
 
             ' Empty owner entries never exclude anything.
             If arrExcluded(i).ToString <> "" AndAlso arrExcluded(i).ToString = sText Then
