@@ -239,14 +239,14 @@ Namespace Xml
         Public Shared Function XmlTo(ByVal xmlString As String, ByVal type As System.Type) As Object
 
             Dim reader As MemoryStream = Nothing
-            Dim debut As XmlSerializer
+            Dim serializer As XmlSerializer
             Dim result As Object
 
             Try
 
                 ' determine the type and create the appropriate
                 ' XmlSerializer object
-                debut = New XmlSerializer(type)
+                serializer = New XmlSerializer(type)
 
                 ' put the string into a byte array so we can open it
                 ' into a memory stream
@@ -254,7 +254,7 @@ Namespace Xml
                 reader = New MemoryStream(buffer)
 
                 ' recreate the data
-                result = debut.Deserialize(reader)
+                result = serializer.Deserialize(reader)
 
                 Return result
             Catch ex As Exception
