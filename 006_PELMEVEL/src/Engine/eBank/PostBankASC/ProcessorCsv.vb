@@ -121,10 +121,10 @@ Partial Friend Class ProcessorCsv
     ''' </summary>
     Private Sub ConcatenateAccountToDescription()
         Dim postLines As PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer = Nothing
-        Dim put As PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration = Nothing
+        Dim configuration As PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration = Nothing
 
-        put = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
-        With put
+        configuration = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
+        With configuration
             .GroupingLevel = NVP_POSTBANK_ASC_GROUP
             .Name = NVP_POSTBANK_ASC_FULL_INFO
 
@@ -133,7 +133,7 @@ Partial Friend Class ProcessorCsv
             .Fields.Add(New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Field(NVP_POSTBANK_ASC_AUFTRAGSGEBER_EMPFANGER))
         End With
 
-        postLines = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, put)
+        postLines = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, configuration)
         postLines.Seperator = " "
 
         'ProcessField 
@@ -142,10 +142,10 @@ Partial Friend Class ProcessorCsv
 
     Private Sub ConcatenateGIROToPostbankNumbers()
         Dim postLines As PELMEVEL.Wrapper.eBank.Shared.ConditionalConcatenator.ConditionalConcatenatorProcessor = Nothing
-        Dim put As PELMEVEL.Wrapper.eBank.Shared.ConditionalConcatenator.Condition = Nothing
+        Dim condition As PELMEVEL.Wrapper.eBank.Shared.ConditionalConcatenator.Condition = Nothing
 
-        put = New PELMEVEL.Wrapper.eBank.Shared.ConditionalConcatenator.Condition
-        With put
+        condition = New PELMEVEL.Wrapper.eBank.Shared.ConditionalConcatenator.Condition
+        With condition
             .FieldToCheck = NVP_POSTBANK_ASC_GIR
             .Grouping = NVP_POSTBANK_ASC_GIR_GROUP
             .TextToAdd = NVP_POSTBANK_ASC_GIR_FULL
@@ -153,7 +153,7 @@ Partial Friend Class ProcessorCsv
             .MaxLength = 8
         End With
 
-        postLines = New PELMEVEL.Wrapper.eBank.Shared.ConditionalConcatenator.ConditionalConcatenatorProcessor(mMainNVP, put)
+        postLines = New PELMEVEL.Wrapper.eBank.Shared.ConditionalConcatenator.ConditionalConcatenatorProcessor(mMainNVP, condition)
 
         'The Actual start of the processing method 
         postLines.Process()
@@ -211,17 +211,17 @@ Partial Friend Class ProcessorCsv
     ''' </summary>
     Private Sub AddMT940Tags()
         Dim transformer As PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer = Nothing
-        Dim put As PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration = Nothing
+        Dim configuration As PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration = Nothing
         Dim addProcessor As AddNVPrcocessor.AddFixedNVPProcessor = Nothing
 
-        put = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
-        With put
+        configuration = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
+        With configuration
             .GroupingLevel = NVP_SL
             .Name = NVP_SL61
             .Fields.Add(New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Field(NVP_SL61))
         End With
 
-        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, put)
+        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, configuration)
         ' This is the same character StatementLineCombiner put at the end, so NVP_SL61 is enclosed
         ' by it on both sides.
         transformer.FixedStart = CONFIG_ING_ASC_PATTERN_CHAR
@@ -229,27 +229,27 @@ Partial Friend Class ProcessorCsv
 
         transformer.Process()
 
-        put = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
-        With put
+        configuration = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
+        With configuration
             .GroupingLevel = NVP_XLS_COMBINED_INFO
             .Name = INVOICE_ADMIN_LED_CODE
             .Fields.Add(New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Field(NVP_XLS_COMBINED_INFO))
         End With
 
-        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, put)
+        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, configuration)
         transformer.FixedStart = NVP_XLS_LED_CODE
         transformer.Seperator = ""
 
         transformer.Process()
 
-        put = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
-        With put
+        configuration = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
+        With configuration
             .GroupingLevel = NVP_XLS_BANK_NAME
             .Name = NVP_SL86
             .Fields.Add(New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Field(NVP_SL86))
         End With
 
-        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, put)
+        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, configuration)
         transformer.FixedStart = NVP_SL86_STARTER
         transformer.Seperator = ""
 
@@ -265,14 +265,14 @@ Partial Friend Class ProcessorCsv
         addProcessor.Process(mMainNVP)
 
         'Fill in amount record
-        put = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
-        With put
+        configuration = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
+        With configuration
             .GroupingLevel = NVP_XLS_ORGINAL_INFO
             .Name = NVP_SL
             .Fields.Add(New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Field(NVP_SL))
         End With
 
-        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, put)
+        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, configuration)
         transformer.FixedStart = NVP_SL_STARTER
         transformer.FixedEnding = NVP_SL_ENDER
         transformer.Seperator = ""
@@ -280,14 +280,14 @@ Partial Friend Class ProcessorCsv
         transformer.Process()
 
         'Fill in information record
-        put = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
-        With put
+        configuration = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Configuration
+        With configuration
             .GroupingLevel = NVP_XLS_INFO
             .Name = NVP_SI
             .Fields.Add(New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.Field(NVP_SI))
         End With
 
-        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, put)
+        transformer = New PELMEVEL.Wrapper.eBank.Shared.ConcatenatorProcessor.ConcatenatorTransformer(mMainNVP, configuration)
         transformer.FixedStart = NVP_SI_STARTER
         transformer.FixedEnding = NVP_SI_ENDER
         transformer.Seperator = ""
