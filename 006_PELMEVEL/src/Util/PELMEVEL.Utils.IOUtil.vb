@@ -24,8 +24,7 @@ Namespace Util
 					fs.Read(filebuf, 0, CInt(fs.Length))
 					fs.Close()
 					' InsertLineBreaks puts a line break after every 76 output characters.
-					Dim inFileString As String = Convert.ToBase64String(filebuf, Base64FormattingOptions.InsertLineBreaks)
-					Return inFileString
+					Return Convert.ToBase64String(filebuf, Base64FormattingOptions.InsertLineBreaks)
 					End Using
 				End If
 			Catch
