@@ -167,18 +167,14 @@ Namespace Xml
         Private Function UTF8ByteArrayToString(ByVal characters As Byte()) As String
 
             Dim utf8 As New UTF8Encoding()
-            Dim constructedString As String = utf8.GetString(characters)
-
-            Return (constructedString)
+            Return utf8.GetString(characters)
 
         End Function
 
         Private Function StringToUTF8ByteArray(ByVal pXmlString As String) As Byte()
 
             Dim utf8 As New UTF8Encoding()
-            Dim byteArray As Byte() = utf8.GetBytes(pXmlString)
-
-            Return byteArray
+            Return utf8.GetBytes(pXmlString)
 
         End Function
 
