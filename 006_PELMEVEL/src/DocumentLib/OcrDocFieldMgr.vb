@@ -171,11 +171,9 @@ Namespace DocumentLib
         '*           "sFldName", if it exists.                                     *
         '***************************************************************************
         Friend Function GetResultField(ByVal sFldName As String, ByVal obResults As OcrEngineDocProcessingResults) As OcrEngineResultField
-            Dim ResultField As OcrEngineResultField
             ' Whatever Find gives for an unknown name is returned as is. Callers test the result
             ' against Nothing, as the methods above do.
-            ResultField = obResults.Fields.Find(sFldName)
-            Return ResultField
+            Return obResults.Fields.Find(sFldName)
         End Function
 
         '***************************************************************************
