@@ -1521,13 +1521,11 @@ Public MustInherit Class OcrEngineFieldMgr
     ''' <returns> Integer </returns>
     ''' <remarks></remarks>
     Public Function ChangeToAscII(ByVal character As String) As Integer
-        Dim ibyte As Integer
         ' Only a single character is accepted; anything else throws. ASCIIEncoding turns
         ' characters outside ASCII into "?", so they come back as 63.
         If character.Length = 1 Then
             Dim encode As New ASCIIEncoding()
-            ibyte = encode.GetBytes(character)(0)
-            Return ibyte
+            Return encode.GetBytes(character)(0)
         Else
             Throw New Exception("")
         End If
