@@ -1614,9 +1614,8 @@ Friend Class Rbarcode1D : Inherits System.Windows.Forms.Control
     End Sub
 
     Public Sub paint(ByVal g2 As Graphics)
-        Dim g As Graphics = g2
         g2.FillRectangle(New SolidBrush(backColor), 0, 0, Size.Width, Size.Height)
-        paintBasis(g)
+        paintBasis(g2)
     End Sub
 
     Protected Sub paintBasis(ByVal g As Graphics)
