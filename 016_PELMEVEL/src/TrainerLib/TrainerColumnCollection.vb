@@ -12,7 +12,7 @@ Public Class TrainerColumnCollection
     ''' Stored as TrainerField in the base collection. Returns its index.
     ''' </summary>
     Public Overloads Function Add(ByVal ic As TrainerColumn) As Integer
-        Return MyBase.Add(CType(ic, TrainerField))
+        Return MyBase.Add(ic)
     End Function
 End Class
 End Namespace

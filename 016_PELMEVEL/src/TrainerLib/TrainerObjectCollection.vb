@@ -169,7 +169,7 @@ Namespace TrainerLib
         Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
             ' Enumerates the underlying ArrayList, so adding or removing entries during
             ' enumeration makes the enumerator throw.
-            Return CType(m_Objects.GetEnumerator, System.Collections.IEnumerator)
+            Return m_Objects.GetEnumerator
         End Function
         #End Region
         

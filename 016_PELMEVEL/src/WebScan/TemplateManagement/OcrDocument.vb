@@ -162,7 +162,7 @@ Public Class OcrDocument
         obDocumentElem.AppendChild(obChildElem)
 
 
-        Return CType(obDocumentElem, XmlNode)
+        Return obDocumentElem
     End Function
 
     Friend Function GetName(ByVal obNode As XmlNode) As String

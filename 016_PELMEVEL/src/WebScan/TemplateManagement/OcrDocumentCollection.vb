@@ -75,7 +75,7 @@ Public Class OcrDocumentCollection
             obNode.AppendChild(obChildNode)
         Next
 
-        Return CType(obNode, XmlNode)
+        Return obNode
     End Function
 
     ''' <summary>

@@ -115,16 +115,16 @@ Namespace WebScan.TemplateManagement
         End Sub
 
         Public Function CreateXmlNode(ByVal obXmlDoc As XmlDocument) As XmlNode
-            Dim obGroupNode As XmlElement = CType(obXmlDoc.CreateElement("group"), XmlElement)
+            Dim obGroupNode As XmlElement = obXmlDoc.CreateElement("group")
 
             '  name
-            Dim obXmlElement As XmlElement = CType(obXmlDoc.CreateElement("name"), XmlElement)
+            Dim obXmlElement As XmlElement = obXmlDoc.CreateElement("name")
             ' Name and Id must not be Nothing here, because ToString on Nothing throws
             ' NullReferenceException.
             obXmlElement.InnerText = Me.Name.ToString
             obGroupNode.AppendChild(obXmlElement)
             '  id
-            obXmlElement = CType(obXmlDoc.CreateElement("id"), XmlElement)
+            obXmlElement = obXmlDoc.CreateElement("id")
             obXmlElement.InnerText = Me.Id.ToString
             obGroupNode.AppendChild(obXmlElement)
 
