@@ -312,7 +312,7 @@ Namespace TrainerLib
                 ' TrimEnd removes every trailing '#', so "A###B###" becomes "A###B"; a last value
                 ' that itself ends in '#' loses those too. Results are always stored against page
                 ' 0 with no rectangle.
-                oFieldMgr.UpdateResultField(obKeyword.FieldName, 0, obKeyword.m_strValue.TrimEnd(CType("#", Char)).TrimEnd(CType("#", Char)).TrimEnd(CType("#", Char)), Nothing, 0, obResults)
+                oFieldMgr.UpdateResultField(obKeyword.FieldName, 0, obKeyword.m_strValue.TrimEnd("#"c).TrimEnd("#"c).TrimEnd("#"c), Nothing, 0, obResults)
             Next
 
         End Sub
@@ -439,7 +439,7 @@ Namespace TrainerLib
                         If oDocEng.EndKeyWordExist(oGlobals, obKeyword.FieldName, obLines(j).RecognizedText, False, False) Then
 
                             rc.Height = obLines(j).RecognizedRectangle.Y - obLines(iCurLine + 1).RecognizedRectangle.Y + obLines(j).RecognizedRectangle.Height
-                            curLineText = curLineText.TrimEnd(CType(" ", Char))
+                            curLineText = curLineText.TrimEnd(" "c)
                             iFindLine = j - 1
                             Return curLineText
                         End If
@@ -470,7 +470,7 @@ Namespace TrainerLib
                                 Dim Threshold As Integer = 40
                                 If (currentBox.Y - PreviousBox.Bottom > Threshold) Then
                                     rc.Height = obLines(j).RecognizedRectangle.Y - obLines(iCurLine + 1).RecognizedRectangle.Y + obLines(j).RecognizedRectangle.Height
-                                    curLineText = curLineText.TrimEnd(CType(" ", Char))
+                                    curLineText = curLineText.TrimEnd(" "c)
                                     iFindLine = j - 1
                                     Return curLineText
                                 Else
@@ -493,7 +493,7 @@ Namespace TrainerLib
                                 Dim Threshold As Integer = 40
                                 If (currentBox.Y - PreviousBox.Bottom > Threshold) Then
                                     rc.Height = obLines(j).RecognizedRectangle.Y - obLines(iCurLine + 1).RecognizedRectangle.Y + obLines(j).RecognizedRectangle.Height
-                                    curLineText = curLineText.TrimEnd(CType(" ", Char))
+                                    curLineText = curLineText.TrimEnd(" "c)
                                     iFindLine = j - 1
                                     Return curLineText
                                 Else
@@ -512,7 +512,7 @@ Namespace TrainerLib
                             Dim Threshold As Integer = 40
                             If (currentBox.Y - PreviousBox.Bottom > Threshold) Then
                                 rc.Height = obLines(j).RecognizedRectangle.Y - obLines(iCurLine + 1).RecognizedRectangle.Y + obLines(j).RecognizedRectangle.Height
-                                curLineText = curLineText.TrimEnd(CType(" ", Char))
+                                curLineText = curLineText.TrimEnd(" "c)
                                 iFindLine = j - 1
                                 Return curLineText
                             Else
@@ -528,7 +528,7 @@ Namespace TrainerLib
                         ' In text mode rc is set to Nothing on every exit, so no position is
                         ' reported.
                         If oDocEng.EndKeyWordExist(oGlobals, obKeyword.FieldName, obLines(j).RecognizedText, False, False) Then
-                            curLineText = curLineText.TrimEnd(CType(" ", Char))
+                            curLineText = curLineText.TrimEnd(" "c)
                             rc = Nothing
                             iFindLine = j - 1
                             Return curLineText
@@ -545,7 +545,7 @@ Namespace TrainerLib
                                 ' A blank line ends the block only after some text was collected,
                                 ' so blank lines right after the keyword are passed over.
                                 If obLines(j).RecognizedText = "" AndAlso curLineText <> "" Then
-                                    curLineText = curLineText.TrimEnd(CType(" ", Char))
+                                    curLineText = curLineText.TrimEnd(" "c)
                                     rc = Nothing
                                     iFindLine = j - 1
                                     Return curLineText
@@ -561,7 +561,7 @@ Namespace TrainerLib
                         ElseIf obKeyword.IsHaveOneLine = False Then
                             If j > iCurLine + 1 Then
                                 If obLines(j).RecognizedText = "" AndAlso curLineText <> "" Then
-                                    curLineText = curLineText.TrimEnd(CType(" ", Char))
+                                    curLineText = curLineText.TrimEnd(" "c)
                                     rc = Nothing
                                     iFindLine = j - 1
                                     Return curLineText
@@ -575,7 +575,7 @@ Namespace TrainerLib
                             End If
                         Else
                             If obLines(j).RecognizedText = "" AndAlso curLineText <> "" Then
-                                curLineText = curLineText.TrimEnd(CType(" ", Char))
+                                curLineText = curLineText.TrimEnd(" "c)
                                 rc = Nothing ' After match rectangle can not be used 
                                 iFindLine = j - 1
                                 Return curLineText
@@ -656,7 +656,7 @@ Namespace TrainerLib
                         ' clear it.
                         If (currentBox.Y - PreviousBox.Bottom > Threshold) Then
 
-                            curLineText = curLineText.TrimEnd(CType(" ", Char))
+                            curLineText = curLineText.TrimEnd(" "c)
                             curLineText = oFieldMgr.ContainsKeyWordFormat(oGlobals, curLineText, "document date", 0, obFirm, False)
                             Return curLineText
                         End If
@@ -677,7 +677,7 @@ Namespace TrainerLib
                         rc = Nothing
                         Return curLineText
                     ElseIf obLines(j).RecognizedText = "" Then
-                        curLineText = curLineText.TrimEnd(CType(" ", Char))
+                        curLineText = curLineText.TrimEnd(" "c)
                         curLineText = oFieldMgr.ContainsKeyWordFormat(oGlobals, curLineText, "document date", 0, obFirm, False)
                         Return curLineText
                     ElseIf j = iCurLine + 1 Then
@@ -686,7 +686,7 @@ Namespace TrainerLib
                 End If
             Next
             ' Text is formatted only when something was collected, so an empty result stays empty.
-            curLineText = curLineText.TrimEnd(CType(" ", Char))
+            curLineText = curLineText.TrimEnd(" "c)
             If curLineText <> "" Then
                 curLineText = oFieldMgr.ContainsKeyWordFormat(oGlobals, curLineText, "document date", 0, obFirm, False)
             End If
@@ -718,12 +718,12 @@ Namespace TrainerLib
                 ' the part before the first space: "12.50 EUR" gives "12.50".
                 curLineText = oFieldMgr.ContainsTextInNextWord(obLines(iCurLine).Words, iCurWord, sKeyword, 20, rc, iIndex, sFldName)
                 If curLineText <> "" Then
-                    curLineText = curLineText.TrimEnd(CType(" ", Char))
+                    curLineText = curLineText.TrimEnd(" "c)
                     If obKeyword.IsFormat = True Then
                         curLineText = oFieldMgr.ContainsKeyWordFormat(oGlobals, curLineText, sFldName, 0, obFirm, False)
                     End If
                     If obKeyword.IsHaveOneWord Then
-                        Dim temp() As String = curLineText.Split(CType(" ", Char))
+                        Dim temp() As String = curLineText.Split(" "c)
                         If temp.Length = 0 Then
 
                         Else
@@ -737,12 +737,12 @@ Namespace TrainerLib
                 'Find Keyword in next Word 
                 curLineText = oFieldMgr.ContainsTextInNextLineWord(obLines, iCurLine, iCurWord, sKeyword, 20, rc, sFldName)
                 If curLineText <> "" Then
-                    curLineText = curLineText.TrimEnd(CType(" ", Char))
+                    curLineText = curLineText.TrimEnd(" "c)
                     If obKeyword.IsFormat = True Then
                         curLineText = oFieldMgr.ContainsKeyWordFormat(oGlobals, curLineText, sFldName, 0, obFirm, False)
                     End If
                     If obKeyword.IsHaveOneWord Then
-                        Dim temp() As String = curLineText.Split(CType(" ", Char))
+                        Dim temp() As String = curLineText.Split(" "c)
                         If temp.Length = 0 Then
 
                         Else
@@ -756,12 +756,12 @@ Namespace TrainerLib
                 'Find keyword without keyword match i.e Only based on find end word find in next word
                 If curLineText = "" Then
                     curLineText = oFieldMgr.ContainsTextInNextLineWordOfNextLine(obLines, iCurLine, iCurWord, sKeyword, 20, rc)
-                    curLineText = curLineText.TrimEnd(CType(" ", Char))
+                    curLineText = curLineText.TrimEnd(" "c)
                     If obKeyword.IsFormat = True Then
                         curLineText = oFieldMgr.ContainsKeyWordFormat(oGlobals, curLineText, sFldName, 0, obFirm, False)
                     End If
                     If obKeyword.IsHaveOneWord Then
-                        Dim temp() As String = curLineText.Split(CType(" ", Char))
+                        Dim temp() As String = curLineText.Split(" "c)
                         If temp.Length = 0 Then
 
                         Else
@@ -786,7 +786,7 @@ Namespace TrainerLib
                 ' With IsFormat and no keyword, the value comes from ContainsKeyWordFormat alone
                 ' and no rectangle is reported.
                 curLineText = oFieldMgr.ContainsKeyWordFormat(oGlobals, curLineText, sFldName, 0, obFirm, False)
-                curLineText = curLineText.TrimEnd(CType(" ", Char))
+                curLineText = curLineText.TrimEnd(" "c)
                 rc = Nothing
                 Return curLineText
             End If

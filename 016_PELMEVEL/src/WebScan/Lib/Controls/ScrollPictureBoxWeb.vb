@@ -72,10 +72,10 @@ Public Class ScrollPictureBoxWeb
         Dim aRectangle As String()
         Dim obRec As TRectangle.TRectangleRow
         Try
-            aRectangles = sRectangles.Split(CType(";", Char))
+            aRectangles = sRectangles.Split(";"c)
             m_DS_Rectangle = New TRectangle
             For Each sRectangle As String In aRectangles
-                aRectangle = sRectangle.Split(CType("-", Char))
+                aRectangle = sRectangle.Split("-"c)
                 obRec = m_DS_Rectangle._TRectangle.NewTRectangleRow
                 obRec.FieldName = aRectangle(0)
                 obRec.FieldRectangle = aRectangle(1)
@@ -155,8 +155,8 @@ Public Class ScrollPictureBoxWeb
             ' index. A braced value with no '|' part throws inside LoadImage and fails the whole
             ' load.
             If strFieldRectangle.IndexOf("{") >= 0 Then 'this number is from ocr
-                aStrFieldRectangle = strFieldRectangle.Split(CType("|", Char))
-                aStrCoor = aStrFieldRectangle(0).TrimStart(CType("{", Char)).TrimEnd(CType("}", Char)).Split(CType(",", Char))
+                aStrFieldRectangle = strFieldRectangle.Split("|"c)
+                aStrCoor = aStrFieldRectangle(0).TrimStart("{"c).TrimEnd("}"c).Split(","c)
                 ' Values that do not split into exactly four comma-separated parts are skipped
                 ' silently.
                 If aStrCoor.Length = 4 Then
