@@ -45,12 +45,12 @@ Public Class OcrTemplateTableRegionCollection
         Return Nothing
     End Function
     Public Function FindTemplateColumnRegion(ByVal strFieldName As String) As OcrTemplateColumnRegion
-        Dim obOcrTemplateTableRegion As OcrTemplateColumnRegion
+        Dim obOcrTemplateColumnRegion As OcrTemplateColumnRegion
 
         For Each objTemplateRegilon As Object In List()
-            obOcrTemplateTableRegion = CType(objTemplateRegilon, OcrTemplateColumnRegion)
-            If (String.Compare(obOcrTemplateTableRegion.TemplateRegionProperties.Name, strFieldName, True, System.Globalization.CultureInfo.InvariantCulture) = 0) Then
-                Return obOcrTemplateTableRegion
+            obOcrTemplateColumnRegion = CType(objTemplateRegilon, OcrTemplateColumnRegion)
+            If (String.Compare(obOcrTemplateColumnRegion.TemplateRegionProperties.Name, strFieldName, True, System.Globalization.CultureInfo.InvariantCulture) = 0) Then
+                Return obOcrTemplateColumnRegion
             End If
         Next
         Return Nothing

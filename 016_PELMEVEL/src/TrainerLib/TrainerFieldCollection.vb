@@ -144,9 +144,9 @@ Namespace TrainerLib
         ''' </summary>
         Public Sub Remove(ByVal value As TrainerField)
             Dim nIdx As Integer = -1
-            For Each _blu As TrainerField In _list
+            For Each obFld As TrainerField In _list
                 nIdx += 1
-                If (_blu.ID = value.ID) Then
+                If (obFld.ID = value.ID) Then
                     _list.RemoveAt(nIdx)
                     ' Returning right after RemoveAt keeps the For Each loop from advancing over a
                     ' list that has just changed, which would throw.
@@ -161,8 +161,8 @@ Namespace TrainerLib
         End Sub
 
         Public Function Contains(ByVal value As TrainerField) As Boolean
-            For Each _blu As TrainerField In _list
-                If (_blu.ID = value.ID) Then
+            For Each obFld As TrainerField In _list
+                If (obFld.ID = value.ID) Then
                     Return True
                 End If
             Next
@@ -182,9 +182,9 @@ Namespace TrainerLib
         ''' </summary>
         Friend Function IndexOf(ByVal value As TrainerField) As Integer
             Dim nIdx As Integer = -1
-            For Each _blu As TrainerField In _list
+            For Each obFld As TrainerField In _list
                 nIdx += 1
-                If (_blu.ID = value.ID) Then
+                If (obFld.ID = value.ID) Then
                     Return nIdx
                 End If
             Next

@@ -29,10 +29,10 @@ Public Class TrainerTable
         For Each ocrTable In obDoc.TableRegions
             ID = ocrTable.TemplateRegionProperties.Name
             Name = ocrTable.TemplateRegionProperties.Name
-            For Each CeregionLocation As OcrTemplateColumnRegion In ocrTable.ColumnRegions
+            For Each obColRgn As OcrTemplateColumnRegion In ocrTable.ColumnRegions
                 ' Only columns whose name the field manager already knows are added, as clones, so
                 ' later edits here do not touch the manager's columns.
-                obTemp = DirectCast(_obTrainerFldMgr.Table.Columns.FindByName(CeregionLocation.RegionField.Name), TrainerColumn)
+                obTemp = DirectCast(_obTrainerFldMgr.Table.Columns.FindByName(obColRgn.RegionField.Name), TrainerColumn)
                 If Not obTemp Is Nothing Then
                     Me.m_Columns.Add(obTemp.Clone)
                 End If

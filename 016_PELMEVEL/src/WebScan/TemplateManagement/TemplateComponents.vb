@@ -475,9 +475,9 @@ Namespace WebScan.TemplateManagement
             strNodeName = "ocrcolumnregion"
             Dim regNodes As XmlNodeList = totalColumnsNode.SelectNodes(strNodeName)
             For Each regNode As XmlNode In regNodes
-                Dim obImageRegion As New OcrTemplateColumnRegion
-                obImageRegion.Load(regNode)
-                _columnRegionCollection.Add(obImageRegion)
+                Dim obColumnRegion As New OcrTemplateColumnRegion
+                obColumnRegion.Load(regNode)
+                _columnRegionCollection.Add(obColumnRegion)
             Next
         End Sub
 
