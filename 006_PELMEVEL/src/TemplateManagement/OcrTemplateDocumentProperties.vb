@@ -277,8 +277,7 @@ Namespace TemplateManagement
             ' Enums are stored as their numeric value, so they are read as Int32 and cast back.
             ' Changing an enum member's number changes the meaning of saved templates.
             Me.Language = CType(xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "language", Defines.DocumentLanguage.English), Defines.DocumentLanguage)
-            ' The fallback here is a raw 1 cast to DocumentCountry, not a named member.
-            Me.Country = CType(xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "country", 1), DocumentCountry)
+            Me.Country = CType(xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "country", DocumentCountry.Netherlands), DocumentCountry)
 
             Me.DocumentType = xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "doctype", 1)
             Me.ReferencePoints = xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "docrefpoints", "")

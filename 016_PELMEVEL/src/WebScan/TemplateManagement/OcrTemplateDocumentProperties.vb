@@ -237,8 +237,8 @@ Namespace WebScan.TemplateManagement
             TargetImageFolder = Xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "targetimagefolder", String.Empty)
             ' The integer is converted straight to the enum. A number the enum does not define is
             ' stored as is, without error.
-            Language = Xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "language", 1)
-            Country = Xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "country", 1)
+            Language = Xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "language", DocumentLanguage.ENGLISH)
+            Country = Xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "country", DocumentCountry.Netherlands)
             DocumentType = Xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "doctype", 1)
             ReferencePoints = Xml.XmlUtil.GetNodeValue_String(obPropertiesNode, "docrefpoints", "")
             TemplateType = Xml.XmlUtil.GetNodeValue_Int32(obPropertiesNode, "templatetype", 1)
