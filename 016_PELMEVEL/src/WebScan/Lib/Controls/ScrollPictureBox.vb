@@ -942,13 +942,13 @@ Namespace WebScan.Lib.Controls
                             ' of that word's characters fall inside. Inner runs of spaces can
                             ' therefore appear; Trim removes them only at the ends.
                             If Not FieldValue = "" Then FieldValue += " "
-                            For Each Ocr As PELMEVEL.WebScan.OcrResults.OcrEngineRecognizedCharacter In oword.Characters
+                            For Each obChar As PELMEVEL.WebScan.OcrResults.OcrEngineRecognizedCharacter In oword.Characters
                                 ' Characters are picked by their left edge only, with both bounds
                                 ' inclusive. A character that starts inside but runs past the
                                 ' right edge is kept.
-                                If ((iLeft <= Ocr.RecognizedRectangle.X) AndAlso _
-                                    (Ocr.RecognizedRectangle.X <= iRight)) Then
-                                    FieldValue += Ocr.RecognizedText
+                                If ((iLeft <= obChar.RecognizedRectangle.X) AndAlso _
+                                    (obChar.RecognizedRectangle.X <= iRight)) Then
+                                    FieldValue += obChar.RecognizedText
                                 End If
                             Next
                         Next
@@ -1295,16 +1295,16 @@ Namespace WebScan.Lib.Controls
                     ' infinity and also ends at the 200 cap.
                     fWidthFactor = CSng(Me.Width) / CSng(rc.Width)
                     fHeightFactor = CSng(Me.Height) / CSng(rc.Height)
-                    Dim iResultFactor As Single = fHeightFactor
+                    Dim fResultFactor As Single = fHeightFactor
                     If fWidthFactor < fHeightFactor Then
-                        iResultFactor = fWidthFactor
+                        fResultFactor = fWidthFactor
                     End If
                     Dim iMaxZoomValue As Integer
                     metaPrevZoomValue = m_iCurrentZoomValue
-                    If Me.CurrentZoomValue * iResultFactor > 200 Then
+                    If Me.CurrentZoomValue * fResultFactor > 200 Then
                         iMaxZoomValue = 200
                     Else
-                        iMaxZoomValue = Convert.ToInt32(Me.CurrentZoomValue * iResultFactor)
+                        iMaxZoomValue = Convert.ToInt32(Me.CurrentZoomValue * fResultFactor)
                     End If
                     iTempZoomVal = m_iCurrentZoomValue
 
@@ -1431,16 +1431,16 @@ Namespace WebScan.Lib.Controls
                     Dim fHeightFactor As Single = 0
                     fWidthFactor = CSng(Me.Width) / CSng(rc.Width)
                     fHeightFactor = CSng(Me.Height) / CSng(rc.Height)
-                    Dim iResultFactor As Single = fHeightFactor
+                    Dim fResultFactor As Single = fHeightFactor
                     If fWidthFactor < fHeightFactor Then
-                        iResultFactor = fWidthFactor
+                        fResultFactor = fWidthFactor
                     End If
                     Dim iMaxZoomValue As Integer
                     metaPrevZoomValue = m_iCurrentZoomValue
-                    If Me.CurrentZoomValue * iResultFactor > 200 Then
+                    If Me.CurrentZoomValue * fResultFactor > 200 Then
                         iMaxZoomValue = 200
                     Else
-                        iMaxZoomValue = Convert.ToInt32(Me.CurrentZoomValue * iResultFactor)
+                        iMaxZoomValue = Convert.ToInt32(Me.CurrentZoomValue * fResultFactor)
                     End If
                     iTempZoomVal = m_iCurrentZoomValue
 
