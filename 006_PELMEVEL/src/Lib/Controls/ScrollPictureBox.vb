@@ -1568,12 +1568,12 @@ Namespace [Lib].Controls
                     ' margin, so that margin is removed before rc is scaled.
                     If m_iImageHeight <= Me.Height Then
 
-                        rc.Y = Convert.ToInt32(rc.Y - CType((Me.Height - m_iImageHeight), Integer) \ 2)
+                        rc.Y = Convert.ToInt32(rc.Y - (Me.Height - m_iImageHeight) \ 2)
 
                     End If
 
                     If m_iImageWidth <= Me.Width Then
-                        rc.X = Convert.ToInt32(rc.X - CType((Me.Width - m_iImageWidth), Integer) \ 2)
+                        rc.X = Convert.ToInt32(rc.X - (Me.Width - m_iImageWidth) \ 2)
                     End If
 
                     ' The requested rectangle is scaled from the previous zoom to the new one. For
@@ -1850,14 +1850,14 @@ Namespace [Lib].Controls
                     ' When the old image was narrower than the control, half the spare width is
                     ' removed from both corners. For example, a control 800 wide and an image 600
                     ' wide shift the corners left by 100.
-                    m_AnchorPnt.X = Convert.ToInt32(m_AnchorPnt.X - CType((Me.Width - m_iImageWidth), Integer) \ 2)
-                    m_DiagonalPnt.X = Convert.ToInt32(m_DiagonalPnt.X - CType((Me.Width - m_iImageWidth), Integer) \ 2)
+                    m_AnchorPnt.X = Convert.ToInt32(m_AnchorPnt.X - (Me.Width - m_iImageWidth) \ 2)
+                    m_DiagonalPnt.X = Convert.ToInt32(m_DiagonalPnt.X - (Me.Width - m_iImageWidth) \ 2)
 
                 End If
 
                 If Me.Height >= m_iImageHeight Then
-                    m_AnchorPnt.Y = Convert.ToInt32(m_AnchorPnt.Y - CType((Me.Height - m_iImageHeight), Integer) \ 2)
-                    m_DiagonalPnt.Y = Convert.ToInt32(m_DiagonalPnt.Y - CType((Me.Height - m_iImageHeight), Integer) \ 2)
+                    m_AnchorPnt.Y = Convert.ToInt32(m_AnchorPnt.Y - (Me.Height - m_iImageHeight) \ 2)
+                    m_DiagonalPnt.Y = Convert.ToInt32(m_DiagonalPnt.Y - (Me.Height - m_iImageHeight) \ 2)
 
                 End If
                 ' When m_bRun is False, the corners are still adjusted but the scratch image stays

@@ -1668,8 +1668,8 @@ Namespace WebScan.Lib.Controls
                 ' Both totals use the previous zoom, so they describe the page as it was shown
                 ' before this rebuild. The centring margins below and in ZoomIn refer to that
                 ' size.
-                metaTotalHeight = CInt(metaImage.Height * metaPrevZoomValue \ 100)
-                metaTotalWidth = CInt(metaImage.Width * metaPrevZoomValue \ 100)
+                metaTotalHeight = metaImage.Height * metaPrevZoomValue \ 100
+                metaTotalWidth = metaImage.Width * metaPrevZoomValue \ 100
 
                 ' While the previous page fitted the control it was centred, so that margin is
                 ' removed from the rubber band points. AdjustTempRectangleForZoom then rescales
