@@ -405,8 +405,7 @@ Namespace [Lib].Controls
 
         Public ReadOnly Property TempRectangle() As Rectangle
             Get
-                Dim rc As Rectangle = MakeRect(m_AnchorPnt, m_DiagonalPnt)
-                Return rc
+                Return MakeRect(m_AnchorPnt, m_DiagonalPnt)
             End Get
         End Property
 
@@ -514,10 +513,7 @@ Namespace [Lib].Controls
             right = If(pnt1.X > pnt2.X, pnt1.X, pnt2.X)
             top = If(pnt1.Y < pnt2.Y, pnt1.Y, pnt2.Y)
             bottom = If(pnt1.Y > pnt2.Y, pnt1.Y, pnt2.Y)
-            Dim rc As Rectangle
-            rc = Rectangle.FromLTRB(left, top, right, bottom)
-
-            Return rc
+            Return Rectangle.FromLTRB(left, top, right, bottom)
 
 
         End Function

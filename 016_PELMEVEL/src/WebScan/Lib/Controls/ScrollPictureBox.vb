@@ -390,8 +390,7 @@ Namespace WebScan.Lib.Controls
                 ' This is in content coordinates (client point minus scroll), so it still includes
                 ' the centring offset and the current zoom. Callers strip both to get page
                 ' coordinates.
-                Dim obRect As Rectangle = MakeRect(metaLocation, metaEndLocation)
-                Return obRect
+                Return MakeRect(metaLocation, metaEndLocation)
             End Get
         End Property
 
@@ -506,8 +505,7 @@ Namespace WebScan.Lib.Controls
             Dim iRight As Integer = (If(pnt1.X > pnt2.X, pnt1.X, pnt2.X))
             Dim iTop As Integer = (If(pnt1.Y < pnt2.Y, pnt1.Y, pnt2.Y))
             Dim iBottom As Integer = (If(pnt1.Y > pnt2.Y, pnt1.Y, pnt2.Y))
-            Dim obRect As Rectangle = Rectangle.FromLTRB(iLeft, iTop, iRight, iBottom)
-            Return obRect
+            Return Rectangle.FromLTRB(iLeft, iTop, iRight, iBottom)
         End Function
 
 
