@@ -50,8 +50,7 @@ Namespace TemplateManagement
 #End Region
 
         Friend Overrides Function CreateThisRootElement(ByVal obDoc As System.Xml.XmlDocument) As System.Xml.XmlElement
-            Dim obRoot As XmlElement = obDoc.CreateElement("ocrcolumnregion")
-            Return obRoot
+            Return obDoc.CreateElement("ocrcolumnregion")
         End Function
 
         ''' <summary>Adds the remaining portion of the field xml to output node</summary>

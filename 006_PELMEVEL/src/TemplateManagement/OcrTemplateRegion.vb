@@ -450,15 +450,13 @@ Namespace TemplateManagement
             ' Padding grows the rectangle on every side. Example: X 100, Y 50, Width 200, Height
             ' 30 and Padding 5 give a rectangle at (95, 45) with size 210 by 40. A negative
             ' padding shrinks the rectangle instead.
-            Dim rc As Rectangle = New Rectangle(m_iX - Me.Padding, m_iY - Me.Padding, (m_iWidth + 2 * Me.Padding), (m_iHeight + 2 * Me.Padding))
-            Return rc
+            Return New Rectangle(m_iX - Me.Padding, m_iY - Me.Padding, (m_iWidth + 2 * Me.Padding), (m_iHeight + 2 * Me.Padding))
         End Function
 
 #Region "shared methods"
         Public Shared Function ToRegionLocation(ByVal rc As Rectangle) As OcrTemplateRegionLocation
             'Takes a rectangle and returns a region location. The padding and page number are ommited
-            Dim l As OcrTemplateRegionLocation = New OcrTemplateRegionLocation(rc)
-            Return l
+            Return New OcrTemplateRegionLocation(rc)
         End Function
 #End Region
 

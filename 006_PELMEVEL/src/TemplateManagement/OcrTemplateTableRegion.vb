@@ -105,8 +105,7 @@ Namespace TemplateManagement
         ''' column list under it.
         ''' </summary>
         Friend Function CreateThisRootElement(ByVal obDoc As System.Xml.XmlDocument) As System.Xml.XmlElement
-            Dim obRoot As XmlElement = obDoc.CreateElement("ocrtableregion")
-            Return obRoot
+            Return obDoc.CreateElement("ocrtableregion")
         End Function
 
         ''' <summary>

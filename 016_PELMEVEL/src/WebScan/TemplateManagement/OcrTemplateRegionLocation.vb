@@ -221,8 +221,7 @@ Namespace WebScan.TemplateManagement
         ''' </summary>
         Public Function GetRegionRectangle() As Rectangle
             'Merge it with padding 
-            Dim rcRegion As New Rectangle(Me.mnX - Padding, Me.mnY - Padding, Me.mnWidth + (2 * Padding), Me.mnHeight + (2 * Padding))
-            Return rcRegion
+            Return New Rectangle(Me.mnX - Padding, Me.mnY - Padding, Me.mnWidth + (2 * Padding), Me.mnHeight + (2 * Padding))
         End Function
 
 
