@@ -120,8 +120,7 @@ Namespace OcrResults
             mainRectArea = srcRect.Width * srcRect.Height
             Dim subRectArea As Integer = 0
             subRectArea = overlapRect.Width * overlapRect.Height
-            Dim percentOverlap As Single = (subRectArea * 100.0F) / mainRectArea
-            Return percentOverlap
+            Return (subRectArea * 100.0F) / mainRectArea
         End Function
 
         Public ReadOnly Property SuspectCount() As Integer

@@ -233,8 +233,7 @@ Namespace WebScan.OcrResults
             Dim iSrcRect As Integer = srcRect.Width * srcRect.Height
             Dim iOverlapRect As Integer = overlapRect.Width * overlapRect.Height
 
-            Dim fl As Single = (iOverlapRect * 100.0F) / iSrcRect
-            Return fl
+            Return (iOverlapRect * 100.0F) / iSrcRect
         End Function
 
         ''' <summary>
