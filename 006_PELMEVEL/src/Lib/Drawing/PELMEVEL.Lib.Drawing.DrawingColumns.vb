@@ -124,8 +124,7 @@ Namespace [Lib].Drawing
         ''' <remarks></remarks>
         Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
             ' A shallow copy: the clone shares the same ParentTable reference.
-            Dim ob As DrawingColumn = CType(Me.MemberwiseClone, DrawingColumn)
-            Return ob
+            Return Me.MemberwiseClone
         End Function
     End Class
 

@@ -499,11 +499,8 @@ Namespace WebScan.Lib.Drawing
 #End Region
 
         Private Function ICloneable_Clone() As Object Implements System.ICloneable.Clone
-            Dim drColumn As DrawingColumn
-
             ' The copy shares ParentTable with the source column.
-            drColumn = CType(Me.MemberwiseClone(), DrawingColumn)
-            Return drColumn
+            Return Me.MemberwiseClone()
 
         End Function
 
