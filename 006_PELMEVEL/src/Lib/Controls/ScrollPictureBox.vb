@@ -1164,7 +1164,7 @@ Namespace [Lib].Controls
         Private Sub OnMouseMoveWithoutClickHandler(ByVal sender As Object, ByVal e As MouseEventArgs)
 
             Dim bIsLabeled As Boolean = False
-            Dim iZoomValue As Single = m_iCurrentZoomValue / 100.0F
+            Dim fZoomValue As Single = m_iCurrentZoomValue / 100.0F
             Dim i As Integer
             If Me.m_Columns Is Nothing = False Then
                 For i = 0 To Me.m_Columns.Length - 1
@@ -1173,7 +1173,7 @@ Namespace [Lib].Controls
                     ' centering offset is not subtracted. For example, client x 300 at 150% with
                     ' no scroll tests x 200. Convert.ToInt16 rounds to the nearest even value and
                     ' throws above 32767.
-                    If Me.m_Columns(i).Rect.Contains(Convert.ToInt16(CType(e.X - Me.AutoScrollPosition.X, Double) / iZoomValue), Convert.ToInt16(CType(e.Y - Me.AutoScrollPosition.Y, Double) / iZoomValue)) Then
+                    If Me.m_Columns(i).Rect.Contains(Convert.ToInt16(CType(e.X - Me.AutoScrollPosition.X, Double) / fZoomValue), Convert.ToInt16(CType(e.Y - Me.AutoScrollPosition.Y, Double) / fZoomValue)) Then
 
                         ' A change event is raised only when the hit index differs from the last
                         ' one reported.
@@ -1198,7 +1198,7 @@ Namespace [Lib].Controls
             Dim j As Integer
             If Me.m_Lines Is Nothing = False Then
                 For j = 0 To Me.m_Lines.Length - 1
-                    If Me.m_Lines(j).Rect.Contains(Convert.ToInt16(CType(e.X - Me.AutoScrollPosition.X, Double) / iZoomValue), Convert.ToInt16(CType(e.Y - Me.AutoScrollPosition.Y, Double) / iZoomValue)) Then
+                    If Me.m_Lines(j).Rect.Contains(Convert.ToInt16(CType(e.X - Me.AutoScrollPosition.X, Double) / fZoomValue), Convert.ToInt16(CType(e.Y - Me.AutoScrollPosition.Y, Double) / fZoomValue)) Then
 
                         If j <> lastLine Then
                             lastLine = j
@@ -1226,7 +1226,7 @@ Namespace [Lib].Controls
 
                         ' Cells are tested last. The first hit ends the handler, so later rows are
                         ' not examined.
-                        If Me.m_Rows(i1).Cell(i2).Rect.Contains(Convert.ToInt16(CType(e.X - Me.AutoScrollPosition.X, Double) / iZoomValue), Convert.ToInt16(CType(e.Y - Me.AutoScrollPosition.Y, Double) / iZoomValue)) Then
+                        If Me.m_Rows(i1).Cell(i2).Rect.Contains(Convert.ToInt16(CType(e.X - Me.AutoScrollPosition.X, Double) / fZoomValue), Convert.ToInt16(CType(e.Y - Me.AutoScrollPosition.Y, Double) / fZoomValue)) Then
                             ' lastRow and lastCol start at -1, so the first cell hit always raises
                             ' OnCellChange.
                             If i1 <> Me.lastRow OrElse i2 <> Me.lastCol Then
