@@ -176,9 +176,9 @@ Namespace TemplateManagement
 
             ' Only 1 to 4 are accepted. A missing type element reads as 0 and makes the whole load
             ' throw.
-            Dim strFieldType As Integer = PELMEVEL.Xml.XmlUtil.GetNodeValue_Int32(obTopNode, "type", 0)
+            Dim iVal As Integer = PELMEVEL.Xml.XmlUtil.GetNodeValue_Int32(obTopNode, "type", 0)
 
-            Select Case strFieldType
+            Select Case iVal
                 Case 1
                     Me.FieldType = OcrFieldType.IndividualField
                 Case 2
@@ -192,9 +192,9 @@ Namespace TemplateManagement
             End Select
 
             ' Falls back to Text only when the conversion throws; the trace line keeps the reason.
-            strFieldType = PELMEVEL.Xml.XmlUtil.GetNodeValue_Int32(obTopNode, "datatype", 0)
+            iVal = PELMEVEL.Xml.XmlUtil.GetNodeValue_Int32(obTopNode, "datatype", 0)
             Try
-                Me.FieldDataType = CType(strFieldType, OcrFieldDataType)
+                Me.FieldDataType = CType(iVal, OcrFieldDataType)
             Catch ex As Exception
                 System.Diagnostics.Trace.WriteLine(ex.Message)
                 Me.FieldDataType = OcrFieldDataType.Text
