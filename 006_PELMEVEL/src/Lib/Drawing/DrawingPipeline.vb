@@ -228,8 +228,8 @@ Namespace [Lib].Drawing
             For Each rc As DrawingRectangle In m_DrawRectangles
                 rc.Render(g, m_iZoomFactor, scrollPos, offsetPos, m_bIsTemp)
             Next
-            For Each rc As DrawingTable In m_DrawTables
-                rc.Render(g, m_iZoomFactor, scrollPos, offsetPos, m_bIsTemp)
+            For Each tb As DrawingTable In m_DrawTables
+                tb.Render(g, m_iZoomFactor, scrollPos, offsetPos, m_bIsTemp)
             Next
         End Sub
 
@@ -245,9 +245,9 @@ Namespace [Lib].Drawing
         End Function
 
         Public Function FindDrawRectangle(ByVal id As String) As DrawingRectangle
-            For Each tb As DrawingRectangle In m_DrawRectangles
-                If String.Compare(id, tb.ObjectId, True) = 0 Then
-                    Return tb
+            For Each rc As DrawingRectangle In m_DrawRectangles
+                If String.Compare(id, rc.ObjectId, True) = 0 Then
+                    Return rc
                 End If
             Next
             Return Nothing
