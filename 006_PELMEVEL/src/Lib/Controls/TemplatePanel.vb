@@ -149,7 +149,7 @@ Public Class TemplatePanel
         ' PanelType.SEI is 0, so every other panel type removes the first tab page, the one with
         ' the client and template info. This runs only once, from the constructor. Changing the
         ' type later through SetPanelType neither restores the page nor removes it.
-        If _PanelType <> 0 Then
+        If _PanelType <> PanelType.SEI Then
             TabControl_GroupDocuments.TabPages.RemoveAt(0)
         End If
     End Sub
