@@ -37,7 +37,7 @@ Namespace TemplateManagement
         Public Overloads Function Add(ByVal obRgn As OcrTemplateImageRegion) As Integer
             ' Check if name is unique
             If Me.Find(obRgn.TemplateRegionProperties.Name) Is Nothing Then
-                Return MyBase.Add(CType(obRgn, OcrTemplateRegion))
+                Return MyBase.Add(obRgn)
             End If
             Return -1
         End Function
