@@ -78,7 +78,7 @@ Partial Friend Class InvoiceFreeform
                                 Dim iVAT As Decimal = Math.Round(iTotalWithoutVAT * iPerc / 100, 2, MidpointRounding.AwayFromZero)
                                 Dim iTotalIncl As Decimal = Math.Round(iTotalWithoutVAT + iVAT, 2, MidpointRounding.AwayFromZero)
 
-                                'Fix for Partner #1019 - Start looking for amounts not at position i, but i-1 of ithe start point was other then 0
+                                'Start looking for amounts not at position i, but i-1 of ithe start point was other then 0
                                 Dim iStartIndex As Integer = 0
                                 ' The VAT search starts a little above the candidate. i > 3 starts
                                 ' at i - 3 (i = 10 starts at 7), i = 1 to 3 starts at i - 1, and i

@@ -1628,7 +1628,7 @@ Public MustInherit Class OcrEngineFieldMgr
     ''' <param name="sFldName">Field name</param>
     ''' <param name="obLine">Recognized line</param>
     ''' <returns>True if able to find</returns>
-    ''' <remarks>Added to fix +A25 - Investering Reserves #2855</remarks>
+    ''' <remarks>Added to fix +A25 - Investering Reserves</remarks>
     Public Function getCharWordIndex(ByVal obWords As OcrEngineRecognizedWordCollection, ByVal iX As Integer, ByRef iWordIndex As Integer, ByRef iCharIndex As Integer, ByVal sFldName As String, ByVal obLine As OcrEngineRecognizedLine) As Boolean
 
         ' An empty word collection is never a match.
@@ -2404,7 +2404,7 @@ _Cont:
             For iWrd As Integer = iWordIndex To obLines(iCurLine + 2).Words.Count - 1
                 rc = obLines(iCurLine + 2).Words(iWrd).RecognizedRectangle
 
-                'C7016, Payment Reference #4019
+                'Payment Reference
 
                 Dim iWordSpace As String = ""
                 Dim bFirstSpace As Boolean = True
@@ -2493,7 +2493,7 @@ _Cont:
             For iWrd As Integer = iWordIndex To obLines(iCurLine + 3).Words.Count - 1
                 rc = obLines(iCurLine + 3).Words(iWrd).RecognizedRectangle
 
-                'C7016, Payment Reference #4019
+                'Payment Reference
 
                 Dim iWordSpace As String = ""
                 Dim bFirstSpace As Boolean = True
@@ -2976,7 +2976,7 @@ _Cont:
                 '-Set chars range acceptance.
                 Dim iAcceptance As Integer = CInt(Math.Round(Convert.ToDecimal(iFullCharCnt * iPerc / 100), 0, MidpointRounding.AwayFromZero))
 
-                'F0450 - Invoice date format wrong in PXS document #111217
+                'Invoice date format wrong in PXS document
                 If sFldName.ToLower() = "invoice date" OrElse sFldName.ToLower() = "analytical number" Then
                     ' Dates and analytical numbers get no tolerance when the format is at most 10
                     ' characters or has at most 4 letters.
@@ -3299,7 +3299,7 @@ _Cont:
                 '-Set chars range acceptance.
                 Dim iAcceptance As Integer = CInt(Math.Round(Convert.ToDecimal(sFrm.Length * iPerc / 100), 0, MidpointRounding.AwayFromZero))
 
-                'F0450 - Invoice date format wrong in PXS document #111217
+                'Invoice date format wrong in PXS document
                 If sFldName.ToLower() = "invoice date" OrElse sFldName.ToLower() = "analytical number" Then
                     If sFrm.Length <= 10 OrElse Me.HasLetters(sFrm) <= 4 Then
                         iAcceptance = 0

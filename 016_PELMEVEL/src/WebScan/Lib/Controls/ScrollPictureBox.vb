@@ -141,7 +141,7 @@ Namespace WebScan.Lib.Controls
             RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, "Initialize", ""))
         End Sub
 
-        'GLI#603 support for setting the field mgr
+        'Support for setting the field mgr
         Public Property FieldMgr() As TrainerFieldMgr
             Get
                 Return metaFieldMgr
@@ -601,7 +601,7 @@ Namespace WebScan.Lib.Controls
                 Else
 
                     If Not Me.TempRectangle.IsEmpty Then
-                        'GLI #1961: Show the shortcut menu if the Tempretangle is not empty.
+                        'Show the shortcut menu if the Tempretangle is not empty.
                         ' item to add is determined within the event handler.
                         RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.OPTAIN_FIELD_OR_TABLE, ""))
 
@@ -610,7 +610,6 @@ Namespace WebScan.Lib.Controls
                             RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.ADD_TABLE, ""))
 
                         End If
-                        'GLI# 346:
                         RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.CREATE_FIELD_1, ""))
                         RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.CREATE_FIELD_2, ""))
                         RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.SUBDATA_CREATE_FIELD_1, ""))
@@ -781,9 +780,9 @@ Namespace WebScan.Lib.Controls
                 ' made. CurrentMarkedColumns therefore holds only columns that the table accepted.
                 metaDrawTable.Columns.Add(obDrawColumn)
                 Dim obTemplateColumn As New WebScan.TemplateManagement.OcrTemplateColumnRegion()
-                'GLI #452 -  These are two different objects that should
+                'These are two different objects that should
                 'have the same name
-                obTemplateColumn.ColumnField.Name = obDrawColumn.ObjectId 'GLI# 1952:
+                obTemplateColumn.ColumnField.Name = obDrawColumn.ObjectId
                 obTemplateColumn.RegionField.Name = obDrawColumn.ObjectId
                 obTemplateColumn.TemplateRegionProperties.Name = obDrawColumn.ObjectId
 
@@ -809,11 +808,11 @@ Namespace WebScan.Lib.Controls
                 obTemplateColumn.RegionLocation.From(obDrawColumn.Area)
                 metaFieldMgr.CurrentMarkedColumns.Add(obTemplateColumn)
             Catch obEx As DrawingRectangleIntersectException
-                'GLI# 402 - Fixing message handling so that it will be written to 
+                'Fixing message handling so that it will be written to 
                 'the log file and will work in both WinTrainer and WinOCR.
                 Trace.WriteLine(obEx.Message, "Error")
 
-                'GLI #1957: Display message that there are overlapping boxes.
+                'Display message that there are overlapping boxes.
                 Dim sMsgText As String = "Message"
                 Dim sMsgTitle As String = "Intersecting columns"
                 Dim e As New ShowMessageEventArgs(sMsgText, sMsgTitle)
@@ -854,7 +853,7 @@ Namespace WebScan.Lib.Controls
             If bStopTable Then
                 If metaDrawTable Is Nothing OrElse metaDrawTable.ObjectId <> "TempTable" Then
                     metaDrawTable = Nothing
-                    'GLI #346 - Clear marked columns before saving current table
+                    'Clear marked columns before saving current table
                     FieldMgr.CurrentMarkedColumns.Clear()
                     Me.ContextMenu.MenuItems.Clear()
                 End If
@@ -868,7 +867,6 @@ Namespace WebScan.Lib.Controls
             Dim scanResults As PELMEVEL.WebScan.OcrResults.OcrEngineProcessingResults
             Dim sValue As String = ""
             Try
-                'GLI: #1392
                 'In Doclink, the pages will always be cropped at this point, so the
                 'current page will usually be 0.
                 scanResults = ProcessRectangle(_DocumentPages, iPageNumber - 1, rc)
@@ -885,7 +883,6 @@ Namespace WebScan.Lib.Controls
         End Function
 
         'Read the text of the zone on the given page.
-        'GLI #608: make public
         Public Function ProcessRectangle(ByVal obPages As PELMEVEL.WebScan.OcrResults.OcrEngineDocumentPageCollection, _
             ByVal iPageNumber As Integer, _
             ByVal obRect As Rectangle) _
@@ -1047,7 +1044,6 @@ Namespace WebScan.Lib.Controls
 
                 'Check whether the temp rectangle is in the Table rectangle area or not
                 If metaDrawTable Is Nothing Then
-                    'GLI #503
                     RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.OPTAIN_FIELD_OR_TABLE, ""))
 
                     If (PipeLine.Tables.Count = 0) Then
@@ -1061,7 +1057,7 @@ Namespace WebScan.Lib.Controls
                     RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.SUBDATA_CREATE_FIELD_2, ""))
 
                 ElseIf Not metaDrawTable Is Nothing Then
-                    'GLI #676: must still adjust for zoom, centering, etc.
+                    'Must still adjust for zoom, centering, etc.
 
                     RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.CREATE_COLUMN_1, ""))
                     RaiseEvent ClickMenuContext(Me, New ContextMenuEventArgs(Me.ContextMenu, scr.CREATE_COLUMN_2, ""))
@@ -1873,7 +1869,7 @@ Namespace WebScan.Lib.Controls
 
 
         'Calculates the size of the zoom factor based on the zoom counter.
-        ' GLOG #5149: lowered the zoom factors at different zoom level in order to search in image more accurtely.
+        ' Lowered the zoom factors at different zoom level in order to search in image more accurtely.
         Public Shared Function CalculateZoomFactor(ByVal iZoomCounter As Integer) As Integer
             ' Step size in zoom percent for a counter: below -20 it is 1, -20..-11 is 2, -10..-6
             ' is 5, -5..-1 is 10, 0..4 is 15, 5..9 is 25, 10..19 is 40, 20..29 is 50, and 30 and
