@@ -171,10 +171,6 @@ namespace VALMENO.Image {
 
 		private void panel1_Paint(object sender, System.Windows.Forms.PaintEventArgs e) {
 			if(image != null) {
-				// The panel takes the image's pixel size, which sets the scroll range regardless
-				// of zoom.
-				panel1.Width = image.Width;
-				panel1.Height = image.Height;
 				if (this.Stretch) {
 					// Stretch draws to the whole control size, ignoring aspect ratio and zoom.
 					VALMENOImageDLL.ImageDraw(image.GetHandle(), e.Graphics.GetHdc(), 0, 0, 
@@ -206,6 +202,10 @@ namespace VALMENO.Image {
 					}
 				}
 				e.Graphics.ReleaseHdc();
+				// The panel takes the drawn size (the image's pixel size when stretched), which sets
+				// the scroll range.
+				panel1.Width = this.Stretch ? image.Width : (int)(image.Width * zoomFactor);
+				panel1.Height = this.Stretch ? image.Height : (int)(image.Height * zoomFactor);
 			} else {
 				// clear up
 				panel1.Width = 1;

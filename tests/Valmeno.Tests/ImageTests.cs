@@ -133,6 +133,32 @@ public class ImageTests
     }
 
     [Fact]
+    public void Viewer_panel_takes_the_zoomed_size_so_an_enlarged_page_is_drawn_whole()
+    {
+        var p = Page(200, 150);
+        using (var g = Graphics.FromImage(p)) g.FillRectangle(Brushes.Black, 150, 100, 40, 40);
+        var file = Png(p, "zoomup");
+        // zoom 2 with no fit mode, and fit to height on a control taller than the page (zoom 3)
+        foreach (var viewer in new[] { new VALMENOImageViewer { Size = new Size(500, 400), FitToWidth = false, ZoomFactor = 2f },
+                                       new VALMENOImageViewer { Size = new Size(700, 450), FitToHeight = true } })
+            using (viewer)
+            {
+                viewer.Image = Load(file);
+                var panel = viewer.Controls[0];
+                float zoom = viewer.FitToHeight ? 3f : 2f;
+                using (var b = new Bitmap(700, 500))
+                {
+                    panel.DrawToBitmap(b, new Rectangle(0, 0, 700, 500));   // the paint sets the panel's size
+                    panel.DrawToBitmap(b, new Rectangle(0, 0, 700, 500));
+                    Assert.Equal(new Size((int)(200 * zoom), (int)(150 * zoom)), panel.Size);
+                    // the block 150,100 40x40 drawn at the zoom, past the page's own size
+                    var c = b.GetPixel((int)(170 * zoom), (int)(120 * zoom));
+                    Assert.True(c.R < 60 && c.G < 60 && c.B < 60);
+                }
+            }
+    }
+
+    [Fact]
     public void Rotate_flip_mirror_negative_brightness_erode_and_dilate_change_the_pixels()
     {
         var page = Page(200, 100);
