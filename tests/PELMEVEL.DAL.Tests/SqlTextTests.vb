@@ -60,6 +60,17 @@ Public Class SqlTextTests
     End Sub
 
     <Fact>
+    Public Sub OracleCrudBuildsOracleStatements()
+        Dim conn = New OracleCrud("Data Source=127.0.0.1").Connection
+        ' the key read back after an insert, as OracleCrud.Create builds it
+        Dim s = conn.CreateSelect()
+        s.Select.Add(New Expression("ORDERS_P_SEQ").Add(New Keyword(".CURRVAL")))
+        s.From.Add("DUAL")
+        Assert.Equal("SELECT ORDERS_P_SEQ.CURRVAL FROM DUAL", Regex.Replace(s.CreateCommand().CommandText, "\s+", " ").Trim())
+        Assert.Equal("DELETE FROM customer WHERE id = :par0", Texts(conn)(5))
+    End Sub
+
+    <Fact>
     Public Sub MySql()
         Dim conn As New PELMEVEL.DAL.MySqlConnection("Driver={MariaDB Unicode};Server=127.0.0.1")
         Dim sql = Texts(conn)

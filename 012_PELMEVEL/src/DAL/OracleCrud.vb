@@ -13,7 +13,7 @@ Namespace DAL
             MyBase.New()
         End Sub
         Public Sub New(ByVal connectString As String)
-            MyBase.New(New SqlConnection(connectString))
+            MyBase.New(New Oracle9Connection(connectString))
         End Sub
         ''' <summary>
         ''' Table name plus "_P_SEQ"; for example, ORDERS uses ORDERS_P_SEQ. Override this for other
