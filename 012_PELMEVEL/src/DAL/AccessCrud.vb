@@ -11,17 +11,23 @@ Public Class AccessCrud
     End Sub
 
     Public Overrides Sub Create(ByVal metaObject As MetaData.MetaObject, ByVal fieldValues As BLL.FieldValueCollection)
+        ' @@IDENTITY is kept per connection, so it must be read on the same connection right after
+        ' the insert: a transaction keeps the connection open between the two.
+        Connection.BeginTransaction()
+        Try
         MyBase.Create(metaObject, fieldValues)
 
         Dim metaField As MetaData.MetaField = metaObject.MetaFields.GetPrimaryKey
-        ' After the base insert, an AutoNumber key is read back as the column's max value. It is
-        ' then stored as the field's original value, so the object knows its new key.
+        ' After the base insert, an AutoNumber key is read back as the connection's last identity.
+        ' It is then stored as the field's original value, so the object knows its new key.
         If metaField.Type = MetaData.MetaType.AutoNumber Then
             Dim selectStatement As SelectStatementBase = Connection.CreateSelect
-            selectStatement.Select.Add(New Expression("max(").Add(New Identifier(metaField.ColumnName)).Add(")"))
-            selectStatement.From.Add(metaObject.PhysicalName)
+            selectStatement.Select.Add(New Expression("@@IDENTITY"))
             fieldValues(metaField.PropertyName).OriginalValue = New BLL.OptionalInt(Convert.ToInt32(selectStatement.ExecuteScalar(0)))
         End If
+        Finally
+            Connection.CommitTransaction()
+        End Try
     End Sub
 
 
