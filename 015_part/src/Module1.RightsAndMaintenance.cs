@@ -151,11 +151,10 @@ internal partial class Module1 {
         DDX_Control(pDX, 1215, (CWnd*)&pThis->m_buttonCollapseNode);
         DDX_Control(pDX, 1216, (CWnd*)&pThis->m_treeRights);
         DDX_Control(pDX, 1234, (CWnd*)&pThis->m_buttonUncheckNode);
-        // ID 1210 is bound both as the Cancel button and as the m_bCancel check value.
         DDX_Control(pDX, 1210, (CWnd*)&pThis->m_buttonCancel);
         DDX_Control(pDX, 1218, (CWnd*)&pThis->m_buttonOk);
         DDX_Check(pDX, 1217, &pThis->m_bCheck);
-        DDX_Check(pDX, 1210, &pThis->m_bCancel);
+        DDX_Check(pDX, 1220, &pThis->m_bCancel);
     }
 
     internal static unsafe AFX_MSGMAP* dpu(CSelectAllRights* pThis) {

@@ -21,3 +21,16 @@ void irc(char *arr, int i, const char *s)
     strncpy(items[i], s, 63);
     if (i >= *(int *)(arr + 8)) *(int *)(arr + 8) = i + 1;
 }
+
+/* Dialog data exchange: the control ID last exchanged with each member's address. */
+static void *ddxMember[64];
+static int ddxId[64], ddxCount;
+static void Ddx(void *p, int id) { if (ddxCount < 64) { ddxMember[ddxCount] = p; ddxId[ddxCount++] = id; } }
+void DDX_Control(void *pDX, int nIDC, void *rControl) { Ddx(rControl, nIDC); }
+void DDX_Check(void *pDX, int nIDC, int *value) { Ddx(value, nIDC); }
+int DdxId(void *p)
+{
+    for (int i = ddxCount - 1; i >= 0; i--)
+        if (ddxMember[i] == p) return ddxId[i];
+    return -1;
+}

@@ -12,6 +12,7 @@ using Xunit;
 public unsafe class NativeTests
 {
     [DllImport("Native017")] static extern sbyte* Item(int i);
+    [DllImport("Native015")] static extern int DdxId(void* member);
 
     // 015 CPEMarginsPage: inches <-> twips (1440 a inch, 3 decimals back) and metric <-> twips (534.85, 2 decimals).
     [Fact]
@@ -47,6 +48,17 @@ public unsafe class NativeTests
             Assert.Equal(newId, itemData[level]);
             Assert.Equal(keptData, itemData[level - 1]);
         }
+    }
+
+    // 015 CSelectAllRights: the Cancel check value is exchanged with its check box (1220, as CUpdateRightsDlg's), not the Cancel push button.
+    [Fact]
+    public void AllRightsDialogExchangesItsCancelCheckWithTheCheckBox()
+    {
+        var dlg = new p015::CSelectAllRights();
+        Admin.dpt(&dlg, null);
+        Assert.Equal(1210, DdxId(&dlg.m_buttonCancel));
+        Assert.Equal(1217, DdxId(&dlg.m_bCheck));
+        Assert.Equal(1220, DdxId(&dlg.m_bCancel));
     }
 
     // 017 CImportDlg: blanks advance the column (a tab to the next stop), then the comma list is split in place.
