@@ -334,6 +334,11 @@ namespace Talsatro.Software.ProSCAN
 
                    OcrEngineDocumentCollection docCollection = new OcrEngineDocumentCollection();
                    myOcrEngine.LoadEngine();
+                   // A named file is recognised itself and its pages returned; otherwise the
+                   // per-invoice files are, their results arriving through the events.
+                   if (MergedFile != "")
+                       docCollection.Add(myOcrEngine._processDocumentWithOCR(null, ref MergedFile, Global_Class.m_bProSCANDebugMode));
+                   else
                        myOcrEngine.ProcessDocumentWithOCR(_DocFileInfoCollection,Global_Class.m_bProSCANDebugMode);
                     myOcrEngine.UnloadEngine();
                     Environment.CurrentDirectory = currentdir;
@@ -343,8 +348,7 @@ namespace Talsatro.Software.ProSCAN
                         Global_Class.prgProscanProgressBar.Show();
                     }
 
-                    // This collection is never filled, so callers get an empty collection and the
-                    // real results arrive through the events.
+                    // Empty for the per-invoice files, whose results arrive through the events.
                     return docCollection;
 
                 }
