@@ -202,10 +202,9 @@ namespace VALMENO.Image {
 					}
 				}
 				e.Graphics.ReleaseHdc();
-				// The panel takes the drawn size (the image's pixel size when stretched), which sets
-				// the scroll range.
-				panel1.Width = this.Stretch ? image.Width : (int)(image.Width * zoomFactor);
-				panel1.Height = this.Stretch ? image.Height : (int)(image.Height * zoomFactor);
+				// The panel takes the drawn size, which sets the scroll range.
+				panel1.Width = this.Stretch ? this.Width : (int)(image.Width * zoomFactor);
+				panel1.Height = this.Stretch ? this.Height : (int)(image.Height * zoomFactor);
 			} else {
 				// clear up
 				panel1.Width = 1;

@@ -138,14 +138,15 @@ public class ImageTests
         var p = Page(200, 150);
         using (var g = Graphics.FromImage(p)) g.FillRectangle(Brushes.Black, 150, 100, 40, 40);
         var file = Png(p, "zoomup");
-        // zoom 2 with no fit mode, and fit to height on a control taller than the page (zoom 3)
+        // zoom 2 with no fit mode, fit to height on a control taller than the page (zoom 3), stretched to 600x450 (zoom 3)
         foreach (var viewer in new[] { new VALMENOImageViewer { Size = new Size(500, 400), FitToWidth = false, ZoomFactor = 2f },
-                                       new VALMENOImageViewer { Size = new Size(700, 450), FitToHeight = true } })
+                                       new VALMENOImageViewer { Size = new Size(700, 450), FitToHeight = true },
+                                       new VALMENOImageViewer { Size = new Size(600, 450), Stretch = true } })
             using (viewer)
             {
                 viewer.Image = Load(file);
                 var panel = viewer.Controls[0];
-                float zoom = viewer.FitToHeight ? 3f : 2f;
+                float zoom = viewer.FitToHeight || viewer.Stretch ? 3f : 2f;
                 using (var b = new Bitmap(700, 500))
                 {
                     panel.DrawToBitmap(b, new Rectangle(0, 0, 700, 500));   // the paint sets the panel's size
