@@ -284,10 +284,10 @@ ByVal bUseSFS As Boolean _
 
                                 ' Ratio of test content size to template content size. For
                                 ' example, heights 2450 and 2200 give yDiff ≈ 1.1136. An empty
-                                ' template rectangle makes these Single divisions by zero, which
-                                ' yield infinity or NaN rather than an exception.
-                                yDiff = CSng(rcPageContentTestDocContent.Height) / CSng(rcPageContentTemplateDoc.Height)
-                                xDiff = CSng(rcPageContentTestDocContent.Width) / CSng(rcPageContentTemplateDoc.Width)
+                                ' template rectangle (a page past the template) keeps the ratio 1,
+                                ' as the field regions below do.
+                                yDiff = If(rcPageContentTemplateDoc.Height = 0, 1.0F, CSng(rcPageContentTestDocContent.Height) / CSng(rcPageContentTemplateDoc.Height))
+                                xDiff = If(rcPageContentTemplateDoc.Width = 0, 1.0F, CSng(rcPageContentTestDocContent.Width) / CSng(rcPageContentTemplateDoc.Width))
 
                                 Dim xOffsetTot As Integer = 0
                                 Dim yOffsetTot As Integer = 0
