@@ -92,7 +92,8 @@ ByVal bUseSFS As Boolean _
         Dim j As Integer
         For iPage = 0 To obPages.Count - 1
             ' Pages after the first page without lines get no content rectangle, so
-            ' alTestDocContent can have fewer entries than obPages.
+            ' alTestDocContent can have fewer entries than obPages; such pages are aligned as
+            ' pages past the template.
             If obPages(iPage).Lines.Count = 0 Then Exit For
 
             ' The left edge starts at 1000, so a page whose lines all start further right records
@@ -274,7 +275,7 @@ ByVal bUseSFS As Boolean _
                                 Dim iMinYOffset As Integer = 0
 
                                 'Careful: offsets are per page
-                                If iPageSave >= alTemplateDoc.Count Then
+                                If iPageSave >= alTemplateDoc.Count OrElse iPageSave >= alTestDocContent.Count Then
                                     rcPageContentTestDocContent = New Rectangle
                                     rcPageContentTemplateDoc = New Rectangle
                                 Else
@@ -629,7 +630,7 @@ ByVal bUseSFS As Boolean _
                 Region.RegionLocation.Width = Convert.ToInt32(Math.Round(Convert.ToDecimal(Region.RegionLocation.Width * xDiff), 0, MidpointRounding.AwayFromZero))
             Else
                 'Careful: offsets are per page
-                If Region.RegionLocation.PageNumber >= alTemplateDoc.Count Then
+                If Region.RegionLocation.PageNumber >= alTemplateDoc.Count OrElse Region.RegionLocation.PageNumber >= alTestDocContent.Count Then
                     yDiff = 1.0F
                     xDiff = 1.0F
                     rcPageContentTestDocContent = New Rectangle
