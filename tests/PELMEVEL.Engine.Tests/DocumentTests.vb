@@ -120,4 +120,19 @@ Public Class DocumentTests
         Assert.Equal("", FieldValue(results, "Sender"))
     End Sub
 
+    ' After a document template's fields are added, the empty ones take the words of their zone, line by line; a
+    ' field that came with a value keeps it.
+    <Fact>
+    Public Sub TemplateZonesFillOnlyTheFieldsLeftEmpty()
+        Dim engine As New PELMEVEL.Lib.OcrEngine("ANY-KEY", AppDomain.CurrentDomain.BaseDirectory)
+        Dim pages = engine.CreateTxtDocumentCollection(String.Join(vbLf, {"Reference R-17", "Parties Jansen BV", "and De Molen"}))
+        Dim results As New OcrEngineDocProcessingResults
+        Dim fieldMgr As New PELMEVEL.Lib.OcrFieldMgr()
+        fieldMgr.AddDocResultField("Reference", 0, OcrEngineResultFieldDataType.dtString, "R-17", New Rectangle(100, 20, 100, 20), False, 0, results)
+        fieldMgr.AddDocResultField("Parties", 0, OcrEngineResultFieldDataType.dtString, "", New Rectangle(0, 35, 400, 40), False, 0, results)
+        GetType(PELMEVEL.Lib.OcrEngine).GetMethod("FindDocMissingFields", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(engine, New Object() {Defines.DocumentLanguage.Dutch, pages, results})
+        Assert.Equal("R-17", CType(results.Fields.Find("Reference"), OcrEngineResultField).Value)
+        Assert.Equal("Parties Jansen BV and De Molen", CType(results.Fields.Find("Parties"), OcrEngineResultField).Value.Trim())
+    End Sub
+
 End Class

@@ -522,6 +522,12 @@ Partial Public NotInheritable Class OcrEngine
 		Dim pLeftCenter, pCenterRight As Point
 		Dim sWord As String
 		Dim iStart As Integer
+		Dim alGivenFields As New ArrayList
+
+		' Fields that come in with a value (the template's) keep it as it is.
+		For Each oResultField In obResults.Fields
+			If oResultField.Value <> "" Then alGivenFields.Add(oResultField)
+		Next
 
 		For i = 0 To obPages.Count - 1
 
@@ -532,10 +538,10 @@ Partial Public NotInheritable Class OcrEngine
 				For Each oResultField In obResults.Fields
 
 					If oResultField.PageNumber = i Then
-						' Unlike FindMissingFields, fields recognized by the template also take
-						' words here, on every line, so their existing value keeps growing.
-						' Nothing is cleaned up or flagged suspect.
-						If oResultField.Value = "" OrElse oResultField.RecognizedByTemplate Then
+						' Unlike FindMissingFields, fields recognized by the template that came in
+						' empty take words on every line, so a zone's value grows by each of its
+						' lines. Nothing is cleaned up or flagged suspect.
+						If oResultField.Value = "" OrElse (oResultField.RecognizedByTemplate AndAlso Not alGivenFields.Contains(oResultField)) Then
 							For Each oWord In oLine.Words
 								rcField = oResultField.ResultRectangle                           '14-06-2011: Get the result rectangle every time, because it may be changed if we find a keyword.
 
