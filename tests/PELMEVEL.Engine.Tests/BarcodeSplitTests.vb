@@ -90,4 +90,20 @@ Public Class BarcodeSplitTests
         Assert.Equal(4, Directory.GetFiles(sOut).Length)
     End Sub
 
+    ' Without a separator each page is written as a TIFF document.
+    <Fact>
+    Public Sub NoSeparatorWritesEachPageAsATiff()
+        Dim files As New Specialized.StringCollection
+        files.AddRange({MakePage("a.tif", "Letter one"), MakePage("b.tif", "Letter two")})
+        Directory.CreateDirectory(Path.Combine(m_sDir, "tmp"))
+        Dim docs As DocFileInfoCollection = New PELMEVEL.DocumentLib.DocumentScanning("ANY-KEY").ProcessImages(files, Path.Combine(m_sDir, "tmp"), Path.Combine(m_sDir, "out"), PELMEVEL.DocumentLib.DocumentScanning.SeperatorType.None)
+        Assert.Equal(2, docs.Count)
+        For Each doc As DocFileInfo In docs
+            Assert.Equal(".TIF", Path.GetExtension(doc.FileName))
+            Using img As System.Drawing.Image = System.Drawing.Image.FromFile(doc.FileName)
+                Assert.Equal(ImageFormat.Tiff, img.RawFormat)
+            End Using
+        Next
+    End Sub
+
 End Class

@@ -308,7 +308,7 @@ Namespace DocumentLib
             ' when it has none.
             If iSeperator = SeperatorType.None OrElse iSeperator = SeperatorType.BarcodeOnSinglePage Then
                 m_oDocPageList.Add(sBlankPageImage)
-                SaveFileInRoot(oDocFileList, sOutputPath, sBarcodeValue, _GetImageFileExt, True, m_oDocPageList, m_bPageAdded)
+                SaveFileInRoot(oDocFileList, sOutputPath, sBarcodeValue, "TIF", True, m_oDocPageList, m_bPageAdded)
             End If
         End Sub
 
