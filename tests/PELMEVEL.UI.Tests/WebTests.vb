@@ -141,6 +141,23 @@ Public Class WebTests
         End Try
     End Sub
 
+    ''' <summary>The optional group's blank first entry, chosen and saved, clears the customer's group.</summary>
+    <Fact>
+    Public Sub CustomerFormClearsTheGroupByItsBlankEntry()
+        Dim code = NewCode()
+        ExampleSite.Sql("INSERT INTO web_customer (Code, Name, Balance, Active, GroupId) VALUES (?, 'Grouped', 1, 'true', 1)", code)
+        Try
+            Dim id = Convert.ToInt32(ExampleSite.Sql("SELECT CustomerId FROM web_customer WHERE Code = ?", code))
+            Dim form = site.Get("Customer.aspx?id=" & id)
+            Dim blank = Regex.Match(form, "<select name=""GroupId""[^>]*>\s*<option value=""([^""]*)""></option>")
+            Assert.True(blank.Success)
+            site.Post("Customer.aspx?id=" & id, form, "Code", code, "Name", "Grouped", "Balance", "1", "Active", "on", "GroupId", blank.Groups(1).Value, "btnOK", "Opslaan")
+            Assert.True(IsDBNull(ExampleSite.Sql("SELECT GroupId FROM web_customer WHERE Code = ?", code)))
+        Finally
+            ExampleSite.Sql("DELETE FROM web_customer WHERE Code = ?", code)
+        End Try
+    End Sub
+
     ''' <summary>Groups.aspx edits inside the list: Add shows the bound form in the list's place, Opslaan saves the group.</summary>
     <Fact>
     Public Sub GroupsListSavesAGroupAddedInsideTheList()

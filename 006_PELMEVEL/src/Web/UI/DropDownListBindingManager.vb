@@ -63,8 +63,9 @@ Namespace Web.UI
         End If
 
         ' For optional fields, a blank first row is added: 0 for integer columns, False for
-        ' Boolean, Guid.Empty for Guid, an empty string otherwise. ControlValidating reads a
-        ' selected value of 0 as no value.
+        ' Boolean, Guid.Empty for Guid. Other cells stay DBNull, shown as empty text (the empty
+        ' string goes to a copy of the values only, as a typed column would refuse it).
+        ' ControlValidating reads a selected value of 0 as no value.
         If Not MetaField.Required Then
           Dim newDataTable As New DataTable()
           Dim dataRowNew As DataRow
@@ -83,11 +84,11 @@ Namespace Web.UI
                sourceTable.Columns(n).DataType Is System.Type.GetType(TYPE_UINT32) OrElse _
                sourceTable.Columns(n).DataType Is System.Type.GetType(TYPE_INT16) OrElse _
                sourceTable.Columns(n).DataType Is System.Type.GetType(TYPE_UINT16) Then
-              dataRowNew.ItemArray(n) = 0
+              dataRowNew.Item(n) = 0
             ElseIf sourceTable.Columns(n).DataType Is System.Type.GetType(TYPE_BOOLEAN) Then
-              dataRowNew.ItemArray(n) = False
+              dataRowNew.Item(n) = False
             ElseIf sourceTable.Columns(n).DataType Is System.Type.GetType(TYPE_GUID) Then
-              dataRowNew.ItemArray(n) = Guid.Empty
+              dataRowNew.Item(n) = Guid.Empty
             Else
               dataRowNew.ItemArray(n) = ""
             End If
@@ -130,14 +131,14 @@ Namespace Web.UI
     End Property
 
     ''' <summary>
-    ''' A selected value of 0 sets the property to Nothing. Any other value is stored as
+    ''' A selected value of 0 sets the property to DBNull. Any other value is stored as
     ''' OptionalInt. A non-numeric value or no selection throws, the exception is discarded, and the
     ''' property is left unchanged.
     ''' </summary>
     Public Overrides Sub ControlValidating()
       Try
         If Int32.Parse(Me.Control.SelectedItem.Value) = 0 Then
-          BO(PropertyName) = Nothing
+          BO(PropertyName) = New BLL.OptionalInt(DBNull.Value)
         Else
           BO(PropertyName) = New BLL.OptionalInt(Int32.Parse(Me.Control.SelectedItem.Value))
         End If
