@@ -91,6 +91,20 @@ Public Class WebTests
         Assert.Contains("<table id=""dig_island"" classId=""island""", page)
     End Sub
 
+    ''' <summary>The DataIslandGrid's paging links are whole calls of its paging script (served to a script-capable
+    ''' browser), which finds the grid's table by the id given.</summary>
+    <Fact>
+    Public Sub DataIslandGridPagingLinksCallItsScript()
+        Dim client As New WebClient()
+        client.Headers.Add("User-Agent", "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.1)")
+        Dim page = client.DownloadString(ExampleSite.Url & "Default.aspx")
+        For Each link In {"_first_", "_previous_", "_next_", "_last_"}
+            Assert.Contains("<a href=""javascript:DIG_GotoPage(&#39;" & link & "&#39;, &#39;island&#39;)"">", page)
+        Next
+        Assert.Contains("function DIG_GotoPage(page, gridId) {var gridNode = document.getElementById('dig_' + gridId);", page)
+        Assert.Contains("<table id=""dig_island""", page)
+    End Sub
+
     <Fact>
     Public Sub CustomersListShowsTheRowsOfTheDatabase()
         Dim code = NewCode()

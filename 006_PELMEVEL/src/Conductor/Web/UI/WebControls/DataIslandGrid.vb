@@ -137,11 +137,13 @@ Namespace Global.Conductor.Web.UI.WebControls
             ' means several grids on one page share one copy.
             If Page.Request.Browser.JavaScript Then
                 Dim javascriptBuilder As New StringBuilder
-                javascriptBuilder.Append("function DIG_GotoPage(page, gridId) {var gridNode = document.getElementById(gridId);var pageSize = parseInt(gridNode.getAttribute('pageSize'));")
+                javascriptBuilder.Append("function DIG_GotoPage(page, gridId) {var gridNode = document.getElementById('dig_' + gridId);var pageSize = parseInt(gridNode.getAttribute('pageSize'));")
                 javascriptBuilder.Append("var dataSourceNode = document.getElementById('dsn_' + gridId);var tableNodes = dataSourceNode.getElementsByTagName('table');")
-                ' Example: with pageSize 10, page 3 gives startRecord 20, so rows for records 20
-                ' to 29 are shown and all others hidden.
-                javascriptBuilder.Append("var tableNodesLength = tableNodes.length;var startRecord = (page-1) * pageSize;")
+                ' A paging link's name gives the page from the one shown (kept on the grid node, 1 at
+                ' first), kept within 1 to the last page. Example: with pageSize 10, page 3 gives
+                ' startRecord 20, so rows for records 20 to 29 are shown and all others hidden.
+                javascriptBuilder.Append("var tableNodesLength = tableNodes.length;var lastPage = Math.ceil(tableNodesLength / pageSize);var currentPage = gridNode.currentPage || 1;")
+                javascriptBuilder.Append("page = Math.max(1, Math.min(lastPage, {_first_: 1, _previous_: currentPage - 1, _next_: currentPage + 1, _last_: lastPage}[page]));gridNode.currentPage = page;var startRecord = (page-1) * pageSize;")
                 javascriptBuilder.Append("for (var i = 0; i < tableNodesLength; i++){var rowNode = gridNode.rows[i+1];")
                 javascriptBuilder.Append("if (i >= startRecord && i < startRecord + pageSize){rowNode.style.display = '';")
                 javascriptBuilder.Append("var xmlNode = tableNodes[i];var childNodes = xmlNode.childNodes;var len = childNodes.length;")
@@ -302,8 +304,8 @@ Namespace Global.Conductor.Web.UI.WebControls
 
         Protected Overridable Sub WritePaging(writer As HtmlTextWriter, [function] As String, text As String)
             ' Example: ClientID "grid1" with "_first_" gives href
-            ' "javascript:DIG_GotoPage(grid1_first_".
-            writer.AddAttribute("href", "javascript:DIG_GotoPage(" & Me.ClientID & [function])
+            ' "javascript:DIG_GotoPage('_first_', 'grid1')".
+            writer.AddAttribute("href", "javascript:DIG_GotoPage('" & [function] & "', '" & Me.ClientID & "')")
             writer.RenderBeginTag("a")
             ' Encoded so "|<" and "<" display literally.
             writer.Write(HttpUtility.HtmlEncode(text))
