@@ -202,4 +202,68 @@ Public Class FormsTests
         End Try
     End Sub
 
+    ''' <summary>A referenced table keyed by Guid, given by its manager (no database).</summary>
+    Private Class KindManager
+        Inherits BOManager
+
+        Public Shared ReadOnly Wholesale As Guid = Guid.NewGuid()
+
+        Public Sub New()
+            MyBase.New(GetType(TestItem))
+            MetaObject = New MetaObject("test_kind", "Kind", "Kinds", TestItem.Meta.Crud)
+            MetaObject.MetaFields.Add(New MetaField("KindId", "KindId", "Id", MetaType.Guid, 36, True) With {.PrimaryKey = True})
+            Dim name As New MetaField("Name", "Name", "Naam", MetaType.VarChar, 20, 20, True)
+            name.DisplayList.AlternateKey = True
+            MetaObject.MetaFields.Add(name)
+        End Sub
+
+        Public Overrides Function GetDataTable() As DataTable
+            Dim table As New DataTable()
+            table.Columns.Add("KindId", GetType(Guid))
+            table.Columns.Add("Name")
+            table.Rows.Add(Guid.NewGuid(), "Retail")
+            table.Rows.Add(Wholesale, "Wholesale")
+            Return table
+        End Function
+    End Class
+
+    ''' <summary>A business object with an optional foreign key of Guids.</summary>
+    Private Class KindItem
+        Inherits BOBase
+
+        Public Shared ReadOnly Meta As MetaObject = Define()
+
+        Private Shared Function Define() As MetaObject
+            Dim m As New MetaObject("test_kinditem", "Item", "Items", TestItem.Meta.Crud)
+            m.MetaFields.Add(New MetaField("Id", "Id", "Id", MetaType.AutoNumber, 10, True) With {.PrimaryKey = True})
+            m.MetaFields.Add(New MetaField("KindId", "KindId", "Soort", MetaType.Guid, 36, False) With {.ForeignKey = New KindManager()})
+            Return m
+        End Function
+
+        Public Sub New()
+            MyBase.New(Meta)
+        End Sub
+
+        Public Property KindId() As OptionalGuid
+            Get
+                Return CType(Me("KindId"), OptionalGuid)
+            End Get
+            Set(ByVal value As OptionalGuid)
+                FieldValues("KindId").CurrentValue = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A new object whose Guid key is empty (shown as no choice) takes the entry the user picks.</summary>
+    <Fact>
+    Public Sub ComboBoxWritesThePickedEntryOverAnEmptyGuid()
+        Dim item As New KindItem With {.KindId = Guid.Empty}
+        Dim combo As New OptionalComboBox()
+        Dim errors = Bind(New ComboBoxBindingManager(combo, item, "KindId"))
+        combo.SelectedIndex = 2
+        Leave(combo)
+        Assert.Empty(errors)
+        Assert.Equal(KindManager.Wholesale, item.KindId.Value)
+    End Sub
+
 End Class

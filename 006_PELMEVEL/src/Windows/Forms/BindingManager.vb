@@ -130,13 +130,11 @@ Namespace Windows.Forms
             Try
                 If Not bIsDBNull Then
 					Try
-						' The BO's current value picks the wrapper. A Guid becomes OptionalGuid,
-						' but only when it is not Guid.Empty. Any other type fails the cast and
-						' falls through to OptionalInt.
+						' The BO's current value picks the wrapper. A Guid, Guid.Empty included,
+						' becomes OptionalGuid. Any other type fails the cast and falls through to
+						' OptionalInt.
 						Dim val As Guid = CType(BO(PropertyName).Value, Guid)
-						If val <> Guid.Empty Then
-							BO(PropertyName) = New BLL.OptionalGuid (Me.Control.SelectedValue)
-						End If
+						BO(PropertyName) = New BLL.OptionalGuid (Me.Control.SelectedValue)
 					Catch
 						BO(PropertyName) = New BLL.OptionalInt(Me.Control.SelectedValue)
 					End Try
