@@ -103,6 +103,24 @@ Public Class ChartTests
         Return New Bitmap(stream)
     End Function
 
+    ''' <summary>A circular gradient in a rectangle away from the origin is lightest at its ellipse's centre and even about
+    ''' it, for whole and fractional bounds.</summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub CircularGradientCentredInItsRectangle(ByVal fractional As Boolean)
+        Dim bounds As New Rectangle(100, 60, 80, 80)
+        Using picture As New Bitmap(200, 160), g = Graphics.FromImage(picture),
+              brush = If(fractional, DrawingUtil.GetCircularGradientBrush(CType(bounds, RectangleF), Color.White, -200S, CGradientType.INSIDE_OUT),
+                                     DrawingUtil.GetCircularGradientBrush(bounds, Color.White, -200S, CGradientType.INSIDE_OUT))
+            g.FillRectangle(brush, bounds)
+            Dim centre = picture.GetPixel(140, 100)
+            Assert.True(centre.R > 230 AndAlso centre.G > 230 AndAlso centre.B > 230, centre.ToString())
+            Dim left = picture.GetPixel(115, 100), right = picture.GetPixel(165, 100), top = picture.GetPixel(140, 75), bottom = picture.GetPixel(140, 125)
+            Assert.True(Math.Abs(CInt(left.R) - right.R) < 12 AndAlso Math.Abs(CInt(top.R) - bottom.R) < 12, left.ToString() & right.ToString() & top.ToString() & bottom.ToString())
+        End Using
+    End Sub
+
     ''' <summary>A tick spacing set by hand below 1 is drawn, not divided by a spacing truncated to 0.</summary>
     <Fact>
     Public Sub ManualTickSpacingBelowOne()
