@@ -233,8 +233,8 @@ Public Class DrawingUtil
             path = New GraphicsPath
             path.AddEllipse(rect.X, rect.Y, rect.Width, rect.Height)
 
-            pointCenter.X = rect.Width / 2.0!
-            pointCenter.Y = rect.Height / 2.0!
+            pointCenter.X = rect.X + rect.Width / 2.0!
+            pointCenter.Y = rect.Y + rect.Height / 2.0!
 
 
             brush = New PathGradientBrush(path)
