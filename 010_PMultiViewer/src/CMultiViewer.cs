@@ -575,7 +575,7 @@ namespace PMultiViewer
             try
             {
                 //kill current process.
-                if(m_pProcess != null)
+                if(m_pProcess != null && !m_pProcess.HasExited)
                 {
                     // Stops the viewer started earlier, so only one external program is tracked
                     // through m_pProcess.
@@ -627,7 +627,7 @@ namespace PMultiViewer
             try
             {
                 // stop current process
-                if(m_pProcess != null)
+                if(m_pProcess != null && !m_pProcess.HasExited)
                 {
                     m_pProcess.Kill();
                 }
@@ -711,16 +711,28 @@ namespace PMultiViewer
                      if(!m_bError)
                      {
                         //libère le process pour visu html pdf
-                        if(m_pProcess != null)
+                        if(m_pProcess != null && !m_pProcess.HasExited)
                         {
                             // Only one external viewer is tracked at a time, so the previous one
-                            // is stopped before the next starts.
+                            // is stopped before the next starts, unless the user has closed it.
                             m_pProcess.Kill();
                         }
                         
                         // Process.Start with a document path opens it in the program associated
-                        // with its extension.
-                        m_pProcess = Process.Start(strFileName);
+                        // with its extension. If that fails, the labels show the error.
+                        try
+                        {
+                            m_pProcess = Process.Start(strFileName);
+                        }
+                        catch(System.ComponentModel.Win32Exception)
+                        {
+                            m_Text1.Text = "Error";
+                            m_Text2.Text = "Can not open file.";
+                            m_ctlPagePictureBox.Visible = false;
+                            m_Text1.Visible = true;
+                            m_Text2.Visible = true;
+                            break;
+                        }
 						m_ctlPagePictureBox.Visible = false;
 
                         // Saves the window position and size through OnClosed, then returns early.
@@ -1363,6 +1375,7 @@ namespace PMultiViewer
                     // Dispose releases only the Process handle. An external viewer that is already
                     // open keeps running.
                     m_pProcess.Dispose();
+                    m_pProcess = null;
                 }
                 
                 // The list is cleared only when it holds files. m_nArraySize, not the array, is

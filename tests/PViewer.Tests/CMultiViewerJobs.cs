@@ -142,16 +142,23 @@ public sealed class CMultiViewerJobs : IDisposable
         Assert.Equal(screen, box.CurrentZoomValue);
     }
 
+    /// <summary>The desktop's program for PDFs, made for the test: it writes down what it is given and shows it for the
+    /// given seconds; PROGRAM names another one instead.</summary>
+    string PdfProgram(int seconds, string program = null)
+    {
+        string apps = Path.Combine(dir, "Data", "applications"), show = Path.Combine(dir, "show"), opened = Path.Combine(dir, "opened.txt");
+        Directory.CreateDirectory(apps);
+        File.WriteAllText(show, "#!/bin/sh\necho \"$$ $1\" >> " + opened + "\nexec sleep " + seconds + "\n");
+        using (var p = Process.Start(new ProcessStartInfo("chmod", "+x " + show) { UseShellExecute = false })) p.WaitForExit();
+        File.WriteAllText(Path.Combine(apps, "show.desktop"), "[Desktop Entry]\nType=Application\nName=Show\nExec=" + (program ?? show) + " %f\nMimeType=application/pdf;\n");
+        File.WriteAllText(Path.Combine(apps, "mimeapps.list"), "[Default Applications]\napplication/pdf=show.desktop\n");
+        return opened;
+    }
+
     [Fact]
     public void HandsPdfsToTheDesktopsProgramForThemOneAtATime()
     {
-        // The desktop's program for PDFs, made for the test: it writes down what it is given and shows it until closed.
-        string apps = Path.Combine(dir, "Data", "applications"), show = Path.Combine(dir, "show"), opened = Path.Combine(dir, "opened.txt");
-        Directory.CreateDirectory(apps);
-        File.WriteAllText(show, "#!/bin/sh\necho \"$$ $1\" >> " + opened + "\nexec sleep 60\n");
-        using (var p = Process.Start(new ProcessStartInfo("chmod", "+x " + show) { UseShellExecute = false })) p.WaitForExit();
-        File.WriteAllText(Path.Combine(apps, "show.desktop"), "[Desktop Entry]\nType=Application\nName=Show\nExec=" + show + " %f\nMimeType=application/pdf;\n");
-        File.WriteAllText(Path.Combine(apps, "mimeapps.list"), "[Default Applications]\napplication/pdf=show.desktop\n");
+        string opened = PdfProgram(60);
         string data = Environment.GetEnvironmentVariable("XDG_DATA_HOME");
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(dir, "Data"));
         try
@@ -175,6 +182,36 @@ public sealed class CMultiViewerJobs : IDisposable
             Click(viewer, "m_btnNext");
             AssertColor("Teal", Shown(viewer));
             Get<Process>(viewer, "m_pProcess").Kill();
+        }
+        finally { Environment.SetEnvironmentVariable("XDG_DATA_HOME", data); }
+    }
+
+    [Fact]
+    public void OpensTheNextPdfOnceTheUserClosedTheLastOrTheListWasResetAndShowsAFailedStart()
+    {
+        string opened = PdfProgram(1);
+        string data = Environment.GetEnvironmentVariable("XDG_DATA_HOME");
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(dir, "Data"));
+        try
+        {
+            string first = Path.Combine(dir, "Invoice.pdf"), second = Path.Combine(dir, "Order.pdf");
+            File.WriteAllText(first, "%PDF-1.4\n%%EOF\n");
+            File.WriteAllText(second, "%PDF-1.4\n%%EOF\n");
+            var viewer = (CMultiViewer)Open(first, second);
+            Assert.True(Get<Process>(viewer, "m_pProcess").WaitForExit(10000));   // the user closed it
+            Click(viewer, "m_btnOpenDoc");
+            Assert.True(Get<Process>(viewer, "m_pProcess").WaitForExit(10000));
+            Click(viewer, "m_btnNext");
+            viewer.ResetFileList();
+            viewer.AddFile(first);
+            viewer.AddFile(second);
+            Click(viewer, "m_btnFirst");
+            for (int i = 0; i < 50 && File.ReadAllLines(opened).Length < 4; i++) System.Threading.Thread.Sleep(100);
+            Assert.Equal(new[] { first, first, second, first }, File.ReadAllLines(opened).Select(l => l.Substring(l.IndexOf(' ') + 1)));
+            PdfProgram(1, Path.Combine(dir, "uninstalled"));
+            Click(viewer, "m_btnNext");
+            Assert.True(Get<Label>(viewer, "m_Text2").Visible);
+            Assert.Equal("Can not open file.", Get<Label>(viewer, "m_Text2").Text);
         }
         finally { Environment.SetEnvironmentVariable("XDG_DATA_HOME", data); }
     }
