@@ -826,7 +826,7 @@ namespace PrintEngine
 						break;
 				}
 
-                microsoftMailDestinationOptions.MailToList = "Dummy@mail.com";
+                microsoftMailDestinationOptions.MailToList = m_strMailToList ?? "Dummy@mail.com";
 
                 // Change the format To MailTo no matter its current setting.
                 mailExportOptions.ExportDestinationType = ExportDestinationType.MicrosoftMail;

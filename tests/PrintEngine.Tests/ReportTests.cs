@@ -173,6 +173,17 @@ public unsafe class ReportTests : IDisposable
     }
 
     [Fact]
+    public void ExportMailsToTheListSet()
+    {
+        var cr = Opened();
+        cr.SetMailToList("accounts@example.com");
+        string mail = Path.Combine(Path.GetTempPath(), "CrystalMail", "accounts@example.com.txt");
+        if (File.Exists(mail)) File.Delete(mail);
+        Assert.True(cr.ExportToPDF("", false, true));
+        Assert.StartsWith("Format: PortableDocFormat\n", File.ReadAllText(mail));
+    }
+
+    [Fact]
     public void ExportToHTMLWritesIntoTheFolder()
     {
         var cr = Opened();
