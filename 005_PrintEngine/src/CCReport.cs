@@ -707,8 +707,23 @@ namespace PrintEngine
 		public void RunPrintThread()
 		{
 			// Always prints one copy of every page, whatever the copy count and page selection
-			// are.
-			m_pReportDocument.PrintToPrinter(1, false, 0, 0);
+			// are. A failure is shown as Print shows it.
+			try
+			{
+				m_pReportDocument.PrintToPrinter(1, false, 0, 0);
+			}
+			catch (Exception ex)
+			{
+				m_bError = true;
+				if (null != ex.InnerException)
+				{
+					MessageBox.Show(string.Format("{0}\n{1}", ex.Message, ex.InnerException.Message), "Print Error", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+				}
+				else
+				{
+					MessageBox.Show(ex.Message, "Print Error", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+				}
+			}
 		}
 
 

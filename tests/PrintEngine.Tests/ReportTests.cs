@@ -158,6 +158,22 @@ public unsafe class ReportTests : IDisposable
     }
 
     [Fact]
+    public void AFailedPrintOnTheThreadIsShownAndLeavesTheProgramRunning()
+    {
+        var cr = Opened();
+        cr.SetPrinterName("ReportTestsOffline");
+        string offline = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "CrystalSpool", "ReportTestsOffline.prn")).FullName;   // the printer takes nothing
+        Assert.True(cr.PrintByThread());
+        Form box = null;
+        for (int i = 0; i < 400 && box == null; i++, Thread.Sleep(50))
+            box = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Text == "Print Error");
+        Assert.NotNull(box);
+        box.BeginInvoke(new Action(box.Close));
+        Directory.Delete(offline);
+        Assert.True(cr.GetError());
+    }
+
+    [Fact]
     public void ExportWritesToDiskAndToMail()
     {
         var cr = Opened();
