@@ -112,6 +112,14 @@ public class EInvoicingTests
     }
 
     [Fact]
+    public void AReferenceBlockWithoutItsOwnReaderKeepsTheInvoiceNumber()
+    {
+        string xml = File.ReadAllText(Path.Combine(Samples, "invoice.xml")).Replace("<cac:AdditionalDocumentReference>",
+            "<cac:ContractDocumentReference><cbc:ID>C-7</cbc:ID></cac:ContractDocumentReference><cac:AdditionalDocumentReference>");
+        Assert.Equal("2026-0042", Read(new MemoryStream(System.Text.Encoding.UTF8.GetBytes(xml))).EInvoicingHeader.JrnlDocumentID);
+    }
+
+    [Fact]
     public void ReadsACreditNote()
     {
         EInvoicingParameters p = Read(Sample("creditnote.xml"));

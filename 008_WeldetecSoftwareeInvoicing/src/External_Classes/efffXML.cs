@@ -410,11 +410,11 @@ namespace Weldetec.Software.eInvoicing.External_Classes
 
                                 break;
                             }
-                            if (sElement.Equals("id"))
+                            if (sElement.Equals("id") && reader.Depth == 2)
                             {
-                                // Only the document's own top-level ID gets here. IDs inside
-                                // reference, party and line blocks are consumed by their own
-                                // readers.
+                                // Only the document's own top-level ID is taken: its text sits
+                                // at depth 2, under the root. IDs inside blocks, with or without
+                                // a reader of their own, are deeper.
                                 _eInvoiceParam.EInvoicingHeader.JrnlDocumentID = reader.Value;
                                 break;
                             }
