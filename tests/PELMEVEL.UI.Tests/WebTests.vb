@@ -246,6 +246,14 @@ Public Class WebTests
         Assert.False(Menu().Authorize("nowhere", session))
     End Sub
 
+    ' A comment among the sites is passed over; the sites around it are read.
+    <Fact>
+    Public Sub ConfigurationReadsTheSitesAroundAComment()
+        Dim file = Path.GetTempFileName()
+        IO.File.WriteAllText(file, "<pelmevel><sites><!-- home --><site name=""home"" redir=""Default.aspx"" /></sites></pelmevel>")
+        Assert.Equal("Default.aspx", New PELMEVELConfiguration(file).Sites("home"))
+    End Sub
+
     ' The last page of a paged table counts the rows it shows; a value holding markup characters is shown as text.
     <Fact>
     Public Sub TableRendererCountsTheLastPageAndShowsMarkupCharactersAsText()

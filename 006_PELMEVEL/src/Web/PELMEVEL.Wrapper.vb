@@ -168,12 +168,15 @@ Namespace Web
     End Sub
 
     ''' <summary>
-    ''' Every child of the sites element must have name and redir attributes, otherwise a
-    ''' PELMEVELConfigException is thrown. A repeated name adds a second value under the same key.
+    ''' Every element child of the sites element must have name and redir attributes, otherwise a
+    ''' PELMEVELConfigException is thrown; comments and text are skipped. A repeated name adds a
+    ''' second value under the same key.
     ''' </summary>
     Private Sub LoadSites(ByVal node As XmlNode)
 
       For Each xmlNodeSite As XmlNode In node
+
+        If xmlNodeSite.NodeType <> XmlNodeType.Element Then Continue For
 
         If xmlNodeSite.Attributes(Common.Constants.XML.Element.Site.Name) Is Nothing Then
           Throw New PELMEVELConfigException(Msg.PELMEVELConfigException_NoName)
