@@ -24,6 +24,7 @@ namespace Talsatro.Software.ProSCAN
         private MyDataTable dtSeparators = new MyDataTable();
         private DataRow drRow;
         private int m_iAccountingYearsSelected;
+        private bool m_bCallerProfile;
 
         private List<string> m_sScanList = new List<string>();
         private ExtendedProperty _opDuplexEnabled = new ExtendedProperty();
@@ -135,8 +136,9 @@ namespace Talsatro.Software.ProSCAN
             try
             {
                 // The caller's profile object is edited in place and the same reference is
-                // returned.
+                // returned. The form opens on its values, not on the defaults and the preset.
                 m_ScanProfile = scScanProfile;
+                m_bCallerProfile = true;
                 if (Global_Class.m_iWinOwner != null)
                     this.ShowDialog(Global_Class.m_iWinOwner);
                 else
@@ -414,10 +416,10 @@ namespace Talsatro.Software.ProSCAN
                 // Defaults are applied first and the registry preset is loaded after them, so any
                 // saved value overrides the default. If the two calls are swapped, saved choices
                 // are lost.
-                FillDefaultScanProfile();
+                if (!m_bCallerProfile) FillDefaultScanProfile();
                 // The same profile fields were already set in ShowWindowAsDialog. These two calls
-                // replace those values when the form loads.
-                m_ScanProfile.LoadPresetFromRegistry();                 // Load preset
+                // replace those values when the form loads; a profile the caller passed is kept.
+                if (!m_bCallerProfile) m_ScanProfile.LoadPresetFromRegistry();                 // Load preset
                 //---------------------
                 /* Loading    Screen */
                 //---------------------
