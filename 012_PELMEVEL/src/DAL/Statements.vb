@@ -136,11 +136,9 @@ Namespace DAL
 		'''     related to the same top level table.</remarks>
 		Public Function ExecuteDataSet() As DataSet
 			SyncLock GetType(ConnectionBase)
-				Dim ds As New DataSet
 				Connection.CommandTimeout = mCmd.CommandTimeout
-				' The dataset receives the one table that ExecuteDataTable returns.
-				ds.Tables.Add(Connection.ExecuteDataTable(mCmd))
-				Return ds
+				' The dataset receives a table for each result set.
+				Return Connection.ExecuteDataSet(mCmd)
 			End SyncLock
 		End Function
 
