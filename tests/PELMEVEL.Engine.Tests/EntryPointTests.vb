@@ -67,6 +67,24 @@ Public Class EntryPointTests
         Assert.Equal("2024-0117", sOut.Split(ChrW(10)).First(Function(l) l.StartsWith("Zone Number = ")).Substring(14).Trim())
     End Sub
 
+    ' A two-page invoice with a firm template whose table has a column: each page maps the column from the template, so
+    ' the template's column keeps its place and width for every page (and the next invoice).
+    <Fact>
+    Public Sub FirmTemplateColumnIsMappedFromTheTemplateOnEachPage()
+        Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()
+        Dim sPage As String = String.Join(vbLf, s_Invoice)
+        Dim firm As New PELMEVEL.InvoiceLib.OcrFirmInfo With {.m_bHasTemplate = True, .TemplateXmlStream =
+            "<ocrtemplate><documentproperties><docname>Bakkerij</docname><docrefpoints>&#0;TestTemplate;1|Rectangle|100;20;410;300</docrefpoints></documentproperties>" &
+            "<ocrtableregions><ocrtableregion><ocrregionproperties><name>Lines</name><active>1</active></ocrregionproperties>" &
+            "<ocrregionlocation><x>100</x><y>200</y><w>400</w><h>60</h><pagenumber>0</pagenumber></ocrregionlocation><ocrcolumnregions><ocrcolumnregion>" &
+            "<ocrregionproperties><name>Quantity</name><active>1</active></ocrregionproperties>" &
+            "<ocrregionlocation><x>300</x><y>200</y><w>60</w><h>60</h><pagenumber>0</pagenumber></ocrregionlocation>" &
+            "<ocrfield><name>Quantity</name><type>1</type><datatype>1</datatype></ocrfield></ocrcolumnregion></ocrcolumnregions></ocrtableregion></ocrtableregions></ocrtemplate>"}
+        engine.ProcessInvoiceImageTemplate(engine.CreateTxtDigitalDocument(sPage & vbFormFeed & sPage), firm, "invoice.tif", "1", True, False)
+        Dim column As PELMEVEL.TemplateManagement.OcrTemplateColumnRegion = engine.Document.TableRegions(0).ColumnRegions(0)
+        Assert.Equal({300, 60}, {column.RegionLocation.X, column.RegionLocation.Width})
+    End Sub
+
     <Fact>
     Public Sub SupplierIsAnsweredFromTheHostsFirmTable()
         Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()

@@ -362,11 +362,6 @@ ByVal bUseSFS As Boolean _
                                 If tableRegion.ColumnRegions.Count > 0 Then
                                     For Each tableColumnRegion As OcrTemplateColumnRegion In tableRegion.ColumnRegions
 
-                                        ' This overwrites the template's own column region in
-                                        ' place. The next page therefore starts from the values
-                                        ' computed for this page, not from the template values.
-                                        tableColumnRegion.RegionLocation.X = CInt((tableColumnRegion.RegionLocation.X - rcPageContentTemplateDoc.X) * xDiff) - iMinXOffset + rcPageContentTestDocContent.X
-                                        tableColumnRegion.RegionLocation.Width = CInt(tableColumnRegion.RegionLocation.Width * xDiff)
                                         ' Columns take the page table rectangle's Y and Height, so
                                         ' that rectangle must be assigned first.
                                         tableColumnRegion.RegionLocation.Y = oEngPage.RecognizedTableRectangle.Y
@@ -395,8 +390,10 @@ ByVal bUseSFS As Boolean _
                                         End Select
 
                                         Dim rectCol As New Rectangle
-                                        rectCol.X = tableColumnRegion.RegionLocation.X
-                                        rectCol.Width = tableColumnRegion.RegionLocation.Width
+                                        ' X and Width are mapped from the template's own column
+                                        ' region, which is left as it is for the next page.
+                                        rectCol.X = CInt((tableColumnRegion.RegionLocation.X - rcPageContentTemplateDoc.X) * xDiff) - iMinXOffset + rcPageContentTestDocContent.X
+                                        rectCol.Width = CInt(tableColumnRegion.RegionLocation.Width * xDiff)
                                         rectCol.Y = tableColumnRegion.RegionLocation.Y
                                         rectCol.Height = tableColumnRegion.RegionLocation.Height
                                         oTableColumn.ResultRectangle = rectCol
