@@ -85,6 +85,15 @@ Public Class EntryPointTests
         Assert.Equal({300, 60}, {column.RegionLocation.X, column.RegionLocation.Width})
     End Sub
 
+    ' An invoice of a standard scan whose firm template file lies in the enhanced-scan folder: the standard one is looked for.
+    <Fact>
+    Public Sub FirmTemplateFileOfTheOtherScanTypeIsTakenFromTheStandardFolder()
+        Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()
+        Dim firm As New PELMEVEL.InvoiceLib.OcrFirmInfo With {.m_bHasTemplate = True, .TemplateXmlFile = "/Templates/Enhanced/Bakkerij.xml"}
+        engine.ProcessInvoiceImageTemplate(engine.CreateTxtDigitalDocument(String.Join(vbLf, s_Invoice)), firm, "invoice.tif", "1", True, False)
+        Assert.Equal("/templates/standard/bakkerij.xml", firm.TemplateXmlFile)
+    End Sub
+
     <Fact>
     Public Sub SupplierIsAnsweredFromTheHostsFirmTable()
         Dim engine As PELMEVEL.Lib.OcrEngine = InvoiceTests.NewEngine()

@@ -207,11 +207,11 @@ ByVal bUseSFS As Boolean _
                     ' lower-cased.
                     If (obFirm.TemplateXmlFile <> "") AndAlso (sTemplateFile = "") Then
                         If oScanType = OcrDocumentScanType.Enhanced Then
-                            If obFirm.TemplateXmlFile.ToLower.IndexOf(EnhancedScanDirectory) <> -1 Then
+                            If obFirm.TemplateXmlFile.ToLower.IndexOf(StandardScanDirectory) <> -1 Then
                                 obFirm.TemplateXmlFile = obFirm.TemplateXmlFile.ToLower.Replace(StandardScanDirectory, FiltervrijeScanDirectory)
                             End If
                         Else
-                            If obFirm.TemplateXmlFile.ToLower.IndexOf(StandardScanDirectory) <> -1 Then
+                            If obFirm.TemplateXmlFile.ToLower.IndexOf(EnhancedScanDirectory) <> -1 Then
                                 obFirm.TemplateXmlFile = obFirm.TemplateXmlFile.ToLower.Replace(EnhancedScanDirectory, StandardScanDirectory)
                             End If
                         End If
