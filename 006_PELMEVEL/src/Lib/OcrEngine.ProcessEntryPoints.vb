@@ -182,8 +182,9 @@ Partial Public NotInheritable Class OcrEngine
             End If
 
             obPages = MyBase.CreateFRDigitalDocument(OcrTextType.Unknown, 9216, sImagePath)
-            ' An empty page collection is treated as a blank page and returns False.
-            If Not obPages Is Nothing AndAlso obPages.Count = 0 Then
+            ' No pages (an unreadable image) or an empty page collection (a blank page) returns
+            ' False.
+            If obPages Is Nothing OrElse obPages.Count = 0 Then
                 _dispose(sImagePath, False)
                 Trace.WriteLine("OCR Engine Initialization failed (blank page)")
                 Return bRes
