@@ -285,7 +285,7 @@ Partial Public NotInheritable Class OcrEngine
                 ' Checks for vertical lines
                 ' -------------------------
                 Dim iV As Integer = 0
-                While iV < (arrVert.Count - 1)
+                While iV < arrVert.Count
 
                     ' serialize vert line
                     sLineFreeVert = (CType(arrVert(iV), Rectangle)).X.ToString() & ";" & _
