@@ -145,7 +145,13 @@ namespace Host
                 // saving: the template's properties from the panel, the template file, its group and document in the catalogue
                 doc.TemplateDocumentProperties.Group.Name = groupName;
                 doc.TemplateDocumentProperties.Document.Name = docName;
-                updateProperties(doc); // reference points and image size come from the engine, whose licence check refuses
+                // reference points and image size come from the engine, whose licence check refuses: the panel's message box
+                // says so, and the user reads it and clicks it away
+                var answer = new Timer { Interval = 200 };
+                answer.Tick += (s2, e2) => { foreach (var box in Application.OpenForms.Cast<Form>().Where(f => f != form).ToList()) { Console.WriteLine("message: " + box.Text); box.Close(); } };
+                answer.Start();
+                updateProperties(doc);
+                answer.Stop();
                 doc.SaveToFile(output);
                 templates.AddTemplateDocument(groupName, doc);
                 var ocrDoc = new OcrDocument { Name = docName, GroupName = groupName, TemplateFilePath = output, DocumentImagePath = image };

@@ -25,6 +25,21 @@ Public Class TemplateTrainerTests
         Assert.Equal(template, catalogue.SelectSingleNode("ocrtemplate/group[name='invoice']/documents/document[name='acme']/templatefile").InnerText)
     End Sub
 
+    ' The reference points cannot be calculated (the engine's licence check refuses): the panel says so.
+    <Theory>
+    <InlineData("invoice")>
+    <InlineData("document")>
+    Public Sub FailedReferencePointsAreReported(ByVal sKind As String)
+        Dim dir = Path.Combine(Path.GetTempPath(), "ui-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim image = Path.Combine(dir, "page.png")
+        Using bmp As New Bitmap(800, 600)
+            bmp.Save(image, Imaging.ImageFormat.Png)
+        End Using
+        Dim output = HostRun.Run("engtrain", """" & image & """", sKind, """" & Path.Combine(dir, "t.xml") & """", "0")
+        Assert.Contains("message: FailedToCoordinates", output)
+    End Sub
+
     <Fact>
     Public Sub ColumnMarkedPastTheTableEdgesEndsInsideTheTable()
         ' The table and column as the canvas's Add column makes them: a selection running past the table's right and bottom.

@@ -579,10 +579,10 @@ Public Class TemplatePanel
             Dim sCoordinates As String = ""
             Dim ObjOcrEngine As OcrEngine = New OcrEngine(OcrLibGlobals.g_sLicenseKey, _OcrEngineType)
             Try
-                ' Any error while loading the engine, computing the points or opening the image is
-                ' swallowed. Assignments that already ran stay in place, so an image that fails to
-                ' open leaves the old ReferencePoints unchanged. The total and keyword settings
-                ' below are still written.
+                ' Any error while loading the engine, computing the points or opening the image
+                ' shows the same message as a False result. Assignments that already ran stay in
+                ' place, so an image that fails to open leaves the old ReferencePoints unchanged.
+                ' The total and keyword settings below are still written.
                 Try ' Calc ReferencePoints
                     ObjOcrEngine.LoadEngine()
 
@@ -604,6 +604,9 @@ Public Class TemplatePanel
 
                     obCurTemplateDocument.TemplateDocumentProperties.ReferencePoints = sCoordinates
                 Catch
+                    Dim errArgs As New ShowMessageEventArgs("FailedToCoordinates", "")
+                    OnClickShowMessagePanel(errArgs)
+                    MessageBox.Show(errArgs.Message, errArgs.MessageTitle)
                 End Try
             Finally
                 ' This runs in the Finally, so the engine is unloaded and disposed even when

@@ -729,10 +729,10 @@ Partial Public Class TemplatePanelDoc
                     OnClickShowMessagePanel(msgArgs)
                     MessageBox.Show(msgArgs.Message, msgArgs.MessageTitle)
                 End If
-                ' Any exception from loading the engine, calculating or opening the image is
-                ' swallowed by the empty Catch. Properties not yet assigned when it happens keep
-                ' their previous values. For example, if the file cannot be opened, width, height
-                ' and reference points all stay as they were.
+                ' Any exception from loading the engine, calculating or opening the image shows
+                ' the same message as a False result. Properties not yet assigned when it happens
+                ' keep their previous values. For example, if the file cannot be opened, width,
+                ' height and reference points all stay as they were.
                 Dim obImage As System.Drawing.Image = System.Drawing.Image.FromFile(sCurImageFilePath)
                 'We need to have the image sizes since it is important during
                 'a batch run to match templates to images. Without images being the same size
@@ -747,6 +747,9 @@ Partial Public Class TemplatePanelDoc
 
                 obCurTemplateDocument.TemplateDocumentProperties.ReferencePoints = sReferencePoints
             Catch
+                Dim msgArgs As ShowMessageEventArgs = New ShowMessageEventArgs("FailedToCoordinates", "")
+                OnClickShowMessagePanel(msgArgs)
+                MessageBox.Show(msgArgs.Message, msgArgs.MessageTitle)
             Finally
                 ' Runs whether or not loading or calculating succeeded, so the engine is always
                 ' unloaded and disposed once per call.
