@@ -103,6 +103,25 @@ Public Class ChartTests
         Return New Bitmap(stream)
     End Function
 
+    ''' <summary>The endpoint markers of a 3D XY line in colours of their own are seen at every point, not filled over by
+    ''' the line's band.</summary>
+    <Fact>
+    Public Sub XYLine3DMarkersShowOverTheBand()
+        Dim chart As New XYLineChart3D("")
+        chart.LineAttributes.ColorType = ColorType.RandomColors
+        chart.LineAttributes.MarkerColorsSameAsLine = False
+        Using picture = Draw(chart, 10, 20, 30, 40, 50)
+            Dim markers = CType(GetType(LineAttributes).GetField("m_arrMarkerColors", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart.LineAttributes), ColorCollection)
+            Dim marker = markers(0).Color.ToArgb(), count = 0
+            For x = 0 To picture.Width - 1
+                For y = 0 To picture.Height - 1
+                    If picture.GetPixel(x, y).ToArgb() = marker Then count += 1
+                Next
+            Next
+            Assert.True(count > 5 * 30, count & " pixels in the markers' colour")
+        End Using
+    End Sub
+
     ''' <summary>A circular gradient in a rectangle away from the origin is lightest at its ellipse's centre and even about
     ''' it, for whole and fractional bounds.</summary>
     <Theory>

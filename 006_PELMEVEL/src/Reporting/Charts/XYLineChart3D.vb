@@ -98,9 +98,10 @@ Namespace Reporting.Charts
     End Sub
 
     ''' <summary>
-    ''' Projects each series to pixels and draws markers and value labels point by point. Only then
-    ''' does it fill the surface, so the surface is painted over any part of a marker or label it
-    ''' covers, and each later series is painted over earlier ones.
+    ''' Projects each series to pixels and draws value labels point by point. Only then does it fill
+    ''' the surface, so the surface is painted over any part of a label it covers, and each later
+    ''' series is painted over earlier ones. The markers are collected on the way and filled over
+    ''' their series' surface.
     ''' </summary>
     Friend Overrides Sub _RenderData()
 
@@ -117,7 +118,7 @@ Namespace Reporting.Charts
       rectMarker = New RectangleF()
       rectMarker.Height = Me.LineAttributes.MarkerAttributes.Size
       rectMarker.Width = Me.LineAttributes.MarkerAttributes.Size
-      markerPath = New Drawing2D.GraphicsPath()
+      markerPath = New Drawing2D.GraphicsPath(Drawing2D.FillMode.Winding)
 
       For iIndex As Integer = 0 To iSeriesCount - 1
 
@@ -162,15 +163,13 @@ Namespace Reporting.Charts
             ptsCurve2(iCtr).Y = ptsCurve1(iCtr).Y - Me.m_fLineThickness
 
             If Me.LineAttributes.DrawEndpointMarkers Then
-              Using markerBrush As New SolidBrush(clrMarker)
-                ' The marker is centred at (x + t/2, y - t/2), midway between the front and back
-                ' edges. The value label below is anchored at the same midpoint.
-                rectMarker.X = ptsCurve1(iCtr).X - _
-                  (Me.LineAttributes.MarkerAttributes.Size / 2) + (Me.m_fLineThickness / 2)
-                rectMarker.Y = ptsCurve1(iCtr).Y - _
-                  (Me.LineAttributes.MarkerAttributes.Size + Me.m_fLineThickness) / 2
-                g_obGraphics.FillEllipse(markerBrush, rectMarker)
-              End Using
+              ' The marker is centred at (x + t/2, y - t/2), midway between the front and back
+              ' edges. The value label below is anchored at the same midpoint.
+              rectMarker.X = ptsCurve1(iCtr).X - _
+                (Me.LineAttributes.MarkerAttributes.Size / 2) + (Me.m_fLineThickness / 2)
+              rectMarker.Y = ptsCurve1(iCtr).Y - _
+                (Me.LineAttributes.MarkerAttributes.Size + Me.m_fLineThickness) / 2
+              markerPath.AddEllipse(rectMarker)
             End If
 
             If Me.DataValueText.Draw Then
@@ -184,6 +183,11 @@ Namespace Reporting.Charts
         Next
 
         DrawSurface(ptsCurve1, ptsCurve2, clrLineSeries)
+        Using markerBrush As New SolidBrush(clrMarker)
+          g_obGraphics.FillPath(markerBrush, markerPath)
+        End Using
+        markerPath.Reset()
+        markerPath.FillMode = Drawing2D.FillMode.Winding
 
       Next
       markerPath.Dispose()
