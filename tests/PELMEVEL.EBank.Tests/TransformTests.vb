@@ -59,6 +59,18 @@ Public Class TransformTests
         Assert.Equal({"D", "123456789", "C", "P1234"}, root.NameValueTypes.SelectMany(Function(r) r.NameValueTypes).Select(Function(p) p.Value).ToArray())
     End Sub
 
+    ''' <summary>The part of a value from its separator: with the separator included the deletion starts at it, the
+    ''' characters before it are kept.</summary>
+    <Theory>
+    <InlineData(True, -1, "1234")>
+    <InlineData(True, 3, "1234CD")>
+    Public Sub PartOfStringDeletedAtTheSeparator(ByVal include As Boolean, ByVal length As Integer, ByVal expected As String)
+        Dim root = Records({"reference", "1234/ABCD"})
+        Dim deleter As New Deleters.DeletePartOfString With {.NVPName = "reference", .DeleterSeperator = "/"c, .IncludeSeperatorInDelete = include, .LengthToDelete = length}
+        deleter.Process(root)
+        Assert.Equal(expected, Value(root, "reference"))
+    End Sub
+
     <Fact>
     Public Sub ShortAccountNumbersGetTheGiroPrefix()
         Dim root = Records({"account", "1234567"}, {"account", "0123456789"}, {"account", "12"})

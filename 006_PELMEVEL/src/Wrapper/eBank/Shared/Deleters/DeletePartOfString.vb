@@ -76,10 +76,10 @@ Namespace Wrapper.eBank.Shared.Deleters
                         If Me.IncludeSeperatorInDelete Then
                             'remove the seperator and length characters
                             If Me.LengthToDelete > 0 Then
-                                col.Value = col.Value.Remove(index - 1, Me.LengthToDelete)
+                                col.Value = col.Value.Remove(index, Me.LengthToDelete)
                             Else
                                 'remove the seperator and everything to the right
-                                col.Value = col.Value.Remove(index - 1)
+                                col.Value = col.Value.Remove(index)
                             End If
                         Else
                             'remove the length characters
