@@ -60,10 +60,12 @@ Public Class TransformTests
     End Sub
 
     ''' <summary>The part of a value from its separator: with the separator included the deletion starts at it, the
-    ''' characters before it are kept.</summary>
+    ''' characters before it are kept; without, it starts after it and the separator stays.</summary>
     <Theory>
     <InlineData(True, -1, "1234")>
     <InlineData(True, 3, "1234CD")>
+    <InlineData(False, -1, "1234/")>
+    <InlineData(False, 3, "1234/D")>
     Public Sub PartOfStringDeletedAtTheSeparator(ByVal include As Boolean, ByVal length As Integer, ByVal expected As String)
         Dim root = Records({"reference", "1234/ABCD"})
         Dim deleter As New Deleters.DeletePartOfString With {.NVPName = "reference", .DeleterSeperator = "/"c, .IncludeSeperatorInDelete = include, .LengthToDelete = length}

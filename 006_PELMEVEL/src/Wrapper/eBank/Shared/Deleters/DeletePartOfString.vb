@@ -84,10 +84,10 @@ Namespace Wrapper.eBank.Shared.Deleters
                         Else
                             'remove the length characters
                             If Me.LengthToDelete > 0 Then
-                                col.Value = col.Value.Remove(index, Me.LengthToDelete)
+                                col.Value = col.Value.Remove(index + 1, Me.LengthToDelete)
                             Else
-                                'remove the seperator and everything to the right
-                                col.Value = col.Value.Remove(index)
+                                'remove everything to the right of the seperator
+                                col.Value = col.Value.Substring(0, index + 1)
                             End If
                         End If
                     End If
