@@ -196,18 +196,18 @@ Namespace Wages
 						colValues(secondColumn) = sLNCCode
 						colValues(firstColumn) = colValues(firstColumn).Replace(sLNCCode, "")
 					Else
-						' A third column that is Nothing or shorter than four characters throws
-						' here. Unlike the branch below, this branch leaves the code in the third
+						' A third column that is Nothing throws here; a shorter one is taken whole.
+						' Unlike the branch below, this branch leaves the code in the third
 						' column.
 						sLNCCode = colValues(thirdColumn).Trim
 						sLNCCode = sLNCCode.TrimStart
-						sLNCCode = sLNCCode.Substring(0, 4)
+						sLNCCode = sLNCCode.Substring(0, Math.Min(4, sLNCCode.Length))
                         colValues(secondColumn) = sLNCCode
                     End If
 				Else
 					sLNCCode = colValues(thirdColumn).Trim
 					sLNCCode = sLNCCode.TrimStart
-					sLNCCode = sLNCCode.Substring(0, 4)
+					sLNCCode = sLNCCode.Substring(0, Math.Min(4, sLNCCode.Length))
 					colValues(secondColumn) = sLNCCode
 					colValues(thirdColumn) = colValues(thirdColumn).Trim.Replace(sLNCCode, "")
 				End If
@@ -247,8 +247,8 @@ Namespace Wages
                     Dim nbrStr As String = colValues(nbrPos)
                     If Not nbrStr Is Nothing AndAlso nbrStr <> "" Then
                         nbrStr = nbrStr.Trim()
-                        ' Shorter than four characters throws here, and that drops the line.
-                        nbrValue = nbrStr.Substring(0, 4)
+                        ' A value shorter than four characters is taken whole.
+                        nbrValue = nbrStr.Substring(0, Math.Min(4, nbrStr.Length))
                         If nbrStr.Length > 4 Then
                             colValues(nbrPos) = nbrStr.Substring(5)
                         Else
@@ -275,10 +275,10 @@ Namespace Wages
                 ' For an unknown code, the new number comes from the line itself. The event below
                 ' compares OldNumber with ᙵ.ᥲᙄ.
                 wageFields.OldNumber = ᙵ.ᥤᙄ
-                wageFields.NewNumber = colValues(documentUtil.GetColumnPosition(code & ᙵ.ᥦᙄ, wagesKeyword.ColumnMapping)).Trim
+                wageFields.NewNumber = (colValues(documentUtil.GetColumnPosition(code & ᙵ.ᥦᙄ, wagesKeyword.ColumnMapping)) & "").Trim
                 wageFields.OldDescription = ᙵ.ᥨᙄ
             End If
-            wageFields.NewDescription = colValues(documentUtil.GetColumnPosition(code & ᙵ.ᥪᙄ, wagesKeyword.ColumnMapping)).Trim
+            wageFields.NewDescription = (colValues(documentUtil.GetColumnPosition(code & ᙵ.ᥪᙄ, wagesKeyword.ColumnMapping)) & "").Trim
 
             'A ADPWageFields object will be create for each transaction on the wages page. 
             'Populate the ADPWageFields.Amount attribute with the column Debet amount value
