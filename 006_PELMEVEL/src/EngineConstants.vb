@@ -660,14 +660,15 @@ Friend Enum ResultFieldType
     TableDump = 1
 End Enum
 
+' Column names of a template's result table, as the template run looks them up (QuantityCol, PriceCol, SumCol, VATCol).
 Friend NotInheritable Class ResultTableColumnSpec
-    Friend Const ProductId As String = "ProductId"
-    Friend Const ProductDescription As String = "ProductDescription"
-    Friend Const ProductQuantity As String = "ProductQuantity"
-    Friend Const ProductPrice As String = "ProductPrice"
-    Friend Const ProductVat As String = "ProductVat"
-    Friend Const ProductSum As String = "ProductSum"
-    Friend Const ProductVatPercentage As String = "ProductVatPercentage"
+    Friend Const ProductId As String = "ProductIdCol"
+    Friend Const ProductDescription As String = "DescriptionCol"
+    Friend Const ProductQuantity As String = "QuantityCol"
+    Friend Const ProductPrice As String = "PriceCol"
+    Friend Const ProductVat As String = "VATCol"
+    Friend Const ProductSum As String = "SumCol"
+    Friend Const ProductVatPercentage As String = "VATPercentageCol"
 End Class
 
 Friend Enum ResultTableRowType

@@ -76,14 +76,21 @@ Public Class EntryPointTests
         Dim firm As New PELMEVEL.InvoiceLib.OcrFirmInfo With {.m_bHasTemplate = True, .TemplateXmlStream =
             "<ocrtemplate><documentproperties><docname>Bakkerij</docname><docrefpoints>&#0;TestTemplate;1|Rectangle|100;20;410;300</docrefpoints></documentproperties>" &
             "<ocrtableregions><ocrtableregion><ocrregionproperties><name>Lines</name><active>1</active></ocrregionproperties>" &
-            "<ocrregionlocation><x>100</x><y>200</y><w>400</w><h>60</h><pagenumber>0</pagenumber></ocrregionlocation><ocrcolumnregions><ocrcolumnregion>" &
-            "<ocrregionproperties><name>Quantity</name><active>1</active></ocrregionproperties>" &
-            "<ocrregionlocation><x>300</x><y>200</y><w>60</w><h>60</h><pagenumber>0</pagenumber></ocrregionlocation>" &
-            "<ocrfield><name>Quantity</name><type>1</type><datatype>1</datatype></ocrfield></ocrcolumnregion></ocrcolumnregions></ocrtableregion></ocrtableregions></ocrtemplate>"}
-        engine.ProcessInvoiceImageTemplate(engine.CreateTxtDigitalDocument(sPage & vbFormFeed & sPage), firm, "invoice.tif", "1", True, False)
+            "<ocrregionlocation><x>100</x><y>200</y><w>400</w><h>60</h><pagenumber>0</pagenumber></ocrregionlocation><ocrcolumnregions>" &
+            TemplateColumn("Quantity", 300) & TemplateColumn("Price", 360) & TemplateColumn("Sum", 420) &
+            "</ocrcolumnregions></ocrtableregion></ocrtableregions></ocrtemplate>"}
+        Dim results = engine.ProcessInvoiceImageTemplate(engine.CreateTxtDigitalDocument(sPage & vbFormFeed & sPage), firm, "invoice.tif", "1", True, False)
         Dim column As PELMEVEL.TemplateManagement.OcrTemplateColumnRegion = engine.Document.TableRegions(0).ColumnRegions(0)
         Assert.Equal({300, 60}, {column.RegionLocation.X, column.RegionLocation.Width})
+        ' each page's table, with its quantity, price and sum columns, is in the results, the column at the same place
+        Assert.Equal(2, results.Tables.Count)
+        Assert.Equal(results.Tables(0).Columns.Find("QuantityCol").ResultRectangle.X, results.Tables(1).Columns.Find("QuantityCol").ResultRectangle.X)
     End Sub
+
+    Private Shared Function TemplateColumn(sName As String, iX As Integer) As String
+        Return "<ocrcolumnregion><ocrregionproperties><name>" & sName & "</name><active>1</active></ocrregionproperties><ocrregionlocation><x>" & iX &
+            "</x><y>200</y><w>60</w><h>60</h><pagenumber>0</pagenumber></ocrregionlocation><ocrfield><name>" & sName & "</name><type>1</type><datatype>1</datatype></ocrfield></ocrcolumnregion>"
+    End Function
 
     ' An invoice of a standard scan whose firm template file lies in the enhanced-scan folder: the standard one is looked for.
     <Fact>
