@@ -17,8 +17,14 @@ using Xunit;
 public sealed class CMultiViewerJobs : IDisposable
 {
     readonly string dir = Path.Combine(Path.GetTempPath(), "PViewer-" + Guid.NewGuid().ToString("N"));
+    readonly string data = Environment.GetEnvironmentVariable("XDG_DATA_HOME");
     public CMultiViewerJobs() { Directory.CreateDirectory(dir); }
-    public void Dispose() { foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) f.Dispose(); Directory.Delete(dir, true); }
+    public void Dispose()
+    {
+        foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) f.Dispose();
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", data);
+        Directory.Delete(dir, true);
+    }
 
     /// <summary>A picture made by ImageMagick, one frame per colour (several only for TIFF and GIF).</summary>
     string Picture(string name, params string[] colors)
@@ -142,8 +148,8 @@ public sealed class CMultiViewerJobs : IDisposable
         Assert.Equal(screen, box.CurrentZoomValue);
     }
 
-    /// <summary>The desktop's program for PDFs, made for the test: it writes down what it is given and shows it for the
-    /// given seconds; PROGRAM names another one instead.</summary>
+    /// <summary>The desktop's program for PDFs, made for the test (the desktop's data folder points at it until the test
+    /// ends): it writes down what it is given and shows it for the given seconds; PROGRAM names another one instead.</summary>
     string PdfProgram(int seconds, string program = null)
     {
         string apps = Path.Combine(dir, "Data", "applications"), show = Path.Combine(dir, "show"), opened = Path.Combine(dir, "opened.txt");
@@ -152,6 +158,7 @@ public sealed class CMultiViewerJobs : IDisposable
         using (var p = Process.Start(new ProcessStartInfo("chmod", "+x " + show) { UseShellExecute = false })) p.WaitForExit();
         File.WriteAllText(Path.Combine(apps, "show.desktop"), "[Desktop Entry]\nType=Application\nName=Show\nExec=" + (program ?? show) + " %f\nMimeType=application/pdf;\n");
         File.WriteAllText(Path.Combine(apps, "mimeapps.list"), "[Default Applications]\napplication/pdf=show.desktop\n");
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(dir, "Data"));
         return opened;
     }
 
@@ -159,61 +166,49 @@ public sealed class CMultiViewerJobs : IDisposable
     public void HandsPdfsToTheDesktopsProgramForThemOneAtATime()
     {
         string opened = PdfProgram(60);
-        string data = Environment.GetEnvironmentVariable("XDG_DATA_HOME");
-        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(dir, "Data"));
-        try
+        string first = Path.Combine(dir, "Invoice.PDF"), second = Path.Combine(dir, "Order.pdf");
+        File.WriteAllText(first, "%PDF-1.4\n%%EOF\n");
+        File.WriteAllText(second, "%PDF-1.4\n%%EOF\n");
+        var viewer = Open(first, second, Picture("Scan.JPG", "teal"));
+        Func<int, string[]> shown = n =>
         {
-            string first = Path.Combine(dir, "Invoice.PDF"), second = Path.Combine(dir, "Order.pdf");
-            File.WriteAllText(first, "%PDF-1.4\n%%EOF\n");
-            File.WriteAllText(second, "%PDF-1.4\n%%EOF\n");
-            var viewer = Open(first, second, Picture("Scan.JPG", "teal"));
-            Func<int, string[]> shown = n =>
-            {
-                for (int i = 0; i < 50 && (!File.Exists(opened) || File.ReadAllLines(opened).Length < n); i++) System.Threading.Thread.Sleep(100);
-                return File.ReadAllLines(opened).Select(l => l.Substring(l.IndexOf(' ') + 1)).ToArray();
-            };
-            Assert.Equal(new[] { first }, shown(1));
-            Assert.False(Box(viewer).Visible);
-            string showing = "/proc/" + File.ReadAllLines(opened)[0].Split(' ')[0];
-            Click(viewer, "m_btnNext");
-            Assert.Equal(new[] { first, second }, shown(2));
-            for (int i = 0; i < 50 && Directory.Exists(showing); i++) System.Threading.Thread.Sleep(100);
-            Assert.False(Directory.Exists(showing), "the first PDF is still shown");
-            Click(viewer, "m_btnNext");
-            AssertColor("Teal", Shown(viewer));
-            Get<Process>(viewer, "m_pProcess").Kill();
-        }
-        finally { Environment.SetEnvironmentVariable("XDG_DATA_HOME", data); }
+            for (int i = 0; i < 50 && (!File.Exists(opened) || File.ReadAllLines(opened).Length < n); i++) System.Threading.Thread.Sleep(100);
+            return File.ReadAllLines(opened).Select(l => l.Substring(l.IndexOf(' ') + 1)).ToArray();
+        };
+        Assert.Equal(new[] { first }, shown(1));
+        Assert.False(Box(viewer).Visible);
+        string showing = "/proc/" + File.ReadAllLines(opened)[0].Split(' ')[0];
+        Click(viewer, "m_btnNext");
+        Assert.Equal(new[] { first, second }, shown(2));
+        for (int i = 0; i < 50 && Directory.Exists(showing); i++) System.Threading.Thread.Sleep(100);
+        Assert.False(Directory.Exists(showing), "the first PDF is still shown");
+        Click(viewer, "m_btnNext");
+        AssertColor("Teal", Shown(viewer));
+        Get<Process>(viewer, "m_pProcess").Kill();
     }
 
     [Fact]
     public void OpensTheNextPdfOnceTheUserClosedTheLastOrTheListWasResetAndShowsAFailedStart()
     {
         string opened = PdfProgram(1);
-        string data = Environment.GetEnvironmentVariable("XDG_DATA_HOME");
-        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(dir, "Data"));
-        try
-        {
-            string first = Path.Combine(dir, "Invoice.pdf"), second = Path.Combine(dir, "Order.pdf");
-            File.WriteAllText(first, "%PDF-1.4\n%%EOF\n");
-            File.WriteAllText(second, "%PDF-1.4\n%%EOF\n");
-            var viewer = (CMultiViewer)Open(first, second);
-            Assert.True(Get<Process>(viewer, "m_pProcess").WaitForExit(10000));   // the user closed it
-            Click(viewer, "m_btnOpenDoc");
-            Assert.True(Get<Process>(viewer, "m_pProcess").WaitForExit(10000));
-            Click(viewer, "m_btnNext");
-            viewer.ResetFileList();
-            viewer.AddFile(first);
-            viewer.AddFile(second);
-            Click(viewer, "m_btnFirst");
-            for (int i = 0; i < 50 && File.ReadAllLines(opened).Length < 4; i++) System.Threading.Thread.Sleep(100);
-            Assert.Equal(new[] { first, first, second, first }, File.ReadAllLines(opened).Select(l => l.Substring(l.IndexOf(' ') + 1)));
-            PdfProgram(1, Path.Combine(dir, "uninstalled"));
-            Click(viewer, "m_btnNext");
-            Assert.True(Get<Label>(viewer, "m_Text2").Visible);
-            Assert.Equal("Can not open file.", Get<Label>(viewer, "m_Text2").Text);
-        }
-        finally { Environment.SetEnvironmentVariable("XDG_DATA_HOME", data); }
+        string first = Path.Combine(dir, "Invoice.pdf"), second = Path.Combine(dir, "Order.pdf");
+        File.WriteAllText(first, "%PDF-1.4\n%%EOF\n");
+        File.WriteAllText(second, "%PDF-1.4\n%%EOF\n");
+        var viewer = (CMultiViewer)Open(first, second);
+        Assert.True(Get<Process>(viewer, "m_pProcess").WaitForExit(10000));   // the user closed it
+        Click(viewer, "m_btnOpenDoc");
+        Assert.True(Get<Process>(viewer, "m_pProcess").WaitForExit(10000));
+        Click(viewer, "m_btnNext");
+        viewer.ResetFileList();
+        viewer.AddFile(first);
+        viewer.AddFile(second);
+        Click(viewer, "m_btnFirst");
+        for (int i = 0; i < 50 && File.ReadAllLines(opened).Length < 4; i++) System.Threading.Thread.Sleep(100);
+        Assert.Equal(new[] { first, first, second, first }, File.ReadAllLines(opened).Select(l => l.Substring(l.IndexOf(' ') + 1)));
+        PdfProgram(1, Path.Combine(dir, "uninstalled"));
+        Click(viewer, "m_btnNext");
+        Assert.True(Get<Label>(viewer, "m_Text2").Visible);
+        Assert.Equal("Can not open file.", Get<Label>(viewer, "m_Text2").Text);
     }
 
     const string Key = @"Software\Talsatro\Software 3.0\Settings\MultiViewer\";
