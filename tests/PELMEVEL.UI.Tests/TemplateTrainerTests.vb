@@ -18,6 +18,7 @@ Public Class TemplateTrainerTests
         End Using
         Dim output = HostRun.Run("engtrain", """" & image & """", "invoice", """" & template & """", "0")
         Assert.Contains("field marked: Invoice number {X=300,Y=60,Width=180,Height=30}", output)
+        Assert.Contains("message: FailedToCoordinates", output)   ' the reference points need the engine, whose licence check refuses
         Assert.Contains("panel: Templates(invoice(acme)); Fields(Invoice number) Tables(Lines(Article no.)) Images", output)
         Assert.Contains("fields InvoiceNumber Text {X=300,Y=60,Width=180,Height=30}; tables Lines {X=40,Y=200,Width=480,Height=200} columns ArticleNumber Text {X=400,Y=210,Width=100,Height=180}", output)
         Dim catalogue As New Xml.XmlDocument()
@@ -25,18 +26,16 @@ Public Class TemplateTrainerTests
         Assert.Equal(template, catalogue.SelectSingleNode("ocrtemplate/group[name='invoice']/documents/document[name='acme']/templatefile").InnerText)
     End Sub
 
-    ' The reference points cannot be calculated (the engine's licence check refuses): the panel says so.
-    <Theory>
-    <InlineData("invoice")>
-    <InlineData("document")>
-    Public Sub FailedReferencePointsAreReported(ByVal sKind As String)
+    ' The reference points cannot be calculated (the engine's licence check refuses): the document panel says so too.
+    <Fact>
+    Public Sub FailedReferencePointsAreReported()
         Dim dir = Path.Combine(Path.GetTempPath(), "ui-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         Dim image = Path.Combine(dir, "page.png")
         Using bmp As New Bitmap(800, 600)
             bmp.Save(image, Imaging.ImageFormat.Png)
         End Using
-        Dim output = HostRun.Run("engtrain", """" & image & """", sKind, """" & Path.Combine(dir, "t.xml") & """", "0")
+        Dim output = HostRun.Run("engtrain", """" & image & """", "document", """" & Path.Combine(dir, "t.xml") & """", "0")
         Assert.Contains("message: FailedToCoordinates", output)
     End Sub
 
