@@ -90,11 +90,11 @@ Public Class BarcodeSplitTests
         Assert.Equal(4, Directory.GetFiles(sOut).Length)
     End Sub
 
-    ' Without a separator each page is written as a TIFF document.
+    ' Without a separator each page is written as a TIFF document, a scan named without an extension too.
     <Fact>
     Public Sub NoSeparatorWritesEachPageAsATiff()
         Dim files As New Specialized.StringCollection
-        files.AddRange({MakePage("a.tif", "Letter one"), MakePage("b.tif", "Letter two")})
+        files.AddRange({MakePage("a.tif", "Letter one"), MakePage("b", "Letter two")})
         Directory.CreateDirectory(Path.Combine(m_sDir, "tmp"))
         Dim docs As DocFileInfoCollection = New PELMEVEL.DocumentLib.DocumentScanning("ANY-KEY").ProcessImages(files, Path.Combine(m_sDir, "tmp"), Path.Combine(m_sDir, "out"), PELMEVEL.DocumentLib.DocumentScanning.SeperatorType.None)
         Assert.Equal(2, docs.Count)

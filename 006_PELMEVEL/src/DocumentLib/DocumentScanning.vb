@@ -78,10 +78,8 @@ Namespace DocumentLib
                 Trace.WriteLine("Start processing image :" & sOriginImageFile)
 
                 sImageFileFromPDF = sOriginImageFile
-                ' A name without a dot gives -1 here and Substring throws. This is outside the
-                ' Try, so it ends the whole call.
-                iPos = sOriginImageFile.LastIndexOf(".")
-                Dim strExt As String = sOriginImageFile.Substring(iPos, sOriginImageFile.Length - iPos)
+                ' A name without an extension gives an empty extension and is read as an image.
+                Dim strExt As String = IO.Path.GetExtension(sOriginImageFile)
                 Try
                     If strExt.ToLower = ".pdf" Then
                         Trace.WriteLine("Start switch PDF to TIF")
