@@ -197,7 +197,8 @@ Partial Public NotInheritable Class OcrEngine
         For Q As Integer = 0 To obPages.Count - 1
 
             Dim obPage As OcrEngineDocumentPage = obPages(Q)
-            If obPage Is Nothing Then
+            ' A page without lines (a blank page) has no content to measure and fails the same way.
+            If obPage Is Nothing OrElse obPage.Lines.Count = 0 Then
                 _dispose(sImagePath, False)
                 Trace.WriteLine("OCR Engine Initialization failed")
                 Return bRes
