@@ -304,7 +304,8 @@ Partial Public NotInheritable Class OcrEngine
                 ' Checks for horizontal lines
                 ' ---------------------------
                 Dim iH As Integer = 0
-                While iH < (arrHorz.Count - 1)
+                ' With no horizontal line the list holds one empty rectangle, which is not written.
+                While iH < arrHorz.Count AndAlso Not CType(arrHorz(iH), Rectangle).IsEmpty
 
                     ' serialize horz line
                     sLineFreeHorz = (CType(arrHorz(iH), Rectangle)).X.ToString() & ";" & _
