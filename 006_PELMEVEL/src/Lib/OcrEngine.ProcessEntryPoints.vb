@@ -525,6 +525,7 @@ Partial Public NotInheritable Class OcrEngine
                     iDoc_Id = Convert.ToInt32(oList(0))
                     fiTemplate = New OcrFirmInfo
                     fiTemplate.ID = oList(1)
+                    Integer.TryParse(oList(1), iFirm_ID)
                     fiTemplate.TemplateXmlFile = oList(2)
                     fiTemplate.m_bHasTemplate = True
                     fiTemplate.m_bProcessLines = iFirm_ID = 1
