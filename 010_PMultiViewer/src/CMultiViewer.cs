@@ -398,6 +398,7 @@ namespace PMultiViewer
             this.Controls.Add(this.m_btnShowExternalDoc);
             this.Name = "CMultiViewer";
             this.ShowIcon = false;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
             this.Text = "CMultiViewer";            
             this.toolStrip1.ResumeLayout(false);
             this.toolStrip1.PerformLayout();
@@ -694,8 +695,10 @@ namespace PMultiViewer
             m_Text1.Text = "";
             m_Text2.Text = "";
 
-            //update current status about this picture.
+            //update current status about this picture; the window keeps where the user put it.
+            Rectangle rcBounds = Bounds;
             LoadRegistryValue();
+            Bounds = rcBounds;
 
             // LoadRegistryValue runs just above, before this call, so its zoom branch still sees
             // the type of the previously shown file. GetFileType also sets m_nFileType as a side

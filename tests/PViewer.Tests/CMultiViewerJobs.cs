@@ -226,8 +226,11 @@ public sealed class CMultiViewerJobs : IDisposable
             Assert.Equal(40, key.GetValue("XValue"));
             Assert.Equal(500, key.GetValue("YSizeValue"));
         }
-        var again = Open(Picture("c.bmp", "orange"));
+        var again = Open(Picture("c.bmp", "orange"), Picture("d.bmp", "red"));
         Assert.Equal(new Rectangle(40, 50, 700, 500), again.Bounds);
+        again.Bounds = new Rectangle(60, 70, 650, 450);
+        Click(again, "m_btnNext");
+        Assert.Equal(new Rectangle(60, 70, 650, 450), again.Bounds);
     }
 
     [Fact]
