@@ -67,7 +67,6 @@ Namespace DocumentLib
 
             Dim iCounter As Integer = 0
             Dim iTotalPagesinfile As Integer = 0
-            Dim iPos As Integer = 0
             For inCount As Integer = 0 To sImageFiles.Count - 1
                 Dim sOriginImageFile As String = sImageFiles(inCount)
                 Dim sImageFileFromPDF As String
